@@ -1,0 +1,61 @@
+Partial Class HomePageForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ExportToHandheldToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ReportFilterToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RefreshAllToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents ExportTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents ExportLinePanel As System.Windows.Forms.Panel
+    Friend WithEvents SplashPanel As System.Windows.Forms.Panel
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EmailSettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ManageUploadsLocationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SoftwareUpdateSettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplashPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents SplashLinePanel As System.Windows.Forms.Panel
+    Friend WithEvents SplashTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents SplashTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents SynchPictureBoxFalse As System.Windows.Forms.PictureBox
+    Friend WithEvents SynchHandheldToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SynchTabletPanel As System.Windows.Forms.Panel
+    Friend WithEvents SynchTabletPictureBoxFalse As System.Windows.Forms.PictureBox
+    Friend WithEvents SynchTabletSuccessPanel As System.Windows.Forms.Panel
+    Friend WithEvents SynchTabletFailureLabel As System.Windows.Forms.Label
+    Friend WithEvents SynchTabletSuccessLabel As System.Windows.Forms.Label
+    Friend WithEvents SynchTabletToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ImportFromTabletToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportToTabletToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SynchTabletLinePanel As System.Windows.Forms.Panel
+    Friend WithEvents SynchTabletTitlePanel As System.Windows.Forms.Panel
+    Friend WithEvents SynchTabletTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents SynchPictureBoxTrue As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents WinformsMap1 As ThinkGeo.MapSuite.DesktopEdition.WinformsMap
+    Friend WithEvents ZoomExtentsToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MapSuccessPanel As System.Windows.Forms.Panel
+    Friend WithEvents MapFailureLabel As System.Windows.Forms.Label
+    Friend WithEvents MapSuccessLabel As System.Windows.Forms.Label
+    Friend WithEvents MapTooltipLabel As System.Windows.Forms.Label
+    Friend WithEvents MapFilterToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents RefreshAllMapToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents SynchTabletPictureBoxTrue As System.Windows.Forms.PictureBox
+    Friend WithEvents LocationPanel As System.Windows.Forms.Panel
+    Friend WithEvents LocationsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents FishBoardToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PrintToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImportClientsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportFileBrowser As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents IPAddressPanel As System.Windows.Forms.Panel
+    Friend WithEvents IPAddressLabel As System.Windows.Forms.Label
+    Friend WithEvents ZoomInToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ZoomOutToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SubReportToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents FishBoardFilterPanel As System.Windows.Forms.Panel
+    Friend WithEvents FishBoardFilterLinePanel As System.Windows.Forms.Panel
+    Friend WithEvents FromDateLabel As System.Windows.Forms.Label
+    Friend WithEvents FromDateTimePicker As System.Windows.Forms.DateTimePicker
+
+End Class

@@ -1,0 +1,128 @@
+Public Class UpdateForm
+
+    ''' <summary>
+    ''' Version string that names both the remote file requested and the local .zip written.
+    ''' </summary>
+    Private m_VersionNumber As String
+#Region "Ctor"
+    Sub New(ByVal VersionNumber As String)
+        InitializeComponent()
+        Me.m_VersionNumber = VersionNumber
+    End Sub
+
+#End Region
+    Private UpdateBroker As New SoftwareUpdateBroker()
+    ''' <summary>
+    ''' Field initializers run during construction, before the constructor body, so the update
+    ''' record is read when the form is created.
+    ''' </summary>
+    Private UpdateURL As String = UpdateBroker.GetRecord.UpdateURL
+
+#Region "Event Handlers"
+    Private Sub UpdateToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpdateToolStripButton.Click
+        Dim objSoftwareUpdateBroker As New SoftwareUpdateBroker()
+        Dim objSoftwareUpdate As SoftwareUpdate = objSoftwareUpdateBroker.GetRecord()
+
+        Dim filereader As System.IO.StreamReader = Nothing
+        Dim objRequest As Net.HttpWebRequest = Nothing
+        Dim objReply As Net.HttpWebResponse = Nothing
+        Dim objFtpStream As System.IO.Stream = Nothing
+        Dim outFile As System.IO.StreamWriter = Nothing
+        Dim demoFile As System.IO.FileStream = Nothing
+
+
+
+        Dim objVersionBroker As New VersionBroker()
+        Dim objVersion As Version = objVersionBroker.GetRecord()
+
+        Dim bufferSize As Integer = 1024
+        ' A VB array bound is inclusive, so this holds 1025 bytes; each read asks for at most
+        ' 1024.
+        Dim buffer(bufferSize) As Byte
+
+        Dim readCount As Integer = 0
+        Dim contentLength As Int64 = 0
+
+        ' Finally always hides the bar and closes the form, including when the folder dialog is
+        ' cancelled.
+        ProgressBar.Visible = True
+        Me.FolderBrowserDialog1.Description = "Select a folder for the download"
+        Me.FolderBrowserDialog1.RootFolder = Environment.SpecialFolder.Desktop
+        Me.FolderBrowserDialog1.SelectedPath = My.Computer.FileSystem.SpecialDirectories.Desktop
+        Try
+            If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                DownloadLabel.Visible = True
+                DownloadAvailableLabel.Visible = False
+                DescriptionRichTextBox.Visible = False
+                UpdateToolStripButton.Enabled = False
+                ' The download runs on the UI thread, so this repaints the labels before the
+                ' blocking read starts.
+                Me.Refresh()
+                ' Request address is the stored base URL, a slash, then the version string.
+                objRequest = Net.WebRequest.Create(objSoftwareUpdate.UpdateURL + "/" + m_VersionNumber)
+                objReply = objRequest.GetResponse()
+                contentLength = objReply.ContentLength
+                objFtpStream = objReply.GetResponseStream()
+                filereader = New System.IO.StreamReader(objFtpStream)
+                If Not IsNothing(filereader) Then
+                    ' The second argument is the FileStream buffer size in bytes.
+                    demoFile = System.IO.File.Create(FolderBrowserDialog1.SelectedPath + "\" + m_VersionNumber + ".zip", 2)
+                    readCount = objFtpStream.Read(buffer, 0, bufferSize)
+                    While readCount > 0
+                        demoFile.Write(buffer, 0, readCount)
+                        readCount = objFtpStream.Read(buffer, 0, bufferSize)
+                        ' ContentLength is -1 when the server sends no length; the bar then stays
+                        ' put. Example: 512 KB written of 2 MB gives 25.
+                        If contentLength > 0 Then
+                            Me.ProgressBar.Value = Math.Min(100, CInt((demoFile.Length / contentLength) * 100))
+                        End If
+                    End While
+                    objFtpStream.Flush()
+                    demoFile.Flush()
+                End If
+            End If
+        Catch ex As Exception
+            ' Only the message is logged, and the user sees a generic text with empty details.
+            LogManager.LogException(ex.Message)
+            Globals.MessageForm.Message = "Error downloading the update"
+            Globals.MessageForm.Details = ""
+            Globals.MessageForm.Icon = System.Drawing.SystemIcons.Error
+            Globals.MessageForm.ShowDialog(Me)
+        Finally
+            If Not IsNothing(objFtpStream) Then
+                objFtpStream.Close()
+            End If
+            If Not IsNothing(outFile) Then
+                outFile.Close()
+            End If
+            If Not IsNothing(demoFile) Then
+                demoFile.Close()
+            End If
+            If Not IsNothing(objReply) Then
+                objReply.Close()
+            End If
+            If Not IsNothing(filereader) Then
+                filereader.Close()
+            End If
+            objFtpStream = Nothing
+            outFile = Nothing
+            demoFile = Nothing
+            filereader = Nothing
+            objRequest = Nothing
+            objReply = Nothing
+            Me.ProgressBar.Value = 100
+            ' Blocks the UI thread for one second so the full bar is seen before the form closes.
+            System.Threading.Thread.Sleep(1000)
+            Me.ProgressBar.Visible = False
+            Me.Close()
+        End Try
+
+    End Sub
+
+    Private Sub UpdateForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.DownloadLabel.Visible = False
+        Me.DownloadAvailableLabel.Visible = True
+        Me.DescriptionRichTextBox.Visible = True
+    End Sub
+#End Region
+End Class
