@@ -70,7 +70,7 @@ Public Class AdiposeBroker
     End Function
 
     Public Function GetCrestLookupCode() As CREST.API.Code.CrestLookupCodes Implements CRESTManager.SyncableObject.GetCrestLookupCode
-        Return Code.CrestLookupCodes.Adiposes
+        Return Code.CrestLookupCodes.Adipose
     End Function
 
     Public Function GetErrorMessages() As String Implements CRESTManager.SyncableObject.GetErrorMessages
@@ -93,7 +93,7 @@ Public Class AdiposeBroker
         Try
             ' On failure the previous m_Adiposes is kept and the message is stored for
             ' GetErrorMessages.
-            m_Adiposes = CrestRC.GetLookupCodes(Of CrestRemoteService.AdiposeCodeDTO)(Code.CrestLookupCodes.Adiposes, LastUpdated, False, False)
+            m_Adiposes = CrestRC.GetLookupCodes(Of CrestRemoteService.AdiposeCodeDTO)(Code.CrestLookupCodes.Adipose, LastUpdated, False, False)
             Return True
         Catch ex As Exception
             m_ErrorMessage = ex.Message

@@ -589,7 +589,7 @@ Public Class AreaBroker
     End Function
 
     Public Function GetCrestLookupCode() As CREST.API.Code.CrestLookupCodes Implements CRESTManager.SyncableObject.GetCrestLookupCode
-        Return CrestLookupCodes.StandardArea
+        Return CrestLookupCodes.StandardAreas
     End Function
 
     Public Function GetErrorMessages() As String Implements CRESTManager.SyncableObject.GetErrorMessages
@@ -625,7 +625,7 @@ Public Class AreaBroker
             ' Get lookups
             ' Note: CREST has a lastupdate > date(1970) for all areas, so there is currently
             '   no benefit of filtering lastupdate for areas.
-            m_StandardAreas = CrestRC.GetLookupCodes(Of CREST.API.CrestRemoteService.StandardAreaCodeDTO)(CrestLookupCodes.StandardArea, Nothing, False, False)
+            m_StandardAreas = CrestRC.GetLookupCodes(Of CREST.API.CrestRemoteService.StandardAreaCodeDTO)(CrestLookupCodes.StandardAreas, Nothing, False, False)
 
             Dim i As Integer
             For i = 0 To m_StandardAreas.Length - 1

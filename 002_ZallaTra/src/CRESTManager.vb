@@ -70,7 +70,7 @@ Public Class CRESTManager
         Dim iPartyId As Integer = -9999
         Dim PartyBroker As PartyBroker = New PartyBroker()
         Try
-            iPartyId = CrestRC.CreateParty(Lodge.LodgeName, CrestPartyType.Fishery, CrestPartyRole.Individual)
+            iPartyId = CrestRC.CreateParty(Lodge.LodgeName, CrestPartyType.Organization, CrestPartyRole.Lodge)
             PartyBroker.InsertPartyUpdateLodge(Lodge.LodgeName, iPartyId, Date.Now)
         Catch ex As CREST.API.Code.Exceptions.DuplicatePartyException
             PartyBroker.InsertPartyUpdateLodge(Lodge.LodgeName, ex.DuplicatePartyId, Date.Now)

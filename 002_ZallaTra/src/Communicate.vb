@@ -41,7 +41,7 @@ Public Class Communicate
         Msg.From.Name = Message.MessageFrom
 
 
-        Msg.BodyParts.Add(Message.v)
+        Msg.BodyParts.Add(Message.Message)
 
         For i As Integer = 0 To Message.Attachments.Count - 1
             Msg.Attachments.Add(New Attachment(Message.Attachments(i)))
@@ -135,7 +135,7 @@ Public Class Communicate
         Msg.From.Name = Message.MessageFrom
 
 
-        Msg.BodyParts.Add(Message.v)
+        Msg.BodyParts.Add(Message.Message)
 
 
         SMTPComponent.SMTPServers.Clear()

@@ -43,6 +43,14 @@ Partial Public Class DocksideCatchControl2012
         End If
     End Sub
 
+    Private Sub OtherCatchData_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        OtherCatchDataGridViewCellChanged()
+    End Sub
+
+    Private Sub HalibutKeptValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        OtherCatchDataGridViewCellChanged()
+    End Sub
+
     ''' <summary>
     ''' Column 0 holds the species and column 1 the count. Clearing a species deletes its row.
     ''' Choosing a species takes it out of every other row's list and puts back the species this row

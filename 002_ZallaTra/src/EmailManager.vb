@@ -70,7 +70,7 @@ Public Class EmailManager
             ' Outlook separates recipients with semicolons.
             mailItem.To = Message.MessageToEMailAddress.Replace(",", ";")
             mailItem.Subject = Message.Subject
-            mailItem.Body = Message.v
+            mailItem.Body = Message.Message
 
             For Each attachment As String In Message.Attachments
                 mailItem.Attachments.Add(attachment)
@@ -100,7 +100,7 @@ Public Class EmailManager
         Dim sLocation As String = Globals.GetThunderBirdPath()
         ' Commas separate compose fields in this argument, so commas in recipients become
         ' semicolons.
-        sURL = "-compose ""to=" & Message.MessageToEMailAddress.Replace(",", ";") & ",subject=" & Message.Subject & ",body='" & Message.v & "'"
+        sURL = "-compose ""to=" & Message.MessageToEMailAddress.Replace(",", ";") & ",subject=" & Message.Subject & ",body='" & Message.Message & "'"
         For Each attachment As String In Message.Attachments
             ' Commas in attachment paths are encoded as %2C so they are not read as field
             ' separators.

@@ -307,7 +307,7 @@ Public Class ExportControl
 
                             MessageText = Lodges.Item(0).LodgeName
 
-                            Message.v = "The attached document contains report information from " & MessageText & "."
+                            Message.Message = "The attached document contains report information from " & MessageText & "."
 
                             If Config Is Nothing Then
                                 Config = ConfigBroker.GetRecord()
@@ -504,7 +504,7 @@ Public Class ExportControl
 
                         MessageText = Lodges.Item(0).LodgeName
 
-                        Message.v = "The attached document contains import data from " & MessageText & "."
+                        Message.Message = "The attached document contains import data from " & MessageText & "."
 
                         If Config Is Nothing Then
                             Config = ConfigBroker.GetRecord()

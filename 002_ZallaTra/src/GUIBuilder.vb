@@ -10,7 +10,7 @@ Public Class GUIBuilder
     Public Shared Function GetButtonCSS(ButtonName As String, BackColor As Color, ForeColor As Color, Location As Point, Size As Size, Center As Boolean) As String
         Return GetButtonCSS(ButtonName, BackColor, ForeColor, Location, Size, Center, 16, False, False)
     End Function
-    Public Shared Function GetButtonCSS(ButtonName As String, BackColor As Color, ForeColor As Color, Location As Point, Size As Size, Center As Boolean, FontSize As Integer, Bold As Boolean, Italized As Boolean) As String
+    Public Shared Function GetButtonCSS(ButtonName As String, BackColor As Color, ForeColor As Color, Optional ByVal Location As Point = Nothing, Optional ByVal Size As Size = Nothing, Optional ByVal Center As Boolean = False, Optional ByVal FontSize As Integer = 16, Optional ByVal Bold As Boolean = False, Optional ByVal Italized As Boolean = False) As String
         Dim sb As New Text.StringBuilder("")
 
 
@@ -48,7 +48,7 @@ Public Class GUIBuilder
         Return sb.ToString
     End Function
 
-    Public Shared Function GetButtonHTML(ButtonName As String, ButtonText As String, Events As String, Optional ByVal Visible As Boolean = True, Optional ByVal Mini As Boolean = False, Optional ByVal Inline As Boolean = False, Optional ByVal AdditionalHTML As String = "") As String
+    Public Shared Function GetButtonHTML(ButtonName As String, ButtonText As String, Optional ByVal Events As String = "", Optional ByVal Visible As Boolean = True, Optional ByVal Mini As Boolean = False, Optional ByVal Inline As Boolean = False, Optional ByVal AdditionalHTML As String = "") As String
         ' Events and AdditionalHTML go into the button tag unchanged, so they must already be
         ' valid attribute text. A hidden button uses visibility rather than display, so it still
         ' takes up its space.
@@ -61,14 +61,14 @@ Public Class GUIBuilder
         Return "#" & Hex(Color.R).PadLeft(2, "0"c) & Hex(Color.G).PadLeft(2, "0"c) & Hex(Color.B).PadLeft(2, "0"c)
     End Function
 
-    Public Shared Function GetComboboxHTML(ComboboxName As String, EventStr As String, Optional ByVal Mini As Boolean = False) As String
+    Public Shared Function GetComboboxHTML(ComboboxName As String, Optional ByVal EventStr As String = "", Optional ByVal Mini As Boolean = False) As String
         ' The "_DIV" id must match the selector written by GetComboboxCSS.
         Return "<DIV ID=""" & ComboboxName & "_DIV"">" & "<SELECT " & IIf(Mini, " data-mini=""true""", "") & " ID=""" & ComboboxName & """ " & EventStr & "></SELECT>" & "</div>"
     End Function
     Public Shared Function GetTextboxHTML(TextboxName As String, EventStr As String, Visible As Boolean) As String
         Return "<DIV " & IIf(Not Visible, "style=""visibility: hidden;""", "") & " ID=""" & TextboxName & "_DIV""><INPUT TYPE=""Text"" ID=""" & TextboxName & """ " & EventStr & " ></INPUT></DIV>"
     End Function
-    Public Shared Function GetTextAreaHTML(TextAreaName As String, EventStr As String, Visible As Boolean) As String
+    Public Shared Function GetTextAreaHTML(TextAreaName As String, Optional ByVal EventStr As String = "", Optional ByVal Visible As Boolean = True) As String
         Return "<DIV " & IIf(Not Visible, "style=""visibility: hidden;""", "") & " ID=""" & TextAreaName & "_DIV""><TextArea ID=""" & TextAreaName & """ " & EventStr & "></TextArea></DIV>"
     End Function
 
@@ -76,7 +76,7 @@ Public Class GUIBuilder
     ''' <summary>
     ''' -9999 marks "no max-height" for MaxHeight.
     ''' </summary>
-    Public Shared Function GetComboboxCSS(ComboboxName As String, Location As Point, Size As Size, FontSize As Integer, Bold As Boolean, Italize As Boolean, Optional ByVal MaxHeight As Integer = -9999) As String
+    Public Shared Function GetComboboxCSS(ComboboxName As String, Location As Point, Size As Size, FontSize As Integer, Optional ByVal Bold As Boolean = False, Optional ByVal Italize As Boolean = False, Optional ByVal MaxHeight As Integer = -9999) As String
         Dim sb As New Text.StringBuilder("")
 
         With sb
@@ -216,7 +216,7 @@ Public Class GUIBuilder
     ''' <summary>
     ''' Returns several lines; callers indent only the first one.
     ''' </summary>
-    Public Shared Function GetCSSFont(FontSize As Integer, Bold As Boolean, Italized As Boolean) As String
+    Public Shared Function GetCSSFont(FontSize As Integer, Bold As Boolean, Optional ByVal Italized As Boolean = False) As String
         Dim sb As New Text.StringBuilder("")
 
         With sb

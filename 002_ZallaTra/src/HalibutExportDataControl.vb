@@ -214,7 +214,7 @@ Public Class HalibutExportDataControl
                         ExportMessage.Attachments.Add(File1)
                         LodgeName = Lodge(0).LodgeName
 
-                        ExportMessage.MessageBody = "The attached document contains halibut data from " & LodgeName & "."
+                        ExportMessage.Message = "The attached document contains halibut data from " & LodgeName & "."
 
                         If Config Is Nothing Then
                             Config = ConfigBroker.GetRecord

@@ -68,7 +68,7 @@ Partial Public Class HalibutLogbookControl
         m_FleshColorList = FleshColorBrk.GetRecords()
 
         Dim TripVesselBroker As HalibutTripInfoBroker = New HalibutTripInfoBroker()
-        m_TripVesselLogs = TripVesselBroker.GetRecords()
+        m_TripVesselLogs = TripVesselBroker.GetRecords(True)
 
 
         ' Every child control, the success panel included, is moved up by that panel's height.

@@ -134,9 +134,9 @@ Public Class HelpForm
 
             Message.MessageFrom = NameTextBox.Text.Trim
             Message.MessageFromEMailAddress = EmailTextBox.Text.Trim
-            Message.MessageBody = CommentsTextBox.Text.Trim
+            Message.Message = CommentsTextBox.Text.Trim
             If Not PhoneNoDash.IsMatch(PhoneTextBox.Text) Then
-                Message.MessageBody += vbCrLf & vbCrLf & "Contact number: " & PhoneTextBox.Text.Trim
+                Message.Message += vbCrLf & vbCrLf & "Contact number: " & PhoneTextBox.Text.Trim
             End If
 
             Dim Sent As Boolean = False

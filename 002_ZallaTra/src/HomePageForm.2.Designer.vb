@@ -9,7 +9,7 @@ Partial Class HomePageForm
     Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExitToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AboutMidaTroMediaToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutObdeToToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReportPanel As System.Windows.Forms.Panel
     Friend WithEvents ReportToolStrip As System.Windows.Forms.ToolStrip
     Friend WithEvents ReportLinePanel As System.Windows.Forms.Panel

@@ -80,7 +80,7 @@ Partial Public Class HomePageForm
         Close()
     End Sub
 
-    Private Sub AboutMidaTroMediaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles AboutMidaTroMediaToolStripMenuItem1.Click
+    Private Sub AboutMidaTroMediaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles AboutObdeToToolStripMenuItem1.Click
         Dim aboutDialog As AboutBox = New AboutBox
         aboutDialog.ShowDialog(Me)
     End Sub

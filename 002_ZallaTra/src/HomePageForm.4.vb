@@ -182,7 +182,7 @@ Partial Public Class HomePageForm
         ElseIf (Globals.CurrentReportName = "Trip Catch Report") Then
             testReport.WriteLodgeGuestReport("Trip Catch Report", Filter, StreamWriter, False)
         ElseIf (Globals.CurrentReportName = "Guest Catch Report") Then
-            testReport.WritePrivelixGuestReport("Guest Catch Report", Filter, StreamWriter, False)
+            testReport.WriteMurphysGuestReport("Guest Catch Report", Filter, StreamWriter, False)
         ElseIf (Globals.CurrentReportName = "On Water Trip Report") Then
             If Not IsPiecesReport Then
                 testReport.writeReport("On Water Trip Report", Filter, "", StreamWriter)

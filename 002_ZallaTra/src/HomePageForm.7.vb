@@ -295,7 +295,7 @@ Partial Public Class HomePageForm
                             Message.MessageFrom = ConfigBroker.GetRecord.ExportFrom
                             Message.MessageFromEMailAddress = ConfigBroker.GetRecord.ExportEmail
                             Message.Attachments.Add(FilePath & ExportName)
-                            Message.Body = "The attached document contains report information from " & LodgeCollection(0).LodgeName & "."
+                            Message.Message = "The attached document contains report information from " & LodgeCollection(0).LodgeName & "."
                             If Config Is Nothing Then
                                 Config = ConfigBroker.GetRecord
                             End If

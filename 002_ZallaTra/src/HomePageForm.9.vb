@@ -293,7 +293,7 @@ Partial Public Class HomePageForm
 
     End Sub
 
-    Private Sub SoldeVelResortsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SoldeVelResortsToolStripMenuItem.Click
+    Private Sub SoldeVelResortsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelvoNorToolStripMenuItem.Click
         ImportClients("Harbourview Lodges")
     End Sub
 
@@ -359,7 +359,7 @@ Partial Public Class HomePageForm
                     If LodgeName = "Pelnelio Fishing Lodge" Then
                         ImportResult = ExcelManager.ImportPelnelioClients(ImportFileBrowser.FileName)
                     ElseIf LodgeName = "Harbourview Lodges" Then
-                        ImportResult = ExcelManager.ImportSoldeVelClients(ImportFileBrowser.FileName)
+                        ImportResult = ExcelManager.ImportWestCoastClients(ImportFileBrowser.FileName)
                     ElseIf LodgeName = "Standard" Then
                         ImportResult = ExcelManager.ImportClients(ImportFileBrowser.FileName, ClientImportChoice.StartEndOnSheet.Checked)
                     End If

@@ -186,12 +186,11 @@ Partial Public Class HomePageForm
     Dim Fish As Fish
     Dim TripFishery As TripFishery
 #Region "Maps Management:"
-    Public Delegate Sub BringControlToFrontEventEventHandler(ByVal sender As Object)
     ''' <summary>
-    ''' This event is Private, so only code inside HomePageForm can attach handlers to it or raise
-    ''' it. RaiseEvent with no handler attached does nothing and does not throw.
+    ''' The logbook controls attach handlers to this event. RaiseEvent with no handler attached
+    ''' does nothing and does not throw.
     ''' </summary>
-    Private Event BringControlToFrontEvent As BringControlToFrontEventEventHandler
+    Public Event BringControlToFrontEvent As BringControlToFrontEventEventHandler
 
 #End Region
 

@@ -407,4 +407,13 @@ Partial Public Class MapManager
     Private Sub creelLayer_DrawingFeatures(ByVal sender As Object, ByVal e As DrawingFeaturesEventArgs) Handles creelLayer.DrawingFeatures
         Console.WriteLine("stop")
     End Sub
+
+    ''' <summary>
+    ''' Keeps the last mouse position on the map and hides the tooltip once the mouse moves on.
+    ''' </summary>
+    Private Sub winformsMap1_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+        lastMouseMove.X = e.X
+        lastMouseMove.Y = e.Y
+        m_MapTooltipLabel.Visible = False
+    End Sub
 End Class

@@ -4,6 +4,10 @@ Public Class MessageForm
     Private m_Details As String = ""
     Private m_UseBiggerOK As Boolean
 
+    Public Sub New()
+        Me.New("", "")
+    End Sub
+
     Public Sub New(ByVal Message As String, ByVal Details As String)
 
         ' This call is required by the designer.

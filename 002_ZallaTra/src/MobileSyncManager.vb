@@ -627,7 +627,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                 End If
 
                 Try
-                    RelationalBroker.ExecuteStatement(cmd)
+                    Call New RelationalBroker().ExecuteStatement(cmd)
                 Catch ex As Exception
                     LogManager.LogException(ex.Message)
 

@@ -79,7 +79,7 @@ Public Class ProgramsBroker
     End Function
 
     Public Function GetCrestLookupCode() As CREST.API.Code.CrestLookupCodes Implements CRESTManager.SyncableObject.GetCrestLookupCode
-        Return Code.CrestLookupCodes.ProgramCode
+        Return Code.CrestLookupCodes.Programs
     End Function
 
     Public Function GetLastUpdate(ByVal SelectCommand As SQLiteCommand) As Date Implements CRESTManager.SyncableObject.GetLastUpdate
@@ -94,7 +94,7 @@ Public Class ProgramsBroker
         Try
             ' Overwriting LastUpdated makes every request fetch the full code list.
             LastUpdated = Nothing 'Get all codes
-            m_Programs = CrestRC.GetLookupCodes(Of CrestRemoteService.ProgramCodeDTO)(Code.CrestLookupCodes.ProgramCode, LastUpdated, False, False)
+            m_Programs = CrestRC.GetLookupCodes(Of CrestRemoteService.ProgramCodeDTO)(Code.CrestLookupCodes.Programs, LastUpdated, False, False)
             For Each program As CrestRemoteService.ProgramCodeDTO In m_Programs
                 If program Is Nothing Then
                 ElseIf program.Projects Is Nothing Then

@@ -22,8 +22,9 @@ Public Class RelationalBroker
     End Function
     Public Shared Function GetConnection(Path As String) As SQLiteConnection
 
-        ' The path is quoted so that folders with spaces still parse.
-        Return New SQLiteConnection("Data Source= """ & Path & """;Password=YOUR_DB_PASSWORD")
+        ' The path is quoted so that folders with spaces still parse. Its folder separators are the
+        ' system's own, since the database engine opens the file itself.
+        Return New SQLiteConnection("Data Source= """ & Path.Replace("\"c, IO.Path.DirectorySeparatorChar) & """;Password=YOUR_DB_PASSWORD")
     End Function
 
     Public Function GetHandheldConnection() As SqlCeConnection

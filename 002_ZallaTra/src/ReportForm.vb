@@ -21,7 +21,7 @@ Public Class ReportForm
     ''' renaming it in GetJS as well.
     ''' </summary>
     Public Shadows Function GetCSS() As String Implements MobileFormInterface.GetCSS
-        Dim CSS As New Text.StringBuilder("")
+        Dim CSS As New StringBuilder("")
         With CSS
             .AppendLine("TD.bordertop {")
             .AppendLine("   border-top: 1px solid black;")
@@ -100,7 +100,7 @@ Public Class ReportForm
     ''' later by script.
     ''' </summary>
     Public Shadows Function GetHTML() As String Implements MobileFormInterface.GetHTML
-        Dim HTML As New Text.StringBuilder("")
+        Dim HTML As New StringBuilder("")
         With HTML
             .AppendLine("<HTML>")
             .AppendLine("<HEAD><TITLE>Trip Report</TITLE></HEAD>")
@@ -141,7 +141,7 @@ Public Class ReportForm
     ''' generated script.
     ''' </summary>
     Public Shadows Function GetJS() As String Implements MobileFormInterface.GetJS
-        Dim JS As New Text.StringBuilder()
+        Dim JS As New StringBuilder()
         With JS
             ' Entry point for the page: sets the grey background, starts the report string with
             ' the title row, then hands off to AddTripRows.

@@ -35,10 +35,10 @@ Partial Public Class ReportManager
             End If
 
             Dim TRB As TabletReportBroker = New TabletReportBroker
-            SQLDR = TRB.GetMurphysGuestReport(Filter)
+            SQLDR = TRB.GetPrivelixGuestReport(Filter)
             ' The bar only ends at Maximum if this count uses the same Filter and matches the rows
-            ' GetMurphysGuestReport returns.
-            NumberOfRows = TRB.GetMurphysGuestReportCount(Filter)
+            ' GetPrivelixGuestReport returns.
+            NumberOfRows = TRB.GetPrivelixGuestReportCount(Filter)
 
             ' Blocks input to the form while the report is built, so the trip combo box read for
             ' each sheet cannot change partway through. The Finally block re-enables the form.
@@ -189,9 +189,9 @@ Partial Public Class ReportManager
                 ' The grouping below needs them ordered by trip_date. If the dates come out of
                 ' order, a day row is written each time the date changes.
                 If Globals.CatchBy = "By Room" Then
-                    SQLDRCatch = TRB.GetMurphysGuestRoomReportCatch(SQLDR("Room Number").ToString, SQLDR("trip_name").ToString, CType(SQLDR("start_date"), Date))
+                    SQLDRCatch = TRB.GetPrivelixGuestRoomReportCatch(SQLDR("Room Number").ToString, SQLDR("trip_name").ToString, CType(SQLDR("start_date"), Date))
                 Else
-                    SQLDRCatch = TRB.GetMurphysGuestReportCatch(CInt(SQLDR("client_id")), SQLDR("trip_name").ToString, CType(SQLDR("start_date"), Date))
+                    SQLDRCatch = TRB.GetPrivelixGuestReportCatch(CInt(SQLDR("client_id")), SQLDR("trip_name").ToString, CType(SQLDR("start_date"), Date))
                 End If
 
                 GuideName = SQLDR("guide_name").ToString

@@ -11,6 +11,9 @@ Partial Public Class ReportManager
     Public PreviousPage As String = ""
     Protected m_ReportSettings As ReportSettings = Nothing
 
+    Public Sub New()
+    End Sub
+
     Public Sub New(ByVal ParentForm As HomePageForm)
         m_ParentForm = ParentForm
     End Sub

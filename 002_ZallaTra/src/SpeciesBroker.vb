@@ -789,7 +789,7 @@ Public Class SpeciesBroker
     End Function
 
     Public Function GetCrestLookupCode() As CrestLookupCodes Implements CRESTManager.SyncableObject.GetCrestLookupCode
-        Return CrestLookupCodes.MarineOrganism
+        Return CrestLookupCodes.Species
     End Function
 
     Public Function GetErrorMessages() As String Implements CRESTManager.SyncableObject.GetErrorMessages
@@ -818,7 +818,7 @@ Public Class SpeciesBroker
 
             'Marine Organisms
             LastUpdated = Nothing 'Force CREST to give us everything
-            m_Species = CrestRC.GetLookupCodes(Of SpeciesCodeDTO)(CrestLookupCodes.MarineOrganism, LastUpdated, False, False)
+            m_Species = CrestRC.GetLookupCodes(Of SpeciesCodeDTO)(CrestLookupCodes.Species, LastUpdated, False, False)
             Return True
         Catch ex As Exception
             ' The message is only set on failure, and a later success does not clear it.

@@ -10,7 +10,11 @@ Namespace My
         End Sub
 
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = My.Forms.HomePageForm
+            If My.Application.CommandLineArgs.Contains("/dockside") Then
+                Me.MainForm = New DocksideMainform
+            Else
+                Me.MainForm = My.Forms.HomePageForm
+            End If
         End Sub
     End Class
 End Namespace
