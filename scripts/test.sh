@@ -5,6 +5,8 @@ cd "$(dirname "$0")/.."
 dotnet build ZallaTra.sln -nologo -v q || exit 1
 runner="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export MONO_IOMAP=all
+# The tests write the installer's registry entries; they get a registry of their own.
+export MONO_REGISTRY_PATH=$(mktemp -d)
 passed=0; failed=0; status=0
 for dll in tests/CREST.API.Tests/bin/Debug/net48/CREST.API.Tests.dll tests/ZallaTra.Tests/bin/Debug/net48/ZallaTra.Tests.dll; do
   out=$(timeout 900 xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1) || status=1
