@@ -90,7 +90,9 @@ Partial Public Class MapManager
             System.Threading.Thread.Sleep(200)
 
             ' Layers draw in the order they are added: area fills, then coastline over them, then
-            ' labels on top.
+            ' labels on top. A later opening replaces the layers an earlier one added.
+            m_WinformsMap1.StaticOverlay.Layers.Clear()
+            m_WinformsMap1.DynamicOverlay.Layers.Clear()
             m_WinformsMap1.StaticOverlay.Layers.Add("CreelLayer", creelLayer)
             m_WinformsMap1.StaticOverlay.Layers.Add("WorldLayer", worldLayer)
             m_WinformsMap1.StaticOverlay.Layers.Add("CreelLabelLayer", creelLabelLayer)
