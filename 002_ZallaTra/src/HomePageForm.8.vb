@@ -210,6 +210,12 @@ Partial Public Class HomePageForm
         updateSettingsForm.ShowDialog(Me)
     End Sub
 
+    Private Sub CheckForSoftwareUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckForSoftwareUpdateToolStripMenuItem.Click
+        UpdateButtonClicked = True
+        UpdateManager = New UpdateManager
+        UpdateManager.UpdateSearch()
+    End Sub
+
 #End Region
 
 End Class
