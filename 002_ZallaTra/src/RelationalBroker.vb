@@ -23,8 +23,9 @@ Public Class RelationalBroker
     Public Shared Function GetConnection(Path As String) As SQLiteConnection
 
         ' The path is quoted so that folders with spaces still parse. Its folder separators are the
-        ' system's own, since the database engine opens the file itself.
-        Return New SQLiteConnection("Data Source= """ & Path.Replace("\"c, IO.Path.DirectorySeparatorChar) & """;Password=YOUR_DB_PASSWORD")
+        ' system's own, since the database engine opens the file itself. BaseSchemaName is empty so
+        ' that the command builders of the XML imports name a table alone ("INSERT INTO [client] ...").
+        Return New SQLiteConnection("Data Source= """ & Path.Replace("\"c, IO.Path.DirectorySeparatorChar) & """;BaseSchemaName=;Password=YOUR_DB_PASSWORD")
     End Function
 
     Public Function GetHandheldConnection() As SqlCeConnection

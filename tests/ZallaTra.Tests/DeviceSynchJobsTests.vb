@@ -1,0 +1,108 @@
+Imports System.Data.SqlServerCe
+
+''' <summary>
+''' Issue #11: trips exchanged with the handheld (RAPI stand-in folder), the tablet (TabletPeer over
+''' TCP) and the tablet web application (OnWaterServer), each run from the main window.
+''' </summary>
+Public Class DeviceSynchJobsTests
+    ' The RAPI stand-in's device is the folder Device under the working folder, which ProgramFolder sets.
+    Private Const DeviceDatabase As String = "Device/Program Files/Trip Reporter/Database/RecELog.sdf"
+
+    Private Shared Function StartMainWindow() As HomePageForm
+        Dialogs.Clear()
+        Dim form As New HomePageForm
+        form.Show()
+        Dim started As Boolean = False
+        Assert.True(RunUntil(Function()
+                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
+                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
+                             End Function))
+        Return form
+    End Function
+
+    ''' <summary>Clicks a button as a user would and returns the message of the dialog it opens ("" when none).</summary>
+    Private Shared Function MessageOf(ByVal form As HomePageForm, ByVal button As ToolStripItem) As String
+        Dialogs.Clear()
+        form.BeginInvoke(New Action(AddressOf button.PerformClick))
+        RunUntil(Function() Dialogs.Count > 0, 15)
+        Return String.Join("|", Dialogs)
+    End Function
+
+    ''' <summary>Runs SQL on the handheld database in the device folder through the program's handheld connection
+    ''' (Synch\RecELog.sdf), creating it from the shipped schema first when the device has none; returns the column v of what they select.</summary>
+    Private Shared Function OnDevice(ByVal folder As ProgramFolder, ByVal ParamArray statements As String()) As List(Of String)
+        Dim device As String = folder.Path & DeviceDatabase, synch As String = folder.Path & "Synch/RecELog.sdf"
+        Directory.CreateDirectory(folder.Path & "Synch")
+        Dim create As Boolean = Not File.Exists(device)
+        If create Then File.Create(synch).Dispose() Else File.Copy(device, synch, True)
+        Dim schema As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "RecELog_sdf.sql"))
+        Dim connection As SqlCeConnection = New RelationalBroker().GetHandheldConnection()
+        Dim rows As New List(Of String)
+        connection.Open()
+        For Each sql As String In If(create, {schema}.Concat(statements), statements)
+            Dim reader As SqlCeDataReader = New SqlCeCommand With {.Connection = connection, .CommandText = sql}.ExecuteReader()
+            While reader.Read()
+                rows.Add(reader("v").ToString())
+            End While
+            reader.Close()
+        Next
+        connection.Close()
+        Directory.CreateDirectory(Path.GetDirectoryName(device))
+        File.Copy(synch, device, True)
+        File.Delete(synch)
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub HandheldImportTakesTheDeviceTripsAndExportPutsTheDesktopLodgeAndGuidesOnTheDevice()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            OnDevice(folder, "INSERT INTO lodge(lodge_name) VALUES('Sunny Lodge')",
+                "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-01 07:00:00', 'Guide A', 2, 0, '2024-06-01 12:00:00')",
+                "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-02 07:00:00', 'Guide B', 3, 0, '2024-06-02 13:00:00')",
+                "INSERT INTO fish(lodge_name, device, trip_start_time, fish_id, time, species_name, released, weight) VALUES('Sunny Lodge', 'HH1', '2024-06-01 07:00:00', 1, '2024-06-01 08:00:00', 'Chinook', 0, 12.5)")
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.HandheldToolStripMenuItem2.PerformClick()
+                form.SynchHandheldToolStripButton.PerformClick()
+                form.ImportFromHandheldToolStripButton.PerformClick()
+                Assert.Equal("The data was successfully imported to the desktop", form.SynchSuccessLabel.Text)
+                Dim trips As List(Of Trip) = New TripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Dim catches As List(Of Fish) = trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).ToList()
+                Assert.Equal("Chinook 12.5", catches.Single().SpeciesName & " " & catches.Single().Weight)
+                ' The import empties the handheld's trips; the export that follows puts the lodge back.
+                Assert.Empty(OnDevice(folder, "SELECT device AS v FROM trip"))
+
+                Assert.True(New GuideBroker().InsertRecord("Guide C", "", ""))
+                form.ExportToHandheldToolStripButton.PerformClick()
+                Assert.Equal("The data was successfully exported to the handheld device", form.SynchSuccessLabel.Text)
+                Assert.Equal({"Guide A", "Guide B", "Guide C"}, OnDevice(folder, "SELECT guide_name AS v FROM guide ORDER BY guide_name"))
+                Assert.Equal({"Sunny Lodge"}, OnDevice(folder, "SELECT lodge_name AS v FROM lodge"))
+            Finally
+                form.Close()
+            End Try
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HandheldSynchIsRefusedWithoutADeviceAndWithoutALodge()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.HandheldToolStripMenuItem2.PerformClick()
+                form.SynchHandheldToolStripButton.PerformClick()
+                Assert.False(form.ImportFromHandheldToolStripButton.Enabled OrElse form.ExportToHandheldToolStripButton.Enabled)
+                Assert.True(form.SynchPictureBoxFalse.Visible)
+                OnDevice(folder)
+                form.SynchHandheldToolStripButton.PerformClick()
+                Assert.Equal("Lodge information is required before you can import from a handheld device", MessageOf(form, form.ImportFromHandheldToolStripButton))
+                Assert.Equal("Lodge information is required before you can export to a handheld device", MessageOf(form, form.ExportToHandheldToolStripButton))
+            Finally
+                form.Close()
+            End Try
+        End Using
+    End Sub
+End Class
