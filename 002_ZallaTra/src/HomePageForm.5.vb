@@ -201,6 +201,22 @@ Partial Public Class HomePageForm
     End Sub
 
     Private Sub SynchHandheldToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SynchHandheldToolStripButton.Click
+        ' With a tablet the desktop waits for it on the Mobile Config address (else the host's
+        ' first address), port portNumber, until an export or import is chosen.
+        If SelectedDevice = "Tablet" Then
+            Me.SynchTabletSuccessPanel.Visible = False
+            Me.BringControlToFront(SynchTabletPanel)
+            Me.SynchTabletPanel.Visible = True
+            If TabletSyncThread Is Nothing OrElse Not TabletSyncThread.IsAlive Then
+                Dim MobileConfig As MobileConfig = New MobileConfigBroker().GetRecord()
+                localAddr = Net.IPAddress.Parse(If(MobileConfig Is Nothing, GetIPAddress(), MobileConfig.IpAddress))
+                tcpListener = New Net.Sockets.TcpListener(localAddr, portNumber)
+                IPAddressLabel.Text = localAddr.ToString & ":" & portNumber
+                TabletSyncThread = New System.Threading.Thread(AddressOf Me.WaitForConnection)
+                TabletSyncThread.Start()
+            End If
+            Exit Sub
+        End If
         ' Hides the result of any earlier synch before the panel is shown again.
         Me.SynchSuccessPanel.Visible = False
 

@@ -115,8 +115,7 @@ Partial Public Class HomePageForm
     ''' connected and is then set to Nothing. No new listener thread is started here.
     ''' </summary>
     Private Sub LeaveTabletSync(ByVal sender As Object, ByVal e As EventArgs) Handles MapsToolStripButton.Click,
-    LodgeToolStripMenuItem.Click, GuidesToolStripMenuItem.Click, ClientsToolStripMenuItem.Click, ExportToolStripButton.Click, ReportsToolStripButton.Click,
-     SynchHandheldToolStripButton.Click
+    LodgeToolStripMenuItem.Click, GuidesToolStripMenuItem.Click, ClientsToolStripMenuItem.Click, ExportToolStripButton.Click, ReportsToolStripButton.Click
         Try
             ' This event applies to key functions in the menu.
             ' When the users leaves the export to tablet, then stop the connection.

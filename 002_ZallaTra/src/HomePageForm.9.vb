@@ -99,7 +99,7 @@ Partial Public Class HomePageForm
             GeneralToolStripMenuItem.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Handheld"
             SpeciesOtherSetupToolStripMenuItem.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Handheld"
             MapsToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Handheld" Or DirectCast(sender, ToolStripMenuItem).Text = "Mammal"
-            SynchHandheldToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Handheld"
+            SynchHandheldToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Handheld" Or DirectCast(sender, ToolStripMenuItem).Text = "Tablet"
             TabletToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Tablet"
             TripWeightToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Tablet"
             TripCatchReportToolStripButton.Visible = DirectCast(sender, ToolStripMenuItem).Text = "Tablet"

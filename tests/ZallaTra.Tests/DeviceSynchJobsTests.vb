@@ -80,6 +80,7 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal({"Guide A", "Guide B", "Guide C"}, OnDevice(folder, "SELECT guide_name AS v FROM guide ORDER BY guide_name"))
                 Assert.Equal({"Sunny Lodge"}, OnDevice(folder, "SELECT lodge_name AS v FROM lodge"))
             Finally
+                form.Timer1.Stop()
                 form.Close()
             End Try
             Assert.Empty(Dialogs)
@@ -101,6 +102,89 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("Lodge information is required before you can import from a handheld device", MessageOf(form, form.ImportFromHandheldToolStripButton))
                 Assert.Equal("Lodge information is required before you can export to a handheld device", MessageOf(form, form.ExportToHandheldToolStripButton))
             Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
+    Private Const TabletTrips As String = "<RED2>" &
+        "<tablet_trip><trip_id>501</trip_id><date_entered>2024-06-03T08:00:00</date_entered><guide_name>Guide A</guide_name><uploaded>false</uploaded><trip_date>2024-06-03T00:00:00</trip_date><period>AM</period><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_trip>" &
+        "<tablet_trip><trip_id>502</trip_id><date_entered>2024-06-03T14:00:00</date_entered><guide_name>Guide B</guide_name><uploaded>false</uploaded><trip_date>2024-06-03T00:00:00</trip_date><period>PM</period><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_trip>" &
+        "<tablet_fish><fish_id>601</fish_id><trip_id>502</trip_id><date_entered>2024-06-03T15:00:00</date_entered><client_id>7</client_id><species_name>Coho</species_name><weight>6.5</weight><kept>true</kept><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_fish></RED2>"
+
+    ''' <summary>Opens the tablet synch panel, lets the tablet stand-in connect and waits until the desktop offers the exchange.</summary>
+    Private Shared Function ConnectTablet(ByVal form As HomePageForm, ByVal tablet As TabletPeer) As Threading.Tasks.Task(Of String)
+        form.SynchHandheldToolStripButton.PerformClick()
+        Dim exchange = Threading.Tasks.Task.Run(Function() tablet.Exchange())
+        Assert.True(RunUntil(Function() form.ImportFromTabletToolStripButton.Enabled AndAlso form.ExportToTabletToolStripButton.Enabled, 20))
+        Return exchange
+    End Function
+
+    <Fact>
+    Public Sub TabletExportSendsTheChosenClientsAndImportStoresTheTabletTrips()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "8081"))
+            Dim clients As New ClientBroker
+            Assert.True(clients.InsertRecord(7, "Ann", "Angler", "T7", Today, Today, "", "", Nothing))
+            Assert.True(clients.InsertRecord(8, "Bob", "Caster", "T8", Today, Today, "", "", Nothing))
+            File.WriteAllText(folder.Path & "trip.xml", TabletTrips)
+            Dim tablet As New TabletPeer("127.0.0.1", 8000, folder.Path & "trip.xml")
+            Dim form As HomePageForm = StartMainWindow()
+            ' The client pickers of the export: every client is chosen; the staff list is empty and is cancelled.
+            Dim picker As New Timer With {.Interval = 20}
+            AddHandler picker.Tick, Sub()
+                                        For Each open As ClientOpenForm In Application.OpenForms.OfType(Of ClientOpenForm)().Where(Function(f) f.Visible).ToList()
+                                            If open.ClientListView.Items.Count = 0 Then
+                                                open.DialogResult = DialogResult.Cancel
+                                            Else
+                                                open.SelectAllToolStripButton.PerformClick()
+                                                open.SelectToolStripButton.PerformClick()
+                                            End If
+                                        Next
+                                    End Sub
+            Try
+                Dim exchange = ConnectTablet(form, tablet)
+                picker.Start()
+                form.ExportToTabletToolStripButton.PerformClick()
+                picker.Stop()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("Import Sunny Lodge|The data was successfully exported to the tablet", exchange.Result & "|" & form.SynchTabletSuccessLabel.Text)
+                Assert.Contains("<first_name>Ann</first_name>", tablet.Received)
+                Assert.Contains("<first_name>Bob</first_name>", tablet.Received)
+
+                exchange = ConnectTablet(form, tablet)
+                form.ImportFromTabletToolStripButton.PerformClick()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("Export Sunny Lodge|SUCCESSFUL|The data was successfully imported to the desktop", exchange.Result & "|" & tablet.Reply & "|" & form.SynchTabletSuccessLabel.Text)
+                Dim trips As List(Of TabletTrip) = New TabletTripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Assert.Equal("Coho 6.5", String.Join(",", New TabletFishBroker().GetRecords(502).Select(Function(f) f.SpeciesName & " " & f.Weight)))
+            Finally
+                picker.Dispose()
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabletSynchWaitsForADeviceAndRefusesAnImportWithoutALodge()
+        Using folder As New ProgramFolder
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "8081"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchHandheldToolStripButton.PerformClick()
+                RunUntil(Function() False, 4)
+                Assert.False(form.ImportFromTabletToolStripButton.Enabled OrElse form.ExportToTabletToolStripButton.Enabled)
+                Assert.Equal("127.0.0.1:8000", form.IPAddressLabel.Text)
+                Dim exchange = ConnectTablet(form, New TabletPeer("127.0.0.1", 8000, ""))
+                form.ImportFromTabletToolStripButton.PerformClick()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("|The data could not be imported to the desktop", exchange.Result & "|" & form.SynchTabletFailureLabel.Text)
+            Finally
+                form.Timer1.Stop()
                 form.Close()
             End Try
         End Using

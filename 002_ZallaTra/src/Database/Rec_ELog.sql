@@ -228,6 +228,9 @@ CREATE TABLE fish (
     scale_number INTEGER,
     flesh_color VARCHAR(16),
     otolith VARCHAR(32),
+    lodge_name VARCHAR(128),
+    device VARCHAR(64),
+    trip_start_time DATETIME,
     PRIMARY KEY (trip_id, fish_id));
 
 CREATE TABLE trip_fishery (
@@ -250,6 +253,9 @@ CREATE TABLE trip_fishery (
     start_sub_area VARCHAR(16),
     end_stat_area INTEGER,
     end_sub_area VARCHAR(16),
+    lodge_name VARCHAR(128),
+    device VARCHAR(64),
+    trip_start_time DATETIME,
     PRIMARY KEY (trip_id, fishery, start_time));
 
 CREATE TABLE mammal (
@@ -308,7 +314,8 @@ CREATE TABLE tablet_trip (
     start_time DATETIME,
     stop_time DATETIME,
     target_species VARCHAR(64),
-    export_id INTEGER);
+    export_id INTEGER,
+    device VARCHAR(64));
 
 CREATE TABLE tablet_fish (
     fish_id INTEGER PRIMARY KEY,
@@ -325,7 +332,9 @@ CREATE TABLE tablet_fish (
     weigh_type VARCHAR(16),
     guide_name VARCHAR(64),
     room_number VARCHAR(32),
-    dock_hand INTEGER);
+    dock_hand INTEGER,
+    lodge_name VARCHAR(128),
+    device VARCHAR(64));
 
 CREATE TABLE tablet_release (
     release_id INTEGER PRIMARY KEY,
@@ -338,7 +347,9 @@ CREATE TABLE tablet_release (
     guide_name VARCHAR(64),
     room_number VARCHAR(32),
     dock_hand INTEGER,
-    marked VARCHAR(16));
+    marked VARCHAR(16),
+    lodge_name VARCHAR(128),
+    device VARCHAR(64));
 
 CREATE TABLE tablet_bio_data (
     bio_data_id INTEGER PRIMARY KEY,
