@@ -602,6 +602,8 @@ Public Class MobileSyncManager : Inherits RelationalBroker
 
             Dim cmd As SQLiteCommand = Nothing
             For idx As Integer = 0 To RecordList.Count - 1
+                ' The device posts fewer fields than a record has slots; the brokers read every slot.
+                RecordList(idx) = Array.FindAll(RecordList(idx), Function(Part) Part IsNot Nothing)
 
                 ' Slot 0 is always the TYPE= field, and every array in RecordList was created
                 ' under one of the six types above. So one branch always assigns cmd.

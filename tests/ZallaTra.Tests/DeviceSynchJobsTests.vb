@@ -89,7 +89,7 @@ Public Class DeviceSynchJobsTests
     End Sub
 
     <Fact>
-    Public Sub HandheldSynchIsRefusedWithoutADeviceAndWithoutALodge()
+    Public Sub HandheldAndMobileSynchAreRefusedWithoutADeviceOrWithoutALodge()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartMainWindow()
             Try
@@ -101,6 +101,7 @@ Public Class DeviceSynchJobsTests
                 form.SynchHandheldToolStripButton.PerformClick()
                 Assert.Equal("Lodge information is required before you can import from a handheld device", MessageOf(form, form.ImportFromHandheldToolStripButton))
                 Assert.Equal("Lodge information is required before you can export to a handheld device", MessageOf(form, form.ExportToHandheldToolStripButton))
+                Assert.Equal("You have not entered a lodge.", MessageOf(form, form.SynchMobileHandheldToolStripButton))
             Finally
                 form.Timer1.Stop()
                 form.Close()
@@ -187,6 +188,55 @@ Public Class DeviceSynchJobsTests
                 form.Timer1.Stop()
                 form.Close()
             End Try
+        End Using
+    End Sub
+
+    ''' <summary>Sends one request to the running OnWaterServer as the tablet's browser would, pumping the window meanwhile.</summary>
+    Private Shared Function Browse(ByVal page As String, Optional ByVal form As String = Nothing) As String
+        Dim request = Threading.Tasks.Task.Run(Function()
+                                                    For attempt As Integer = 1 To 100 ' while the server starts
+                                                        Try
+                                                            Using web As New Net.WebClient
+                                                                If form Is Nothing Then Return web.DownloadString("http://127.0.0.1:18081/" & page)
+                                                                web.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
+                                                                Return web.UploadString("http://127.0.0.1:18081/" & page, form)
+                                                            End Using
+                                                        Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.ConnectFailure
+                                                            Threading.Thread.Sleep(200)
+                                                        End Try
+                                                    Next
+                                                    Return ""
+                                                End Function)
+        Assert.True(RunUntil(Function() request.IsCompleted, 30))
+        Return request.Result
+    End Function
+
+    <Fact>
+    Public Sub MobileSyncServesTheTabletApplicationAndStoresTheTripsItSendsBack()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "18081"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchMobileHandheldToolStripButton.PerformClick()
+                Dim sync As SyncMobileControl = form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single()
+                Assert.Equal("Application Link: 127.0.0.1:18081", sync.AppLinkLabel.Text)
+                sync.SyncToolStripButton.PerformClick()
+                Assert.Contains("Splash", Browse("index.html"))
+                Assert.Contains("function SyncBackData(", Browse("sync.js"))
+                ' What SyncBackData posts: two trips, then the catch of the first, as jQuery encodes them.
+                Dim trip As String = "type=Trip&lodge_name=Sunny+Lodge&device=Tab1&trip_start_time=2024-06-0{0}+07%3A00%3A00&guide_name=Guide+{1}&total_anglers=2&uploaded=false&trip_end_time=2024-06-0{0}+12%3A00%3A00&name=&location_name="
+                Dim reply As String = Browse("sync.php", String.Format(trip, 4, "A") & "&" & String.Format(trip, 5, "B") &
+                    "&type=Fish&trip_start_time=2024-06-04+07%3A00%3A00&device=Tab1&lodge_name=Sunny+Lodge&fish_id=1&latitude=&longitude=&time=2024-06-04+08%3A00%3A00&hart_code=&species_name=Chinook&released=false&marked=&weight=9.5&length=&girth=&preditor=&pieces=&pounds=&dna_sample=&condition_of_fish=&traps=&fish_type=&soak=&location_name=")
+                Assert.Contains("<result>true</result>", reply)
+                Dim trips As List(Of Trip) = New TripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+            Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
 End Class
