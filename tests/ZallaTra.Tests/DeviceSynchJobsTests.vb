@@ -1,0 +1,242 @@
+Imports System.Data.SqlServerCe
+
+''' <summary>
+''' Issue #11: trips exchanged with the handheld (RAPI stand-in folder), the tablet (TabletPeer over
+''' TCP) and the tablet web application (OnWaterServer), each run from the main window.
+''' </summary>
+Public Class DeviceSynchJobsTests
+    ' The RAPI stand-in's device is the folder Device under the working folder, which ProgramFolder sets.
+    Private Const DeviceDatabase As String = "Device/Program Files/Trip Reporter/Database/RecELog.sdf"
+
+    Private Shared Function StartMainWindow() As HomePageForm
+        Dialogs.Clear()
+        Dim form As New HomePageForm
+        form.Show()
+        Dim started As Boolean = False
+        Assert.True(RunUntil(Function()
+                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
+                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
+                             End Function))
+        Return form
+    End Function
+
+    ''' <summary>Clicks a button as a user would and returns the message of the dialog it opens ("" when none).</summary>
+    Private Shared Function MessageOf(ByVal form As HomePageForm, ByVal button As ToolStripItem) As String
+        Dialogs.Clear()
+        form.BeginInvoke(New Action(AddressOf button.PerformClick))
+        RunUntil(Function() Dialogs.Count > 0, 15)
+        Return String.Join("|", Dialogs)
+    End Function
+
+    ''' <summary>Runs SQL on the handheld database in the device folder through the program's handheld connection
+    ''' (Synch\RecELog.sdf), creating it from the shipped schema first when the device has none; returns the column v of what they select.</summary>
+    Private Shared Function OnDevice(ByVal folder As ProgramFolder, ByVal ParamArray statements As String()) As List(Of String)
+        Dim device As String = folder.Path & DeviceDatabase, synch As String = folder.Path & "Synch/RecELog.sdf"
+        Directory.CreateDirectory(folder.Path & "Synch")
+        Dim create As Boolean = Not File.Exists(device)
+        If create Then File.Create(synch).Dispose() Else File.Copy(device, synch, True)
+        Dim schema As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "RecELog_sdf.sql"))
+        Dim connection As SqlCeConnection = New RelationalBroker().GetHandheldConnection()
+        Dim rows As New List(Of String)
+        connection.Open()
+        For Each sql As String In If(create, {schema}.Concat(statements), statements)
+            Dim reader As SqlCeDataReader = New SqlCeCommand With {.Connection = connection, .CommandText = sql}.ExecuteReader()
+            While reader.Read()
+                rows.Add(reader("v").ToString())
+            End While
+            reader.Close()
+        Next
+        connection.Close()
+        Directory.CreateDirectory(Path.GetDirectoryName(device))
+        File.Copy(synch, device, True)
+        File.Delete(synch)
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub HandheldImportTakesTheDeviceTripsAndExportPutsTheDesktopLodgeAndGuidesOnTheDevice()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            OnDevice(folder, "INSERT INTO lodge(lodge_name) VALUES('Sunny Lodge')",
+                "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-01 07:00:00', 'Guide A', 2, 0, '2024-06-01 12:00:00')",
+                "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-02 07:00:00', 'Guide B', 3, 0, '2024-06-02 13:00:00')",
+                "INSERT INTO fish(lodge_name, device, trip_start_time, fish_id, time, species_name, released, weight) VALUES('Sunny Lodge', 'HH1', '2024-06-01 07:00:00', 1, '2024-06-01 08:00:00', 'Chinook', 0, 12.5)")
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.HandheldToolStripMenuItem2.PerformClick()
+                form.SynchHandheldToolStripButton.PerformClick()
+                form.ImportFromHandheldToolStripButton.PerformClick()
+                Assert.Equal("The data was successfully imported to the desktop", form.SynchSuccessLabel.Text)
+                Dim trips As List(Of Trip) = New TripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Dim catches As List(Of Fish) = trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).ToList()
+                Assert.Equal("Chinook 12.5", catches.Single().SpeciesName & " " & catches.Single().Weight)
+                ' The import empties the handheld's trips; the export that follows puts the lodge back.
+                Assert.Empty(OnDevice(folder, "SELECT device AS v FROM trip"))
+
+                Assert.True(New GuideBroker().InsertRecord("Guide C", "", ""))
+                form.ExportToHandheldToolStripButton.PerformClick()
+                Assert.Equal("The data was successfully exported to the handheld device", form.SynchSuccessLabel.Text)
+                Assert.Equal({"Guide A", "Guide B", "Guide C"}, OnDevice(folder, "SELECT guide_name AS v FROM guide ORDER BY guide_name"))
+                Assert.Equal({"Sunny Lodge"}, OnDevice(folder, "SELECT lodge_name AS v FROM lodge"))
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HandheldAndMobileSynchAreRefusedWithoutADeviceOrWithoutALodge()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.HandheldToolStripMenuItem2.PerformClick()
+                form.SynchHandheldToolStripButton.PerformClick()
+                Assert.False(form.ImportFromHandheldToolStripButton.Enabled OrElse form.ExportToHandheldToolStripButton.Enabled)
+                Assert.True(form.SynchPictureBoxFalse.Visible)
+                OnDevice(folder)
+                form.SynchHandheldToolStripButton.PerformClick()
+                Assert.Equal("Lodge information is required before you can import from a handheld device", MessageOf(form, form.ImportFromHandheldToolStripButton))
+                Assert.Equal("Lodge information is required before you can export to a handheld device", MessageOf(form, form.ExportToHandheldToolStripButton))
+                Assert.Equal("You have not entered a lodge.", MessageOf(form, form.SynchMobileHandheldToolStripButton))
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
+    Private Const TabletTrips As String = "<RED2>" &
+        "<tablet_trip><trip_id>501</trip_id><date_entered>2024-06-03T08:00:00</date_entered><guide_name>Guide A</guide_name><uploaded>false</uploaded><trip_date>2024-06-03T00:00:00</trip_date><period>AM</period><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_trip>" &
+        "<tablet_trip><trip_id>502</trip_id><date_entered>2024-06-03T14:00:00</date_entered><guide_name>Guide B</guide_name><uploaded>false</uploaded><trip_date>2024-06-03T00:00:00</trip_date><period>PM</period><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_trip>" &
+        "<tablet_fish><fish_id>601</fish_id><trip_id>502</trip_id><date_entered>2024-06-03T15:00:00</date_entered><client_id>7</client_id><species_name>Coho</species_name><weight>6.5</weight><kept>true</kept><lodge_name>Sunny Lodge</lodge_name><device>Tab1</device></tablet_fish></RED2>"
+
+    ''' <summary>Opens the tablet synch panel, lets the tablet stand-in connect and waits until the desktop offers the exchange.</summary>
+    Private Shared Function ConnectTablet(ByVal form As HomePageForm, ByVal tablet As TabletPeer) As Threading.Tasks.Task(Of String)
+        form.SynchHandheldToolStripButton.PerformClick()
+        Dim exchange = Threading.Tasks.Task.Run(Function() tablet.Exchange())
+        Assert.True(RunUntil(Function() form.ImportFromTabletToolStripButton.Enabled AndAlso form.ExportToTabletToolStripButton.Enabled, 20))
+        Return exchange
+    End Function
+
+    <Fact>
+    Public Sub TabletExportSendsTheChosenClientsAndImportStoresTheTabletTrips()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "8081"))
+            Dim clients As New ClientBroker
+            Assert.True(clients.InsertRecord(7, "Ann", "Angler", "T7", Today, Today, "", "", Nothing))
+            Assert.True(clients.InsertRecord(8, "Bob", "Caster", "T8", Today, Today, "", "", Nothing))
+            File.WriteAllText(folder.Path & "trip.xml", TabletTrips)
+            Dim tablet As New TabletPeer("127.0.0.1", 8000, folder.Path & "trip.xml")
+            Dim form As HomePageForm = StartMainWindow()
+            ' The client pickers of the export: every client is chosen; the staff list is empty and is cancelled.
+            Dim picker As New Timer With {.Interval = 20}
+            AddHandler picker.Tick, Sub()
+                                        For Each open As ClientOpenForm In Application.OpenForms.OfType(Of ClientOpenForm)().Where(Function(f) f.Visible).ToList()
+                                            If open.ClientListView.Items.Count = 0 Then
+                                                open.DialogResult = DialogResult.Cancel
+                                            Else
+                                                open.SelectAllToolStripButton.PerformClick()
+                                                open.SelectToolStripButton.PerformClick()
+                                            End If
+                                        Next
+                                    End Sub
+            Try
+                Dim exchange = ConnectTablet(form, tablet)
+                picker.Start()
+                form.ExportToTabletToolStripButton.PerformClick()
+                picker.Stop()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("Import Sunny Lodge|The data was successfully exported to the tablet", exchange.Result & "|" & form.SynchTabletSuccessLabel.Text)
+                Assert.Contains("<first_name>Ann</first_name>", tablet.Received)
+                Assert.Contains("<first_name>Bob</first_name>", tablet.Received)
+
+                exchange = ConnectTablet(form, tablet)
+                form.ImportFromTabletToolStripButton.PerformClick()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("Export Sunny Lodge|SUCCESSFUL|The data was successfully imported to the desktop", exchange.Result & "|" & tablet.Reply & "|" & form.SynchTabletSuccessLabel.Text)
+                Dim trips As List(Of TabletTrip) = New TabletTripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Assert.Equal("Coho 6.5", String.Join(",", New TabletFishBroker().GetRecords(502).Select(Function(f) f.SpeciesName & " " & f.Weight)))
+            Finally
+                picker.Dispose()
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabletSynchWaitsForADeviceAndRefusesAnImportWithoutALodge()
+        Using folder As New ProgramFolder
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "8081"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchHandheldToolStripButton.PerformClick()
+                RunUntil(Function() False, 4)
+                Assert.False(form.ImportFromTabletToolStripButton.Enabled OrElse form.ExportToTabletToolStripButton.Enabled)
+                Assert.Equal("127.0.0.1:8000", form.IPAddressLabel.Text)
+                Dim exchange = ConnectTablet(form, New TabletPeer("127.0.0.1", 8000, ""))
+                form.ImportFromTabletToolStripButton.PerformClick()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("|The data could not be imported to the desktop", exchange.Result & "|" & form.SynchTabletFailureLabel.Text)
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Sends one request to the running OnWaterServer as the tablet's browser would, pumping the window meanwhile.</summary>
+    Private Shared Function Browse(ByVal page As String, Optional ByVal form As String = Nothing) As String
+        Dim request = Threading.Tasks.Task.Run(Function()
+                                                    For attempt As Integer = 1 To 100 ' while the server starts
+                                                        Try
+                                                            Using web As New Net.WebClient
+                                                                If form Is Nothing Then Return web.DownloadString("http://127.0.0.1:18081/" & page)
+                                                                web.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
+                                                                Return web.UploadString("http://127.0.0.1:18081/" & page, form)
+                                                            End Using
+                                                        Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.ConnectFailure
+                                                            Threading.Thread.Sleep(200)
+                                                        End Try
+                                                    Next
+                                                    Return ""
+                                                End Function)
+        Assert.True(RunUntil(Function() request.IsCompleted, 30))
+        Return request.Result
+    End Function
+
+    <Fact>
+    Public Sub MobileSyncServesTheTabletApplicationAndStoresTheTripsItSendsBack()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "18081"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchMobileHandheldToolStripButton.PerformClick()
+                Dim sync As SyncMobileControl = form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single()
+                Assert.Equal("Application Link: 127.0.0.1:18081", sync.AppLinkLabel.Text)
+                sync.SyncToolStripButton.PerformClick()
+                Assert.Contains("Splash", Browse("index.html"))
+                Assert.Contains("function SyncBackData(", Browse("sync.js"))
+                ' What SyncBackData posts: two trips, then the catch of the first, as jQuery encodes them.
+                Dim trip As String = "type=Trip&lodge_name=Sunny+Lodge&device=Tab1&trip_start_time=2024-06-0{0}+07%3A00%3A00&guide_name=Guide+{1}&total_anglers=2&uploaded=false&trip_end_time=2024-06-0{0}+12%3A00%3A00&name=&location_name="
+                Dim reply As String = Browse("sync.php", String.Format(trip, 4, "A") & "&" & String.Format(trip, 5, "B") &
+                    "&type=Fish&trip_start_time=2024-06-04+07%3A00%3A00&device=Tab1&lodge_name=Sunny+Lodge&fish_id=1&latitude=&longitude=&time=2024-06-04+08%3A00%3A00&hart_code=&species_name=Chinook&released=false&marked=&weight=9.5&length=&girth=&preditor=&pieces=&pounds=&dna_sample=&condition_of_fish=&traps=&fish_type=&soak=&location_name=")
+                Assert.Contains("<result>true</result>", reply)
+                Dim trips As List(Of Trip) = New TripBroker().GetRecords()
+                Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
+                Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+End Class
