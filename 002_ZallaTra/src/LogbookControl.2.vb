@@ -201,6 +201,9 @@ Partial Public Class LogbookControl
             Row.Cells(0).ReadOnly = True
         Next
         Me.AddOtherSpeciesRow()
+        ' Mono's grid starts editing the first row as it is added (EditOnEnter), before that row is
+        ' filled and made read-only; committing that edit would blank its species.
+        OtherCatchDataGridView.CancelEdit()
         AddHandler OtherCatchDataGridView.CellValueChanged, AddressOf OtherCatchDataGridView_CellValueChanged
     End Sub
 

@@ -72,17 +72,17 @@ Partial Public Class LogbookControl
     Private Const HALIBUT_SPECIES_CODE As String = "614"
     Private Const CHINOOK_SPECIES_CODE As String = "124"
     Private m_HalibutTripInfo As HalibutTripInfo
-    Private SalmonSpecies() As String
+    Private SalmonSpecies() As String = {"Chinook", "Coho", "Pink", "Chum", "Sockeye"}
 
-    Private SalmonCodes() As String
-    Private OtherSpeciesCodes() As String
+    Private SalmonCodes() As String = {"124", "115", "108", "112", "118"}
+    Private OtherSpeciesCodes() As String = {"467", "614", "449", "424", "442", "426", "407", "402", "XKG", "SDF"}
     Private OtherSpecies() As String
 
     ''' <summary>
     ''' At class level Dim declares Private fields, so both dictionaries are private like the fields
-    ''' around them. Each stays Nothing until it is assigned.
+    ''' around them. Both start empty.
     ''' </summary>
-    Dim FilterByDict As Dictionary(Of String, String), OrderByDict As Dictionary(Of String, String)
+    Dim FilterByDict As New Dictionary(Of String, String), OrderByDict As New Dictionary(Of String, String)
     Private m_ErrorMessage As String
 
     Private m_FleshColorList As List(Of FleshColor)

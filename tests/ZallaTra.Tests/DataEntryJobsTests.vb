@@ -1,0 +1,123 @@
+Imports System.Data.SQLite
+
+''' <summary>
+''' Issue #8: the catch and trip data-entry jobs, each run from the main window on a fresh program
+''' folder whose lookup tables hold a few areas, locations and species (as a CREST import leaves them).
+''' </summary>
+Public Class DataEntryJobsTests
+
+    Private Shared Sub Exec(ByVal sql As String, ParamArray values() As Object)
+        Using connection As SQLiteConnection = RelationalBroker.GetConnection(Directory.GetCurrentDirectory() & "/Database/Rec_ELog.S3DB")
+            connection.Open()
+            Using command As New SQLiteCommand(sql, connection)
+                For i As Integer = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("p" & i, values(i))
+                Next
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Areas 12 and 13, one location each, and species of every kind the screens list.</summary>
+    Private Shared Sub SeedLookups()
+        For Each a In {"12|All", "12|12-1", "13|All", "13|13-2"}
+            Exec("INSERT INTO area (stat_area, sub_area, synced_with_CREST, programs) VALUES (@p0, @p1, 1, 'all')", CInt(a.Split("|"c)(0)), a.Split("|"c)(1))
+        Next
+        Exec("INSERT INTO location VALUES ('Bay A', 12, '12-1'), ('Point B', 13, '13-2')")
+        For Each s In {"Chinook|124|Salmon", "Coho|115|Salmon", "Lingcod|467|Groundfish", "Halibut (Rec)|614|Groundfish", "Halibut (Quota)|614|Groundfish", "Dungeness|XKG|Shellfish", "Yelloweye|442|Groundfish"}
+            Dim f() As String = s.Split("|"c)
+            Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES (@p0, @p1, @p2, 1, 'all')", f(0), f(1), f(2))
+            For Each m In {"PAPERLOGBOOK", "HALIBUTLOGBOOK"}
+                Exec("INSERT INTO module_species (species_name, module_name) VALUES (@p0, @p1)", f(0), m)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Shows the main window, lets its start-up run, then picks the device.</summary>
+    Friend Shared Function StartMainWindow(ByVal device As String) As HomePageForm
+        Dialogs.Clear()
+        Dim form As New HomePageForm
+        form.Show()
+        Dim started As Boolean = False
+        Assert.True(RunUntil(Function()
+                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
+                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
+                             End Function))
+        For Each item As ToolStripMenuItem In form.DeviceTypeToolStripMenuItem.DropDownItems
+            If item.Text = device AndAlso Not item.Checked Then item.PerformClick()
+        Next
+        Return form
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then Return DirectCast(c, T)
+            Dim inner As T = Find(Of T)(c)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function OpenLogbook() As HomePageForm
+        Dim form As HomePageForm = StartMainWindow("Paper Logbook")
+        form.LogbookToolStripButton.PerformClick()
+        Return form
+    End Function
+
+    Private Shared Sub FillLogbookTrip(ByVal log As LogbookControl, ByVal vessel As String, ByVal anglers As String, ByVal chinookKept As Integer, ByVal lingcodKept As Integer)
+        log.VesselLodgeMarinaTextbox.Text = vessel
+        log.OperatorsNameTextbox.Text = "Op " & vessel
+        log.InterviewedYesRadioButton.Checked = True
+        log.GuidedNoRadioButton.Checked = True
+        log.GearStartTextbox.Text = "08:00"
+        log.GearEndTextbox.Text = "11:30"
+        log.NumberAnglersTextbox.Text = anglers
+        log.CreelAreaComboBox.SelectedItem = "12"
+        log.SubAreaComboBox.SelectedIndex = 0
+        log.FishingLocationComboBox.SelectedIndex = 0
+        log.SalmonDataGridView.Rows(0).Cells(1).Value = chinookKept
+        log.OtherCatchDataGridView.Rows(0).Cells(1).Value = lingcodKept
+    End Sub
+
+    <Fact>
+    Public Sub PaperLogbookTripsAreSavedAndReadBackAfterARestart()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim form As HomePageForm = OpenLogbook()
+            Dim log As LogbookControl = Find(Of LogbookControl)(form.HalibutLogbookPanel)
+            ' A non-numeric angler count is refused and nothing is stored.
+            FillLogbookTrip(log, "Vessel One", "two", 2, 1)
+            log.VesselSaveToolStripButton.PerformClick()
+            Assert.True(log.LogbookSummaryInfoFailureLabel.Visible)
+            Assert.Equal("There is an error with the required fields.", log.LogbookSummaryInfoFailureLabel.Text)
+            Assert.Empty(New HalibutTripInfoBroker().GetRecords(False))
+            log.NumberAnglersTextbox.Text = "2"
+            log.VesselSaveToolStripButton.PerformClick()
+            Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
+            log.NewVesselToolStripButton.PerformClick()
+            FillLogbookTrip(log, "Vessel Two", "3", 1, 4)
+            log.VesselSaveToolStripButton.PerformClick()
+            Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
+            form.Close()
+            form.Dispose()
+
+            form = OpenLogbook()
+            log = Find(Of LogbookControl)(form.HalibutLogbookPanel)
+            log.PreviousLogToolStripButton.PerformClick()
+            Assert.Equal("Vessel Two", log.VesselLodgeMarinaTextbox.Text)
+            Assert.Equal("3", log.NumberAnglersTextbox.Text)
+            Assert.Equal("3.5", log.HoursFishedTextbox.Text)
+            Assert.Equal("1", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            Assert.Equal("4", log.OtherCatchDataGridView.Rows(0).Cells(1).Value.ToString)
+            log.PreviousLogToolStripButton.PerformClick()
+            Assert.Equal("Vessel One", log.VesselLodgeMarinaTextbox.Text)
+            Assert.Equal("2", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            form.Close()
+            Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(False)
+            Assert.Equal({"Vessel One", "Vessel Two"}, trips.Select(Function(t) t.VesselLodgeMarina))
+            Assert.Equal(4, New HalibutCatchBroker().GetRecords(trips(1).TripID).Single(Function(c) c.SpeciesName = "Lingcod").Kept)
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+End Class
