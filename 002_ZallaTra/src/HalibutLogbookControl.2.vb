@@ -223,6 +223,9 @@ Partial Public Class HalibutLogbookControl
 
         ' The free-choice row always comes after the fixed species rows.
         AddOtherSpeciesRow()
+        ' Mono's grid starts editing the first row as it is added (EditOnEnter), before that row is
+        ' filled and made read-only; committing that edit would blank its species.
+        OtherCatchDataGridView.CancelEdit()
 
         AddHandler OtherCatchDataGridView.CellValueChanged, AddressOf OtherCatchDataGridView_CellValueChanged
 

@@ -24,7 +24,7 @@ Public Class DataEntryJobsTests
             Exec("INSERT INTO area (stat_area, sub_area, synced_with_CREST, programs) VALUES (@p0, @p1, 1, 'all')", CInt(a.Split("|"c)(0)), a.Split("|"c)(1))
         Next
         Exec("INSERT INTO location VALUES ('Bay A', 12, '12-1'), ('Point B', 13, '13-2')")
-        For Each s In {"Chinook|124|Salmon", "Coho|115|Salmon", "Lingcod|467|Groundfish", "Halibut (Rec)|614|Groundfish", "Halibut (Quota)|614|Groundfish", "Dungeness|XKG|Shellfish", "Yelloweye|442|Groundfish"}
+        For Each s In {"Chinook|124|Salmon", "Coho|115|Salmon", "Lingcod|467|Groundfish", "Halibut (Rec)|614|Groundfish", "Halibut (Quota)|614|Groundfish", "Dungeness|XKG|Shellfish", "Yelloweye|442|Groundfish", "Chinook Slot Size|124|Salmon"}
             Dim f() As String = s.Split("|"c)
             Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES (@p0, @p1, @p2, 1, 'all')", f(0), f(1), f(2))
             For Each m In {"PAPERLOGBOOK", "HALIBUTLOGBOOK"}
@@ -44,10 +44,18 @@ Public Class DataEntryJobsTests
                                  Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
                              End Function))
         For Each item As ToolStripMenuItem In form.DeviceTypeToolStripMenuItem.DropDownItems
-            If item.Text = device AndAlso Not item.Checked Then item.PerformClick()
+            If item.Text = device AndAlso Not item.Checked Then Click(item)
         Next
         Return form
     End Function
+
+    ''' <summary>Clicks as a user would; a dialog the click opens is closed and its message kept.</summary>
+    Private Shared Sub Click(ByVal item As ToolStripItem)
+        RunUntil(Function()
+                     item.PerformClick()
+                     Return True
+                 End Function)
+    End Sub
 
     Private Shared Function Find(Of T As Control)(ByVal parent As Control) As T
         For Each c As Control In parent.Controls
@@ -60,7 +68,7 @@ Public Class DataEntryJobsTests
 
     Private Shared Function OpenLogbook() As HomePageForm
         Dim form As HomePageForm = StartMainWindow("Paper Logbook")
-        form.LogbookToolStripButton.PerformClick()
+        Click(form.LogbookToolStripButton)
         Return form
     End Function
 
@@ -87,29 +95,29 @@ Public Class DataEntryJobsTests
             Dim log As LogbookControl = Find(Of LogbookControl)(form.HalibutLogbookPanel)
             ' A non-numeric angler count is refused and nothing is stored.
             FillLogbookTrip(log, "Vessel One", "two", 2, 1)
-            log.VesselSaveToolStripButton.PerformClick()
+            Click(log.VesselSaveToolStripButton)
             Assert.True(log.LogbookSummaryInfoFailureLabel.Visible)
             Assert.Equal("There is an error with the required fields.", log.LogbookSummaryInfoFailureLabel.Text)
             Assert.Empty(New HalibutTripInfoBroker().GetRecords(False))
             log.NumberAnglersTextbox.Text = "2"
-            log.VesselSaveToolStripButton.PerformClick()
+            Click(log.VesselSaveToolStripButton)
             Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
-            log.NewVesselToolStripButton.PerformClick()
+            Click(log.NewVesselToolStripButton)
             FillLogbookTrip(log, "Vessel Two", "3", 1, 4)
-            log.VesselSaveToolStripButton.PerformClick()
+            Click(log.VesselSaveToolStripButton)
             Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
             form.Close()
             form.Dispose()
 
             form = OpenLogbook()
             log = Find(Of LogbookControl)(form.HalibutLogbookPanel)
-            log.PreviousLogToolStripButton.PerformClick()
+            Click(log.PreviousLogToolStripButton)
             Assert.Equal("Vessel Two", log.VesselLodgeMarinaTextbox.Text)
             Assert.Equal("3", log.NumberAnglersTextbox.Text)
             Assert.Equal("3.5", log.HoursFishedTextbox.Text)
             Assert.Equal("1", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
             Assert.Equal("4", log.OtherCatchDataGridView.Rows(0).Cells(1).Value.ToString)
-            log.PreviousLogToolStripButton.PerformClick()
+            Click(log.PreviousLogToolStripButton)
             Assert.Equal("Vessel One", log.VesselLodgeMarinaTextbox.Text)
             Assert.Equal("2", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
             form.Close()
@@ -117,6 +125,76 @@ Public Class DataEntryJobsTests
             Assert.Equal({"Vessel One", "Vessel Two"}, trips.Select(Function(t) t.VesselLodgeMarina))
             Assert.Equal(4, New HalibutCatchBroker().GetRecords(trips(1).TripID).Single(Function(c) c.SpeciesName = "Lingcod").Kept)
             Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    Private Shared Function OpenHalibut() As HomePageForm
+        Dim form As HomePageForm = StartMainWindow("Quota Halibut")
+        Click(form.RecHalibutToolStripButton)
+        Return form
+    End Function
+
+    Private Shared Sub FillHalibutTrip(ByVal log As HalibutLogbookControl, ByVal operatorName As String, ByVal gearEnd As String, ByVal lingcodKept As Integer)
+        log.NameCombobox.SelectedIndex = 0
+        log.OperatorsNameTextbox.Text = operatorName
+        log.InterviewedNoRadioButton.Checked = True
+        log.GuidedYesRadioButton.Checked = True
+        log.GearStartTextbox.Text = "07:00"
+        log.GearEndTextbox.Text = gearEnd
+        log.NumberAnglersTextbox.Text = "4"
+        log.CreelSubAreaComboBox.SelectedIndex = 1
+        log.SalmonDataGridView.Rows(0).Cells(1).Value = 1
+        log.OtherCatchDataGridView.Rows(0).Cells(1).Value = lingcodKept
+    End Sub
+
+    <Fact>
+    Public Sub QuotaHalibutVesselAndTripsAreSavedAndReadBackAfterARestart()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim form As HomePageForm = OpenHalibut()
+            ' No licence yet: the licence screen is offered instead.
+            Assert.Single(Dialogs)
+            Click(form.LicencesToolStripMenuItem)
+            Dim licences As LicenceControl = Find(Of LicenceControl)(form.LicencePanel)
+            licences.VesselLodgeMarina0Textbox.Text = "Sea Star"
+            licences.LicenceCategory0Textbox.Text = "XRQ"
+            licences.LicenceNumber0Textbox.Text = "77"
+            licences.LicenceYear0Textbox.Text = "99"
+            licences.Active0Checkbox.Checked = True
+            Click(licences.SaveToolStripButton)
+            Assert.Equal(0, New VesselInfoBroker().GetRecordCount)
+            licences.LicenceYear0Textbox.Text = CStr(Today.Year)
+            Click(licences.SaveToolStripButton)
+            Assert.Equal(77, New VesselInfoBroker().GetRecords().Single().LicenceNumber)
+
+            Click(form.RecHalibutToolStripButton)
+            Dim log As HalibutLogbookControl = Find(Of HalibutLogbookControl)(form.HalibutLogbookPanel)
+            FillHalibutTrip(log, "Ann", "25:00", 2)
+            Click(log.VesselSaveToolStripButton)
+            Assert.Equal("There is an error with the required fields.", log.VesselSummaryInfoFailureLabel.Text)
+            log.GearEndTextbox.Text = "12:00"
+            Click(log.VesselSaveToolStripButton)
+            Assert.Equal("The information was saved successully.", log.VesselSummaryInfoSuccessLabel.Text)
+            Click(log.NewVesselToolStripButton)
+            FillHalibutTrip(log, "Bob", "09:30", 3)
+            Click(log.VesselSaveToolStripButton)
+            form.Close()
+            form.Dispose()
+
+            form = OpenHalibut()
+            log = Find(Of HalibutLogbookControl)(form.HalibutLogbookPanel)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Bob", log.OperatorsNameTextbox.Text)
+            Assert.Equal("Sea Star", log.NameCombobox.Text)
+            Assert.Equal("2.5", log.HoursFishedTextbox.Text)
+            Assert.Equal("3", log.OtherCatchDataGridView.Rows(0).Cells(1).Value.ToString)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Ann", log.OperatorsNameTextbox.Text)
+            Assert.Equal("1", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            form.Close()
+            Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(True)
+            Assert.Equal({"Ann", "Bob"}, trips.Select(Function(t) t.OperatorsName))
+            Assert.Equal(1, New HalibutSalmonCatchBroker().GetRecords(trips(0).TripID).Single().PresentKept)
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
