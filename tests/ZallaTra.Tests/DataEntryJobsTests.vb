@@ -198,4 +198,53 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+    ''' <summary>The lodge, its "Tablet" location and the species the dockside screens weigh.</summary>
+    Private Shared Sub SeedDockside()
+        SeedLookups()
+        Assert.True(New LodgeBroker().InsertRecord("Harbour Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+        Exec("INSERT INTO module_location VALUES ('Bay A', 'Tablet', 1)")
+        Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES ('Halibut', '614', 'Groundfish', 1, 'all')")
+        For Each s In {"Halibut|Length (cm)", "Chinook|Weight (pounds)", "Coho|Weight (pounds)", "Lingcod|Weight (pounds)"}
+            Exec("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES (@p0, @p1, 1)", s.Split("|"c)(0), s.Split("|"c)(1))
+        Next
+    End Sub
+
+    Private Shared Sub Press(ByVal button As Button)
+        RunUntil(Function()
+                     button.PerformClick()
+                     Return True
+                 End Function)
+    End Sub
+
+    <Fact>
+    Public Sub DocksideWindowOpensFromBothStartsAndReviewsStoredTrips()
+        Using folder As New ProgramFolder
+            SeedDockside()
+            ' From the main window, the Tablet button opens the Dockside window as a dialog.
+            Dim home As HomePageForm = StartMainWindow("Tablet")
+            Click(home.TabletToolStripButton)
+            home.Close()
+            Assert.Contains(New DocksideMainform().Text, Dialogs)
+            Dim broker As New TabletTripBroker
+            For Each anglers In {2, 4}
+                Dim sample As New TabletBioData With {.TripID = -9999, .SpeciesName = "Halibut", .ForkLength = 100D, .ForkLengthUnit = "cm", .Weight = -9999.9999D, .WeightUnit = "", .Sex = "F"}
+                Assert.True(broker.InsertRecordAndCatch(Now, "", False, Today, "", "Bay A", "", "", "", "Harbour Lodge", "lodge", anglers, 1, 1, False, Today.AddHours(8), Today.AddHours(12), "Halibut", New List(Of TabletFish) From {New TabletFish With {.DateEntered = Now, .ClientID = -9999, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}}, New List(Of TabletRelease), New List(Of TabletBioData) From {sample}, New List(Of TabletAnglerLicenceTabletTrip)))
+            Next
+            ' The /dockside start command makes DocksideMainform the main window.
+            CatchBy = "By Lodge"
+            Dim dockside As New DocksideMainform
+            dockside.Show()
+            Press(Find(Of DocksideSplashControl)(dockside).ReviewButton)
+            Assert.Equal(2, Find(Of DocksideReviewControl)(dockside).CatchListview.Items.Count)
+            Press(Find(Of DocksideReviewControl)(dockside).MainMenuButton)
+            Press(Find(Of DocksideSplashControl)(dockside).CatchBoardButton)
+            Assert.NotNull(Find(Of DocksideReportControl)(dockside))
+            dockside.Close()
+            ' The stored halibut length comes back converted by the ConvertLength SQL function.
+            Dim trips As List(Of TabletTrip) = broker.GetRecords()
+            Assert.Equal({2, 4}, trips.Select(Function(t) t.TotalFishers).OrderBy(Function(n) n))
+            Assert.Equal(39.37D, New TabletBioDataBroker().GetHalibutRecords(trips(0).TripID).Single().LengthInInch)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
 End Class
