@@ -88,6 +88,10 @@ Public Class HandheldFisheryForm
             Dim StartTime As DateTime = New DateTime(Trip.TripStartTime.Year, Trip.TripStartTime.Month, Trip.TripStartTime.Day, CInt(StartTimeMaskedTextBox.Text.Trim.Remove(2)), CInt(StartTimeMaskedTextBox.Text.Trim.Remove(0, 3)), 0)
             Dim EndTime As DateTime = New DateTime(Trip.TripStartTime.Year, Trip.TripStartTime.Month, Trip.TripStartTime.Day, CInt(EndTimeMaskedTextBox.Text.Trim.Remove(2)), CInt(EndTimeMaskedTextBox.Text.Trim.Remove(0, 3)), 0)
 
+            With TripFishery
+                Success = TripFisheryBroker.UpdateRecord(FisheryComboBox.Text, .TargetSpecies, StartTime, EndTime, .StartLatitude, .StartLongitude, .EndLatitude, .EndLongitude, .StartGPSReadTime, .StartHorizontalAccuracy, .StartVerticalAccuracy, .EndGPSReadTime, .EndHorizontalAccuracy, .EndVerticalAccuracy, .StartStatArea, .StartSubArea, .EndStatArea, .EndSubArea, .TripID, .Fishery, .StartTime)
+            End With
+
             If Not Success Then
                 MessageForm.Message = "There was an error saving the information."
                 MessageForm.Details = ""

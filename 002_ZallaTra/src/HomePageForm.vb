@@ -86,13 +86,13 @@ Partial Public Class HomePageForm
     Dim EditDataControl As EditDataControl
     Private SyncMobileControl As SyncMobileControl
     ''' <summary>
-    ''' These broker fields are Private and start as Nothing. Each one must be created before its
-    ''' first use, or member access throws a NullReferenceException.
+    ''' These broker fields are Private. TabletTripBroker starts as Nothing and must be created
+    ''' before its first use, or member access throws a NullReferenceException.
     ''' </summary>
-    Dim TripBroker As TripBroker
+    Dim TripBroker As New TripBroker
     Dim TabletTripBroker As TabletTripBroker
-    Dim FishBroker As FishBroker
-    Dim TripFisheryBroker As TripFisheryBroker 'Instance for the broker
+    Dim FishBroker As New FishBroker
+    Dim TripFisheryBroker As New TripFisheryBroker 'Instance for the broker
 
     ''' <summary>
     ''' This value is 0 until it is assigned, so any sizing done before then works from zero.

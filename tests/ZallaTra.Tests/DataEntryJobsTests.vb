@@ -34,9 +34,9 @@ Public Class DataEntryJobsTests
     End Sub
 
     ''' <summary>Shows the main window, lets its start-up run, then picks the device.</summary>
-    Friend Shared Function StartMainWindow(ByVal device As String) As HomePageForm
+    Friend Shared Function StartMainWindow(ByVal device As String, Optional ByVal form As HomePageForm = Nothing) As HomePageForm
         Dialogs.Clear()
-        Dim form As New HomePageForm
+        If form Is Nothing Then form = New HomePageForm
         form.Show()
         Dim started As Boolean = False
         Assert.True(RunUntil(Function()
@@ -244,6 +244,92 @@ Public Class DataEntryJobsTests
             Dim trips As List(Of TabletTrip) = broker.GetRecords()
             Assert.Equal({2, 4}, trips.Select(Function(t) t.TotalFishers).OrderBy(Function(n) n))
             Assert.Equal(39.37D, New TabletBioDataBroker().GetHalibutRecords(trips(0).TripID).Single().LengthInInch)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>Runs act on the first T dialog the click opens, before the dialog closer sees it.</summary>
+    Private Shared Sub WithDialog(Of T As Form)(ByVal item As ToolStripItem, ByVal act As Action(Of T))
+        Dim acted As Boolean = False
+        Using timer As New Timer With {.Interval = 20}
+            AddHandler timer.Tick, Sub()
+                                       Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                       If dialog IsNot Nothing AndAlso Not acted Then
+                                           acted = True
+                                           act(dialog)
+                                       End If
+                                   End Sub
+            timer.Start()
+            Click(item)
+        End Using
+        Assert.True(acted)
+    End Sub
+
+    ''' <summary>Two handheld trips as the handheld import leaves them, each with a catch and a fishery.</summary>
+    Private Shared Sub SeedHandheld()
+        SeedLookups()
+        Exec("INSERT INTO guide (guide_name) VALUES ('Al'), ('Bo')")
+        For Each id In {1, 2}
+            Dim start As Date = Today.AddDays(-id).AddHours(7)
+            Exec("INSERT INTO trip (trip_id, lodge_name, device, trip_start_time, guide_name, total_anglers, trip_end_time) VALUES (@p0, 'Harbour Lodge', 'HH1', @p1, 'Al', 2, @p2)", id, start, start.AddHours(5))
+            Exec("INSERT INTO fish (trip_id, fish_id, time, species_name, released, marked, weight, stat_area, sub_area) VALUES (@p0, 1, @p1, 'Chinook', 0, 'Marked', 8.5, 12, '12-1'), (@p0, 2, @p1, 'Coho', 1, 'Unmarked', 4, 12, '12-1')", id, start.AddHours(1))
+            Exec("INSERT INTO trip_fishery (trip_id, fishery, start_time, end_time, target_species) VALUES (@p0, 'Salmon', @p1, @p2, 'Chinook')", id, start, start.AddHours(4))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub HandheldTripFisheryAndCatchAreUpdatedAndDeletedFromTheMainWindow()
+        Using folder As New ProgramFolder
+            SeedHandheld()
+            Dim form As HomePageForm = StartMainWindow("Handheld", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ModifyDataToolStripMenuItem)
+            Assert.Equal(2, form.TripListView.Items.Count)
+            form.TripListView.Items(0).Selected = True
+            Dim trip As Trip = CType(form.TripListView.Items(0).Tag, Trip)
+            WithDialog(Of HandheldTripForm)(form.UpdateTripToolStripButton,
+                Sub(dialog)
+                    dialog.TotalAnglersTextbox.Text = "five"
+                    dialog.SaveToolStripButton.PerformClick()
+                    dialog.TotalAnglersTextbox.Text = "5"
+                    dialog.GuideNameComboBox.SelectedItem = "Bo"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Contains("There is an error with the required fields.", Dialogs)
+            Assert.Equal(5, New TripBroker().GetRecord(trip.TripID).TotalAnglers)
+            Assert.Equal("Bo", form.TripListView.Items(0).SubItems(3).Text)
+
+            form.TripListView.Items(0).Selected = True
+            form.FisheryListView.Items(0).Selected = True
+            WithDialog(Of HandheldFisheryForm)(form.UpdateFishery_ToolStripButton,
+                Sub(dialog)
+                    dialog.FisheryComboBox.SelectedItem = "Groundfish"
+                    dialog.EndTimeMaskedTextBox.Text = "10:15"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Dim fishery As TripFishery = New TripFisheryBroker().GetRecords(trip.TripID).Single()
+            Assert.Equal({"Groundfish", "10:15"}, {fishery.Fishery, fishery.EndTime.ToString("HH:mm")})
+
+            form.TripListView.Items(0).Selected = True
+            form.CatchListView.Items(0).Selected = True
+            WithDialog(Of HandheldCatchForm)(form.UpdateCatch_ToolStripButton,
+                Sub(dialog)
+                    dialog.WeightTextbox.Text = "9.25"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(9.25D, New FishBroker().GetRecord(trip.TripID, 1).Weight)
+
+            ' Each delete asks first; only Yes removes the row.
+            form.TripListView.Items(0).Selected = True
+            form.CatchListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(form.DeleteHandheldCatchButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            Assert.Single(New FishBroker().GetRecords(trip.TripID))
+            form.FisheryListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(form.DeleteHandheldTripFisheryButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            ' A fishery whose time still holds a catch is kept.
+            Assert.Single(New TripFisheryBroker().GetRecords(trip.TripID))
+            Assert.Contains("There was an error deleting the information from the database.", Dialogs)
+            WithDialog(Of MessageForm)(form.DeleteHandheldTripButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            form.Close()
+            Assert.Equal(1, New TripBroker().GetRecords().Count)
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
