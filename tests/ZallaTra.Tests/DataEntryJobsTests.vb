@@ -247,19 +247,29 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
-    ''' <summary>Runs act on the first T dialog the click opens, before the dialog closer sees it.</summary>
+    ''' <summary>
+    ''' Clicks item and runs act on the first T dialog it opens; a message box that act or the click
+    ''' opens is closed and its message kept, and the T dialog is closed after act.
+    ''' </summary>
     Private Shared Sub WithDialog(Of T As Form)(ByVal item As ToolStripItem, ByVal act As Action(Of T))
         Dim acted As Boolean = False
-        Using timer As New Timer With {.Interval = 20}
-            AddHandler timer.Tick, Sub()
-                                       Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                                       If dialog IsNot Nothing AndAlso Not acted Then
-                                           acted = True
-                                           act(dialog)
-                                       End If
+        Using actor As New Timer With {.Interval = 20}, closer As New Timer With {.Interval = 50}
+            AddHandler actor.Tick, Sub()
+                                       Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                       If dialog Is Nothing OrElse acted Then Return
+                                       acted = True
+                                       act(dialog)
+                                       If dialog.Visible AndAlso dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
                                    End Sub
-            timer.Start()
-            Click(item)
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso (acted OrElse Not TypeOf f Is T)).ToList()
+                                            Dialogs.Add(box.Message)
+                                            box.DialogResult = DialogResult.Cancel
+                                        Next
+                                    End Sub
+            actor.Start()
+            closer.Start()
+            item.PerformClick()
         End Using
         Assert.True(acted)
     End Sub
@@ -330,6 +340,59 @@ Public Class DataEntryJobsTests
             WithDialog(Of MessageForm)(form.DeleteHandheldTripButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
             form.Close()
             Assert.Equal(1, New TripBroker().GetRecords().Count)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>Two dockside trips as the tablet leaves them: a kept fish, a release and a halibut sample each.</summary>
+    Private Shared Function SeedTabletTrips() As List(Of TabletTrip)
+        SeedDockside()
+        Dim broker As New TabletTripBroker
+        For Each anglers In {2, 4}
+            Dim kept As New TabletFish With {.DateEntered = Now, .ClientID = -9999, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}
+            Dim released As New TabletRelease With {.ClientID = -9999, .SpeciesName = "Coho", .Quantity = 2, .LocationName = "Bay A", .Marked = "Unmarked", .GuideName = "", .RoomNumber = ""}
+            Dim sample As New TabletBioData With {.TripID = -9999, .SpeciesName = "Halibut", .ForkLength = 100D, .ForkLengthUnit = "cm", .Weight = -9999.9999D, .WeightUnit = "", .Sex = "F"}
+            Assert.True(broker.InsertRecordAndCatch(Now, "", False, Today, "", "Bay A", "", "", "", "Harbour Lodge", "lodge", anglers, 1, 1, False, Today.AddHours(8), Today.AddHours(12), "Halibut", New List(Of TabletFish) From {kept}, New List(Of TabletRelease) From {released}, New List(Of TabletBioData) From {sample}, New List(Of TabletAnglerLicenceTabletTrip)))
+        Next
+        Return broker.GetRecords()
+    End Function
+
+    <Fact>
+    Public Sub TabletTripAndCatchAreModifiedAndDeletedFromTheMainWindow()
+        Using folder As New ProgramFolder
+            Dim trips As List(Of TabletTrip) = SeedTabletTrips()
+            Dim form As HomePageForm = StartMainWindow("Tablet", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ByLodgeToolStripMenuItem)
+            Click(form.ModifyDataToolStripMenuItem)
+            Dim edit As EditDataControl = Find(Of EditDataControl)(form.TabletDataPanel)
+            Assert.Equal(2, edit.TabletListView.Items.Count)
+            edit.TabletListView.Items(0).Selected = True
+            Dim trip As TabletTrip = CType(edit.TabletListView.Items(0).Tag, TabletTrip)
+            WithDialog(Of TabletTripForm)(edit.UpdateTabletTripToolStripButton,
+                Sub(dialog)
+                    dialog.PeriodComboBox.SelectedIndex = 0
+                    dialog.TotalNumBoatsTextbox.Text = "two"
+                    dialog.SaveToolStripButton.PerformClick()
+                    dialog.TotalNumBoatsTextbox.Text = "3"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Contains("There is an error with the required fields.", Dialogs)
+            Assert.Equal(3, New TabletTripBroker().GetRecord(trip.TripID).TotalBoats)
+
+            edit.Tablet_Main_TabControl.SelectedTab = edit.TabletCatch_TabPage
+            edit.TabletListView.Items(0).Selected = True
+            edit.TabletCatchListView.Items(0).Selected = True
+            WithDialog(Of TabletCatchForm)(edit.UpdateTabletCatch_ToolStripButton,
+                Sub(dialog)
+                    dialog.WeightTextBox.Text = "11.5"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(11.5D, New TabletFishBroker().GetRecords(trip.TripID).Single().Weight)
+
+            edit.TabletListView.Items(0).Selected = True
+            edit.TabletCatchListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(edit.DeleteTableCatchToolStripButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            Assert.Empty(New TabletFishBroker().GetRecords(trip.TripID))
+            form.Close()
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
