@@ -396,4 +396,52 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+    ''' <summary>The unit conversions the SQL calls, run by the database engine on the program's connection.</summary>
+    <Theory>
+    <InlineData("ConvertLength", 10, "cm", "in", 3.9)>
+    <InlineData("ConvertLength", 10, "IN", "cm", 25.4)>
+    <InlineData("ConvertLength", 10.456, "cm", "cm", 10.5)>
+    <InlineData("ConvertLength", 10, "cm", "ft", Nothing)>
+    <InlineData("ConvertWeight", 10, "lbs", "Kgs", 4.5)>
+    <InlineData("ConvertWeight", 10, "kg", "lb", 22.0)>
+    <InlineData("ConvertWeight", 3.33, "Kgs", "kg", 3.33)>
+    <InlineData("ConvertWeight", 10, "oz", "kg", Nothing)>
+    Public Sub SqlFunctionsConvertUnits(ByVal name As String, ByVal value As Double, ByVal fromUnit As String, ByVal toUnit As String, ByVal expected As Object)
+        Using folder As New ProgramFolder
+            Using connection As SQLiteConnection = RelationalBroker.GetConnection(folder.Path & "Database/Rec_ELog.S3DB")
+                connection.Open()
+                Using command As New SQLiteCommand("SELECT " & name & "(@Value, @From, @To, 1)", connection)
+                    command.Parameters.AddWithValue("Value", value)
+                    command.Parameters.AddWithValue("From", fromUnit)
+                    command.Parameters.AddWithValue("To", toUnit)
+                    Dim result As Object = command.ExecuteScalar()
+                    Assert.Equal(If(expected, DBNull.Value), If(TypeOf result Is DBNull, result, CObj(Convert.ToDouble(result))))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>The paper logbook's rules: anglers 1 to 99, 24-hour gear times, hours fished across midnight.</summary>
+    <Theory>
+    <InlineData("99", "08:00", "11:30", True, "3.5")>
+    <InlineData("0", "08:00", "11:30", False, "3.5")>
+    <InlineData("100", "08:00", "11:30", False, "3.5")>
+    <InlineData("3", "22:30", "01:15", True, "2.75")>
+    <InlineData("3", "8:00", "11:30", False, "3.5")>
+    Public Sub PaperLogbookChecksAnglersAndGearTimes(ByVal anglers As String, ByVal gearStart As String, ByVal gearEnd As String, ByVal saved As Boolean, ByVal hours As String)
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim host As New Form
+            Dim log As New LogbookControl(Nothing, Nothing)
+            host.Controls.Add(log)
+            host.Show()
+            FillLogbookTrip(log, "Vessel", anglers, 1, 1)
+            log.GearStartTextbox.Text = gearStart
+            log.GearEndTextbox.Text = gearEnd
+            Assert.Equal(hours, log.HoursFishedTextbox.Text)
+            Click(log.VesselSaveToolStripButton)
+            host.Close()
+            Assert.Equal(saved, New HalibutTripInfoBroker().GetRecords(False).Count = 1)
+        End Using
+    End Sub
 End Class
