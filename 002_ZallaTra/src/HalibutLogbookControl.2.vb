@@ -286,6 +286,9 @@ Partial Public Class HalibutLogbookControl
             DgRow.Cells(0).Value = Species
             DgRow.Cells(0).ReadOnly = True
         End If
+        ' Mono's grid starts editing its current cell as a row is added (EditOnEnter); committing
+        ' that stale edit later would blank the cell.
+        BiologicalDataDataGridView.CancelEdit()
 
     End Sub
 

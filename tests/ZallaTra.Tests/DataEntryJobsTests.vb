@@ -173,6 +173,10 @@ Public Class DataEntryJobsTests
             Click(log.VesselSaveToolStripButton)
             Assert.Equal("There is an error with the required fields.", log.VesselSummaryInfoFailureLabel.Text)
             log.GearEndTextbox.Text = "12:00"
+            ' One quota halibut kept brings its biological sample row, which needs a round weight.
+            log.OtherCatchDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Halibut (Quota)").Cells(1).Value = "1"
+            log.BiologicalDataDataGridView.Rows(0).Cells(5).Value = "12.5"
+            log.BiologicalDataDataGridView.Rows(0).Cells(6).Value = "lbs"
             Click(log.VesselSaveToolStripButton)
             Assert.Equal("The information was saved successully.", log.VesselSummaryInfoSuccessLabel.Text)
             Click(log.NewVesselToolStripButton)
@@ -195,6 +199,8 @@ Public Class DataEntryJobsTests
             Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(True)
             Assert.Equal({"Ann", "Bob"}, trips.Select(Function(t) t.OperatorsName))
             Assert.Equal(1, New HalibutSalmonCatchBroker().GetRecords(trips(0).TripID).Single().PresentKept)
+            Dim sample As HalibutBioData = New HalibutBioDataBroker().GetRecords(trips(0).TripID).Single()
+            Assert.Equal({"Halibut (Quota)", "12.5", "lbs"}, {sample.SpeciesName, sample.Weight.ToString(), sample.WeightUnit})
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
