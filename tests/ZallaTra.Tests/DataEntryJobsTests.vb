@@ -352,9 +352,10 @@ Public Class DataEntryJobsTests
     ''' <summary>Two dockside trips as the tablet leaves them: a kept fish, a release and a halibut sample each.</summary>
     Private Shared Function SeedTabletTrips() As List(Of TabletTrip)
         SeedDockside()
+        Exec("INSERT INTO client (client_id, first_name, last_name, tag_number, start_date, end_date) VALUES (1, 'Ann', 'Lee', '12', @p0, @p1)", Today.AddDays(-1), Today.AddDays(1))
         Dim broker As New TabletTripBroker
         For Each anglers In {2, 4}
-            Dim kept As New TabletFish With {.DateEntered = Now, .ClientID = -9999, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}
+            Dim kept As New TabletFish With {.DateEntered = Now, .ClientID = 1, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}
             Dim released As New TabletRelease With {.ClientID = -9999, .SpeciesName = "Coho", .Quantity = 2, .LocationName = "Bay A", .Marked = "Unmarked", .GuideName = "", .RoomNumber = ""}
             Dim sample As New TabletBioData With {.TripID = -9999, .SpeciesName = "Halibut", .ForkLength = 100D, .ForkLengthUnit = "cm", .Weight = -9999.9999D, .WeightUnit = "", .Sex = "F"}
             Assert.True(broker.InsertRecordAndCatch(Now, "", False, Today, "", "Bay A", "", "", "", "Harbour Lodge", "lodge", anglers, 1, 1, False, Today.AddHours(8), Today.AddHours(12), "Halibut", New List(Of TabletFish) From {kept}, New List(Of TabletRelease) From {released}, New List(Of TabletBioData) From {sample}, New List(Of TabletAnglerLicenceTabletTrip)))
@@ -448,6 +449,28 @@ Public Class DataEntryJobsTests
             Click(log.VesselSaveToolStripButton)
             host.Close()
             Assert.Equal(saved, New HalibutTripInfoBroker().GetRecords(False).Count = 1)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub FishPiecesAreCountedForEachClientsFish()
+        Using folder As New ProgramFolder
+            Dim trips As List(Of TabletTrip) = SeedTabletTrips()
+            Dim form As HomePageForm = StartMainWindow("Tablet")
+            Click(form.ByClientToolStripMenuItem)
+            Click(form.LabelFishPiecesToolStripMenuItem)
+            Dim pieces As FishPiecesControl = Find(Of FishPiecesControl)(form.FishPiecesPanel)
+            pieces.FishPieces_Table.Controls("SideA0").Text = "3"
+            pieces.FishPieces_Table.Controls("SideB0").Text = "x"
+            Click(pieces.SaveToolStripButton)
+            Assert.Equal("There is an error with the required fields.", pieces.FailureLabel.Text)
+            pieces.FishPieces_Table.Controls("SideB0").Text = "4"
+            Click(pieces.SaveToolStripButton)
+            Click(form.LabelFishPiecesToolStripMenuItem)
+            Assert.Equal({"3", "4"}, {pieces.FishPieces_Table.Controls("SideA0").Text, pieces.FishPieces_Table.Controls("SideB0").Text})
+            form.Close()
+            Dim fish As TabletFish = trips.SelectMany(Function(t) New TabletFishBroker().GetRecords(t.TripID)).Single(Function(f) f.SideA <> -9999)
+            Assert.Equal({3, 4}, {fish.SideA, fish.SideB})
+            Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
 End Class
