@@ -1,0 +1,476 @@
+Imports System.Data.SQLite
+
+''' <summary>
+''' Issue #8: the catch and trip data-entry jobs, each run from the main window on a fresh program
+''' folder whose lookup tables hold a few areas, locations and species (as a CREST import leaves them).
+''' </summary>
+Public Class DataEntryJobsTests
+
+    Private Shared Sub Exec(ByVal sql As String, ParamArray values() As Object)
+        Using connection As SQLiteConnection = RelationalBroker.GetConnection(Directory.GetCurrentDirectory() & "/Database/Rec_ELog.S3DB")
+            connection.Open()
+            Using command As New SQLiteCommand(sql, connection)
+                For i As Integer = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("p" & i, values(i))
+                Next
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Areas 12 and 13, one location each, and species of every kind the screens list.</summary>
+    Private Shared Sub SeedLookups()
+        For Each a In {"12|All", "12|12-1", "13|All", "13|13-2"}
+            Exec("INSERT INTO area (stat_area, sub_area, synced_with_CREST, programs) VALUES (@p0, @p1, 1, 'all')", CInt(a.Split("|"c)(0)), a.Split("|"c)(1))
+        Next
+        Exec("INSERT INTO location VALUES ('Bay A', 12, '12-1'), ('Point B', 13, '13-2')")
+        For Each s In {"Chinook|124|Salmon", "Coho|115|Salmon", "Lingcod|467|Groundfish", "Halibut (Rec)|614|Groundfish", "Halibut (Quota)|614|Groundfish", "Dungeness|XKG|Shellfish", "Yelloweye|442|Groundfish", "Chinook Slot Size|124|Salmon"}
+            Dim f() As String = s.Split("|"c)
+            Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES (@p0, @p1, @p2, 1, 'all')", f(0), f(1), f(2))
+            For Each m In {"PAPERLOGBOOK", "HALIBUTLOGBOOK"}
+                Exec("INSERT INTO module_species (species_name, module_name) VALUES (@p0, @p1)", f(0), m)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Shows the main window, lets its start-up run, then picks the device.</summary>
+    Friend Shared Function StartMainWindow(ByVal device As String, Optional ByVal form As HomePageForm = Nothing) As HomePageForm
+        Dialogs.Clear()
+        If form Is Nothing Then form = New HomePageForm
+        form.Show()
+        Dim started As Boolean = False
+        Assert.True(RunUntil(Function()
+                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
+                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
+                             End Function))
+        For Each item As ToolStripMenuItem In form.DeviceTypeToolStripMenuItem.DropDownItems
+            If item.Text = device AndAlso Not item.Checked Then Click(item)
+        Next
+        Return form
+    End Function
+
+    ''' <summary>Clicks as a user would; a dialog the click opens is closed and its message kept.</summary>
+    Private Shared Sub Click(ByVal item As ToolStripItem)
+        RunUntil(Function()
+                     item.PerformClick()
+                     Return True
+                 End Function)
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then Return DirectCast(c, T)
+            Dim inner As T = Find(Of T)(c)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function OpenLogbook() As HomePageForm
+        Dim form As HomePageForm = StartMainWindow("Paper Logbook")
+        Click(form.LogbookToolStripButton)
+        Return form
+    End Function
+
+    Private Shared Sub FillLogbookTrip(ByVal log As LogbookControl, ByVal vessel As String, ByVal anglers As String, ByVal chinookKept As Integer, ByVal lingcodKept As Integer)
+        log.VesselLodgeMarinaTextbox.Text = vessel
+        log.OperatorsNameTextbox.Text = "Op " & vessel
+        log.InterviewedYesRadioButton.Checked = True
+        log.GuidedNoRadioButton.Checked = True
+        log.GearStartTextbox.Text = "08:00"
+        log.GearEndTextbox.Text = "11:30"
+        log.NumberAnglersTextbox.Text = anglers
+        log.CreelAreaComboBox.SelectedItem = "12"
+        log.SubAreaComboBox.SelectedIndex = 0
+        log.FishingLocationComboBox.SelectedIndex = 0
+        log.SalmonDataGridView.Rows(0).Cells(1).Value = chinookKept
+        log.OtherCatchDataGridView.Rows(0).Cells(1).Value = lingcodKept
+    End Sub
+
+    <Fact>
+    Public Sub PaperLogbookTripsAreSavedAndReadBackAfterARestart()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim form As HomePageForm = OpenLogbook()
+            Dim log As LogbookControl = Find(Of LogbookControl)(form.HalibutLogbookPanel)
+            ' A non-numeric angler count is refused and nothing is stored.
+            FillLogbookTrip(log, "Vessel One", "two", 2, 1)
+            Click(log.VesselSaveToolStripButton)
+            Assert.True(log.LogbookSummaryInfoFailureLabel.Visible)
+            Assert.Equal("There is an error with the required fields.", log.LogbookSummaryInfoFailureLabel.Text)
+            Assert.Empty(New HalibutTripInfoBroker().GetRecords(False))
+            log.NumberAnglersTextbox.Text = "2"
+            Click(log.VesselSaveToolStripButton)
+            Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
+            Click(log.NewVesselToolStripButton)
+            FillLogbookTrip(log, "Vessel Two", "3", 1, 4)
+            Click(log.VesselSaveToolStripButton)
+            Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
+            form.Close()
+            form.Dispose()
+
+            form = OpenLogbook()
+            log = Find(Of LogbookControl)(form.HalibutLogbookPanel)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Vessel Two", log.VesselLodgeMarinaTextbox.Text)
+            Assert.Equal("3", log.NumberAnglersTextbox.Text)
+            Assert.Equal("3.5", log.HoursFishedTextbox.Text)
+            Assert.Equal("1", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            Assert.Equal("4", log.OtherCatchDataGridView.Rows(0).Cells(1).Value.ToString)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Vessel One", log.VesselLodgeMarinaTextbox.Text)
+            Assert.Equal("2", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            form.Close()
+            Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(False)
+            Assert.Equal({"Vessel One", "Vessel Two"}, trips.Select(Function(t) t.VesselLodgeMarina))
+            Assert.Equal(4, New HalibutCatchBroker().GetRecords(trips(1).TripID).Single(Function(c) c.SpeciesName = "Lingcod").Kept)
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    Private Shared Function OpenHalibut() As HomePageForm
+        Dim form As HomePageForm = StartMainWindow("Quota Halibut")
+        Click(form.RecHalibutToolStripButton)
+        Return form
+    End Function
+
+    Private Shared Sub FillHalibutTrip(ByVal log As HalibutLogbookControl, ByVal operatorName As String, ByVal gearEnd As String, ByVal lingcodKept As Integer)
+        log.NameCombobox.SelectedIndex = 0
+        log.OperatorsNameTextbox.Text = operatorName
+        log.InterviewedNoRadioButton.Checked = True
+        log.GuidedYesRadioButton.Checked = True
+        log.GearStartTextbox.Text = "07:00"
+        log.GearEndTextbox.Text = gearEnd
+        log.NumberAnglersTextbox.Text = "4"
+        log.CreelSubAreaComboBox.SelectedIndex = 1
+        log.SalmonDataGridView.Rows(0).Cells(1).Value = 1
+        log.OtherCatchDataGridView.Rows(0).Cells(1).Value = lingcodKept
+    End Sub
+
+    <Fact>
+    Public Sub QuotaHalibutVesselAndTripsAreSavedAndReadBackAfterARestart()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim form As HomePageForm = OpenHalibut()
+            ' No licence yet: the licence screen is offered instead.
+            Assert.Single(Dialogs)
+            Click(form.LicencesToolStripMenuItem)
+            Dim licences As LicenceControl = Find(Of LicenceControl)(form.LicencePanel)
+            licences.VesselLodgeMarina0Textbox.Text = "Sea Star"
+            licences.LicenceCategory0Textbox.Text = "XRQ"
+            licences.LicenceNumber0Textbox.Text = "77"
+            licences.LicenceYear0Textbox.Text = "99"
+            licences.Active0Checkbox.Checked = True
+            Click(licences.SaveToolStripButton)
+            Assert.Equal(0, New VesselInfoBroker().GetRecordCount)
+            licences.LicenceYear0Textbox.Text = CStr(Today.Year)
+            Click(licences.SaveToolStripButton)
+            Assert.Equal(77, New VesselInfoBroker().GetRecords().Single().LicenceNumber)
+
+            Click(form.RecHalibutToolStripButton)
+            Dim log As HalibutLogbookControl = Find(Of HalibutLogbookControl)(form.HalibutLogbookPanel)
+            FillHalibutTrip(log, "Ann", "25:00", 2)
+            Click(log.VesselSaveToolStripButton)
+            Assert.Equal("There is an error with the required fields.", log.VesselSummaryInfoFailureLabel.Text)
+            log.GearEndTextbox.Text = "12:00"
+            ' One quota halibut kept brings its biological sample row, which needs a round weight.
+            log.OtherCatchDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Halibut (Quota)").Cells(1).Value = "1"
+            log.BiologicalDataDataGridView.Rows(0).Cells(5).Value = "12.5"
+            log.BiologicalDataDataGridView.Rows(0).Cells(6).Value = "lbs"
+            Click(log.VesselSaveToolStripButton)
+            Assert.Equal("The information was saved successully.", log.VesselSummaryInfoSuccessLabel.Text)
+            Click(log.NewVesselToolStripButton)
+            FillHalibutTrip(log, "Bob", "09:30", 3)
+            Click(log.VesselSaveToolStripButton)
+            form.Close()
+            form.Dispose()
+
+            form = OpenHalibut()
+            log = Find(Of HalibutLogbookControl)(form.HalibutLogbookPanel)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Bob", log.OperatorsNameTextbox.Text)
+            Assert.Equal("Sea Star", log.NameCombobox.Text)
+            Assert.Equal("2.5", log.HoursFishedTextbox.Text)
+            Assert.Equal("3", log.OtherCatchDataGridView.Rows(0).Cells(1).Value.ToString)
+            Click(log.PreviousLogToolStripButton)
+            Assert.Equal("Ann", log.OperatorsNameTextbox.Text)
+            Assert.Equal("1", log.SalmonDataGridView.Rows(0).Cells(1).Value.ToString)
+            form.Close()
+            Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(True)
+            Assert.Equal({"Ann", "Bob"}, trips.Select(Function(t) t.OperatorsName))
+            Assert.Equal(1, New HalibutSalmonCatchBroker().GetRecords(trips(0).TripID).Single().PresentKept)
+            Dim sample As HalibutBioData = New HalibutBioDataBroker().GetRecords(trips(0).TripID).Single()
+            Assert.Equal({"Halibut (Quota)", "12.5", "lbs"}, {sample.SpeciesName, sample.Weight.ToString(), sample.WeightUnit})
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>The lodge, its "Tablet" location and the species the dockside screens weigh.</summary>
+    Private Shared Sub SeedDockside()
+        SeedLookups()
+        Assert.True(New LodgeBroker().InsertRecord("Harbour Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+        Exec("INSERT INTO module_location VALUES ('Bay A', 'Tablet', 1)")
+        Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES ('Halibut', '614', 'Groundfish', 1, 'all')")
+        For Each s In {"Halibut|Length (cm)", "Chinook|Weight (pounds)", "Coho|Weight (pounds)", "Lingcod|Weight (pounds)"}
+            Exec("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES (@p0, @p1, 1)", s.Split("|"c)(0), s.Split("|"c)(1))
+        Next
+    End Sub
+
+    Private Shared Sub Press(ByVal button As Button)
+        RunUntil(Function()
+                     button.PerformClick()
+                     Return True
+                 End Function)
+    End Sub
+
+    <Fact>
+    Public Sub DocksideWindowOpensFromBothStartsAndReviewsStoredTrips()
+        Using folder As New ProgramFolder
+            SeedDockside()
+            ' From the main window, the Tablet button opens the Dockside window as a dialog.
+            Dim home As HomePageForm = StartMainWindow("Tablet")
+            Click(home.TabletToolStripButton)
+            home.Close()
+            Assert.Contains(New DocksideMainform().Text, Dialogs)
+            Dim broker As New TabletTripBroker
+            For Each anglers In {2, 4}
+                Dim sample As New TabletBioData With {.TripID = -9999, .SpeciesName = "Halibut", .ForkLength = 100D, .ForkLengthUnit = "cm", .Weight = -9999.9999D, .WeightUnit = "", .Sex = "F"}
+                Assert.True(broker.InsertRecordAndCatch(Now, "", False, Today, "", "Bay A", "", "", "", "Harbour Lodge", "lodge", anglers, 1, 1, False, Today.AddHours(8), Today.AddHours(12), "Halibut", New List(Of TabletFish) From {New TabletFish With {.DateEntered = Now, .ClientID = -9999, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}}, New List(Of TabletRelease), New List(Of TabletBioData) From {sample}, New List(Of TabletAnglerLicenceTabletTrip)))
+            Next
+            ' The /dockside start command makes DocksideMainform the main window.
+            CatchBy = "By Lodge"
+            Dim dockside As New DocksideMainform
+            dockside.Show()
+            Press(Find(Of DocksideSplashControl)(dockside).ReviewButton)
+            Assert.Equal(2, Find(Of DocksideReviewControl)(dockside).CatchListview.Items.Count)
+            Press(Find(Of DocksideReviewControl)(dockside).MainMenuButton)
+            Press(Find(Of DocksideSplashControl)(dockside).CatchBoardButton)
+            Assert.NotNull(Find(Of DocksideReportControl)(dockside))
+            dockside.Close()
+            ' The stored halibut length comes back converted by the ConvertLength SQL function.
+            Dim trips As List(Of TabletTrip) = broker.GetRecords()
+            Assert.Equal({2, 4}, trips.Select(Function(t) t.TotalFishers).OrderBy(Function(n) n))
+            Assert.Equal(39.37D, New TabletBioDataBroker().GetHalibutRecords(trips(0).TripID).Single().LengthInInch)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>
+    ''' Clicks item and runs act on the first T dialog it opens; a message box that act or the click
+    ''' opens is closed and its message kept, and the T dialog is closed after act.
+    ''' </summary>
+    Private Shared Sub WithDialog(Of T As Form)(ByVal item As ToolStripItem, ByVal act As Action(Of T))
+        Dim acted As Boolean = False
+        Using actor As New Timer With {.Interval = 20}, closer As New Timer With {.Interval = 50}
+            AddHandler actor.Tick, Sub()
+                                       Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                       If dialog Is Nothing OrElse acted Then Return
+                                       acted = True
+                                       act(dialog)
+                                       If dialog.Visible AndAlso dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
+                                   End Sub
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.OfType(Of MessageForm)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso (acted OrElse Not TypeOf f Is T)).ToList()
+                                            Dialogs.Add(box.Message)
+                                            box.DialogResult = DialogResult.Cancel
+                                        Next
+                                    End Sub
+            actor.Start()
+            closer.Start()
+            item.PerformClick()
+        End Using
+        Assert.True(acted)
+    End Sub
+
+    ''' <summary>Two handheld trips as the handheld import leaves them, each with a catch and a fishery.</summary>
+    Private Shared Sub SeedHandheld()
+        SeedLookups()
+        Exec("INSERT INTO guide (guide_name) VALUES ('Al'), ('Bo')")
+        For Each id In {1, 2}
+            Dim start As Date = Today.AddDays(-id).AddHours(7)
+            Exec("INSERT INTO trip (trip_id, lodge_name, device, trip_start_time, guide_name, total_anglers, trip_end_time) VALUES (@p0, 'Harbour Lodge', 'HH1', @p1, 'Al', 2, @p2)", id, start, start.AddHours(5))
+            Exec("INSERT INTO fish (trip_id, fish_id, time, species_name, released, marked, weight, stat_area, sub_area) VALUES (@p0, 1, @p1, 'Chinook', 0, 'Marked', 8.5, 12, '12-1'), (@p0, 2, @p1, 'Coho', 1, 'Unmarked', 4, 12, '12-1')", id, start.AddHours(1))
+            Exec("INSERT INTO trip_fishery (trip_id, fishery, start_time, end_time, target_species) VALUES (@p0, 'Salmon', @p1, @p2, 'Chinook')", id, start, start.AddHours(4))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub HandheldTripFisheryAndCatchAreUpdatedAndDeletedFromTheMainWindow()
+        Using folder As New ProgramFolder
+            SeedHandheld()
+            Dim form As HomePageForm = StartMainWindow("Handheld", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ModifyDataToolStripMenuItem)
+            Assert.Equal(2, form.TripListView.Items.Count)
+            form.TripListView.Items(0).Selected = True
+            Dim trip As Trip = CType(form.TripListView.Items(0).Tag, Trip)
+            WithDialog(Of HandheldTripForm)(form.UpdateTripToolStripButton,
+                Sub(dialog)
+                    dialog.TotalAnglersTextbox.Text = "five"
+                    dialog.SaveToolStripButton.PerformClick()
+                    dialog.TotalAnglersTextbox.Text = "5"
+                    dialog.GuideNameComboBox.SelectedItem = "Bo"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Contains("There is an error with the required fields.", Dialogs)
+            Assert.Equal(5, New TripBroker().GetRecord(trip.TripID).TotalAnglers)
+            Assert.Equal("Bo", form.TripListView.Items(0).SubItems(3).Text)
+
+            form.TripListView.Items(0).Selected = True
+            form.FisheryListView.Items(0).Selected = True
+            WithDialog(Of HandheldFisheryForm)(form.UpdateFishery_ToolStripButton,
+                Sub(dialog)
+                    dialog.FisheryComboBox.SelectedItem = "Groundfish"
+                    dialog.EndTimeMaskedTextBox.Text = "10:15"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Dim fishery As TripFishery = New TripFisheryBroker().GetRecords(trip.TripID).Single()
+            Assert.Equal({"Groundfish", "10:15"}, {fishery.Fishery, fishery.EndTime.ToString("HH:mm")})
+
+            form.TripListView.Items(0).Selected = True
+            form.CatchListView.Items(0).Selected = True
+            WithDialog(Of HandheldCatchForm)(form.UpdateCatch_ToolStripButton,
+                Sub(dialog)
+                    dialog.WeightTextbox.Text = "9.25"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(9.25D, New FishBroker().GetRecord(trip.TripID, 1).Weight)
+
+            ' Each delete asks first; only Yes removes the row.
+            form.TripListView.Items(0).Selected = True
+            form.CatchListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(form.DeleteHandheldCatchButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            Assert.Single(New FishBroker().GetRecords(trip.TripID))
+            form.FisheryListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(form.DeleteHandheldTripFisheryButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            ' A fishery whose time still holds a catch is kept.
+            Assert.Single(New TripFisheryBroker().GetRecords(trip.TripID))
+            Assert.Contains("There was an error deleting the information from the database.", Dialogs)
+            WithDialog(Of MessageForm)(form.DeleteHandheldTripButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            form.Close()
+            Assert.Equal(1, New TripBroker().GetRecords().Count)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>Two dockside trips as the tablet leaves them: a kept fish, a release and a halibut sample each.</summary>
+    Private Shared Function SeedTabletTrips() As List(Of TabletTrip)
+        SeedDockside()
+        Exec("INSERT INTO client (client_id, first_name, last_name, tag_number, start_date, end_date) VALUES (1, 'Ann', 'Lee', '12', @p0, @p1)", Today.AddDays(-1), Today.AddDays(1))
+        Dim broker As New TabletTripBroker
+        For Each anglers In {2, 4}
+            Dim kept As New TabletFish With {.DateEntered = Now, .ClientID = 1, .SpeciesName = "Chinook", .Weight = 9.5D, .Kept = True, .Marked = "Marked", .LocationName = "Bay A", .WeighType = "Weight (pounds)", .GuideName = "", .RoomNumber = ""}
+            Dim released As New TabletRelease With {.ClientID = -9999, .SpeciesName = "Coho", .Quantity = 2, .LocationName = "Bay A", .Marked = "Unmarked", .GuideName = "", .RoomNumber = ""}
+            Dim sample As New TabletBioData With {.TripID = -9999, .SpeciesName = "Halibut", .ForkLength = 100D, .ForkLengthUnit = "cm", .Weight = -9999.9999D, .WeightUnit = "", .Sex = "F"}
+            Assert.True(broker.InsertRecordAndCatch(Now, "", False, Today, "", "Bay A", "", "", "", "Harbour Lodge", "lodge", anglers, 1, 1, False, Today.AddHours(8), Today.AddHours(12), "Halibut", New List(Of TabletFish) From {kept}, New List(Of TabletRelease) From {released}, New List(Of TabletBioData) From {sample}, New List(Of TabletAnglerLicenceTabletTrip)))
+        Next
+        Return broker.GetRecords()
+    End Function
+
+    <Fact>
+    Public Sub TabletTripAndCatchAreModifiedAndDeletedFromTheMainWindow()
+        Using folder As New ProgramFolder
+            Dim trips As List(Of TabletTrip) = SeedTabletTrips()
+            Dim form As HomePageForm = StartMainWindow("Tablet", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ByLodgeToolStripMenuItem)
+            Click(form.ModifyDataToolStripMenuItem)
+            Dim edit As EditDataControl = Find(Of EditDataControl)(form.TabletDataPanel)
+            Assert.Equal(2, edit.TabletListView.Items.Count)
+            edit.TabletListView.Items(0).Selected = True
+            Dim trip As TabletTrip = CType(edit.TabletListView.Items(0).Tag, TabletTrip)
+            WithDialog(Of TabletTripForm)(edit.UpdateTabletTripToolStripButton,
+                Sub(dialog)
+                    dialog.PeriodComboBox.SelectedIndex = 0
+                    dialog.TotalNumBoatsTextbox.Text = "two"
+                    dialog.SaveToolStripButton.PerformClick()
+                    dialog.TotalNumBoatsTextbox.Text = "3"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Contains("There is an error with the required fields.", Dialogs)
+            Assert.Equal(3, New TabletTripBroker().GetRecord(trip.TripID).TotalBoats)
+
+            edit.Tablet_Main_TabControl.SelectedTab = edit.TabletCatch_TabPage
+            edit.TabletListView.Items(0).Selected = True
+            edit.TabletCatchListView.Items(0).Selected = True
+            WithDialog(Of TabletCatchForm)(edit.UpdateTabletCatch_ToolStripButton,
+                Sub(dialog)
+                    dialog.WeightTextBox.Text = "11.5"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(11.5D, New TabletFishBroker().GetRecords(trip.TripID).Single().Weight)
+
+            edit.TabletListView.Items(0).Selected = True
+            edit.TabletCatchListView.Items(0).Selected = True
+            WithDialog(Of MessageForm)(edit.DeleteTableCatchToolStripButton, Sub(dialog) dialog.DialogResult = DialogResult.Yes)
+            Assert.Empty(New TabletFishBroker().GetRecords(trip.TripID))
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>The unit conversions the SQL calls, run by the database engine on the program's connection.</summary>
+    <Theory>
+    <InlineData("ConvertLength", 10, "cm", "in", 3.9)>
+    <InlineData("ConvertLength", 10, "IN", "cm", 25.4)>
+    <InlineData("ConvertLength", 10.456, "cm", "cm", 10.5)>
+    <InlineData("ConvertLength", 10, "cm", "ft", Nothing)>
+    <InlineData("ConvertWeight", 10, "lbs", "Kgs", 4.5)>
+    <InlineData("ConvertWeight", 10, "kg", "lb", 22.0)>
+    <InlineData("ConvertWeight", 3.33, "Kgs", "kg", 3.33)>
+    <InlineData("ConvertWeight", 10, "oz", "kg", Nothing)>
+    Public Sub SqlFunctionsConvertUnits(ByVal name As String, ByVal value As Double, ByVal fromUnit As String, ByVal toUnit As String, ByVal expected As Object)
+        Using folder As New ProgramFolder
+            Using connection As SQLiteConnection = RelationalBroker.GetConnection(folder.Path & "Database/Rec_ELog.S3DB")
+                connection.Open()
+                Using command As New SQLiteCommand("SELECT " & name & "(@Value, @From, @To, 1)", connection)
+                    command.Parameters.AddWithValue("Value", value)
+                    command.Parameters.AddWithValue("From", fromUnit)
+                    command.Parameters.AddWithValue("To", toUnit)
+                    Dim result As Object = command.ExecuteScalar()
+                    Assert.Equal(If(expected, DBNull.Value), If(TypeOf result Is DBNull, result, CObj(Convert.ToDouble(result))))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>The paper logbook's rules: anglers 1 to 99, 24-hour gear times, hours fished across midnight.</summary>
+    <Theory>
+    <InlineData("99", "08:00", "11:30", True, "3.5")>
+    <InlineData("0", "08:00", "11:30", False, "3.5")>
+    <InlineData("100", "08:00", "11:30", False, "3.5")>
+    <InlineData("3", "22:30", "01:15", True, "2.75")>
+    <InlineData("3", "8:00", "11:30", False, "3.5")>
+    Public Sub PaperLogbookChecksAnglersAndGearTimes(ByVal anglers As String, ByVal gearStart As String, ByVal gearEnd As String, ByVal saved As Boolean, ByVal hours As String)
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim host As New Form
+            Dim log As New LogbookControl(Nothing, Nothing)
+            host.Controls.Add(log)
+            host.Show()
+            FillLogbookTrip(log, "Vessel", anglers, 1, 1)
+            log.GearStartTextbox.Text = gearStart
+            log.GearEndTextbox.Text = gearEnd
+            Assert.Equal(hours, log.HoursFishedTextbox.Text)
+            Click(log.VesselSaveToolStripButton)
+            host.Close()
+            Assert.Equal(saved, New HalibutTripInfoBroker().GetRecords(False).Count = 1)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub FishPiecesAreCountedForEachClientsFish()
+        Using folder As New ProgramFolder
+            Dim trips As List(Of TabletTrip) = SeedTabletTrips()
+            Dim form As HomePageForm = StartMainWindow("Tablet")
+            Click(form.ByClientToolStripMenuItem)
+            Click(form.LabelFishPiecesToolStripMenuItem)
+            Dim pieces As FishPiecesControl = Find(Of FishPiecesControl)(form.FishPiecesPanel)
+            pieces.FishPieces_Table.Controls("SideA0").Text = "3"
+            pieces.FishPieces_Table.Controls("SideB0").Text = "x"
+            Click(pieces.SaveToolStripButton)
+            Assert.Equal("There is an error with the required fields.", pieces.FailureLabel.Text)
+            pieces.FishPieces_Table.Controls("SideB0").Text = "4"
+            Click(pieces.SaveToolStripButton)
+            Click(form.LabelFishPiecesToolStripMenuItem)
+            Assert.Equal({"3", "4"}, {pieces.FishPieces_Table.Controls("SideA0").Text, pieces.FishPieces_Table.Controls("SideB0").Text})
+            form.Close()
+            Dim fish As TabletFish = trips.SelectMany(Function(t) New TabletFishBroker().GetRecords(t.TripID)).Single(Function(f) f.SideA <> -9999)
+            Assert.Equal({3, 4}, {fish.SideA, fish.SideB})
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+End Class
