@@ -487,6 +487,9 @@ Public Class CRESTManager
             Catch ex As SQLite.SQLiteException
                 LogManager.LogException(ex.Message)
             Finally
+                ' The read transaction is ended before the close: the SQLite library used here keeps a
+                ' closed connection open, with the transaction's lock, while its command lives.
+                If SelectTransaction IsNot Nothing Then SelectTransaction.Rollback()
                 ConnectionToDb.Close()
             End Try
             Return TripRecords
@@ -687,9 +690,9 @@ Public Class CRESTManager
                     .HalibutQuotaCatch = (CType(BioReader("HalibutQuotaCatch"), Boolean))
                     ' The ordinal must be above 0 for the value to be read, so ScaleBook and
                     ' ScaleNumber cannot be the first selected column.
-                    If ((BioReader.GetOrdinal("ScaleBook") > 0) And (BioReader("ScaleBook") IsNot DBNull.Value)) Then _
+                    If ((BioReader.GetOrdinal("ScaleBook") > 0) AndAlso (BioReader("ScaleBook") IsNot DBNull.Value)) Then _
                         .ScaleBook = CType(BioReader("ScaleBook"), Int32)
-                    If ((BioReader.GetOrdinal("ScaleNumber") > 0) And (BioReader("ScaleNumber") IsNot DBNull.Value)) Then _
+                    If ((BioReader.GetOrdinal("ScaleNumber") > 0) AndAlso (BioReader("ScaleNumber") IsNot DBNull.Value)) Then _
                         .ScaleNumber = CType(BioReader("ScaleNumber"), Int32)
                 End With 'BioRecord
                 BioRecords.Add(BioRecord)

@@ -667,9 +667,8 @@ Public Class ExportControl
                         Dim File As String
                         Dim MessageText As String = ""
                         Dim FileToUpload As String = ""
-                        ' Built without the Replace calls used for the email attachments, so the
-                        ' lodge name and the ", " after the day go into the path as they are.
-                        FileToUpload = ExportDirectory & "\ZallaTra-" & Lodges.Item(0).LodgeName & " (" & MonthName(DateTime.Month) & " " & DateTime.Day & ", " & DateTime.Year & " " & PadZeros(CStr(DateTime.TimeOfDay.Hours), 2) & "." & PadZeros(CStr(DateTime.TimeOfDay.Minutes), 2) & "." & PadZeros(CStr(DateTime.TimeOfDay.Seconds), 2) & ")" & ".xml"
+                        ' The name CreateFile wrote the file under.
+                        FileToUpload = ExportDirectory & "\" & ("ZallaTra-" & Lodges.Item(0).LodgeName & " (" & MonthName(DateTime.Month) & " " & DateTime.Day & " " & DateTime.Year & " " & PadZeros(CStr(DateTime.TimeOfDay.Hours), 2) & "." & PadZeros(CStr(DateTime.TimeOfDay.Minutes), 2) & "." & PadZeros(CStr(DateTime.TimeOfDay.Seconds), 2) & ")" & ".xml").Replace("/", " ").Replace("\", " ")
 
                         MessageText = Lodges.Item(0).LodgeName
 

@@ -587,6 +587,15 @@ Partial Public Class HomePageForm
 
     Private Sub UploadBRAVETRAToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UploadBRAVETRAToolStripButton.Click
 
+        ' The same activation gate as the other BRAVETRA exports.
+        If VersionBroker.IsActivated() = False Then
+            If BringUpActivationForm() = False Then
+                Return
+            End If
+        End If
+
+        ExportControl.UploadToBRAVETRA(ProgressBar, ExportSuccessLabel, ExportFailureLabel, ExportSuccessPanel, ExportControlWithPanelSize)
+
     End Sub
 
     Private Sub HandheldTripReportToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HandheldTripReportToolStripButton.Click

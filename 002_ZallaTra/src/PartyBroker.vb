@@ -167,7 +167,7 @@ Public Class PartyBroker
     Public Sub DeleteOldLookupCodes(ByVal IgnoreList As String, ByVal ActionCommand As SQLiteCommand) Implements CRESTManager.SyncableObject.DeleteOldLookupCodes
         Dim CodeSelect As String = "SELECT party_code FROM lodge"
 
-        ActionCommand.CommandText = "DELETE FROM party WHERE party_code NOT IN (" & CodeSelect & ")"
+        ActionCommand.CommandText = "DELETE FROM party WHERE code NOT IN (" & CodeSelect & ")"
         ActionCommand.ExecuteNonQuery()
     End Sub
 

@@ -813,9 +813,6 @@ Public Class SpeciesBroker
 
     Public Function GetLookupCodes(ByVal CrestRC As CrestRemoteClient, ByVal LastUpdated As DateTime) As Boolean Implements CRESTManager.SyncableObject.GetLookupCodes
         Try
-            'Because time is down to the second and CREST updates on day most likely since it is a batch process
-            LastUpdated = DateAdd(DateInterval.Day, -1, LastUpdated)
-
             'Marine Organisms
             LastUpdated = Nothing 'Force CREST to give us everything
             m_Species = CrestRC.GetLookupCodes(Of SpeciesCodeDTO)(CrestLookupCodes.Species, LastUpdated, False, False)

@@ -356,7 +356,7 @@ Public Class TripBroker
             " LEFT JOIN trip_fishery ON trip_fishery.trip_id = trip.trip_id AND trip_fishery.target_species IS NOT NULL" & _
             " LEFT JOIN species ON trip_fishery.target_species = species.species_name" & _
             " LEFT JOIN (SELECT trip_id, start_latitude, start_longitude, MIN(start_time) FROM trip_fishery GROUP BY trip_id) first_trip_fishery ON first_trip_fishery.trip_id = trip.trip_id" & _
-            " LEFT JOIN (SELCECT trip_id, COUNT(*) AS species_count FROM trip_fishery WHERE lower(species.species_type) <> 'shellfish' GROUP BY trip_id ) non_shellfish ON non_shellfish.trip_id = trip.trip_id" & _
+            " LEFT JOIN (SELECT trip_id, COUNT(*) AS species_count FROM trip_fishery LEFT JOIN species ON trip_fishery.target_species = species.species_name WHERE lower(species.species_type) <> 'shellfish' GROUP BY trip_id ) non_shellfish ON non_shellfish.trip_id = trip.trip_id" & _
             " WHERE trip.trip_id IN (" & Where & ") AND trip_fishery.target_species IS NOT NULL" & _
             " GROUP BY trip.trip_id ORDER BY trip_start_time"
 
