@@ -122,7 +122,7 @@ Public Class TripBroker
         End If
         If TransactionAdd Then
             InsertCommand.CommandText = InsertCommand.CommandText & "INSERT INTO transaction_history(transaction_id, transaction_date, status) VALUES (@transaction_id, @transaction_date, @status);"
-            InsertCommand.Parameters.AddWithValue("Status", "Successful")
+            InsertCommand.Parameters.AddWithValue("status", "Successful")
             InsertCommand.CommandText &= "INSERT INTO transaction_history_trip(trip_id, transaction_id) VALUES((SELECT trip_id FROM trip WHERE lodge_name = @lodge_name AND device = @device AND datetime(trip_start_time) = datetime(@trip_start_time)), @transaction_id);"
         End If
 
