@@ -233,6 +233,9 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
                 Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
             Finally
+                ' Each page served arms a 10 s timer that hides the main window's progress bar; it
+                ' must fire while the window still exists.
+                RunUntil(Function() False, 11)
                 form.Timer1.Stop()
                 form.Close()
             End Try
