@@ -675,7 +675,7 @@ Public Class FishBroker
         ' *** Returns a command object for SELECTING all document ***
         Dim command As New SQLiteCommand
 
-        command.CommandText = "SELECT lodge_name, device, trip_start_time, fish.* FROM fish ORDER BY fish_id"
+        command.CommandText = "SELECT lodge_name, device, trip_start_time, fish.* FROM fish INNER JOIN trip ON trip.trip_id = fish.trip_id ORDER BY fish_id"
 
         GetImportRecordsForXML = command
 

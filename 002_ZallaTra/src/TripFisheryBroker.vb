@@ -371,7 +371,7 @@ Public Class TripFisheryBroker
     ''' <remarks></remarks>
     Public Function GetImportRecordsForXML() As SQLiteCommand
         Dim Command As New SQLiteCommand
-        Command.CommandText = "SELECT * FROM trip_fishery ORDER BY lodge_name, device, trip_start_time, fishery, start_time"
+        Command.CommandText = "SELECT lodge_name, device, trip_start_time, trip_fishery.* FROM trip_fishery INNER JOIN trip ON trip.trip_id = trip_fishery.trip_id ORDER BY lodge_name, device, trip_start_time, fishery, start_time"
 
         Return Command
     End Function

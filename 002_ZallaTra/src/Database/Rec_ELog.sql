@@ -228,9 +228,6 @@ CREATE TABLE fish (
     scale_number INTEGER,
     flesh_color VARCHAR(16),
     otolith VARCHAR(32),
-    lodge_name VARCHAR(128),
-    device VARCHAR(64),
-    trip_start_time DATETIME,
     PRIMARY KEY (trip_id, fish_id));
 
 CREATE TABLE trip_fishery (
@@ -253,9 +250,6 @@ CREATE TABLE trip_fishery (
     start_sub_area VARCHAR(16),
     end_stat_area INTEGER,
     end_sub_area VARCHAR(16),
-    lodge_name VARCHAR(128),
-    device VARCHAR(64),
-    trip_start_time DATETIME,
     PRIMARY KEY (trip_id, fishery, start_time));
 
 CREATE TABLE mammal (
