@@ -204,6 +204,8 @@ Public Class ReportSettings
             Dim li_temp As ListViewItem = Nothing
             For li As Integer = 0 To value.Count - 1
                 li_temp = value(li).Clone
+                ' Mono's Clone leaves sub-item tags behind, and the column and operator are tags.
+                For si As Integer = 1 To li_temp.SubItems.Count - 1 : li_temp.SubItems(si).Tag = value(li).SubItems(si).Tag : Next
                 m_filter_by_listviewitems.Add(li_temp)
             Next
 

@@ -486,9 +486,9 @@ Public Class ExportControl
 
                         Message.Subject = "BRAVETRA Rec ELog Export"
 
-                        If ConfigBroker.GetRecord.ExportsToHeadOffice Then
-                            ' With ExportsToHeadOffice set, head office is added as a second,
-                            ' comma-separated recipient.
+                        If ConfigBroker.GetRecord.ExportsToHeadOffice = "True" Then
+                            ' With ExportsToHeadOffice "True", head office is added as a second,
+                            ' comma-separated recipient. The setting is empty until something sets it.
                             Message.MessageToEMailAddress = ConfigBroker.GetRecord.BRAVETRAEmail & "," & ConfigBroker.GetRecord.HeadOfficeEmail
                         Else
                             Message.MessageToEMailAddress = ConfigBroker.GetRecord.BRAVETRAEmail

@@ -40,6 +40,8 @@ Public Class FilterForm
                 ' adding the stored instance here would throw while it is still held by another
                 ' list.
                 a_Item = CType(ReportSettings.FilterByListViewItems(iIndex).Clone, ListViewItem)
+                ' Mono's Clone leaves sub-item tags behind, so they are copied too.
+                For si As Integer = 1 To a_Item.SubItems.Count - 1 : a_Item.SubItems(si).Tag = ReportSettings.FilterByListViewItems(iIndex).SubItems(si).Tag : Next
                 FilterListView.Items.Add(a_Item)
             Next
 

@@ -16,7 +16,7 @@ Partial Public Class HomePageForm
 
 #End Region
 
-    Friend WithEvents PrivelixFilterPanel As System.Windows.Forms.Panel
+    Friend WithEvents PrivelixFilterPanel As New System.Windows.Forms.Panel
 
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
 

@@ -151,6 +151,8 @@ Partial Public Class HomePageForm
 
             End If
 
+            CurrentSubReportName = ""
+
         ElseIf CurrentSubReportName = "Trip Weight Report" Then
 
             If BoardTripNameComboBox.SelectedIndex > 0 Then
@@ -164,7 +166,7 @@ Partial Public Class HomePageForm
         End If
 
         ' An empty string means no filter. Each branch clears the sub-report name before the
-        ' refresh, except the Guest Report and Trip Weight branches.
+        ' refresh, except the Trip Weight branch, which is chosen by it.
         RefreshReport(sqlCommand)
 
     End Sub

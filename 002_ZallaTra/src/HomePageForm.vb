@@ -168,10 +168,10 @@ Partial Public Class HomePageForm
 #End Region
 
     ''' <summary>
-    ''' This starts as Nothing. VB's = operator on strings treats Nothing as equal to "", while Is
-    ''' Nothing tells the two apart, so pick the test that matches the intent.
+    ''' This starts empty, because the trip name handler calls Contains on it before any report
+    ''' has set it.
     ''' </summary>
-    Private LastFilter As String
+    Private LastFilter As String = ""
 #End Region
 #Region "File Menu Strip:"
 

@@ -512,7 +512,7 @@ Public Class ModuleReportManager
                         CatchReportInfo.AppendLine(GetSpeciesLine(SubSelectReader, False))
 
                     Loop
-                    CatchReportInfo.AppendLine(GetSpeciesLine(SubSelectReader, False))
+                    CatchReportInfo.AppendLine(GetSpeciesLine(SubSelectReader, True))
 
                     SubSelectReader.Close()
                     If FirstTable Then
@@ -718,9 +718,9 @@ Public Class ModuleReportManager
         'write the line
         TableData.Append("<TR>")
         For index As Integer = 0 To reader.FieldCount - 1
-            ' BlankLine forces an empty row. Or evaluates both sides, so the cell is read even
-            ' when BlankLine is True.
-            If reader.Item(index) Is DBNull.Value Or BlankLine = True Then
+            ' BlankLine forces an empty row without reading the reader, which may be past its
+            ' last row.
+            If BlankLine = True OrElse reader.Item(index) Is DBNull.Value Then
                 TableData.Append("<TD CLASS='species_info'>&nbsp;&nbsp;</TD>")
             Else
                 TableData.Append("<TD CLASS='species_info'>" & reader.Item(index).ToString & "</TD>")

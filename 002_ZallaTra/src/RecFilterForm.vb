@@ -37,7 +37,8 @@ Public Class RecFilterForm
                     If Not ListViewItems(i) Is Nothing Then
                         ' Rows are cloned because a ListViewItem cannot sit in two ListViews at
                         ' once. Edits here only reach the caller's array through CloneFilterList.
-                        FilterListView.Items.Add(ListViewItems(i).Clone)
+                        ' Mono's Clone leaves sub-item tags behind, so the column name is copied too.
+                        FilterListView.Items.Add(ListViewItems(i).Clone).SubItems(1).Tag = ListViewItems(i).SubItems(1).Tag
                     End If
                 Next
 
@@ -188,6 +189,7 @@ Public Class RecFilterForm
             ' Each row is cloned into the shared array, so later removals or a Clear on the list
             ' leave the array alone until this method runs again.
             Dim Temp As ListViewItem = DirectCast(FilterListView.Items.Item(i).Clone(), ListViewItem)
+            Temp.SubItems(1).Tag = FilterListView.Items.Item(i).SubItems(1).Tag
 
             If m_Title = "On Water Trip Report" Then
                 OnWaterFilterBy(i) = Temp

@@ -43,9 +43,9 @@ Public Class ReportBroker
         dataSelectCommand.Connection = Connection
 
         If Filter = "" Then
-            whereFilter = "WHERE trip.name <> '' || tmp3.num_mammals > 0 "
+            whereFilter = "WHERE trip.name <> '' OR tmp3.num_mammals > 0 "
         Else
-            whereFilter = Filter & " AND trip.name <> '' || tmp3.num_mammals > 0 "
+            whereFilter = Filter & " AND (trip.name <> '' OR tmp3.num_mammals > 0) "
         End If
 
         dataSelectCommand.CommandText = "SELECT trip.trip_id,lodge_name,trip.name, device, trip_start_time, trip_end_time, tmp.has_location, tmp2.has_gps FROM trip LEFT JOIN (SELECT trip_id, COUNT(*) AS has_location FROM fish WHERE NULLIF(location_name, '') IS NOT NULL GROUP BY trip_id) tmp ON trip.trip_id = tmp.trip_id  LEFT JOIN (SELECT trip_id, COUNT(*) AS has_gps FROM fish WHERE latitude IS NOT NULL AND longitude IS NOT NULL GROUP BY trip_id) tmp2 ON trip.trip_id = tmp2.trip_id LEFT JOIN (SELECT trip_id, COUNT(*) AS num_mammals FROM mammal GROUP BY trip_id) tmp3 ON trip.trip_id = tmp3.trip_id " & whereFilter & " ORDER BY lodge_name, trip_start_time desc, device"

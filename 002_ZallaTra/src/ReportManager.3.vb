@@ -59,9 +59,10 @@ Partial Public Class ReportManager
             'then fill in report based on entire year
             myStartDate = myClientBroker.GetMinStartTripStaff(myYear)
             myEndDate = myClientBroker.GetMaxEndTrip(myYear)
-            If myStartDate = Nothing Then
+            If myStartDate = Nothing AndAlso myEndDate <> Nothing Then
                 ' With no staff start date, the start becomes the day after the end date. The
-                ' progress maximum computed below is then -1 + 1 = 0.
+                ' progress maximum computed below is then -1 + 1 = 0. Without an end date both
+                ' fall back to the year below, so the days are not counted from year 1.
                 myStartDate = DateAdd(DateInterval.Day, 1, myEndDate)
             End If
         End If

@@ -1836,7 +1836,7 @@ Public Class TabletFishBroker
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
         If DockHand = -9999 Then
-            ActionCommand.Parameters.AddWithValue("Dockhand", DBNull.Value)
+            ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
         End If
@@ -1907,7 +1907,7 @@ Public Class TabletFishBroker
         End If
         TabletFishCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
         If DockHand = -9999 Then
-            TabletFishCommand.Parameters.AddWithValue("Dockhand", DBNull.Value)
+            TabletFishCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             TabletFishCommand.Parameters.AddWithValue("DockHand", DockHand)
         End If
@@ -2038,7 +2038,7 @@ Public Class TabletFishBroker
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
         If DockHand = -9999 Then
-            ActionCommand.Parameters.AddWithValue("Dockhand", DBNull.Value)
+            ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
         End If

@@ -648,7 +648,7 @@ Public Class TabletReportBroker
         End If
 
         Command.Connection = Connection
-        Command.CommandText = "SELECT COUNT(*) FROM client LEFT JOIN tablet_fish ON client.client_id = tablet_fish.client_id WHERE tablet_fish.client_id IS NOT NULL " & GuestOrGuide & Filter + " GROUP BY client.client_id"
+        Command.CommandText = "SELECT COUNT(*) FROM (SELECT client.client_id FROM client LEFT JOIN tablet_fish ON client.client_id = tablet_fish.client_id WHERE tablet_fish.client_id IS NOT NULL " & GuestOrGuide & Filter + " GROUP BY client.client_id)"
 
         Try
             Connection.Open()
