@@ -1,7 +1,8 @@
 #!/bin/bash
 # Creates the program's databases under <outdir>: Database/Rec_ELog.S3DB (desktop) and
 # Synch/RecELog.sdf (handheld stand-in), each encrypted with the password that
-# RelationalBroker.vb opens it with, plus the empty Scripts/Updates folder that start-up reads.
+# RelationalBroker.vb opens it with, plus the empty Scripts/Updates folder that start-up reads and the Exports folder
+# that the exports write into.
 # Existing database files are kept.
 set -euo pipefail
 [ $# -eq 1 ] || { echo "usage: $0 <outdir>" >&2; exit 2; }
@@ -24,4 +25,4 @@ create() { # <file> <schema> <password>
 
 create "$out/Database/Rec_ELog.S3DB" "$src/Database/Rec_ELog.sql" "$(password 'New SQLiteConnection(')"
 create "$out/Synch/RecELog.sdf" "$src/Database/RecELog_sdf.sql" "$(password 'RecELog.sdf;')"
-mkdir -p "$out/Scripts/Updates"
+mkdir -p "$out/Scripts/Updates" "$out/Exports"

@@ -199,7 +199,7 @@ Public Class HalibutExportDataControl
 
                         ' When head office also receives exports, both addresses go in one
                         ' comma-separated recipient string.
-                        If CType(ConfigBroker.GetRecord().ExportsToHeadOffice, Boolean) Then
+                        If ConfigBroker.GetRecord().ExportsToHeadOffice = "True" Then
                             ExportMessage.MessageToEMailAddress = ConfigBroker.GetRecord().BRAVETRAEmail & "," & ConfigBroker.GetRecord.HeadOfficeEmail
                         Else
                             ExportMessage.MessageToEMailAddress = ConfigBroker.GetRecord().BRAVETRAEmail
