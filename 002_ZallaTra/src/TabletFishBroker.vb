@@ -1257,7 +1257,7 @@ Public Class TabletFishBroker
 
     Public Function GetImportRecordsForXML() As SQLiteCommand
         Dim SelectCommand As New SQLiteCommand
-        SelectCommand.CommandText = "SELECT * FROM tablet_fish ORDER BY lodge_name, device, date_entered, fish_id"
+        SelectCommand.CommandText = "SELECT * FROM tablet_fish ORDER BY date_entered, fish_id"
 
         Return SelectCommand
     End Function

@@ -672,7 +672,7 @@ Public Class TabletReleaseBroker
     ''' </summary>
     Public Function GetImportRecordsForXML() As SQLiteCommand
         Dim ActionCommand As SQLiteCommand = New SQLiteCommand
-        ActionCommand.CommandText = "SELECT * FROM tablet_release ORDER BY lodge_name, device, date_entered, release_id"
+        ActionCommand.CommandText = "SELECT * FROM tablet_release ORDER BY date_entered, release_id"
         Return ActionCommand
     End Function
 

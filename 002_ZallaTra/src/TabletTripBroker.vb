@@ -903,7 +903,7 @@ Public Class TabletTripBroker
 	''' </summary>
 	Public Function GetImportRecordsForXML() As SQLiteCommand
 		Dim cmd As New SQLiteCommand
-		cmd.CommandText = "SELECT * FROM tablet_trip  ORDER BY lodge_name, device, date_entered"
+		cmd.CommandText = "SELECT * FROM tablet_trip  ORDER BY lodge_name, date_entered"
 		Return cmd
 	End Function
 

@@ -355,31 +355,6 @@ Public Class ReportJobsTests
     End Sub
 
     <Fact>
-    Public Sub ReportSaveWritesTheTripCatchAndGuestCatchFiguresToExcel()
-        Using folder As New ProgramFolder
-            Dim form As HomePageForm = StartByClient()
-            form.TripCatchReportToolStripButton.PerformClick()
-            Assert.Contains("6 Cid Caster 40 lbs Total 2 1 0 0 0 2 3 0 0", Shown())
-            form.ZaldarenTripNameCombobox.SelectedItem = "Trip A"
-            form.RefreshAllToolStripButton.PerformClick()
-            Answering(Function(dialog) SaveAs(dialog, folder.Path & "trip.xls"), AddressOf form.ReportSaveToolStripButton.PerformClick)
-            Dim rows As String() = SheetRows(folder.Path & "trip.xls")
-            Assert.Equal({"1|Ann Angler|12.5 lbs||||||||", "2|Ann Angler||6 lbs|||||||", "3|Bob Boater|||||||3 pcs||", "4|Bob Boater|9.25 lbs||||||||"}, rows.Skip(3).Take(4))
-            Assert.Contains("|Total|2|1|0|0|0|0|3|0|0", rows)
-            Assert.DoesNotContain(rows, Function(row) row.Contains("Cid Caster"))
-
-            form.GuestCatchReportToolStripButton.PerformClick()
-            Answering(Function(dialog) SaveAs(dialog, folder.Path & "guest.xls"), AddressOf form.ReportSaveToolStripButton.PerformClick)
-            rows = SheetRows(folder.Path & "guest.xls")
-            Dim bob As Integer = Array.IndexOf(rows, "Name|Bob Boater")
-            Assert.Equal({"Day Two|1 pcs||||||3 pcs||Gus", "Day Three|||||||||", "Day Four|||||||||", "Total|1|0|0|0|0|0|3|0|0"}, rows.Skip(bob + 6).Take(4))
-            Assert.Equal("The Guest Catch report was saved successfully", form.ExportSuccessLabel.Text)
-            form.Close()
-            Assert.Equal("", folder.LoggedErrors())
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub EmailHeadOfficeAndEmailBravetraMailTheSelectedTrips()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()

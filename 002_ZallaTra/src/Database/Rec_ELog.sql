@@ -308,8 +308,7 @@ CREATE TABLE tablet_trip (
     start_time DATETIME,
     stop_time DATETIME,
     target_species VARCHAR(64),
-    export_id INTEGER,
-    device VARCHAR(64));
+    export_id INTEGER);
 
 CREATE TABLE tablet_fish (
     fish_id INTEGER PRIMARY KEY,
@@ -326,9 +325,7 @@ CREATE TABLE tablet_fish (
     weigh_type VARCHAR(16),
     guide_name VARCHAR(64),
     room_number VARCHAR(32),
-    dock_hand INTEGER,
-    lodge_name VARCHAR(128),
-    device VARCHAR(64));
+    dock_hand INTEGER);
 
 CREATE TABLE tablet_release (
     release_id INTEGER PRIMARY KEY,
@@ -341,9 +338,7 @@ CREATE TABLE tablet_release (
     guide_name VARCHAR(64),
     room_number VARCHAR(32),
     dock_hand INTEGER,
-    marked VARCHAR(16),
-    lodge_name VARCHAR(128),
-    device VARCHAR(64));
+    marked VARCHAR(16));
 
 CREATE TABLE tablet_bio_data (
     bio_data_id INTEGER PRIMARY KEY,
