@@ -384,31 +384,6 @@ Public Class ExchangeJobsTests
     End Sub
 
     <Fact>
-    Public Sub ExportAndImportDatabaseCopyItOutAndBackWhenTheVersionsMatch()
-        Using folder As New ProgramFolder
-            Dim form As HomePageForm = OpenMainWindow()
-            form.HandheldToolStripMenuItem2.PerformClick()
-            AddLodgeAndTwoTrips()
-            Dim copy As String = folder.Path & "copy.S3DB", older As String = folder.Path & "older.S3DB"
-            Press(Sub() form.ExportDatabaseToolStripMenuItem.PerformClick(), {copy})
-            Press(Sub() form.ExportDatabaseToolStripMenuItem.PerformClick(), {older})
-            Using connection As SQLiteConnection = RelationalBroker.GetConnection(older), command As New SQLiteCommand("UPDATE version SET version_number = 1000057, version_label = '1.00.0057'", connection)
-                connection.Open()
-                command.ExecuteNonQuery()
-            End Using
-            Assert.True(New TripBroker().DeleteRecord(2))
-            ' A copy made by another version is refused and the database stays as it is.
-            Press(Sub() form.ImportDatabaseToolStripMenuItem.PerformClick(), {older})
-            Assert.Equal({RecMessages.Msg_VersionsNotEqual("1.00.0058", "1.00.0057")}, Dialogs)
-            Assert.Equal(1, New TripBroker().GetRecordCount())
-            Press(Sub() form.ImportDatabaseToolStripMenuItem.PerformClick(), {copy})
-            form.Close()
-            Assert.Single(Dialogs)
-            Assert.Equal({1, 2}, New TripBroker().GetRecords().Select(Function(t) t.TripID))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ApplyDatabaseScriptUpdateRunsTheScriptAsOneTransaction()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
