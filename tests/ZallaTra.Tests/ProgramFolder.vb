@@ -26,6 +26,8 @@ Public Class ProgramFolder
         Registry.SetValue(Key, "Path", Path)
         Registry.SetValue(Key, "Version", Diagnostics.FileVersionInfo.GetVersionInfo(GetType(HomePageForm).Assembly.Location).FileVersion)
         Directory.SetCurrentDirectory(Path)
+        ' Each test starts with the stand-ins' default folders, under this program folder.
+        Environment.SetEnvironmentVariable("OutlookOutbox", Nothing)
     End Sub
 
     ''' <summary>What the program logged into Logs\error_log.txt, or "" when nothing.</summary>
