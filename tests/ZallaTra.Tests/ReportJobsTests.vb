@@ -425,9 +425,25 @@ Public Class ReportJobsTests
                       End Function, AddressOf form.PrintCoolerLabelsToolStripMenuItem.PerformClick)
             Dim label As String = File.ReadAllText(Directory.GetFiles(folder.Path & "Labels").Single()).Replace(vbCr, "")
             Assert.EndsWith($"first_name: Bob{vbLf}last_name: Boater{vbLf}trip_start_date: {New Date(Y, 7, 1).ToLongDateString()}{vbLf}licence_number: L2{vbLf}lodge_name: Lodge A{vbLf}catch_1: Chinook - 1{vbLf}{vbLf}catch_2: Lingcod - 2{vbLf}{vbLf}catch_3: {vbLf}", label)
+            ' By Room, the label template names the room's occupants.
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CoolerLabel.label"), folder.Path & "CoolerLabel.label")
+            Assert.True(New ClientBroker().InsertRecord(5, "Dee", "Diver", "T1", New Date(Y, 7, 1), New Date(Y, 7, 4), "", "L5", "Trip A"))
+            Assert.True(New TabletFishBroker().InsertRecord(1, 2, 1, 1, False, New Date(Y, 7, 2), 5, "Coho", 4D, True, "", "", -9999, -9999, "Pounds", "", "T1", -9999, -9999))
+            form.ByRoomToolStripMenuItem.PerformClick()
+            Answering(Function(dialog)
+                          Dim labels As LabelClientSelectForm = TryCast(dialog, LabelClientSelectForm)
+                          If labels Is Nothing Then Return False
+                          ' Each guest is listed under the room number; either occupant prints the room.
+                          labels.ClientListView.Items.Cast(Of ListViewItem).Last(Function(item) item.Text = "T1").Selected = True
+                          labels.PrintToolStripButton.PerformClick()
+                          labels.Close()
+                          Return True
+                      End Function, AddressOf form.PrintCoolerLabelsToolStripMenuItem.PerformClick)
+            label = File.ReadAllText(Directory.GetFiles(folder.Path & "Labels").Max()).Replace(vbCr, "")
+            Assert.EndsWith($"TEXT: Occupants: {vbLf}TEXT_1: {vbLf}TEXT__1: Room #:{vbLf}first_name: Ann Angler, Dee Diver{vbLf}last_name: {vbLf}trip_start_date: {New Date(Y, 7, 1).ToLongDateString()}{vbLf}licence_number: T1{vbLf}lodge_name: Lodge A{vbLf}catch_1: Coho - 1{vbLf}{vbLf}catch_2: {vbLf}catch_3: {vbLf}", label)
             form.Close()
             Assert.Equal("", ErrorsBesidesRelease(folder))
-            Assert.Equal({"Cooler Labels", "The label(s) were printed successfully."}, Dialogs)
+            Assert.Equal({"Cooler Labels", "The label(s) were printed successfully.", "Cooler Labels", "The label(s) were printed successfully."}, Dialogs)
         End Using
     End Sub
 
