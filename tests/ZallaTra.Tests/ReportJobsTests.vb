@@ -354,6 +354,73 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Receives one mail as an SMTP server on 127.0.0.1 port 25, the port the program sends to when
+    ''' SSL is off (its port setting is used only with SSL); returns the commands and data received.
+    ''' </summary>
+    Private Shared Function ReceiveOneMail() As Task(Of String)
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 25)
+        listener.Start()
+        Return Task.Run(Function()
+                            Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient(), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                                listener.Stop()
+                                Dim received As New Text.StringBuilder
+                                writer.WriteLine("220 ready")
+                                Dim line As String = reader.ReadLine()
+                                Do Until line Is Nothing OrElse line = "QUIT"
+                                    received.AppendLine(line)
+                                    If line = "DATA" Then
+                                        writer.WriteLine("354 go on")
+                                        Do
+                                            line = reader.ReadLine()
+                                            received.AppendLine(line)
+                                        Loop Until line Is Nothing OrElse line = "."
+                                    End If
+                                    writer.WriteLine("250 ok")
+                                    line = reader.ReadLine()
+                                Loop
+                                writer.WriteLine("221 bye")
+                                Return received.ToString()
+                            End Using
+                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub SendReportMailsTheReportThroughTheSmtpServerOfTheEmailSettings()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            MailThroughOutlook(folder)
+            Dim received As Task(Of String) = ReceiveOneMail()
+            Answering(Function(dialog)
+                          If TypeOf dialog Is EMailSetupForm Then
+                              DirectCast(dialog, EMailSetupForm).UseOutlookCheckBox.Checked = False
+                              DirectCast(dialog, EMailSetupForm).SMTPTextBox.Text = "127.0.0.1"
+                              DirectCast(dialog, EMailSetupForm).SaveToolStripButton.PerformClick()
+                          ElseIf TypeOf dialog Is ReportSendForm Then
+                              DirectCast(dialog, ReportSendForm).SendBRAVETRACheckBox.Checked = True
+                              DirectCast(dialog, ReportSendForm).SendHOCheckBox.Checked = True
+                              DirectCast(dialog, ReportSendForm).SendToolStripButton.PerformClick()
+                              Return True
+                          End If
+                          dialog.DialogResult = If(dialog Is DecisionForm, DialogResult.Yes, DialogResult.Cancel)
+                          Return True
+                      End Function, Sub()
+                                        form.EmailSettingsToolStripMenuItem.PerformClick()
+                                        form.SportCatchToolStripButton.PerformClick()
+                                        form.SendToolStripButton.PerformClick()
+                                    End Sub)
+            Assert.True(received.Wait(30000))
+            Dim mail As String = received.Result
+            Assert.Contains($"MAIL FROM:<lodge@example.org>{vbLf}RCPT TO:<agency@example.org>{vbLf}RCPT TO:<office@example.org>{vbLf}DATA", mail)
+            Assert.Contains("Subject: Sportfish Catch Report", mail)
+            Assert.Contains("The attached document contains report information from Lodge A.", mail)
+            Assert.Contains("filename=""Sportfish Report.xls""", mail)
+            Assert.Equal({"Email Settings", "Report Recipients", "Are you sure you want to send the Sportfish Catch report?"}, Dialogs)
+            form.Close()
+            Assert.Equal("", ErrorsBesidesRelease(folder))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub EmailHeadOfficeAndEmailBravetraMailTheSelectedTrips()
         Using folder As New ProgramFolder
