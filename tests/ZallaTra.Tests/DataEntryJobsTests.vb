@@ -254,10 +254,68 @@ Public Class DataEntryJobsTests
         End Using
     End Sub
     ''' <summary>
+    ''' A daily trip with a kept Chinook and its biosample, entered on the catch screen of the Dockside
+    ''' window. Mono's DataGridView makes the other-catch grid's first cell current when its handle is
+    ''' made and then swaps in a new new-row, so the next current-cell change (Load's Rows.Clear)
+    ''' throws in DataGridView.OnCellLeave; that error is passed over as a user would, and no other.
+    ''' The sample's number fields are all filled: on Mono a blank one holds "", which it cannot save.
+    ''' </summary>
+    <Fact>
+    Public Sub DocksideDailyTripCatchAndBiosampleAreEnteredOnTheCatchScreen()
+        Using folder As New ProgramFolder
+            SeedDockside()
+            CatchBy = "By Lodge"
+            Dialogs.Clear()
+            Dim errors As New List(Of Exception)
+            Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
+            AddHandler Application.ThreadException, onError
+            Try
+                Dim dockside As New DocksideMainform
+                dockside.Show()
+                Press(Find(Of DocksideSplashControl)(dockside).EnterCatchButton)
+                Dim entry As DocksideCatchControl2012 = Find(Of DocksideCatchControl2012)(dockside)
+                entry.FishingLocationCombobox.SelectedIndex = 0
+                Press(entry.PeriodButton)
+                entry.TargetSpeciesCombobox.SelectedIndex = 0
+                entry.NumberOfAnglersTextbox.Text = "2"
+                entry.NumberOfBoatsTextbox.Text = "1"
+                entry.NumberOfGuidesTextbox.Text = "1"
+                entry.SalmonDataGridView.Rows(0).Cells(2).Value = "1"
+                Press(entry.SaveButton)
+                WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
+                    Sub(bio)
+                        With bio.BiologicalDataDataGridView.Rows(0)
+                            .Cells(0).Value = "Chinook"
+                            .Cells(1).Value = "72"
+                            .Cells(2).Value = "cm"
+                            .Cells(5).Value = "F"
+                            .Cells(6).Value = "501"
+                            .Cells(8).Value = "7"
+                            .Cells(9).Value = "3"
+                            .Cells(10).Value = "12"
+                        End With
+                        bio.SaveButton.PerformClick()
+                    End Sub)
+                dockside.Close()
+            Finally
+                RemoveHandler Application.ThreadException, onError
+            End Try
+            Assert.All(errors, Sub(e) Assert.Contains("DataGridView.OnCellLeave", e.StackTrace))
+            Assert.Equal({"Saved Successfully", "Saved Successfully"}, Dialogs)
+            Dim trip As TabletTrip = New TabletTripBroker().GetRecords().Single()
+            Assert.Equal({"Bay A", "06:00", "12:00", "2"}, {trip.Area1, trip.StartTime.ToString("HH:mm"), trip.StopTime.ToString("HH:mm"), CStr(trip.TotalFishers)})
+            Dim fish As TabletFish = New TabletFishBroker().GetRecords(trip.TripID).Single()
+            Assert.Equal({"Chinook", "Marked", "1"}, {fish.SpeciesName, fish.Marked, CStr(fish.Weight)})
+            Dim sample As TabletBioData = New TabletBioDataBroker().GetRecords(trip.TripID).Single()
+            Assert.Equal({"Chinook", "72", "cm", "F", "501"}, {sample.SpeciesName, CStr(sample.ForkLength), sample.ForkLengthUnit, sample.Sex, CStr(sample.HeadTagNumber)})
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+    ''' <summary>
     ''' Clicks item and runs act on the first T dialog it opens; a message box that act or the click
     ''' opens is closed and its message kept, and the T dialog is closed after act.
     ''' </summary>
-    Private Shared Sub WithDialog(Of T As Form)(ByVal item As ToolStripItem, ByVal act As Action(Of T))
+    Private Shared Sub WithDialog(Of T As Form)(ByVal item As Object, ByVal act As Action(Of T))
         Dim acted As Boolean = False
         Using actor As New Timer With {.Interval = 20}, closer As New Timer With {.Interval = 50}
             AddHandler actor.Tick, Sub()
