@@ -290,6 +290,9 @@ Partial Public Class LogbookControl
             Row.Cells(0).Value = Species
             Row.Cells(0).ReadOnly = True
         End If
+        ' Mono's grid starts editing its current cell as a row is added (EditOnEnter); committing
+        ' that stale edit later would blank the cell.
+        BiologicalDataDataGridView.CancelEdit()
     End Sub
 
     Private Sub PopulateAreaCB(ByVal CreelAreaCB As ComboBox)

@@ -104,6 +104,12 @@ Public Class DataEntryJobsTests
             Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
             Click(log.NewVesselToolStripButton)
             FillLogbookTrip(log, "Vessel Two", "3", 1, 4)
+            ' One quota halibut kept brings its biological sample row, which needs a round weight.
+            Dim halibut As DataGridViewRow = log.OtherCatchDataGridView.Rows(log.OtherCatchDataGridView.RowCount - 1)
+            halibut.Cells(0).Value = CType(halibut.Cells(0), DataGridViewComboBoxCell).Items.Cast(Of Species).Single(Function(s) s.SpeciesName = "Halibut (Quota)")
+            halibut.Cells(1).Value = "1"
+            log.BiologicalDataDataGridView.Rows(0).Cells(5).Value = "12.5"
+            log.BiologicalDataDataGridView.Rows(0).Cells(6).Value = "lbs"
             Click(log.VesselSaveToolStripButton)
             Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
             form.Close()
@@ -124,6 +130,8 @@ Public Class DataEntryJobsTests
             Dim trips As List(Of HalibutTripInfo) = New HalibutTripInfoBroker().GetRecords(False)
             Assert.Equal({"Vessel One", "Vessel Two"}, trips.Select(Function(t) t.VesselLodgeMarina))
             Assert.Equal(4, New HalibutCatchBroker().GetRecords(trips(1).TripID).Single(Function(c) c.SpeciesName = "Lingcod").Kept)
+            Dim sample As HalibutBioData = New HalibutBioDataBroker().GetRecords(trips(1).TripID).Single()
+            Assert.Equal({"Halibut (Quota)", "12.5", "lbs"}, {sample.SpeciesName, sample.Weight.ToString(), sample.WeightUnit})
             Assert.Empty(Dialogs)
             Assert.Equal("", folder.LoggedErrors())
         End Using
