@@ -1,5 +1,4 @@
 Imports System.Data.SQLite
-Imports System.Reflection
 Imports System.Xml.Linq
 
 ''' <summary>
@@ -25,39 +24,6 @@ Friend Module Jobs
                      Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
                  End Function)
         Return form
-    End Function
-
-    ''' <summary>
-    ''' Runs a click and answers the modal dialogs it opens in turn: Answer may take a dialog
-    ''' (returning True), a file dialog gets the next of Files, the shared DecisionForm is answered
-    ''' Yes, and any other dialog is closed with its message (or title) kept in Dialogs.
-    ''' </summary>
-    Sub Press(ByVal click As Action, Optional ByVal files As String() = Nothing, Optional ByVal answer As Func(Of Form, Boolean) = Nothing)
-        Dim names As New Queue(Of String)(If(files, {}))
-        Using answering As New Timer With {.Interval = 50}
-            AddHandler answering.Tick,
-                Sub()
-                    ' The dialog opened last is the one on top.
-                    Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
-                    Dim owner As Object = dialog?.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(dialog)
-                    If dialog Is Nothing OrElse (answer IsNot Nothing AndAlso answer(dialog)) Then
-                    ElseIf TypeOf owner Is FileDialog AndAlso names.Count > 0 Then
-                        FileDialogPart(Of ComboBox)(owner, "fileNameComboBox").Text = names.Dequeue()
-                        FileDialogPart(Of Button)(owner, "openSaveButton").PerformClick()
-                    ElseIf dialog Is Globals.DecisionForm Then
-                        dialog.DialogResult = DialogResult.Yes
-                    Else
-                        Dialogs.Add(If(TypeOf dialog Is MessageForm, DirectCast(dialog, MessageForm).Message, dialog.Text))
-                        dialog.DialogResult = DialogResult.Cancel
-                    End If
-                End Sub
-            answering.Start()
-            click()
-        End Using
-    End Sub
-
-    Private Function FileDialogPart(Of T)(ByVal dialog As Object, ByVal name As String) As T
-        Return DirectCast(GetType(FileDialog).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), T)
     End Function
 
     ''' <summary>Saves changed settings through the program's config broker, as its settings forms do.</summary>
@@ -171,7 +137,7 @@ Friend Class FtpReceiver
 End Class
 
 Public Class ExchangeJobsTests
-    <Fact(Skip:="Drives Mono's file dialog, which can open a message box the test cannot answer and hang the run")>
+    <Fact>
     Public Sub ExportForBravetraWritesTheTripsPastTheActivationCheck()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
@@ -230,7 +196,7 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
-    <Fact(Skip:="Drives Mono's file dialog, which can open a message box the test cannot answer and hang the run")>
+    <Fact>
     Public Sub ExportForHeadOfficeWritesTheSelectedTrips()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
@@ -254,7 +220,7 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
-    <Fact(Skip:="Drives Mono's file dialog, which can open a message box the test cannot answer and hang the run")>
+    <Fact>
     Public Sub ExportForBravetraFromTheLogbookWritesTheTicksPastTheActivationCheck()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
@@ -285,7 +251,7 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
-    <Fact(Skip:="Drives Mono's file dialog, which can open a message box the test cannot answer and hang the run")>
+    <Fact>
     Public Sub ExportShellfishEffortWritesEveryPlaceOfEachEffort()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
@@ -380,6 +346,31 @@ Public Class ExchangeJobsTests
             Assert.Equal({"12|12-3|12-3", "12|All|12", "13|All|13"}, Rows("SELECT stat_area, sub_area, crest_code FROM area ORDER BY stat_area, sub_area"))
             Assert.Equal({"Quadra Island|13|All", "Sub Area 12-3|12|12-3"}, Rows("SELECT * FROM location ORDER BY location_name"))
             Assert.Equal({"Marked|2", "Not checked|0", "Unmarked|1"}, Rows("SELECT adipose_name, adipose_code FROM adipose ORDER BY adipose_name"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportAndImportDatabaseCopyItOutAndBackWhenTheVersionsMatch()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = OpenMainWindow()
+            form.HandheldToolStripMenuItem2.PerformClick()
+            AddLodgeAndTwoTrips()
+            Dim copy As String = folder.Path & "copy.S3DB", older As String = folder.Path & "older.S3DB"
+            Press(Sub() form.ExportDatabaseToolStripMenuItem.PerformClick(), {copy})
+            Press(Sub() form.ExportDatabaseToolStripMenuItem.PerformClick(), {older})
+            Using connection As SQLiteConnection = RelationalBroker.GetConnection(older), command As New SQLiteCommand("UPDATE version SET version_number = 1000057, version_label = '1.00.0057'", connection)
+                connection.Open()
+                command.ExecuteNonQuery()
+            End Using
+            Assert.True(New TripBroker().DeleteRecord(2))
+            ' A copy made by another version is refused and the database stays as it is.
+            Press(Sub() form.ImportDatabaseToolStripMenuItem.PerformClick(), {older})
+            Assert.Equal({RecMessages.Msg_VersionsNotEqual("1.00.0058", "1.00.0057")}, Dialogs)
+            Assert.Equal(1, New TripBroker().GetRecordCount())
+            Press(Sub() form.ImportDatabaseToolStripMenuItem.PerformClick(), {copy})
+            form.Close()
+            Assert.Single(Dialogs)
+            Assert.Equal({1, 2}, New TripBroker().GetRecords().Select(Function(t) t.TripID))
         End Using
     End Sub
 

@@ -38,7 +38,7 @@ Public Class ReportJobsTests
                                        If Not (f.Modal AndAlso f.Visible) Then
                                            handled.Remove(f)
                                        ElseIf handled.Add(f) Then
-                                           Dialogs.Add(If(TypeOf f Is MessageForm, DirectCast(f, MessageForm).Message, f.Text))
+                                           Dialogs.Add(Said(f))
                                            ' Answered outside the tick, so that a dialog the answer opens is answered in turn.
                                            f.BeginInvoke(Sub() If Not answer(f) Then f.DialogResult = DialogResult.Cancel)
                                        End If
@@ -103,13 +103,6 @@ Public Class ReportJobsTests
     ''' <summary>The rows of an Excel XML file, each as its cell texts joined by "|".</summary>
     Private Shared Function SheetRows(ByVal path As String) As String()
         Return Regex.Matches(File.ReadAllText(path), "<ss:Row.*?</ss:Row>", RegexOptions.Singleline).Cast(Of Match).Select(Function(row) String.Join("|", Regex.Matches(row.Value, "<ss:Data[^>]*>(.*?)</ss:Data>", RegexOptions.Singleline).Cast(Of Match).Select(Function(cell) Net.WebUtility.HtmlDecode(Regex.Replace(cell.Groups(1).Value, "<[^>]*>", "")).Replace(ChrW(&H2011), "-"c).Trim()))).ToArray()
-    End Function
-
-    ''' <summary>Types path into Mono's file dialog and presses its Save button.</summary>
-    Private Shared Function SaveAs(ByVal dialog As Form, ByVal path As String) As Boolean
-        dialog.Controls.OfType(Of ComboBox)().First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-        dialog.Controls.OfType(Of Button)().First(Function(button) button.Text = "Save").PerformClick()
-        Return True
     End Function
 
     ''' <summary>
@@ -306,7 +299,7 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
-    <Fact(Skip:="Drives Mono's file dialog, which can open a message box the test cannot answer and hang the run")>
+    <Fact>
     Public Sub SportfishStaffAndBiosampleReportsCountTheYearsCatchAndSaveWritesItToExcel()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
@@ -314,7 +307,7 @@ Public Class ReportJobsTests
             Assert.Contains(Day(7, 2).Replace("|", " ") & " 1 " & Day(7, 3).Replace("|", " "), Shown())
 
             form.SportCatchToolStripButton.PerformClick()
-            Answering(Function(dialog) SaveAs(dialog, folder.Path & "sport.xls"), AddressOf form.SaveToolStripButton.PerformClick)
+            Press(AddressOf form.SaveToolStripButton.PerformClick, {folder.Path & "sport.xls"})
             Dim rows As String() = SheetRows(folder.Path & "sport.xls")
             Assert.Contains(Day(7, 2) & "|Gus|||||||||1||||||||2||||3||", rows)
             Assert.Contains(Day(8, 2) & "|Gus||||||||||1|||||||||1||||", rows)
@@ -351,6 +344,31 @@ Public Class ReportJobsTests
             Assert.Contains(Day(7, 2) & "|Gus|||||||||1||||||||2||||3||", SheetRows(folder.Path & "Exports/Sportfish Report.xls"))
             form.Close()
             Assert.Equal("", ErrorsBesidesRelease(folder))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportSaveWritesTheTripCatchAndGuestCatchFiguresToExcel()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            form.TripCatchReportToolStripButton.PerformClick()
+            Assert.Contains("6 Cid Caster 40 lbs Total 2 1 0 0 0 2 3 0 0", Shown())
+            form.ZaldarenTripNameCombobox.SelectedItem = "Trip A"
+            form.RefreshAllToolStripButton.PerformClick()
+            Press(AddressOf form.ReportSaveToolStripButton.PerformClick, {folder.Path & "trip.xls"})
+            Dim rows As String() = SheetRows(folder.Path & "trip.xls")
+            Assert.Equal({"1|Ann Angler|12.5 lbs||||||||", "2|Ann Angler||6 lbs|||||||", "3|Bob Boater|||||||3 pcs||", "4|Bob Boater|9.25 lbs||||||||"}, rows.Skip(3).Take(4))
+            Assert.Contains("|Total|2|1|0|0|0|0|3|0|0", rows)
+            Assert.DoesNotContain(rows, Function(row) row.Contains("Cid Caster"))
+
+            form.GuestCatchReportToolStripButton.PerformClick()
+            Press(AddressOf form.ReportSaveToolStripButton.PerformClick, {folder.Path & "guest.xls"})
+            rows = SheetRows(folder.Path & "guest.xls")
+            Dim bob As Integer = Array.IndexOf(rows, "Name|Bob Boater")
+            Assert.Equal({"Day Two|1 pcs||||||3 pcs||Gus", "Day Three|||||||||", "Day Four|||||||||", "Total|1|0|0|0|0|0|3|0|0"}, rows.Skip(bob + 6).Take(4))
+            Assert.Equal("The Guest Catch report was saved successfully", form.ExportSuccessLabel.Text)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
 
