@@ -191,6 +191,8 @@ Public Class DeviceSynchJobsTests
         End Using
     End Sub
 
+    Private Shared LastRequest As Threading.Tasks.Task
+
     ''' <summary>Sends one request to the running OnWaterServer as the tablet's browser would, pumping the window meanwhile.</summary>
     Private Shared Function Browse(ByVal page As String, Optional ByVal form As String = Nothing) As String
         Dim request = Threading.Tasks.Task.Run(Function()
@@ -207,6 +209,7 @@ Public Class DeviceSynchJobsTests
                                                     Next
                                                     Return ""
                                                 End Function)
+        LastRequest = request
         Assert.True(RunUntil(Function() request.IsCompleted, 30))
         Return request.Result
     End Function
@@ -234,7 +237,8 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
             Finally
                 ' Each page served arms a 10 s timer that hides the main window's progress bar; it
-                ' must fire while the window still exists.
+                ' must fire while the window still exists, so the last request ends first.
+                RunUntil(Function() LastRequest Is Nothing OrElse LastRequest.IsCompleted, 120)
                 RunUntil(Function() False, 11)
                 form.Timer1.Stop()
                 form.Close()
