@@ -227,6 +227,10 @@ Public Class DeviceSynchJobsTests
                 sync.SyncToolStripButton.PerformClick()
                 Assert.Contains("Splash", Browse("index.html"))
                 Assert.Contains("function SyncBackData(", Browse("sync.js"))
+                ' The page's images come from MobileHandheld\images in the program folder.
+                Directory.CreateDirectory(folder.Path & "MobileHandheld/images")
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MobileHandheld/images/BRAVETRALogo.png"), folder.Path & "MobileHandheld/images/BRAVETRALogo.png")
+                Assert.Contains("PNG", Browse("BRAVETRALogo.png"))
                 ' What SyncBackData posts: two trips, then the catch of the first, as jQuery encodes them.
                 Dim trip As String = "type=Trip&lodge_name=Sunny+Lodge&device=Tab1&trip_start_time=2024-06-0{0}+07%3A00%3A00&guide_name=Guide+{1}&total_anglers=2&uploaded=false&trip_end_time=2024-06-0{0}+12%3A00%3A00&name=&location_name="
                 Dim reply As String = Browse("sync.php", String.Format(trip, 4, "A") & "&" & String.Format(trip, 5, "B") &
