@@ -1,9 +1,11 @@
 ' Stand-in for Quiksoft EasyMail .NET (SMTP and SSL, plus the licence key holders of POP3 and Parse).
-' A replacement, not the product: SMTP.Send hands the message on to System.Net.Mail.SmtpClient, so it
-' goes to the SMTP server the program's email settings name. License.Key only stores what it is given.
+' A replacement, not the product: SMTP.Send hands the message on to MailKit's SmtpClient, so it goes to
+' the SMTP server the program's email settings name, over SSL from the first byte (SSL on connect) after
+' Connect with the SSL interface, else in plain text. License.Key only stores what it is given.
 Imports System.IO
-Imports System.Net
-Imports System.Net.Mail
+Imports MailKit.Net.Smtp
+Imports MailKit.Security
+Imports MimeKit
 
 Namespace Quiksoft.EasyMail.SMTP
 
@@ -98,7 +100,7 @@ Namespace Quiksoft.EasyMail.SMTP
         Public ReadOnly SMTPServers As New SMTPServerCollection
         Private m_SSL As Object
 
-        ''' <summary>Given an SSL interface, later sends go over TLS (SmtpClient.EnableSsl, i.e. STARTTLS).</summary>
+        ''' <summary>Given an SSL interface (SMTPOverSSL), later sends go over SSL from the first byte.</summary>
         Public Sub Connect(ByVal SSLInterface As Object)
             m_SSL = SSLInterface
         End Sub
@@ -110,29 +112,32 @@ Namespace Quiksoft.EasyMail.SMTP
         ''' <summary>Sends through the first server in SMTPServers; mail errors come back as the EasyMail exceptions.</summary>
         Public Sub Send(ByVal Msg As EmailMessage)
             Dim Server As SMTPServer = SMTPServers(0)
-            Using Mail As New MailMessage, Client As New SmtpClient(Server.Name, Server.Port)
-                Mail.From = New MailAddress(Msg.From.Email, Msg.From.Name)
-                For Each Recipient As String In Msg.Recipients
-                    Mail.To.Add(Recipient)
+            Dim Mail As New MimeMessage
+            Mail.From.Add(New MailboxAddress(Msg.From.Name, Msg.From.Email))
+            For Each Recipient As String In Msg.Recipients
+                Mail.To.AddRange(InternetAddressList.Parse(Recipient))
+            Next
+            Mail.Subject = Msg.Subject
+            Dim Body As New BodyBuilder With {.TextBody = String.Join(vbCrLf, Msg.BodyParts)}
+            Try
+                For Each Item As Attachment In Msg.Attachments
+                    Body.Attachments.Add(Path.GetFileName(Item.FileName), File.ReadAllBytes(Item.FileName))
                 Next
-                Mail.Subject = Msg.Subject
-                Mail.Body = String.Join(vbCrLf, Msg.BodyParts)
+            Catch ex As IOException
+                Throw New FileIOException(ex.Message, ex)
+            End Try
+            Mail.Body = Body.ToMessageBody()
+            Using Client As New SmtpClient
                 Try
-                    For Each Item As Attachment In Msg.Attachments
-                        Mail.Attachments.Add(New System.Net.Mail.Attachment(Item.FileName))
-                    Next
-                Catch ex As IOException
-                    Throw New FileIOException(ex.Message, ex)
-                End Try
-                If Server.AuthMode <> SMTPAuthMode.None Then Client.Credentials = New NetworkCredential(Server.Account, Server.Password)
-                Client.EnableSsl = m_SSL IsNot Nothing
-                Try
+                    Client.Connect(Server.Name, Server.Port, If(m_SSL IsNot Nothing, SecureSocketOptions.SslOnConnect, SecureSocketOptions.None))
+                    If Server.AuthMode <> SMTPAuthMode.None AndAlso Server.Account <> "" Then Client.Authenticate(Server.Account, Server.Password)
                     Client.Send(Mail)
-                Catch ex As SmtpException When ex.StatusCode = SmtpStatusCode.ClientNotPermitted OrElse CInt(ex.StatusCode) = 535
+                    Client.Disconnect(True)
+                Catch ex As Exception When TypeOf ex Is AuthenticationException OrElse (TypeOf ex Is SmtpCommandException AndAlso DirectCast(ex, SmtpCommandException).StatusCode = SmtpStatusCode.AuthenticationRequired)
                     Throw New SMTPAuthenticationException(ex.Message, ex)
-                Catch ex As SmtpException When ex.StatusCode = SmtpStatusCode.GeneralFailure
+                Catch ex As Exception When TypeOf ex Is Net.Sockets.SocketException OrElse TypeOf ex Is IOException OrElse TypeOf ex Is SslHandshakeException
                     Throw New SMTPConnectionException(ex.Message, ex)
-                Catch ex As SmtpException
+                Catch ex As Exception When TypeOf ex Is SmtpCommandException OrElse TypeOf ex Is SmtpProtocolException
                     Throw New SMTPProtocolException(ex.Message, ex)
                 End Try
             End Using

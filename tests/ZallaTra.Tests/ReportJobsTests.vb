@@ -1,3 +1,5 @@
+Imports System.Security.Cryptography.X509Certificates
+Imports BC = Org.BouncyCastle
 Imports System.Text.RegularExpressions
 
 ''' <summary>
@@ -347,15 +349,42 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    ''' <summary>A certificate for 127.0.0.1 with its key, made by BouncyCastle (Mono has no CertificateRequest).</summary>
+    Private Shared Function SelfSignedCertificate() As X509Certificate2
+        Dim keys As New BC.Crypto.Generators.RsaKeyPairGenerator
+        keys.Init(New BC.Crypto.KeyGenerationParameters(New BC.Security.SecureRandom, 2048))
+        Dim pair As BC.Crypto.AsymmetricCipherKeyPair = keys.GenerateKeyPair()
+        Dim name As New BC.Asn1.X509.X509Name("CN=127.0.0.1")
+        Dim generator As New BC.X509.X509V3CertificateGenerator
+        generator.SetSerialNumber(BC.Math.BigInteger.One) : generator.SetIssuerDN(name) : generator.SetSubjectDN(name) : generator.SetPublicKey(pair.Public)
+        generator.SetNotBefore(Now.AddDays(-1)) : generator.SetNotAfter(Now.AddDays(1))
+        Dim store As BC.Pkcs.Pkcs12Store = New BC.Pkcs.Pkcs12StoreBuilder().Build()
+        store.SetKeyEntry("test", New BC.Pkcs.AsymmetricKeyEntry(pair.Private), {New BC.Pkcs.X509CertificateEntry(generator.Generate(New BC.Crypto.Operators.Asn1SignatureFactory("SHA256WITHRSA", pair.Private)))})
+        Using pfx As New MemoryStream
+            store.Save(pfx, "".ToCharArray(), New BC.Security.SecureRandom)
+            Return New X509Certificate2(pfx.ToArray(), "")
+        End Using
+    End Function
+
+    ''' <summary>The client's stream, with a certificate over SSL as its server.</summary>
+    Private Shared Function Opened(ByVal client As Net.Sockets.TcpClient, ByVal certificate As X509Certificate2) As Stream
+        If certificate Is Nothing Then Return client.GetStream()
+        Dim ssl As New Net.Security.SslStream(client.GetStream())
+        ssl.AuthenticateAsServer(certificate)
+        Return ssl
+    End Function
+
     ''' <summary>
     ''' Receives one mail as an SMTP server on 127.0.0.1 port 25, the port the program sends to when
-    ''' SSL is off (its port setting is used only with SSL); returns the commands and data received.
+    ''' SSL is off (its port setting is used only with SSL), or with a certificate over SSL from the
+    ''' first byte on a free port, given back in port; returns the commands and data received.
     ''' </summary>
-    Private Shared Function ReceiveOneMail() As Task(Of String)
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 25)
+    Private Shared Function ReceiveOneMail(Optional ByVal certificate As X509Certificate2 = Nothing, Optional ByRef port As Integer = 25) As Task(Of String)
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, port)
         listener.Start()
+        port = DirectCast(listener.LocalEndpoint, Net.IPEndPoint).Port
         Return Task.Run(Function()
-                            Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient(), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                            Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient(), stream As Stream = Opened(client, certificate), reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
                                 listener.Stop()
                                 Dim received As New Text.StringBuilder
                                 writer.WriteLine("220 ready")
@@ -378,16 +407,22 @@ Public Class ReportJobsTests
                         End Function)
     End Function
 
-    <Fact>
-    Public Sub SendReportMailsTheReportThroughTheSmtpServerOfTheEmailSettings()
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub SendReportMailsTheReportThroughTheSmtpServerOfTheEmailSettings(ByVal useSsl As Boolean)
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
             MailThroughOutlook(folder)
-            Dim received As Task(Of String) = ReceiveOneMail()
+            ' With Use SSL, a self-signed certificate that only this test trusts, on a free port.
+            Dim certificate As X509Certificate2 = SelfSignedCertificate()
+            Net.ServicePointManager.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) cert.GetCertHashString() = certificate.GetCertHashString()
+            Dim port As Integer = If(useSsl, 0, 25)
+            Dim received As Task(Of String) = ReceiveOneMail(If(useSsl, certificate, Nothing), port)
             Answering(Function(dialog)
                           If TypeOf dialog Is EMailSetupForm Then
                               DirectCast(dialog, EMailSetupForm).UseOutlookCheckBox.Checked = False
                               DirectCast(dialog, EMailSetupForm).SMTPTextBox.Text = "127.0.0.1"
+                              DirectCast(dialog, EMailSetupForm).OutboundSSLCheckBox.Checked = useSsl
+                              DirectCast(dialog, EMailSetupForm).OutboundPortTextBox.Text = port.ToString()
                               DirectCast(dialog, EMailSetupForm).SaveToolStripButton.PerformClick()
                           ElseIf TypeOf dialog Is ReportSendForm Then
                               DirectCast(dialog, ReportSendForm).SendBRAVETRACheckBox.Checked = True
@@ -403,6 +438,7 @@ Public Class ReportJobsTests
                                         form.SendToolStripButton.PerformClick()
                                     End Sub)
             Assert.True(received.Wait(30000))
+            Net.ServicePointManager.ServerCertificateValidationCallback = Nothing
             Dim mail As String = received.Result
             Assert.Contains($"MAIL FROM:<lodge@example.org>{vbLf}RCPT TO:<agency@example.org>{vbLf}RCPT TO:<office@example.org>{vbLf}DATA", mail)
             Assert.Contains("Subject: Sportfish Catch Report", mail)
