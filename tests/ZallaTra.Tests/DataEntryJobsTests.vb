@@ -37,12 +37,7 @@ Public Class DataEntryJobsTests
     Friend Shared Function StartMainWindow(ByVal device As String, Optional ByVal form As HomePageForm = Nothing) As HomePageForm
         Dialogs.Clear()
         If form Is Nothing Then form = New HomePageForm
-        form.Show()
-        Dim started As Boolean = False
-        Assert.True(RunUntil(Function()
-                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
-                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
-                             End Function))
+        Assert.True(ShowAndStart(form))
         For Each item As ToolStripMenuItem In form.DeviceTypeToolStripMenuItem.DropDownItems
             If item.Text = device AndAlso Not item.Checked Then Click(item)
         Next

@@ -17,12 +17,7 @@ Friend Module Jobs
             open.Close()
         Next
         Dim form As HomePageForm = ZallaTra.My.MyProject.Forms.HomePageForm
-        form.Show()
-        Dim started As Boolean = False
-        RunUntil(Function()
-                     started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
-                     Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
-                 End Function)
+        ShowAndStart(form)
         Return form
     End Function
 

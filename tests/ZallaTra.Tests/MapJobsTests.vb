@@ -109,12 +109,7 @@ Public Class MapJobsTests
         Next
         Dialogs.Clear()
         Dim form As HomePageForm = Global.ZallaTra.My.MyProject.Forms.HomePageForm
-        form.Show()
-        Dim started As Boolean = False
-        Assert.True(RunUntil(Function()
-                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
-                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
-                             End Function))
+        Assert.True(ShowAndStart(form))
         Click(form.MapsToolStripButton)
         Assert.True(form.MapPanel.Visible)
         Return form

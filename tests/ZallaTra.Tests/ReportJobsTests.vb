@@ -16,12 +16,7 @@ Public Class ReportJobsTests
         DockKeptFilterBy = Nothing
         CurrentSubReportName = ""
         Dim form As New HomePageForm
-        form.Show()
-        Dim started As Boolean = False
-        Assert.True(RunUntil(Function()
-                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
-                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
-                             End Function))
+        Assert.True(ShowAndStart(form))
         Return form
     End Function
 
@@ -413,10 +408,10 @@ Public Class ReportJobsTests
             Dim form As HomePageForm = StartByClient()
             MailThroughOutlook(folder)
             ' With Use SSL, a self-signed certificate that only this test trusts, on a free port.
-            Dim certificate As X509Certificate2 = SelfSignedCertificate()
-            Net.ServicePointManager.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) cert.GetCertHashString() = certificate.GetCertHashString()
+            Dim certificate As X509Certificate2 = If(useSsl, SelfSignedCertificate(), Nothing)
+            If useSsl Then Net.ServicePointManager.ServerCertificateValidationCallback = Function(sender, cert, chain, errors) cert.GetCertHashString() = certificate.GetCertHashString()
             Dim port As Integer = If(useSsl, 0, 25)
-            Dim received As Task(Of String) = ReceiveOneMail(If(useSsl, certificate, Nothing), port)
+            Dim received As Task(Of String) = ReceiveOneMail(certificate, port)
             Answering(Function(dialog)
                           If TypeOf dialog Is EMailSetupForm Then
                               DirectCast(dialog, EMailSetupForm).UseOutlookCheckBox.Checked = False

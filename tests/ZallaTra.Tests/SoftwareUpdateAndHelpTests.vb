@@ -8,12 +8,7 @@ Public Class SoftwareUpdateAndHelpTests
 
     Private Shared Function StartMainWindow() As HomePageForm
         Dim form As New HomePageForm
-        form.Show()
-        Dim started As Boolean = False
-        Assert.True(RunUntil(Function()
-                                 started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
-                                 Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
-                             End Function))
+        Assert.True(ShowAndStart(form))
         Return form
     End Function
 

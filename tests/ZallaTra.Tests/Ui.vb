@@ -22,6 +22,20 @@ Public Module Ui
         End Try
     End Function
 
+    ''' <summary>
+    ''' Shows the main window and pumps until its start-up has run: Timer2 is switched on when the
+    ''' window is shown; its tick runs the start-up sequence, which hides the progress bar and
+    ''' re-enables the window when it ends. False when that does not happen in time.
+    ''' </summary>
+    Public Function ShowAndStart(ByVal form As HomePageForm) As Boolean
+        form.Show()
+        Dim started As Boolean = False
+        Return RunUntil(Function()
+                            started = started OrElse form.Timer2.Enabled OrElse form.ProgressBar.Visible
+                            Return started AndAlso Not form.Timer2.Enabled AndAlso form.Enabled AndAlso Not form.ProgressBar.Visible
+                        End Function)
+    End Function
+
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
             If form.Modal Then
