@@ -45,6 +45,8 @@ Public Class LodgeControl
         Dim programsBroker As New ProgramsBroker, programsList As List(Of Programs) = programsBroker.GetRecords(False)
         ProgramCombobox.Items.Clear()
         ProgramCombobox.Items.AddRange(programsList.ToArray)
+        ' The box is hidden, so a lodge takes the first program unless Load restores its own.
+        If ProgramCombobox.Items.Count > 0 Then ProgramCombobox.SelectedIndex = 0
     End Sub
 
     Public Function SaveLodge() As Boolean

@@ -2,7 +2,7 @@ Imports System.Data.SQLite
 
 ''' <summary>
 ''' Issue #8: the catch and trip data-entry jobs, each run from the main window on a fresh program
-''' folder whose lookup tables hold a few areas, locations and species (as a CREST import leaves them).
+''' folder with the shipped areas and species and a few locations.
 ''' </summary>
 Public Class DataEntryJobsTests
 
@@ -18,19 +18,9 @@ Public Class DataEntryJobsTests
         End Using
     End Sub
 
-    ''' <summary>Areas 12 and 13, one location each, and species of every kind the screens list.</summary>
+    ''' <summary>One location in each of the shipped stat areas 12 and 13 (the species are the shipped ones).</summary>
     Private Shared Sub SeedLookups()
-        For Each a In {"12|All", "12|12-1", "13|All", "13|13-2"}
-            Exec("INSERT INTO area (stat_area, sub_area, synced_with_CREST, programs) VALUES (@p0, @p1, 1, 'all')", CInt(a.Split("|"c)(0)), a.Split("|"c)(1))
-        Next
-        Exec("INSERT INTO location VALUES ('Bay A', 12, '12-1'), ('Point B', 13, '13-2')")
-        For Each s In {"Chinook|124|Salmon", "Coho|115|Salmon", "Lingcod|467|Groundfish", "Halibut (Rec)|614|Groundfish", "Halibut (Quota)|614|Groundfish", "Dungeness|XKG|Shellfish", "Yelloweye|442|Groundfish", "Chinook Slot Size|124|Salmon"}
-            Dim f() As String = s.Split("|"c)
-            Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES (@p0, @p1, @p2, 1, 'all')", f(0), f(1), f(2))
-            For Each m In {"PAPERLOGBOOK", "HALIBUTLOGBOOK"}
-                Exec("INSERT INTO module_species (species_name, module_name) VALUES (@p0, @p1)", f(0), m)
-            Next
-        Next
+        Exec("INSERT INTO location VALUES ('Bay A', 12, '12-3'), ('Point B', 13, 'All')")
     End Sub
 
     ''' <summary>Shows the main window, lets its start-up run, then picks the device.</summary>
@@ -207,15 +197,11 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
-    ''' <summary>The lodge, its "Tablet" location and the species the dockside screens weigh.</summary>
+    ''' <summary>The lodge and its "Tablet" location (the species the dockside screens weigh are the shipped ones).</summary>
     Private Shared Sub SeedDockside()
         SeedLookups()
         Assert.True(New LodgeBroker().InsertRecord("Harbour Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
         Exec("INSERT INTO module_location VALUES ('Bay A', 'Tablet', 1)")
-        Exec("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES ('Halibut', '614', 'Groundfish', 1, 'all')")
-        For Each s In {"Halibut|Length (cm)", "Chinook|Weight (pounds)", "Coho|Weight (pounds)", "Lingcod|Weight (pounds)"}
-            Exec("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES (@p0, @p1, 1)", s.Split("|"c)(0), s.Split("|"c)(1))
-        Next
     End Sub
 
     Private Shared Sub Press(ByVal button As Button)

@@ -331,13 +331,16 @@ Public Class ExchangeJobsTests
                              c.CrestPassWord = "secret"
                          End Sub)
             Dialogs.Clear()
+            Dim species As List(Of String) = Rows("SELECT species_name FROM species ORDER BY species_name")
             Press(Sub() form.ImportDataFromCRESTToolStripMenuItem.PerformClick(), answer:=AddressOf ImportDone)
             form.Close()
             Assert.Equal({"Data has been successfully synced with KREST"}, Dialogs)
             ' Only the codes of the Rec eLog project land (lookups.xml of the stand-in).
             Assert.Equal({"RECELOG|Lodge logbook"}, Rows("SELECT code, program_name FROM programs"))
             Assert.Equal({"101|Sample Bay Lodge", "102|North Point Resort"}, Rows("SELECT code, name FROM party ORDER BY code"))
-            Assert.Equal({"115|Coho Salmon|Salmon", "124|Chinook Salmon|Salmon", "424|Yelloweye Rockfish|Rockfish", "614|Halibut|Groundfish"}, Rows("SELECT species_code, species_name, species_type FROM species ORDER BY species_code"))
+            ' The stand-in's species are the shipped ones under the same names: the import marks them and adds none.
+            Assert.Equal(species, Rows("SELECT species_name FROM species ORDER BY species_name"))
+            Assert.Equal({"115|Coho|Salmon", "124|Chinook|Salmon", "442|Yelloweye|Rockfish", "614|Halibut|Groundfish"}, Rows("SELECT species_code, MIN(species_name), species_type FROM species WHERE programs = 'RECELOG' GROUP BY species_code ORDER BY species_code"))
             Assert.Equal({"12|12-3|12-3", "12|All|12", "13|All|13"}, Rows("SELECT stat_area, sub_area, crest_code FROM area ORDER BY stat_area, sub_area"))
             Assert.Equal({"Quadra Island|13|All", "Sub Area 12-3|12|12-3"}, Rows("SELECT * FROM location ORDER BY location_name"))
             Assert.Equal({"Marked|2", "Not checked|0", "Unmarked|1"}, Rows("SELECT adipose_name, adipose_code FROM adipose ORDER BY adipose_name"))

@@ -485,7 +485,7 @@ Public Class ReportJobsTests
             Dim mail As String = Directory.GetFiles(outbox).Single()
             Assert.StartsWith($"To: office@example.org{vbLf}Subject: BRAVETRA Rec ELog Report", File.ReadAllText(mail).Replace(vbCr, ""))
             Dim rows As String() = SheetRows(Directory.GetFiles(folder.Path & "Exports").Single())
-            Assert.Equal({"Species Name|Hart Code|Weight/Length/Pieces|Kept|Marked|Location Name", "Chinook||12.5|True||", "Coho||6|True||", "Lingcod||3|True||", "Chinook||9.25|True||", "Halibut||22|True||"}, rows.Skip(3).Take(6))
+            Assert.Equal({"Species Name|Hart Code|Weight/Length/Pieces|Kept|Marked|Location Name", "Chinook|124|12.5|True||", "Coho|115|6|True||", "Lingcod|467|3|True||", "Chinook|124|9.25|True||", "Halibut|614|22|True||"}, rows.Skip(3).Take(6))
             File.Delete(mail)
 
             ' Email BRAVETRA is behind the activation check, so the export is called past it.

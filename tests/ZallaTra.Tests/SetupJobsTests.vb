@@ -191,7 +191,8 @@ Public Class SetupJobsTests
                 .SaveToolStripButton.PerformClick()
                 Assert.True(.SuccessLabel.Visible, .FailureLabel.Text)
             End With
-            Assert.Equal("Eagle Lodge P7 Dee", New LodgeBroker().GetRecords().Select(Function(l) String.Join(" ", l.LodgeName, l.PartyCode, l.ContactName)).Single())
+            ' The lodge takes the shipped program, which the species and area lists are read for.
+            Assert.Equal("Eagle Lodge P7 Dee RECELOG", New LodgeBroker().GetRecords().Select(Function(l) String.Join(" ", l.LodgeName, l.PartyCode, l.ContactName, l.ProgramCode)).Single())
 
             form = Restart(form)
             Click(form.LodgeToolStripMenuItem)
@@ -212,10 +213,7 @@ Public Class SetupJobsTests
     Public Sub LocationIsSavedAssignedOpenedAndRenamed()
         Using folder As New ProgramFolder
             Dialogs.Clear()
-            ' Areas come from CREST; one synced area open to every program.
-            Dim areas As New AreaBroker
-            areas.InsertRecord(12, "3")
-            areas.UpdateRecord(12, "3", "12-3", True, Now, "ALL", "12", "3")
+            ' The areas are the shipped ones.
             Dim form As HomePageForm = Start()
             Click(form.LocationsToolStripMenuItem)
             With form.LocationControl
@@ -223,7 +221,7 @@ Public Class SetupJobsTests
                 .LocationTextBox.Text = "Bay"
                 .SaveToolStripButton.PerformClick()
                 Assert.Equal(Drawing.Color.Pink, .SubComboBox.BackColor)
-                .SubComboBox.SelectedItem = "3"
+                .SubComboBox.SelectedItem = "12-3"
                 .SaveToolStripButton.PerformClick()
                 Assert.True(.SuccessLabel.Visible, .FailureLabel.Text)
                 InDialog(Of ManageLocationsForm)(.ManageToolStripButton,
@@ -244,7 +242,7 @@ Public Class SetupJobsTests
                                               d.OpenButton.PerformClick()
                                           End Sub)
             With form.LocationControl
-                Assert.Equal("12 3 Bay", String.Join(" ", .StatComboBox.Text, .SubComboBox.Text, .LocationTextBox.Text))
+                Assert.Equal("12 12-3 Bay", String.Join(" ", .StatComboBox.Text, .SubComboBox.Text, .LocationTextBox.Text))
                 .LocationTextBox.Text = "Cove"
                 .SaveToolStripButton.PerformClick()
                 Assert.True(.SuccessLabel.Visible, .FailureLabel.Text)
@@ -298,7 +296,8 @@ Public Class SetupJobsTests
     Public Sub HandheldSettingsAreSavedAndShownAgain()
         Using folder As New ProgramFolder
             Dialogs.Clear()
-            Seed("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES ('Cabezon', 'CAB', 'Groundfish', 1, 'ALL'), ('Chinook', 'CHN', 'Salmon', 1, 'ALL')")
+            ' One species beside the shipped ones, whose names the setup leaves out.
+            Seed("INSERT INTO species (species_name, species_code, species_type, synced_with_CREST, programs) VALUES ('Cabezon', 'CAB', 'Groundfish', 1, 'ALL')")
             Dim form As HomePageForm = Start()
             Click(form.HandheldToolStripMenuItem2)
             InDialog(Of HandheldSettingsForm)(form.GeneralToolStripMenuItem,
@@ -414,26 +413,26 @@ Public Class SetupJobsTests
     Public Sub SpeciesWeightSetupAssignsSpeciesAndUnits()
         Using folder As New ProgramFolder
             Dialogs.Clear()
-            Seed("INSERT INTO species (species_name, synced_with_CREST, programs) VALUES ('Halibut', 1, 'ALL'), ('Lingcod', 1, 'ALL')")
-            Seed("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES ('Halibut', 'Pounds', 0), ('Lingcod', 'Pieces', 0)")
+            ' Two of the shipped species are taken off the tablet first.
+            Seed("UPDATE tablet_setup_species_weight SET used = 0 WHERE species_name IN ('Halibut', 'Lingcod')")
             Dim form As HomePageForm = Start()
             InDialog(Of ManageSpeciesForm)(form.SpeciesWeightPieceSetupToolStripMenuItem,
                                            Sub(d)
                                                Choose(d.UnassignedListView, "Halibut")
                                                d.AssignButton.PerformClick()
                                                Dim grid As DataGridView = d.AssignedDataGridView
-                                               grid.CurrentCell = grid.Rows(0).Cells(1)
+                                               grid.CurrentCell = grid.Rows(grid.RowCount - 1).Cells(1)
                                                grid.BeginEdit(False)
                                                DirectCast(grid.EditingControl, ComboBox).SelectedItem = "Inches"
                                            End Sub)
-            Dim saved As SetupTabletWeigh = New SetupTabletWeighBroker().GetDisplayRecords().Single()
+            Dim saved As SetupTabletWeigh = New SetupTabletWeighBroker().GetDisplayRecords().Single(Function(w) w.SpeciesName = "Halibut")
             Assert.Equal("Halibut Inches", saved.SpeciesName & " " & saved.WeighType)
 
             form = Restart(form)
             InDialog(Of ManageSpeciesForm)(form.SpeciesWeightPieceSetupToolStripMenuItem,
                                            Sub(d)
                                                Assert.Equal("Lingcod", d.UnassignedListView.Items.Cast(Of ListViewItem).Single().Text)
-                                               Assert.Equal("Halibut Inches", d.AssignedDataGridView.Rows(0).Cells(0).Value & " " & d.AssignedDataGridView.Rows(0).Cells(1).Value)
+                                               Assert.Equal("Inches", d.AssignedDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Halibut").Cells(1).Value)
                                            End Sub)
             form.Close()
             Assert.Empty(Dialogs)

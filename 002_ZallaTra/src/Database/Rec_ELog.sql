@@ -470,3 +470,44 @@ CREATE TABLE transaction_history_halibut_trip (
 INSERT INTO version (version_number, version_label, date_updated, activated)
     VALUES (1000058, '1.00.0058', CURRENT_TIMESTAMP, 0);
 INSERT INTO support_address (email_address, phone_number) VALUES ('', '');
+
+-- Lookup rows the screens read, as Import Data from KREST (whose menu item is hidden) would leave
+-- them: the species and names the code compares against, open to every program ('ALL' for
+-- InProgramList) and synced, in both logbook modules; the tablet weights the Dock Side grids list;
+-- stat areas with their sub-areas; the adipose codes; the lodge's program.
+INSERT INTO programs (code, program_name, synced_with_CREST) VALUES ('RECELOG', 'Lodge logbook', 1);
+INSERT INTO species (species_name, species_code, species_type, species_group, synced_with_CREST, programs) VALUES
+    ('Chinook', '124', 'Salmon', 'Salmon', 1, 'ALL'),
+    ('Coho', '115', 'Salmon', 'Salmon', 1, 'ALL'),
+    ('Pink', '108', 'Salmon', 'Salmon', 1, 'ALL'),
+    ('Chum', '112', 'Salmon', 'Salmon', 1, 'ALL'),
+    ('Sockeye', '118', 'Salmon', 'Salmon', 1, 'ALL'),
+    ('Steelhead', NULL, 'Salmon', NULL, 1, 'ALL'),
+    ('Chinook Undersized', '124', 'Salmon', NULL, 1, 'ALL'),
+    ('Chinook Slot Size', '124', 'Salmon', NULL, 1, 'ALL'),
+    ('Chinook > 77cm (over Slot Size)', '124', 'Salmon', NULL, 1, 'ALL'),
+    ('Coho undersized (less than 30cm)', '115', 'Salmon', NULL, 1, 'ALL'),
+    ('Coho (greater than 30cm)', '115', 'Salmon', NULL, 1, 'ALL'),
+    ('Halibut', '614', 'Groundfish', 'Groundfish', 1, 'ALL'),
+    ('Halibut (Rec)', '614', 'Groundfish', NULL, 1, 'ALL'),
+    ('Halibut (Quota)', '614', 'Groundfish', NULL, 1, 'ALL'),
+    ('Lingcod', '467', 'Groundfish', 'Groundfish', 1, 'ALL'),
+    ('Yelloweye', '442', 'Rockfish', 'Rockfish', 1, 'ALL'),
+    ('Quillback', '424', 'Rockfish', 'Rockfish', 1, 'ALL'),
+    ('Black', '426', 'Rockfish', 'Rockfish', 1, 'ALL'),
+    ('Dungeness', 'XKG', 'Shellfish', 'Shellfish', 1, 'ALL'),
+    ('Rock', 'XKG', 'Shellfish', 'Shellfish', 1, 'ALL'),
+    ('Prawn', 'XKG', 'Shellfish', 'Shellfish', 1, 'ALL'),
+    ('Shrimp', 'XKG', 'Shellfish', 'Shellfish', 1, 'ALL');
+INSERT INTO module_species (species_name, module_name) SELECT species_name, 'PAPERLOGBOOK' FROM species;
+INSERT INTO module_species (species_name, module_name) SELECT species_name, 'HALIBUTLOGBOOK' FROM species;
+INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES
+    ('Chinook', 'Pieces', 1), ('Coho', 'Pieces', 1), ('Pink', 'Pieces', 1), ('Chum', 'Pieces', 1),
+    ('Sockeye', 'Pieces', 1), ('Steelhead', 'Pieces', 1), ('Halibut', 'Pounds', 1), ('Lingcod', 'Pieces', 1),
+    ('Yelloweye', 'Pieces', 1), ('Quillback', 'Pieces', 1), ('Black', 'Pieces', 1), ('Dungeness', 'Pieces', 1),
+    ('Rock', 'Pieces', 1), ('Prawn', 'Pieces', 1), ('Shrimp', 'Pieces', 1);
+INSERT INTO area (stat_area, sub_area, crest_code, synced_with_CREST, programs) VALUES
+    (12, 'All', '12', 1, 'ALL'),
+    (12, '12-3', '12-3', 1, 'ALL'),
+    (13, 'All', '13', 1, 'ALL');
+INSERT INTO adipose (adipose_name, adipose_code) VALUES ('Marked', '2'), ('Unmarked', '1');
