@@ -59,7 +59,9 @@ Partial Public Class DocksideCatchControl2012
     Private Sub OtherCatchDataGridView_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles OtherCatchDataGridView.CellValueChanged
         If e.ColumnIndex = 0 And e.RowIndex > -1 Then
             Dim Cell As DataGridViewCell = OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
-            If Cell.Value = "" Then
+            ' Only a species once chosen, kept in Tag, counts as cleared. Mono's grid also writes
+            ' back the blank text of edits it opens itself, such as on the new row.
+            If Cell.Value = "" AndAlso Cell.Tag IsNot Nothing Then
                 OtherCatchDataGridView.Rows.RemoveAt(e.RowIndex)
             Else
                 For o As Integer = 0 To OtherCatchDataGridView.Rows.Count - 1
@@ -136,6 +138,9 @@ Partial Public Class DocksideCatchControl2012
     ''' row above is unlocked.
     ''' </summary>
     Private Sub OtherCatchDataGridView_UserAddedRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles OtherCatchDataGridView.UserAddedRow
+        ' A row with its species list is no newly added row: Mono raises this event for the new row
+        ' itself when entry moves onto it, while a row added after it starts with an empty list.
+        If CType(e.Row.Cells(0), DataGridViewComboBoxCell).Items.Count > 0 Then Exit Sub
         Dim Cell As DataGridViewComboBoxCell = OtherCatchDataGridView.Rows(e.Row.Index).Cells(0)
         Cell.Items.Clear()
         Cell.Items.AddRange(CType(OtherCatchDataGridView.Rows(e.Row.Index - 1).Cells(0), DataGridViewComboBoxCell).Items)

@@ -411,6 +411,9 @@ Partial Public Class DocksideCatchControl2012
                         OtherCatchDataGridView.Rows(j).Cells(2).Value = otherFishList(j).RelUnknown
                     End If
                 Next
+                ' Mono opened an edit on the first added row before its species was set. It is
+                ' dropped, so that leaving the cell does not write the blank back.
+                OtherCatchDataGridView.CancelEdit()
 
             End If
 

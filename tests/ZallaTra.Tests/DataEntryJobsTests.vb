@@ -257,62 +257,97 @@ Public Class DataEntryJobsTests
         End Using
     End Sub
     ''' <summary>
-    ''' A daily trip with a kept Chinook and its biosample, entered on the catch screen of the Dockside
-    ''' window. Mono's DataGridView makes the other-catch grid's first cell current when its handle is
-    ''' made and then swaps in a new new-row, so the next current-cell change (Load's Rows.Clear)
-    ''' throws in DataGridView.OnCellLeave; that error is passed over as a user would, and no other.
-    ''' The sample's number fields are all filled: on Mono a blank one holds "", which it cannot save.
+    ''' A daily trip entered on the catch screen of the Dockside window as a user would: a marked
+    ''' Chinook, two unmarked Coho, a Lingcod picked in the new row of the other-catch grid with its
+    ''' count typed into the cell entry moves to, and a biosample. After a restart it is opened from
+    ''' the review list, a Yelloweye is added the same way, and the catch board lists them all.
+    ''' Cells are typed into after a click on them (Mono opens the list of a new-row cell on the
+    ''' second click); pressing Save takes the focus from the grid. The sample's number fields are
+    ''' all filled: on Mono a blank one holds "", which it cannot save.
     ''' </summary>
     <Fact>
     Public Sub DocksideDailyTripCatchAndBiosampleAreEnteredOnTheCatchScreen()
         Using folder As New ProgramFolder
             SeedDockside()
+            ' Until the shipped rows: a second species the other-catch grid offers.
+            Exec("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES ('Yelloweye', 'Weight (pounds)', 1)")
             CatchBy = "By Lodge"
             Dialogs.Clear()
-            Dim errors As New List(Of Exception)
-            Dim onError As Threading.ThreadExceptionEventHandler = Sub(s, e) errors.Add(e.Exception)
-            AddHandler Application.ThreadException, onError
-            Try
-                Dim dockside As New DocksideMainform
-                dockside.Show()
-                Press(Find(Of DocksideSplashControl)(dockside).EnterCatchButton)
-                Dim entry As DocksideCatchControl2012 = Find(Of DocksideCatchControl2012)(dockside)
-                entry.FishingLocationCombobox.SelectedIndex = 0
-                Press(entry.PeriodButton)
-                entry.TargetSpeciesCombobox.SelectedIndex = 0
-                entry.NumberOfAnglersTextbox.Text = "2"
-                entry.NumberOfBoatsTextbox.Text = "1"
-                entry.NumberOfGuidesTextbox.Text = "1"
-                entry.SalmonDataGridView.Rows(0).Cells(2).Value = "1"
-                Press(entry.SaveButton)
-                WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
-                    Sub(bio)
-                        With bio.BiologicalDataDataGridView.Rows(0)
-                            .Cells(0).Value = "Chinook"
-                            .Cells(1).Value = "72"
-                            .Cells(2).Value = "cm"
-                            .Cells(5).Value = "F"
-                            .Cells(6).Value = "501"
-                            .Cells(8).Value = "7"
-                            .Cells(9).Value = "3"
-                            .Cells(10).Value = "12"
-                        End With
-                        bio.SaveButton.PerformClick()
-                    End Sub)
-                dockside.Close()
-            Finally
-                RemoveHandler Application.ThreadException, onError
-            End Try
-            Assert.All(errors, Sub(e) Assert.Contains("DataGridView.OnCellLeave", e.StackTrace))
-            Assert.Equal({"Saved Successfully", "Saved Successfully"}, Dialogs)
+            Dim dockside As New DocksideMainform
+            dockside.Show()
+            Press(Find(Of DocksideSplashControl)(dockside).EnterCatchButton)
+            Dim entry As DocksideCatchControl2012 = Find(Of DocksideCatchControl2012)(dockside)
+            entry.FishingLocationCombobox.SelectedIndex = 0
+            Press(entry.PeriodButton)
+            entry.TargetSpeciesCombobox.SelectedIndex = 0
+            entry.NumberOfAnglersTextbox.Text = "2"
+            entry.NumberOfBoatsTextbox.Text = "1"
+            entry.NumberOfGuidesTextbox.Text = "1"
+            Dim salmon = entry.SalmonDataGridView.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value))
+            salmon("Chinook").Cells(2).Value = "1"
+            salmon("Coho").Cells(1).Value = "2"
+            ' A pasted count that is no number is refused and nothing is stored.
+            EnterOtherCatch(entry, "Lingcod", "one")
+            Assert.Equal({"There is an error with the required fields."}, Dialogs)
+            Assert.Empty(New TabletTripBroker().GetRecords())
+            entry.OtherCatchDataGridView.BeginEdit(True)
+            entry.OtherCatchDataGridView.EditingControl.Text = "1"
+            entry.SaveButton.Select()
+            Press(entry.SaveButton)
+            WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
+                Sub(bio)
+                    With bio.BiologicalDataDataGridView.Rows(0)
+                        .Cells(0).Value = "Chinook"
+                        .Cells(1).Value = "72"
+                        .Cells(2).Value = "cm"
+                        .Cells(5).Value = "F"
+                        .Cells(6).Value = "501"
+                        .Cells(8).Value = "7"
+                        .Cells(9).Value = "3"
+                        .Cells(10).Value = "12"
+                    End With
+                    bio.SaveButton.PerformClick()
+                End Sub)
+            dockside.Close()
+
+            dockside = New DocksideMainform
+            dockside.Show()
+            Press(Find(Of DocksideSplashControl)(dockside).ReviewButton)
+            Dim review As DocksideReviewControl = Find(Of DocksideReviewControl)(dockside)
+            review.CatchListview.Items.Cast(Of ListViewItem).Single(Function(i) TypeOf i.Tag Is TabletFish AndAlso DirectCast(i.Tag, TabletFish).SpeciesName = "Lingcod").Selected = True
+            Press(review.EditButton)
+            entry = Find(Of DocksideCatchControl2012)(dockside)
+            salmon = entry.SalmonDataGridView.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value))
+            Assert.Equal({"1", "2", "Lingcod", "1"}, {CStr(salmon("Chinook").Cells(2).Value), CStr(salmon("Coho").Cells(1).Value), CStr(entry.OtherCatchDataGridView.Rows(0).Cells(0).Value), CStr(entry.OtherCatchDataGridView.Rows(0).Cells(1).Value)})
+            EnterOtherCatch(entry, "Yelloweye", "1")
+            Press(entry.MainMenuButton)
+            Press(Find(Of DocksideSplashControl)(dockside).CatchBoardButton)
+            dockside.Close()
+            Assert.Equal({"There is an error with the required fields.", "Saved Successfully", "Saved Successfully", "Saved Successfully"}, Dialogs)
+            Dim board As String = File.ReadAllText(ReportManager.HTMLFileName)
+            Assert.All({"Chinook - 1 pcs", "Coho - 2 pcs", "Lingcod - 1 pcs", "Yelloweye - 1 pcs"}, Sub(line) Assert.Contains(line, board))
             Dim trip As TabletTrip = New TabletTripBroker().GetRecords().Single()
             Assert.Equal({"Bay A", "06:00", "12:00", "2"}, {trip.Area1, trip.StartTime.ToString("HH:mm"), trip.StopTime.ToString("HH:mm"), CStr(trip.TotalFishers)})
-            Dim fish As TabletFish = New TabletFishBroker().GetRecords(trip.TripID).Single()
-            Assert.Equal({"Chinook", "Marked", "1"}, {fish.SpeciesName, fish.Marked, CStr(fish.Weight)})
+            Dim fish = New TabletFishBroker().GetRecords(trip.TripID).Select(Function(f) f.SpeciesName & " " & f.Marked & " " & f.Weight)
+            Assert.Equal({"Chinook Marked 1", "Coho Unmarked 2", "Lingcod  1", "Yelloweye  1"}, fish.OrderBy(Function(f) f))
             Dim sample As TabletBioData = New TabletBioDataBroker().GetRecords(trip.TripID).Single()
             Assert.Equal({"Chinook", "72", "cm", "F", "501"}, {sample.SpeciesName, CStr(sample.ForkLength), sample.ForkLengthUnit, sample.Sex, CStr(sample.HeadTagNumber)})
             Assert.Equal("", folder.LoggedErrors())
         End Using
+    End Sub
+
+    ''' <summary>Picks the species in the new row of the other-catch grid, types the count where entry moves to, and saves.</summary>
+    Private Shared Sub EnterOtherCatch(ByVal entry As DocksideCatchControl2012, ByVal species As String, ByVal count As String)
+        Dim other As DataGridView = entry.OtherCatchDataGridView
+        other.Select()
+        other.CurrentCell = other.Rows(other.NewRowIndex).Cells(0)
+        other.BeginEdit(True)
+        Dim list As ComboBox = DirectCast(other.EditingControl, ComboBox)
+        list.SelectedIndex = list.FindStringExact(species)
+        other.CurrentCell = other.CurrentRow.Cells(1)
+        other.EditingControl.Text = count
+        entry.SaveButton.Select()
+        Press(entry.SaveButton)
     End Sub
     ''' <summary>
     ''' Clicks item and runs act on the first T dialog it opens; a message box that act or the click
