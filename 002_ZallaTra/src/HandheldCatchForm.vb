@@ -113,6 +113,7 @@ Public Class HandheldCatchForm
         MarkedComboBox.Items.Add("Unknown")
         MarkedComboBox.Items.Add("Marked")
         MarkedComboBox.Items.Add("Unmarked")
+        MarkedComboBox.Text = Me.Fish.Marked
 
         ' Undoes the Save enabling caused by the field and species events fired while loading.
         SaveToolStripButton.Enabled = False

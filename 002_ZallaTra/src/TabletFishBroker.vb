@@ -979,7 +979,7 @@ Public Class TabletFishBroker
                                         "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                              "client_id, room_number FROM tablet_fish " & _
                                              "WHERE (marked = 'Unmarked' OR marked = '') " & _
-                                             "AND trip_id = @TripID AND weigh_type <> 'Pieces') AS kept_adipose_present ON " & _
+                                             "AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
                                                 "kept_adipose_present.trip_id = all_species.trip_id AND " & _
                                                 "kept_adipose_present.species_name = all_species.species_name "
 
@@ -990,7 +990,7 @@ Public Class TabletFishBroker
                                     "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                            "client_id, room_number FROM tablet_fish " & _
                                     "WHERE marked = 'Marked' AND trip_id = @TripID " & _
-                                          "AND weigh_type <> 'Pieces') AS kept_adipose_absent ON " & _
+                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
                                           "kept_adipose_absent.trip_id = all_species.trip_id AND " & _
                                           "kept_adipose_absent.species_name = all_species.species_name "
 
@@ -1071,7 +1071,7 @@ Public Class TabletFishBroker
                                         "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                              "client_id, room_number FROM tablet_fish " & _
                                              "WHERE (lower(marked) = 'unmarked' OR NULLIF(marked, '') IS NULL OR  lower(marked) = 'unknown' OR lower(marked) = 'undetermined') " & _
-                                           " AND trip_id = @TripID AND weigh_type <> 'Pieces') AS kept_adipose_present ON " & _
+                                           " AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
                                                 "kept_adipose_present.trip_id = all_species.trip_id AND " & _
                                                 "kept_adipose_present.species_name = all_species.species_name "
 
@@ -1082,7 +1082,7 @@ Public Class TabletFishBroker
                                     "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                            "client_id, room_number FROM tablet_fish " & _
                                     "WHERE lower(marked) = 'marked' AND trip_id = @TripID " & _
-                                          "AND weigh_type <> 'Pieces') AS kept_adipose_absent ON " & _
+                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
                                           "kept_adipose_absent.trip_id = all_species.trip_id AND " & _
                                           "kept_adipose_absent.species_name = all_species.species_name "
 

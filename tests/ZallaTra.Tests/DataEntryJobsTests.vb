@@ -393,6 +393,7 @@ Public Class DataEntryJobsTests
                     dialog.SaveToolStripButton.PerformClick()
                 End Sub)
             Assert.Equal(9.25D, New FishBroker().GetRecord(trip.TripID, 1).Weight)
+            Assert.Equal("Marked", New FishBroker().GetRecord(trip.TripID, 1).Marked)
 
             ' Each delete asks first; only Yes removes the row.
             form.TripListView.Items(0).Selected = True

@@ -487,6 +487,7 @@ Public Class ReportJobsTests
             Dim rows As String() = SheetRows(Directory.GetFiles(folder.Path & "Exports").Single())
             Assert.Equal({"Species Name|Hart Code|Weight/Length/Pieces|Kept|Marked|Location Name", "Chinook||12.5|True||", "Coho||6|True||", "Lingcod||3|True||", "Chinook||9.25|True||", "Halibut||22|True||"}, rows.Skip(3).Take(6))
             File.Delete(mail)
+            Execute("UPDATE tablet_fish SET marked = 'Marked' WHERE weight = 9.25")
 
             ' Email BRAVETRA is behind the activation check, so the export is called past it.
             Answering(yes, Sub() form.ExportControl.EmailToBRAVETRA(form.ProgressBar, form.ExportSuccessLabel, form.ExportFailureLabel, form.ExportSuccessPanel, 400))
@@ -494,6 +495,8 @@ Public Class ReportJobsTests
             Dim export As String = File.ReadAllText(Directory.GetFiles(folder.Path & "Exports", "*.xml").Single())
             Assert.Contains($"<trip_date>02/07/{Y}</trip_date>", export)
             Assert.Contains($"<trip_date>02/08/{Y}</trip_date>", export)
+            ' Each species of the 2 July trip carries its own counts of unmarked (present) and marked (absent) kept fish.
+            Assert.Equal({"Chinook|1|1", "Coho|1|", "Halibut|1|", "Lingcod|3|"}, Xml.Linq.XDocument.Parse(export).Root.Elements("header_info").First().Elements("catch_info").Select(Function(c) c.Element("species_name").Value & "|" & c.Element("kept_adipose_present").Value & "|" & c.Element("kept_adipose_absent").Value))
             form.Close()
             Assert.Equal("", ErrorsBesidesRelease(folder))
             Assert.Equal({"Are you sure you want to email the trip report?", "Are you sure you want to email the trip data to the reporting agency?"}, Dialogs)
