@@ -637,14 +637,15 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                     Dim Msg As String = ex.Message
                     ' Duplicate-key errors for trips, trip fisheries and fish count as
                     ' success, so a batch resent after a partial import still reports true.
-                    ' The match is on the SQLite message text, so changing those unique
-                    ' columns or the message wording stops the match. Mammal, guide and
-                    ' location duplicates are not listed and count as failures.
-                    If Msg.Contains("columns lodge_name, device, trip_start_time are not unique") Then
+                    ' The match is on the SQLite message text, in the older library's wording
+                    ' or the current one, so changing those unique columns or the message
+                    ' wording stops the match. Mammal, guide and location duplicates are not
+                    ' listed and count as failures.
+                    If Msg.Contains("columns lodge_name, device, trip_start_time are not unique") OrElse Msg.Contains("UNIQUE constraint failed: trip.lodge_name, trip.device, trip.trip_start_time") Then
                         'do nothing
-                    ElseIf Msg.Contains("columns trip_id, fishery, start_time are not unique") Then
+                    ElseIf Msg.Contains("columns trip_id, fishery, start_time are not unique") OrElse Msg.Contains("UNIQUE constraint failed: trip_fishery.trip_id, trip_fishery.fishery, trip_fishery.start_time") Then
                         'do nothing
-                    ElseIf Msg.Contains("columns trip_id, fish_id are not unique") Then
+                    ElseIf Msg.Contains("columns trip_id, fish_id are not unique") OrElse Msg.Contains("UNIQUE constraint failed: fish.trip_id, fish.fish_id") Then
                         'do nothing
                     Else
                         ErrorMessages.Add(Msg)

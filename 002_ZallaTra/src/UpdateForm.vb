@@ -1,7 +1,8 @@
 Public Class UpdateForm
 
     ''' <summary>
-    ''' Version string that names both the remote file requested and the local .zip written.
+    ''' File name (BRAVETRA Rec ELog <version>.zip) that names both the remote file requested and
+    ''' the local file written.
     ''' </summary>
     Private m_VersionNumber As String
 #Region "Ctor"
@@ -66,7 +67,7 @@ Public Class UpdateForm
                 filereader = New System.IO.StreamReader(objFtpStream)
                 If Not IsNothing(filereader) Then
                     ' The second argument is the FileStream buffer size in bytes.
-                    demoFile = System.IO.File.Create(FolderBrowserDialog1.SelectedPath + "\" + m_VersionNumber + ".zip", 2)
+                    demoFile = System.IO.File.Create(FolderBrowserDialog1.SelectedPath + "\" + m_VersionNumber, 2)
                     readCount = objFtpStream.Read(buffer, 0, bufferSize)
                     While readCount > 0
                         demoFile.Write(buffer, 0, readCount)

@@ -78,10 +78,10 @@ Public Class XMLManager
             e.Status = UpdateStatus.SkipCurrentRow
             e.Row.RowError = e.Errors.Message
             Dim ex As Exception = e.Errors
-            ' Tolerated errors are recognised only by exact message text, with line breaks
-            ' flattened to spaces. Any other wording, including the same error from another
-            ' provider version, falls to the final branch and stops the table.
-            If ex.Message = "Input string was not in a correct format." Or ex.Message.Replace(vbNewLine, " ") = "Abort due to constraint violation columns lodge_name, device, trip_start_time are not unique" Then
+            ' Tolerated errors are recognised only by message text: the exact text with line breaks
+            ' flattened to spaces, or a duplicate trip in the current SQLite wording. Any other
+            ' wording falls to the final branch and stops the table.
+            If ex.Message = "Input string was not in a correct format." Or ex.Message.Replace(vbNewLine, " ") = "Abort due to constraint violation columns lodge_name, device, trip_start_time are not unique" Or ex.Message.Contains("UNIQUE constraint failed: trip.lodge_name, trip.device, trip.trip_start_time") Then
                 ' A duplicate client is retried as an UPDATE of the same parameters keyed on
                 ' client_id. Other commands that hit a tolerated error, such as a trip already
                 ' present for the same lodge, device and start time, are skipped without setting
@@ -111,6 +111,13 @@ Public Class XMLManager
                         e.Status = UpdateStatus.SkipCurrentRow
                         LogException(exception.Message)
                     End Try
+                Else
+                    ' The SQLite library leaves the failed statement unreset, and the next row
+                    ' would fail on it ("library routine called out of sequence"); a new text
+                    ' prepares it afresh.
+                    Dim skippedCommandText As String = e.Command.CommandText
+                    e.Command.CommandText = ""
+                    e.Command.CommandText = skippedCommandText
                 End If
             Else
                 ImportExceptionMessage = e.Errors.Message

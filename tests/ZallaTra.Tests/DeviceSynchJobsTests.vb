@@ -68,6 +68,12 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("Chinook 12.5", catches.Single().SpeciesName & " " & catches.Single().Weight)
                 ' The import empties the handheld's trips; the export that follows puts the lodge back.
                 Assert.Empty(OnDevice(folder, "SELECT device AS v FROM trip"))
+                ' Again with a trip already imported and a new one: the first is passed over, the second stored.
+                OnDevice(folder, "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-02 07:00:00', 'Guide B', 3, 0, '2024-06-02 13:00:00')",
+                    "INSERT INTO trip VALUES('Sunny Lodge', 'HH1', '2024-06-03 07:00:00', 'Guide A', 1, 0, '2024-06-03 12:00:00')")
+                form.ImportFromHandheldToolStripButton.PerformClick()
+                Assert.False(form.SynchFailureLabel.Visible)
+                Assert.Equal(3, New TripBroker().GetRecords().Count)
 
                 Assert.True(New GuideBroker().InsertRecord("Guide C", "", ""))
                 form.ExportToHandheldToolStripButton.PerformClick()
@@ -234,6 +240,9 @@ Public Class DeviceSynchJobsTests
                 Dim trips As List(Of Trip) = New TripBroker().GetRecords()
                 Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
                 Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
+                ' Sent again with a new trip: the one already stored counts as done.
+                Assert.Contains("<result>true</result>", Browse("sync.php", String.Format(trip, 5, "B") & "&" & String.Format(trip, 6, "C")))
+                Assert.Equal(3, New TripBroker().GetRecords().Count)
             Finally
                 ' Each page served arms a 10 s timer that hides the main window's progress bar; it
                 ' must fire while the window still exists, so the last request ends first.
@@ -242,7 +251,8 @@ Public Class DeviceSynchJobsTests
                 form.Timer1.Stop()
                 form.Close()
             End Try
-            Assert.Equal("", folder.LoggedErrors())
+            ' The sync back logs the duplicate it passes over.
+            Assert.Equal("", Text.RegularExpressions.Regex.Replace(folder.LoggedErrors(), ".* - constraint failed\nUNIQUE constraint failed: trip\..*\n", ""))
         End Using
     End Sub
 End Class

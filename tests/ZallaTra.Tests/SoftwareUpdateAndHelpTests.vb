@@ -98,7 +98,7 @@ Public Class SoftwareUpdateAndHelpTests
                 Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
                 form.Close()
                 Assert.Empty(Dialogs)
-                Assert.Equal("zip of 1.00.0059", File.ReadAllText(folder.Path & "BRAVETRA Rec ELog 1.00.0059.zip.zip"))
+                Assert.Equal("zip of 1.00.0059", File.ReadAllText(folder.Path & "BRAVETRA Rec ELog 1.00.0059.zip"))
                 Assert.Equal("", folder.LoggedErrors())
             End Using
         End Using
