@@ -198,7 +198,7 @@ Public Class DeviceSynchJobsTests
                                                                 web.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
                                                                 Return web.UploadString("http://127.0.0.1:18081/" & page, form)
                                                             End Using
-                                                        Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.ConnectFailure
+                                                        Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.ConnectFailure OrElse (form Is Nothing AndAlso ex.Status = Net.WebExceptionStatus.ReceiveFailure) ' a GET goes again, as a browser's does, when Mono's WebClient reuses a connection the server has closed
                                                             Threading.Thread.Sleep(200)
                                                         End Try
                                                     Next
@@ -222,10 +222,17 @@ Public Class DeviceSynchJobsTests
                 sync.SyncToolStripButton.PerformClick()
                 Assert.Contains("Splash", Browse("index.html"))
                 Assert.Contains("function SyncBackData(", Browse("sync.js"))
-                ' The page's images come from MobileHandheld\images in the program folder.
+                ' Images and jquery.js come from MobileHandheld in the program folder; the browser fetches every file the manifest lists.
                 Directory.CreateDirectory(folder.Path & "MobileHandheld/images")
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MobileHandheld/images/BRAVETRALogo.png"), folder.Path & "MobileHandheld/images/BRAVETRALogo.png")
-                Assert.Contains("PNG", Browse("BRAVETRALogo.png"))
+                For Each shipped As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MobileHandheld"), "*", SearchOption.AllDirectories)
+                    File.Copy(shipped, folder.Path & shipped.Substring(AppDomain.CurrentDomain.BaseDirectory.Length))
+                Next
+                Dim manifest As String() = Browse("cache.manifest").Split(ChrW(10))
+                Dim served = manifest.Skip(1).TakeWhile(Function(line) line <> "NETWORK:").ToDictionary(Function(line) line, Function(line) Browse(line))
+                Assert.DoesNotContain("", served.Values)
+                Assert.Contains("PNG", served("BRAVETRALogo.png"))
+                Assert.Contains("jQuery JavaScript Library v1.8.2", served("jquery.js"))
+                Assert.Equal(ChrW(0) & ChrW(0) & ChrW(1) & ChrW(0), served("favicon.ico").Substring(0, 4))
                 ' What SyncBackData posts: two trips, then the catch of the first, as jQuery encodes them.
                 Dim trip As String = "type=Trip&lodge_name=Sunny+Lodge&device=Tab1&trip_start_time=2024-06-0{0}+07%3A00%3A00&guide_name=Guide+{1}&total_anglers=2&uploaded=false&trip_end_time=2024-06-0{0}+12%3A00%3A00&name=&location_name="
                 Dim reply As String = Browse("sync.php", String.Format(trip, 4, "A") & "&" & String.Format(trip, 5, "B") &
