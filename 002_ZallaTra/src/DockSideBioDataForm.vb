@@ -77,6 +77,9 @@ Public Class DockSideBioDataForm
 
         BiologicalDataDataGridView.Rows.Add()
         CType(BiologicalDataDataGridView.Rows(BiologicalDataDataGridView.Rows.Count - 1).Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.AddRange(m_SpeciesUsedList.ToArray())
+        ' Mono opened an edit on the first row before its species list was filled. It is
+        ' dropped, so that the list the user opens holds the species.
+        BiologicalDataDataGridView.CancelEdit()
         ' Filling the rows fires CellValueChanged, which enables Save through DataChanged.
         ' Disabling Save here means it only lights up after a user edit.
         SaveButton.Enabled = False

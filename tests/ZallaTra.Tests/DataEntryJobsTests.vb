@@ -255,8 +255,6 @@ Public Class DataEntryJobsTests
     Public Sub DocksideDailyTripCatchAndBiosampleAreEnteredOnTheCatchScreen()
         Using folder As New ProgramFolder
             SeedDockside()
-            ' Until the shipped rows: a second species the other-catch grid offers.
-            Exec("INSERT INTO tablet_setup_species_weight (species_name, weigh_type, used) VALUES ('Yelloweye', 'Weight (pounds)', 1)")
             CatchBy = "By Lodge"
             Dialogs.Clear()
             Dim dockside As New DocksideMainform
@@ -282,8 +280,11 @@ Public Class DataEntryJobsTests
             Press(entry.SaveButton)
             WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
                 Sub(bio)
+                    ' The species is picked from the list that the first cell opens, as a user does.
+                    bio.BiologicalDataDataGridView.BeginEdit(True)
+                    CType(bio.BiologicalDataDataGridView.EditingControl, ComboBox).SelectedItem = "Chinook"
+                    bio.BiologicalDataDataGridView.EndEdit()
                     With bio.BiologicalDataDataGridView.Rows(0)
-                        .Cells(0).Value = "Chinook"
                         .Cells(1).Value = "72"
                         .Cells(2).Value = "cm"
                         .Cells(5).Value = "F"

@@ -307,8 +307,8 @@ Public Class ExchangeJobsTests
             Assert.Equal(0, New TripBroker().GetNotUploadedRecordCount())
             Assert.Equal({"Example Cove Resort|103"}, Rows("SELECT lodge_name, party_code FROM lodge"))
             ' A tablet trip of two species goes with each species' own kept counts.
-            Execute("INSERT INTO tablet_trip (trip_id, date_entered, trip_date, area1, lodge_name, total_fishers, total_guides, start_time, stop_time, target_species) VALUES (1, ?, ?, 'Sub Area 12-3', 'Example Cove Resort', 2, 1, ?, ?, 'Chinook Salmon')", Today, Today, Today.AddHours(6), Today.AddHours(11))
-            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook Salmon', 9, 1, 'Marked', 'Pounds'), (1, 'Chinook Salmon', 8, 1, 'Unmarked', 'Pounds'), (1, 'Coho Salmon', 5, 1, 'Unmarked', 'Pounds')")
+            Execute("INSERT INTO tablet_trip (trip_id, date_entered, trip_date, area1, lodge_name, total_fishers, total_guides, start_time, stop_time, target_species) VALUES (1, ?, ?, 'Sub Area 12-3', 'Example Cove Resort', 2, 1, ?, ?, 'Chinook')", Today, Today, Today.AddHours(6), Today.AddHours(11))
+            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook', 9, 1, 'Marked', 'Pounds'), (1, 'Chinook', 8, 1, 'Unmarked', 'Pounds'), (1, 'Coho', 5, 1, 'Unmarked', 'Pounds')")
             form = OpenMainWindow()
             form.TabletToolStripMenuItem2.PerformClick()
             form.ExportToolStripButton.PerformClick()

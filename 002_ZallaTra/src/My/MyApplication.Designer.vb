@@ -11,6 +11,9 @@ Namespace My
 
         Protected Overrides Sub OnCreateMainForm()
             If My.Application.CommandLineArgs.Contains("/dockside") Then
+                ' The tracking mode that the main window's start-up reads from the config, in its order.
+                Dim appConfig As Config = New ConfigBroker().GetRecord
+                Globals.CatchBy = If(appConfig Is Nothing OrElse appConfig.TrackByClient, "By Client", If(appConfig.TrackByLodge, "By Lodge", If(appConfig.TrackByRoom, "By Room", "By Guide")))
                 Me.MainForm = New DocksideMainform
             Else
                 Me.MainForm = My.Forms.HomePageForm
