@@ -86,11 +86,10 @@ Partial Public Class HomePageForm
     Dim EditDataControl As EditDataControl
     Private SyncMobileControl As SyncMobileControl
     ''' <summary>
-    ''' These broker fields are Private. TabletTripBroker starts as Nothing and must be created
-    ''' before its first use, or member access throws a NullReferenceException.
+    ''' These broker fields are Private, each created with the form.
     ''' </summary>
     Dim TripBroker As New TripBroker
-    Dim TabletTripBroker As TabletTripBroker
+    Dim TabletTripBroker As New TabletTripBroker
     Dim FishBroker As New FishBroker
     Dim TripFisheryBroker As New TripFisheryBroker 'Instance for the broker
 

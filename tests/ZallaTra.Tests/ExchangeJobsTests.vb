@@ -138,6 +138,9 @@ Public Class ExchangeJobsTests
             Dim form As HomePageForm = OpenMainWindow()
             form.HandheldToolStripMenuItem2.PerformClick()
             AddLodgeAndTwoTrips()
+            ' A tablet trip is waiting too.
+            Execute("INSERT INTO tablet_trip (trip_id, date_entered, trip_date, area1, lodge_name, total_fishers, total_guides, start_time, stop_time, target_species) VALUES (1, ?, ?, 'Sub Area 12-3', 'Example Cove Resort', 2, 1, ?, ?, 'Chinook')", Today, Today, Today.AddHours(6), Today.AddHours(11))
+            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook', 9, 1, 'Unmarked', 'Pounds')")
             form.ExportToolStripButton.PerformClick()
             Dim grids As ExportControl = form.ExportControl
             Assert.Equal(2, grids.ExportHandheldDataGridView.Rows.Count)
@@ -147,17 +150,25 @@ Public Class ExchangeJobsTests
             Press(Sub() form.ExportBRAVETRAToolStripButton.PerformClick(), {file})
             Assert.Equal({"Activation"}, Dialogs)
             Assert.False(IO.File.Exists(file))
-            ' Past the check, the handler writes the file and then marks the trips exported.
-            Dim written As String = Nothing
-            Press(Sub() written = New XMLManager(grids.ExportHandheldDataGridView.SelectedRows, grids.ExportTabletDataGridView.SelectedRows, "EXPORTDFO", Now).CreateFile(), {file})
-            Assert.Equal("True", written)
-            Assert.True(New TripBroker().ManageUpdates())
-            form.Close()
+            ' Activated as the Activate dialog stores it: the file holds the trips of the device
+            ' chosen, which are marked exported.
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            Press(Sub() form.ExportBRAVETRAToolStripButton.PerformClick(), {file})
+            Assert.Equal("The data export was successful", form.ExportSuccessLabel.Text)
             Dim trips As List(Of XElement) = XDocument.Load(file).Root.Elements("header_info").ToList()
             Assert.Equal({"1", "2"}, trips.Select(Function(t) t.Element("trip_id").Value))
             Assert.All(trips, Sub(t) Assert.Equal("Ann & Bob <Smith>", t.Element("operators_name").Value))
             Assert.All(trips, Sub(t) Assert.Equal("Halibut|1", t.Element("catch_info").Element("species_name").Value & "|" & t.Element("catch_info").Element("kept_adipose_present").Value))
             Assert.Equal(0, New TripBroker().GetNotUploadedRecordCount())
+            ' On the tablet the user selects its trips in the grid, and the tablet trip is written.
+            form.TabletToolStripMenuItem2.PerformClick()
+            grids.SelectAllTabletCheckBox.Checked = True
+            Press(Sub() form.ExportBRAVETRAToolStripButton.PerformClick(), {folder.Path & "tablet.xml"})
+            Dim trip As XElement = XDocument.Load(folder.Path & "tablet.xml").Root.Elements("header_info").Single()
+            Assert.Equal("1|D|3|Chinook|1", String.Join("|", trip.Element("trip_id").Value, trip.Element("record_type").Value, trip.Element("total_anglers").Value, trip.Element("catch_info").Element("species_name").Value, trip.Element("catch_info").Element("kept_adipose_present").Value))
+            ' The program keeps running.
+            Assert.True(form.Visible)
+            form.Close()
         End Using
     End Sub
 
@@ -179,9 +190,10 @@ Public Class ExchangeJobsTests
             Press(Sub() form.UploadBRAVETRAToolStripButton.PerformClick())
             Assert.Equal({"Activation"}, Dialogs)
             Assert.Equal(2, New TripBroker().GetNotUploadedRecordCount())
-            ' Past the check (the question is answered Yes): the file goes to the server.
+            ' Activated as the Activate dialog stores it (the question is answered Yes): the file goes to the server.
             Dialogs.Clear()
-            Press(Sub() grids.UploadToBRAVETRA(form.ProgressBar, form.ExportSuccessLabel, form.ExportFailureLabel, form.ExportSuccessPanel, 400))
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            Press(Sub() form.UploadBRAVETRAToolStripButton.PerformClick())
             Assert.Empty(Dialogs)
             Assert.Equal("The data export was uploaded successfully", form.ExportSuccessLabel.Text)
             form.Close()
@@ -235,9 +247,10 @@ Public Class ExchangeJobsTests
             Press(Sub() export.ExportBRAVETRAToolStripButton.PerformClick(), {file})
             Assert.Equal({"Activation"}, Dialogs)
             Assert.False(IO.File.Exists(file))
-            ' Past the check the handler writes the ticked trips and marks them uploaded.
-            Assert.True(New HalibutExporter().GetHalibutXML(String.Join(", ", ticked), file))
-            Assert.True(New HalibutTripInfoBroker().UpdateUploaded(String.Join(", ", ticked)))
+            ' Activated as the Activate dialog stores it: the ticked trips are written and marked uploaded.
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            Press(Sub() export.ExportBRAVETRAToolStripButton.PerformClick(), {file})
+            Assert.Equal({"Activation", "The data was exported successfully."}, Dialogs)
             form.Close()
             Dim trips As List(Of XElement) = XDocument.Load(file).Root.Elements("header_info").ToList()
             Assert.Equal({"p1|3|B-7", "p2|4|B-7"}, trips.Select(Function(t) t.Element("trip_id").Value & "|" & t.Element("total_anglers").Value & "|" & t.Element("guid").Value))

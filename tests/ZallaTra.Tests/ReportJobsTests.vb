@@ -489,8 +489,9 @@ Public Class ReportJobsTests
             File.Delete(mail)
             Execute("UPDATE tablet_fish SET marked = 'Marked' WHERE weight = 9.25")
 
-            ' Email BRAVETRA is behind the activation check, so the export is called past it.
-            Answering(yes, Sub() form.ExportControl.EmailToBRAVETRA(form.ProgressBar, form.ExportSuccessLabel, form.ExportFailureLabel, form.ExportSuccessPanel, 400))
+            ' Email BRAVETRA is behind the activation check, stored as the Activate dialog stores it.
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            Answering(yes, AddressOf form.EmailBRAVETRAToolStripButton.PerformClick)
             Assert.StartsWith($"To: agency@example.org{vbLf}Subject: BRAVETRA Rec ELog Export", File.ReadAllText(Directory.GetFiles(outbox).Single()).Replace(vbCr, ""))
             Dim export As String = File.ReadAllText(Directory.GetFiles(folder.Path & "Exports", "*.xml").Single())
             Assert.Contains($"<trip_date>02/07/{Y}</trip_date>", export)
