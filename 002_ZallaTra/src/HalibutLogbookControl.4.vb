@@ -584,7 +584,7 @@ Partial Public Class HalibutLogbookControl
             BioDataGridRow.Cells(9).Value = ""
             BioDataGridRow.Cells(9).Style.BackColor = Color.White
             'Flesh colour.
-            BioDataGridRow.Cells(10).Value = ""
+            BioDataGridRow.Cells(10).Value = Nothing
             BioDataGridRow.Cells(10).Style.BackColor = Color.White
             'Otolith.
             BioDataGridRow.Cells(11).Value = ""

@@ -307,7 +307,7 @@ Partial Public Class LogbookControl
                 .Cells(12).Value = ""
                 .Cells(12).Style.BackColor = Color.White
 
-                .Cells(13).Value = ""
+                .Cells(13).Value = Nothing
                 .Cells(13).Style.BackColor = Color.White
 
                 .Cells(14).Value = ""

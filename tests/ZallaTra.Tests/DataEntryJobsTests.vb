@@ -72,6 +72,14 @@ Public Class DataEntryJobsTests
         log.OtherCatchDataGridView.Rows(0).Cells(1).Value = lingcodKept
     End Sub
 
+    ''' <summary>Makes the given cells of a row current in turn, as Tab does: Mono writes "" back into each blank one left.</summary>
+    Private Shared Sub TabAcross(ByVal grid As DataGridView, ByVal row As Integer, ParamArray cells() As Integer)
+        grid.Select()
+        For Each cell In cells
+            grid.CurrentCell = grid.Rows(row).Cells(cell)
+        Next
+    End Sub
+
     <Fact>
     Public Sub PaperLogbookTripsAreSavedAndReadBackAfterARestart()
         Using folder As New ProgramFolder
@@ -89,6 +97,10 @@ Public Class DataEntryJobsTests
             Assert.True(log.LogbookSummaryInfoSuccessLabel.Visible)
             Click(log.NewVesselToolStripButton)
             FillLogbookTrip(log, "Vessel Two", "3", 1, 4)
+            ' Tab passes the blank count cells and the biological grid's entry row, its species cell too.
+            TabAcross(log.SalmonDataGridView, 0, 1, 2, 3, 4, 5)
+            TabAcross(log.OtherCatchDataGridView, 0, 1, 2)
+            TabAcross(log.BiologicalDataDataGridView, 0, 3, 0, 1, 2, 3, 5, 9)
             ' One quota halibut kept brings its biological sample row, which needs a round weight.
             Dim halibut As DataGridViewRow = log.OtherCatchDataGridView.Rows(log.OtherCatchDataGridView.RowCount - 1)
             halibut.Cells(0).Value = CType(halibut.Cells(0), DataGridViewComboBoxCell).Items.Cast(Of Species).Single(Function(s) s.SpeciesName = "Halibut (Quota)")
@@ -166,6 +178,9 @@ Public Class DataEntryJobsTests
             Click(log.VesselSaveToolStripButton)
             Assert.Equal("There is an error with the required fields.", log.VesselSummaryInfoFailureLabel.Text)
             log.GearEndTextbox.Text = "12:00"
+            TabAcross(log.SalmonDataGridView, 0, 1, 2, 3, 4, 5)
+            TabAcross(log.OtherCatchDataGridView, 0, 1, 2)
+            TabAcross(log.BiologicalDataDataGridView, 0, 3, 0, 1, 2, 3, 5, 9)
             ' One quota halibut kept brings its biological sample row, which needs a round weight.
             log.OtherCatchDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Halibut (Quota)").Cells(1).Value = "1"
             log.BiologicalDataDataGridView.Rows(0).Cells(5).Value = "12.5"
