@@ -972,43 +972,43 @@ Public Class TabletFishBroker
 
         ' Pieces rows pass their weight through as a count. Here unmarked means 'Unmarked' or ''.
         ' A NULL marked value matches neither this set nor markedFish.
-        Dim unmarkedFish As String = "(SELECT trip_id, date_entered, species_name, weight, client_id,room_number " & _
+        Dim unmarkedFish As String = "(SELECT trip_id, species_name, SUM(weight) AS weight FROM (SELECT trip_id, date_entered, species_name, weight, client_id,room_number " & _
                                              "FROM tablet_fish WHERE (marked = 'Unmarked' OR marked= '') " & _
                                              "AND trip_id = @TripID AND weigh_type = 'Pieces' " & _
                                         "UNION ALL " & _
                                         "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                              "client_id, room_number FROM tablet_fish " & _
                                              "WHERE (marked = 'Unmarked' OR marked = '') " & _
-                                             "AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
+                                             "AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
                                                 "kept_adipose_present.trip_id = all_species.trip_id AND " & _
                                                 "kept_adipose_present.species_name = all_species.species_name "
 
-        Dim markedFish As String = "(SELECT trip_id, date_entered, species_name, weight, client_id, room_number " & _
+        Dim markedFish As String = "(SELECT trip_id, species_name, SUM(weight) AS weight FROM (SELECT trip_id, date_entered, species_name, weight, client_id, room_number " & _
                                     "FROM tablet_fish WHERE marked = 'Marked' AND trip_id = @TripID " & _
                                                          "AND weigh_type = 'Pieces' " & _
                                     "UNION ALL " & _
                                     "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                            "client_id, room_number FROM tablet_fish " & _
                                     "WHERE marked = 'Marked' AND trip_id = @TripID " & _
-                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
+                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
                                           "kept_adipose_absent.trip_id = all_species.trip_id AND " & _
                                           "kept_adipose_absent.species_name = all_species.species_name "
 
         ' Release totals come from quantity, so one release row can stand for several fish.
-        Dim ReleaseAdiposePresent As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
-                                        "tablet_release WHERE marked = 'Unmarked' AND trip_id = @TripID) AS rel_adipose_present " & _
+        Dim ReleaseAdiposePresent As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
+                                        "tablet_release WHERE marked = 'Unmarked' AND trip_id = @TripID GROUP BY trip_id, species_name) AS rel_adipose_present " & _
                             "ON rel_adipose_present.trip_id = all_species.trip_id AND " & _
                             "rel_adipose_present.species_name = all_species.species_name "
 
-        Dim ReleaseAdiposeAbsent As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
+        Dim ReleaseAdiposeAbsent As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
                                         "tablet_release WHERE marked='Marked' AND " & _
-                                        "trip_id = @TripID) AS rel_adipose_absent " & _
+                                        "trip_id = @TripID GROUP BY trip_id, species_name) AS rel_adipose_absent " & _
                                         "ON rel_adipose_absent.trip_id = all_species.trip_id  AND " & _
                                         "rel_adipose_absent.species_name = all_species.species_name "
 
-        Dim ReleaseUnknown As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
+        Dim ReleaseUnknown As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
                                         "tablet_release WHERE (marked='Unknown' or marked = '' or marked IS NULL " & _
-                                        "AND trip_id = @TripID) AND trip_id = @TripID) AS rel_unknown " & _
+                                        "AND trip_id = @TripID) AND trip_id = @TripID GROUP BY trip_id, species_name) AS rel_unknown " & _
                                         "ON rel_unknown.trip_id = all_species.trip_id  AND " & _
                                         "rel_unknown.species_name = all_species.species_name "
 
@@ -1062,7 +1062,7 @@ Public Class TabletFishBroker
         ' marked is compared in lower case. For kept fish, 'unmarked', blank, NULL, 'unknown' and
         ' 'undetermined' all feed UnmarkedKept, and there is no unknown-kept column.
         ' NULLIF(marked, '') IS NULL covers both blank and NULL.
-        Dim unmarkedFish As String = "(SELECT trip_id, date_entered, species_name, weight, client_id,room_number " & _
+        Dim unmarkedFish As String = "(SELECT trip_id, species_name, SUM(weight) AS weight FROM (SELECT trip_id, date_entered, species_name, weight, client_id,room_number " & _
                                              "FROM tablet_fish " & _
                                          "WHERE (lower(marked) = 'unmarked' OR NULLIF(marked, '') IS NULL OR " & _
                                                " lower(marked) = 'unknown' OR lower(marked) = 'undetermined') " & _
@@ -1071,38 +1071,38 @@ Public Class TabletFishBroker
                                         "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                              "client_id, room_number FROM tablet_fish " & _
                                              "WHERE (lower(marked) = 'unmarked' OR NULLIF(marked, '') IS NULL OR  lower(marked) = 'unknown' OR lower(marked) = 'undetermined') " & _
-                                           " AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
+                                           " AND trip_id = @TripID AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) GROUP BY trip_id, species_name) AS kept_adipose_present ON " & _
                                                 "kept_adipose_present.trip_id = all_species.trip_id AND " & _
                                                 "kept_adipose_present.species_name = all_species.species_name "
 
-        Dim markedFish As String = "(SELECT trip_id, date_entered, species_name, weight, client_id, room_number " & _
+        Dim markedFish As String = "(SELECT trip_id, species_name, SUM(weight) AS weight FROM (SELECT trip_id, date_entered, species_name, weight, client_id, room_number " & _
                                     "FROM tablet_fish WHERE lower(marked) = 'marked' AND trip_id = @TripID " & _
                                                          "AND weigh_type = 'Pieces' " & _
                                     "UNION ALL " & _
                                     "SELECT trip_id, date_entered, species_name, COUNT(*) AS weight, " & _
                                            "client_id, room_number FROM tablet_fish " & _
                                     "WHERE lower(marked) = 'marked' AND trip_id = @TripID " & _
-                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
+                                          "AND weigh_type <> 'Pieces' GROUP BY trip_id, species_name) GROUP BY trip_id, species_name) AS kept_adipose_absent ON " & _
                                           "kept_adipose_absent.trip_id = all_species.trip_id AND " & _
                                           "kept_adipose_absent.species_name = all_species.species_name "
 
 
         ' On the release side only 'unmarked', blank or NULL count as unmarked. 'unknown' and
         ' 'undetermined' go to UnknownReleased, unlike the kept side.
-        Dim ReleaseAdiposePresent As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
-                                        "tablet_release WHERE (lower(marked) = 'unmarked' OR NULLIF(marked, '') IS NULL) AND trip_id = @TripID) AS rel_adipose_present " & _
+        Dim ReleaseAdiposePresent As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
+                                        "tablet_release WHERE (lower(marked) = 'unmarked' OR NULLIF(marked, '') IS NULL) AND trip_id = @TripID GROUP BY trip_id, species_name) AS rel_adipose_present " & _
                             "ON rel_adipose_present.trip_id = all_species.trip_id AND " & _
                             "rel_adipose_present.species_name = all_species.species_name "
 
-        Dim ReleaseAdiposeAbsent As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
+        Dim ReleaseAdiposeAbsent As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
                                         "tablet_release WHERE lower(marked) = 'marked' AND " & _
-                                        "trip_id = @TripID) AS rel_adipose_absent " & _
+                                        "trip_id = @TripID GROUP BY trip_id, species_name) AS rel_adipose_absent " & _
                                         "ON rel_adipose_absent.trip_id = all_species.trip_id  AND " & _
                                         "rel_adipose_absent.species_name = all_species.species_name "
 
-        Dim ReleaseUnknown As String = "(SELECT trip_id, date_entered, species_name, quantity, client_id, room_number FROM " & _
+        Dim ReleaseUnknown As String = "(SELECT trip_id, date_entered, species_name, SUM(quantity) AS quantity, client_id, room_number FROM " & _
                                         "tablet_release WHERE (lower(marked) = 'unknown' OR lower(marked) = 'undetermined') " & _
-                                        "AND trip_id = @TripID) AS rel_unknown " & _
+                                        "AND trip_id = @TripID GROUP BY trip_id, species_name) AS rel_unknown " & _
                                         "ON rel_unknown.trip_id = all_species.trip_id  AND " & _
                                         "rel_unknown.species_name = all_species.species_name "
 

@@ -306,9 +306,10 @@ Public Class ExchangeJobsTests
             Assert.Equal({"1|" & guid, "2|" & guid}, Rows("SELECT trip_id, transaction_id FROM transaction_history_trip ORDER BY trip_id"))
             Assert.Equal(0, New TripBroker().GetNotUploadedRecordCount())
             Assert.Equal({"Example Cove Resort|103"}, Rows("SELECT lodge_name, party_code FROM lodge"))
-            ' A tablet trip of two species goes with each species' own kept counts.
+            ' A tablet trip of two species, several rows each and a release row, goes with each species' own counts.
             Execute("INSERT INTO tablet_trip (trip_id, date_entered, trip_date, area1, lodge_name, total_fishers, total_guides, start_time, stop_time, target_species) VALUES (1, ?, ?, 'Sub Area 12-3', 'Example Cove Resort', 2, 1, ?, ?, 'Chinook')", Today, Today, Today.AddHours(6), Today.AddHours(11))
-            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook', 9, 1, 'Marked', 'Pounds'), (1, 'Chinook', 8, 1, 'Unmarked', 'Pounds'), (1, 'Coho', 5, 1, 'Unmarked', 'Pounds')")
+            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook', 9, 1, 'Marked', 'Pounds'), (1, 'Chinook', 8, 1, 'Unmarked', 'Pounds'), (1, 'Coho', 5, 1, 'Unmarked', 'Pounds'), (1, 'Chinook', 1, 1, 'Marked', 'Pieces'), (1, 'Chinook', 1, 1, 'Unmarked', 'Pieces'), (1, 'Coho', 1, 1, 'Unmarked', 'Pieces'), (1, 'Coho', 1, 1, 'Unmarked', 'Pieces')")
+            Execute("INSERT INTO tablet_release (trip_id, species_name, quantity, marked) VALUES (1, 'Coho', 2, 'Marked')")
             form = OpenMainWindow()
             form.TabletToolStripMenuItem2.PerformClick()
             form.ExportToolStripButton.PerformClick()
@@ -316,7 +317,7 @@ Public Class ExchangeJobsTests
             Press(Sub() form.ExportToCRESTToolStripButton.PerformClick())
             form.Close()
             sent = XElement.Load(folder.Path & "crest/" & IO.File.ReadAllLines(folder.Path & "crest/imports.log")(1).Split(ControlChars.Tab)(2) & ".xml")
-            Assert.Equal({"124|1|1", "115|0|1"}, sent.Descendants("RecELogCatchRecord").Select(Function(c) c.Attribute("Species").Value & "|" & c.Element("MarkedKept").Value & "|" & c.Element("UnmarkedKept").Value))
+            Assert.Equal({"124|2|2|0", "115|0|3|2"}, sent.Descendants("RecELogCatchRecord").Select(Function(c) c.Attribute("Species").Value & "|" & c.Element("MarkedKept").Value & "|" & c.Element("UnmarkedKept").Value & "|" & c.Element("MarkedReleased").Value))
         End Using
     End Sub
 

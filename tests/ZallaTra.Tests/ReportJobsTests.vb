@@ -488,6 +488,8 @@ Public Class ReportJobsTests
             Assert.Equal({"Species Name|Hart Code|Weight/Length/Pieces|Kept|Marked|Location Name", "Chinook|124|12.5|True||", "Coho|115|6|True||", "Lingcod|467|3|True||", "Chinook|124|9.25|True||", "Halibut|614|22|True||"}, rows.Skip(3).Take(6))
             File.Delete(mail)
             Execute("UPDATE tablet_fish SET marked = 'Marked' WHERE weight = 9.25")
+            Execute("INSERT INTO tablet_fish (trip_id, species_name, weight, kept, marked, weigh_type) VALUES (1, 'Chinook', 1, 1, 'Marked', 'Pieces'), (1, 'Chinook', 1, 1, 'Unmarked', 'Pieces'), (1, 'Coho', 1, 1, 'Unmarked', 'Pieces'), (1, 'Coho', 1, 1, 'Unmarked', 'Pieces')")
+            Execute("INSERT INTO tablet_release (trip_id, species_name, quantity, marked) VALUES (1, 'Coho', 2, 'Marked')")
 
             ' Email BRAVETRA is behind the activation check, so the export is called past it.
             Answering(yes, Sub() form.ExportControl.EmailToBRAVETRA(form.ProgressBar, form.ExportSuccessLabel, form.ExportFailureLabel, form.ExportSuccessPanel, 400))
@@ -495,8 +497,8 @@ Public Class ReportJobsTests
             Dim export As String = File.ReadAllText(Directory.GetFiles(folder.Path & "Exports", "*.xml").Single())
             Assert.Contains($"<trip_date>02/07/{Y}</trip_date>", export)
             Assert.Contains($"<trip_date>02/08/{Y}</trip_date>", export)
-            ' Each species of the 2 July trip carries its own counts of unmarked (present) and marked (absent) kept fish.
-            Assert.Equal({"Chinook|1|1", "Coho|1|", "Halibut|1|", "Lingcod|3|"}, Xml.Linq.XDocument.Parse(export).Root.Elements("header_info").First().Elements("catch_info").Select(Function(c) c.Element("species_name").Value & "|" & c.Element("kept_adipose_present").Value & "|" & c.Element("kept_adipose_absent").Value))
+            ' Each species of the 2 July trip carries its own counts of unmarked (present) and marked (absent) kept fish, one a row, and of marked released fish.
+            Assert.Equal({"Chinook|2|2|", "Coho|3||2", "Halibut|1||", "Lingcod|3||"}, Xml.Linq.XDocument.Parse(export).Root.Elements("header_info").First().Elements("catch_info").Select(Function(c) c.Element("species_name").Value & "|" & c.Element("kept_adipose_present").Value & "|" & c.Element("kept_adipose_absent").Value & "|" & c.Element("released_adipose_absent").Value))
             form.Close()
             Assert.Equal("", ErrorsBesidesRelease(folder))
             Assert.Equal({"Are you sure you want to email the trip report?", "Are you sure you want to email the trip data to the reporting agency?"}, Dialogs)
