@@ -487,6 +487,10 @@ Public Class DockSideBioDataForm
     End Function
 
     Private Sub BiologicalDataDataGridView_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles BiologicalDataDataGridView.CellValueChanged
+        ' Mono's grid writes the blank text back into a cell entered and left without typing, where
+        ' .NET leaves Nothing, and ClearBioDataLine blanks a row with "": such a "" outside the
+        ' species counts as Nothing.
+        If e.ColumnIndex <> SPECIES_COLUMN_INDEX AndAlso e.RowIndex >= 0 AndAlso Equals(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "") Then BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = Nothing
         If e.ColumnIndex = SPECIES_COLUMN_INDEX And e.RowIndex >= 0 Then
             If BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing OrElse BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "" Then
                 ' The last row is always the entry row, so clearing its species blanks the whole
@@ -578,8 +582,8 @@ Public Class DockSideBioDataForm
     End Sub
 
     ''' <summary>
-    ''' Every cell is set to "" rather than Nothing and painted white. The species cell then holds
-    ''' "", so GetBioData's species test skips the row.
+    ''' Every cell is set to "" and painted white; CellValueChanged makes each "" but the species
+    ''' Nothing. The species cell then holds "", so GetBioData's species test skips the row.
     ''' </summary>
     Private Sub ClearBioDataLine(ByVal RowIndex As Integer)
         If BiologicalDataDataGridView.RowCount > RowIndex Then

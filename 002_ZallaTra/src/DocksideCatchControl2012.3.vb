@@ -187,6 +187,15 @@ Partial Public Class DocksideCatchControl2012
         End If
     End Sub
 
+    ''' <summary>
+    ''' Mono's grid writes the blank text back into a count cell entered and left without typing,
+    ''' where .NET leaves Nothing, so such a "" is made Nothing again when the edit ends.
+    ''' </summary>
+    Private Sub DataGridView_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles SalmonDataGridView.CellEndEdit, OtherCatchDataGridView.CellEndEdit
+        Dim Grid As DataGridView = DirectCast(sender, DataGridView)
+        If e.ColumnIndex > 0 AndAlso Equals(Grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, "") Then Grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = Nothing
+    End Sub
+
     Private Sub SalmonDataGridView_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalmonDataGridView.CurrentCellChanged
         Dim Scrn As DataGridView = DirectCast(sender, DataGridView)
         ' The Focused check keeps a Tab from being sent when the current cell changes while the

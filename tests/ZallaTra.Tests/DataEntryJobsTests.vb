@@ -248,8 +248,8 @@ Public Class DataEntryJobsTests
     ''' count typed into the cell entry moves to, and a biosample. After a restart it is opened from
     ''' the review list, a Yelloweye is added the same way, and the catch board lists them all.
     ''' Cells are typed into after a click on them (Mono opens the list of a new-row cell on the
-    ''' second click); pressing Save takes the focus from the grid. The sample's number fields are
-    ''' all filled: on Mono a blank one holds "", which it cannot save.
+    ''' second click); pressing Save takes the focus from the grid. Cells left blank, also those the
+    ''' user tabs through (Mono writes "" into them), are stored as not recorded.
     ''' </summary>
     <Fact>
     Public Sub DocksideDailyTripCatchAndBiosampleAreEnteredOnTheCatchScreen()
@@ -268,7 +268,12 @@ Public Class DataEntryJobsTests
             entry.NumberOfBoatsTextbox.Text = "1"
             entry.NumberOfGuidesTextbox.Text = "1"
             Dim salmon = entry.SalmonDataGridView.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells(0).Value))
-            salmon("Chinook").Cells(2).Value = "1"
+            entry.SalmonDataGridView.Select()
+            entry.SalmonDataGridView.CurrentCell = salmon("Chinook").Cells(1)
+            Tab(entry.SalmonDataGridView)
+            entry.SalmonDataGridView.EditingControl.Text = "1"
+            Tab(entry.SalmonDataGridView)
+            Tab(entry.SalmonDataGridView)
             salmon("Coho").Cells(1).Value = "2"
             ' A pasted count that is no number is refused and nothing is stored.
             EnterOtherCatch(entry, "Lingcod", "one")
@@ -276,6 +281,7 @@ Public Class DataEntryJobsTests
             Assert.Empty(New TabletTripBroker().GetRecords())
             entry.OtherCatchDataGridView.BeginEdit(True)
             entry.OtherCatchDataGridView.EditingControl.Text = "1"
+            Tab(entry.OtherCatchDataGridView)
             entry.SaveButton.Select()
             Press(entry.SaveButton)
             WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
@@ -289,10 +295,10 @@ Public Class DataEntryJobsTests
                         .Cells(2).Value = "cm"
                         .Cells(5).Value = "F"
                         .Cells(6).Value = "501"
-                        .Cells(8).Value = "7"
-                        .Cells(9).Value = "3"
-                        .Cells(10).Value = "12"
+                        bio.BiologicalDataDataGridView.CurrentCell = .Cells(8)
                     End With
+                    Tab(bio.BiologicalDataDataGridView)
+                    bio.SaveButton.Select()
                     bio.SaveButton.PerformClick()
                 End Sub)
             dockside.Close()
@@ -318,7 +324,8 @@ Public Class DataEntryJobsTests
             Dim fish = New TabletFishBroker().GetRecords(trip.TripID).Select(Function(f) f.SpeciesName & " " & f.Marked & " " & f.Weight)
             Assert.Equal({"Chinook Marked 1", "Coho Unmarked 2", "Lingcod  1", "Yelloweye  1"}, fish.OrderBy(Function(f) f))
             Dim sample As TabletBioData = New TabletBioDataBroker().GetRecords(trip.TripID).Single()
-            Assert.Equal({"Chinook", "72", "cm", "F", "501"}, {sample.SpeciesName, CStr(sample.ForkLength), sample.ForkLengthUnit, sample.Sex, CStr(sample.HeadTagNumber)})
+            Assert.Equal({"Chinook", "72", "cm", "F", "501", "-9999", "-9999", "-9999"}, {sample.SpeciesName, CStr(sample.ForkLength), sample.ForkLengthUnit, sample.Sex, CStr(sample.HeadTagNumber), CStr(sample.DNANumber), CStr(sample.ScaleBookNumber), CStr(sample.ScaleNumber)})
+            Assert.Empty(New TabletReleaseBroker().GetRecords(trip.TripID))
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
@@ -335,6 +342,10 @@ Public Class DataEntryJobsTests
         other.EditingControl.Text = count
         entry.SaveButton.Select()
         Press(entry.SaveButton)
+    End Sub
+    ''' <summary>Presses Tab in the grid's cell being edited, as a user does (Mono's SendKeys needs an active window, which Xvfb has not).</summary>
+    Private Shared Sub Tab(ByVal grid As DataGridView)
+        grid.EditingControl.PreProcessMessage(System.Windows.Forms.Message.Create(grid.EditingControl.Handle, &H100, New IntPtr(Keys.Tab), IntPtr.Zero))
     End Sub
     ''' <summary>
     ''' Clicks item and runs act on the first T dialog it opens; a message box that act or the click
