@@ -70,7 +70,7 @@ Public Class Area
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
         ' The exact type must match, so a subclass instance falls back to the base Equals.
-        If obj.GetType Is GetType(Area) Then
+        If obj IsNot Nothing AndAlso obj.GetType Is GetType(Area) Then
             ' VB "=" treats a Nothing SubArea as equal to "". Because this uses "And" rather than
             ' "AndAlso", both comparisons always run.
             Return CType(obj, Area).StatArea = m_stat_area And CType(obj, Area).SubArea = m_sub_area
