@@ -406,7 +406,7 @@ Public Class AreaBroker
         Dim DBCmd As New SQLiteCommand
 
         DBCmd.CommandText = "SELECT * FROM area " & _
-            " WHERE STR(stat_area) + '|' + sub_area IN (SELECT STR(stat_area) + '|' + sub_area FROM location)" & _
+            " WHERE stat_area || '|' || sub_area IN (SELECT stat_area || '|' || sub_area FROM location)" & _
             "ORDER BY stat_area, sub_area"
 
         Return DBCmd

@@ -382,11 +382,4 @@ Public Class RelationalBroker
             End If
         End Function
     End Class
-    ' STR(value) as the area export's SQL calls it: the value as text.
-    <System.Data.SQLite.SQLiteFunction(Name:="STR", FuncType:=System.Data.SQLite.FunctionType.Scalar, Arguments:=1)> Friend Class Str
-        Inherits SQLiteFunction
-        Public Overloads Overrides Function Invoke(ByVal args() As Object) As Object
-            Return args(0).ToString()
-        End Function
-    End Class
 End Class
