@@ -16,10 +16,10 @@ Public Class CSVManager
             Dim tablecount As Integer = ReportBroker.GetCount(SelectCommand, Filter)
             ' The bar must have a nonzero Maximum. Its current fill ratio is scaled to the row
             ' count and the rows are added on top. A bar at 50 of 100 with 200 rows gets Maximum
-            ' 300 and Value 1, because Value is the ceiling of the ratio itself.
+            ' 300 and Value 100, because Value is the ratio scaled to the row count.
             Dim ratio As Decimal = ProgressBar.Value / ProgressBar.Maximum
             ProgressBar.Maximum = CInt(Decimal.Ceiling(ratio * tablecount)) + tablecount
-            ProgressBar.Value = CInt(Decimal.Ceiling(ratio))
+            ProgressBar.Value = CInt(Decimal.Ceiling(ratio * tablecount))
 
             reader = ReportBroker.GetReport(SelectCommand, OrderBy, Filter)
 
@@ -104,9 +104,9 @@ Public Class CSVManager
                     mStream.Write(GetInfoStr(reader.Item(i)))
                 Next
                 mStream.WriteLine(",")
-                ' The progress reported is a fraction rounded to 0 or 1, not a percentage. With 10
-                ' rows, rows 1 to 4 report 0 and rows 5 to 10 report 1.
-                Worker.ReportProgress(CInt(Math.Round((ProgressBarVal / ProgressBarMax), 0, MidpointRounding.AwayFromZero)))
+                ' The progress reported is a percentage rounded to a whole number. With 10
+                ' rows, row 1 reports 10 and row 10 reports 100.
+                Worker.ReportProgress(CInt(Math.Round((ProgressBarVal / ProgressBarMax) * 100, 0, MidpointRounding.AwayFromZero)))
 
             End While
             reader.Close()
