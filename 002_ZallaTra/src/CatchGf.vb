@@ -426,7 +426,7 @@ Public Class CatchGf
             .AppendLine("   localStorage.Latitude = Fish.Latitude;")
             .AppendLine("   localStorage.Longitude = Fish.Longitude;")
             .AppendLine("   if(Fish.SpeciesName != 'Halibut') {")
-            .AppendLine("       document.getElementById('CGF_HalibutLabel').style.visibilty = 'hidden';")
+            .AppendLine("       document.getElementById('CGF_HalibutLabel').style.visibility = 'hidden';")
             .AppendLine("   }")
             ' All ten count buttons are hidden whatever the species, so the count of a single
             ' stored fish cannot be changed here.
@@ -453,16 +453,16 @@ Public Class CatchGf
             .AppendLine("   HideButton(document.getElementById('CGF_BlackKeptButton'));")
             .AppendLine("   HideButton(document.getElementById('CGF_BlackRelButton'));")
             .AppendLine("   if(Fish.Released == true) {")
-            .AppendLine("       document.getElementById('CGF_KeptLabel').visibility = 'hidden';")
+            .AppendLine("       document.getElementById('CGF_KeptLabel').style.visibility = 'hidden';")
             .AppendLine("   } else {")
-            .AppendLine("       document.getElementById('CGF_RelLabel').visibility = 'hidden';")
+            .AppendLine("       document.getElementById('CGF_RelLabel').style.visibility = 'hidden';")
             .AppendLine("   }")
             ' Clear is hidden in single-fish mode. Add and Delete are shown in an area they
             ' share almost exactly with Salmon and Other, as placed in the CSS.
             .AppendLine("   HideButton(document.getElementById('CGF_ClearButton'));")
             .AppendLine("   ShowButton(document.getElementById('CGF_DelButton'));")
             .AppendLine("   ShowButton(document.getElementById('CGF_AddButton'));")
-            .AppendLine("   DisplayMoreData(Fish);")
+            .AppendLine("   CGF_DisplayMoreData(Fish);")
             .AppendLine("}")
 
             'Function during loading single fish 
