@@ -12,7 +12,7 @@ Public Class CatchGfOther
         Dim HTML As New StringBuilder
         With HTML
             .AppendLine("<HTML>")
-            .AppendLine("<HEAD><TITLE>Catch Other Groundfish</TITLE></HTML>")
+            .AppendLine("<HEAD><TITLE>Catch Other Groundfish</TITLE></HEAD>")
             .AppendLine("   <BODY>")
             ' The stylesheet name is built from GetName, so renaming the form changes which .css
             ' file the page requests.
@@ -412,6 +412,7 @@ Public Class CatchGfOther
             .AppendLine("   document.getElementById('CGO_PredatorLabel').style.top = parseInt(document.getElementById('CGO_PredatorButton_div').style.top.replace('px', '')) - 16 + 'px';")
             .AppendLine("   document.getElementById('CGO_LengthWeightLabel').style.top = parseInt(document.getElementById('CGO_DoneButton_div').style.top.replace('px','')) + 3 + 'px';")
             .AppendLine("   document.getElementById('CGO_MarkedLabel').style.top = parseInt(document.getElementById('CGO_DoneButton_div').style.top.replace('px','')) + 16 + 'px';")
+            .AppendLine("   document.getElementById('CGO_StatusLabel').style.top = 273 + 'px';")
             .AppendLine("   document.getElementById('CGO_StatusLabel').innerHTML = '';")
             .AppendLine("   document.getElementById('CGO_PredatorLabel').innerHTML = '';")
             .AppendLine("}")
@@ -462,6 +463,9 @@ Public Class CatchGfOther
             .AppendLine("       SpeciesLabel.id = 'CGO_Name' + (i+1) + 'Label';")
             .AppendLine("       SpeciesLabel.style.cssText = 'text-overflow: ellipsis; max-width: 116px;';")
             .AppendLine("       SpeciesLabel.style.position = 'absolute';")
+            .AppendLine("       if (btnText.toLowerCase().endsWith(' ' + localStorage.IntendedFishery.toLowerCase())) {")
+            .AppendLine("           btnText = btnText.substring(0, btnText.toLowerCase().lastIndexOf(' ' + localStorage.IntendedFishery.toLowerCase()));")
+            .AppendLine("       }")
             .AppendLine("       SpeciesLabel.innerHTML = btnText.replace(' ','&nbsp;');")
             .AppendLine("       SpeciesLabel.style.left = '62px';")
             ' The added label sits 5px below the top of its Kept button.
@@ -630,7 +634,7 @@ Public Class CatchGfOther
             .AppendLine("   }")
             .AppendLine("   document.getElementById('CGO_ChangedFlagLabel').innerHTML = '';")
             .AppendLine("   var fishBroker = new FishBroker();")
-            .AppendLine("   fishBroker.GetRecordCountByTime(new Date(localStorage.TimeCaught), CO_SetupLenPredBtns);")
+            .AppendLine("   fishBroker.GetRecordCountByTime(new Date(localStorage.TimeCaught), CGO_SetupLenPredBtns);")
             .AppendLine("}")
             ' The current trip is fetched first because each record needs its TripID.
             .AppendLine("function CGO_SaveForm() {")
