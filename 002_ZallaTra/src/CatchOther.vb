@@ -10,7 +10,7 @@ Public Class CatchOther
 
         With StringBuilder
             .AppendLine("<HTML>")
-            .AppendLine("<HEAD><TITLE>Catch Other Groundfish</TITLE></HTML>")
+            .AppendLine("<HEAD><TITLE>Catch Other Groundfish</TITLE></HEAD>")
             .AppendLine("   <BODY>")
             ' The stylesheet file name comes from GetName, giving CatchOther.css.
             .AppendLine("       <DIV id=""content""><link rel=""stylesheet"" href=""" + GetName() + ".css"" type=""text/css"" media=""screen"" />")
@@ -542,7 +542,7 @@ Public Class CatchOther
             .AppendLine("   var Predator = document.getElementById('CO_PredatorLabel').innerHTML;")
             ' An empty predator label is saved as null rather than an empty string. The same
             ' value goes on every fish inserted in this save.
-            .AppendLine("   if(Predator == '') {")
+            .AppendLine("   if(Predator == '' || Predator == '&nbsp;') {")
             .AppendLine("       Predator = null;")
             .AppendLine("   }")
             .AppendLine("   var FishList = new Array();")
