@@ -268,7 +268,7 @@ Public Class CatchSalmonForm
             .AppendLine("#CSF_LengthWeightLabel {")
             .AppendLine("   position: absolute;")
             .AppendLine("   top: 294px;")
-            .AppendLine("   left 0px;")
+            .AppendLine("   left: 0px;")
             .AppendLine("   height: 26px;")
             .AppendLine("   width: 89px;")
             .AppendLine("   font-size: 11px;")
