@@ -325,6 +325,7 @@ Public Class CatchSf
             .AppendLine("   SetButtonText(document.getElementById('CSFF_PrawnRel'), '0');")
             .AppendLine("   SetButtonText(document.getElementById('CSFF_ShrimpKept'), '0');")
             .AppendLine("   SetButtonText(document.getElementById('CSFF_ShrimpRel'), '0');")
+            .AppendLine("   ['CSFF_DungenessKept','CSFF_DungenessRel','CSFF_RockKept','CSFF_RockRel','CSFF_PrawnKept','CSFF_PrawnRel','CSFF_ShrimpKept','CSFF_ShrimpRel'].forEach(function(id) { document.getElementById(id).value = ''; });")
 
             .AppendLine("   SetButtonText(document.getElementById('CSFF_NumTraps'), '0');")
             .AppendLine("   SetButtonText(document.getElementById('CSFF_SoakHours'), '0');")
