@@ -113,13 +113,14 @@ Public Class Client
     ''' back to reference equality.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj.GetType Is GetType(Client) Then
+        If obj Is Nothing Then
+            Return False
+        ElseIf obj.GetType Is GetType(Client) Then
             Return CType(obj, Client).ClientID = m_client_id
         ElseIf obj.GetType Is GetType(String) Then
             ' Visual Basic turns the string into a number for this comparison, so "12" and "012"
-            ' both match ID 12, and a non-numeric string raises a cast error instead of returning
-            ' False.
-            Return CStr(obj) = m_client_id
+            ' both match ID 12, and a non-numeric string returns False.
+            Return IsNumeric(obj) AndAlso CStr(obj) = m_client_id
         ElseIf obj.GetType Is GetType(Integer) Then
             Return CInt(obj) = m_client_id
         Else
