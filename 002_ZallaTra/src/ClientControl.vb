@@ -232,6 +232,7 @@ Public Class ClientControl
             End If
 
             Dim Client As Client = ClientOpenForm.GetClient()
+            ClientOpenForm.Dispose()
 
             Me.FirstNameTextBox.Text = Client.FirstName
             Me.LastNameTextBox.Text = Client.LastName
@@ -246,6 +247,7 @@ Public Class ClientControl
             Return True
 
         End If
+        ClientOpenForm.Dispose()
         Return False
 
     End Function
@@ -263,6 +265,7 @@ Public Class ClientControl
 
 
         Dim OpenForm = ClientOpenForm.ShowDialog(Me)
+        ClientOpenForm.Dispose()
 
         ' Any close other than Cancel resets the form to a blank record.
         If Not (OpenForm = Windows.Forms.DialogResult.Cancel) Then
