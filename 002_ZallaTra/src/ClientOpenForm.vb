@@ -134,7 +134,7 @@ Public Class ClientOpenForm
             Dim thisClient As New Client()
 
             For Each item As ListViewItem In thisSelectedItemCollection
-                thisClient = ClientList.Item(item.Index)
+                thisClient = CType(item.Tag, Client)
                 SelectedClientList.Add(thisClient)
             Next
 
