@@ -473,11 +473,12 @@ Public Class TabletSynchManager
                 Dim app_path As String = Globals.GetApplicationPath & "Synch"
                 Dim fs As System.IO.FileStream = New System.IO.FileStream(app_path & "\desktop_export.xml", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
                 If fs IsNot Nothing Then
-                    Dim sr As New System.IO.StreamReader(fs)
-                    While Not sr.EndOfStream
-                        m_sendBytes = System.Text.Encoding.ASCII.GetBytes(sr.ReadLine.ToString() & vbCrLf)
-                        networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
-                    End While
+                    Using sr As New System.IO.StreamReader(fs)
+                        While Not sr.EndOfStream
+                            m_sendBytes = System.Text.Encoding.ASCII.GetBytes(sr.ReadLine.ToString() & vbCrLf)
+                            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+                        End While
+                    End Using
                 End If
             End If
 
@@ -532,6 +533,8 @@ Public Class TabletSynchManager
                 If response.EndsWith("</RED2>") Then
                     sw.Write(response)
                     sw.Flush()
+                Else
+                    Return False
                 End If
 
 
