@@ -50,6 +50,8 @@ Public Class Communicate
         SMTPComponent.SMTPServers.Clear()
         SMTPComponent.SMTPServers.Add(Server)
 
+        Dim Connected As Boolean = False
+
         Try
 
             If OutboundSSL Then
@@ -66,6 +68,7 @@ Public Class Communicate
                 SSLCopmonent.SecureProtocol = SecureProtocol.SMTPOverSSL
 
                 SMTPComponent.Connect(SSLCopmonent.GetInterface)
+                Connected = True
 
             End If
 
@@ -75,6 +78,7 @@ Public Class Communicate
             ' Disconnect pairs with the Connect made only on the SSL path.
             If OutboundSSL Then
                 SMTPComponent.Disconnect()
+                Connected = False
 
             End If
 
@@ -111,6 +115,13 @@ Public Class Communicate
         Catch ex As Exception
             LogException(ex.Message)
             Return False
+        Finally
+            If Connected Then
+                Try
+                    SMTPComponent.Disconnect()
+                Catch
+                End Try
+            End If
         End Try
 
     End Function
@@ -204,9 +215,12 @@ Public Class Communicate
 
             ' Get the request stream, and write the bytes into it.
             Dim rs As Stream = ftp.GetRequestStream()
-            rs.Write(fs, 0, fs.Length)
-            rs.Close()
-            rs.Dispose()
+            Try
+                rs.Write(fs, 0, fs.Length)
+            Finally
+                rs.Close()
+                rs.Dispose()
+            End Try
 
         Catch ex As Exception
             LogException(ex.Message)
