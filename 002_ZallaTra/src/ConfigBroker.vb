@@ -105,9 +105,11 @@ Public Class ConfigBroker
                     .TrackByClient = reader("track_by_client")
                 End If
 
-                ' Unlike the flags above, this column has no DBNull check: a NULL here lands in
-                ' the Catch and leaves the Crest fields, LastSyncDate and CRESTProgram unset.
-                .RecordMammals = reader("record_mammals")
+                If reader("record_mammals") Is DBNull.Value Then
+                    .RecordMammals = False
+                Else
+                    .RecordMammals = reader("record_mammals")
+                End If
 
                 .CrestUserName = reader("crest_user_name").ToString
                 .CrestPassWord = reader("crest_password").ToString
