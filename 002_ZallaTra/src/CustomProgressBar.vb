@@ -250,9 +250,12 @@ Public Class CustomProgressBar
         End If
     End Sub
     Public Sub Increment(ByVal value As Integer, Optional ByVal Delay As Boolean = True)
-        ' Goes straight to the base value, so on newer Windows m_MyValue and the shadowed Value
-        ' getter do not change.
-        MyBase.Value += value
+        ' Uses the shadowed Value and Maximum, so the result is clamped at Maximum.
+        If (Me.Value + value) > Me.Maximum Then
+            Me.Value = Me.Maximum
+        Else
+            Me.Value += value
+        End If
         If Delay Then
             System.Threading.Thread.Sleep(30)
         End If
