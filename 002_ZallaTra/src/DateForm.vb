@@ -45,12 +45,11 @@ Public Class DateForm
             PopulateMonthCB()
             PopulateYearCB()
 
-            ' Month must be set before day: setting it fires MonthCombobox_SelectedIndexChanged,
-            ' which fills the day list. The year is still unselected then, so that list is sized
-            ' for the current year.
+            ' Year and month must be set before day: setting the month fires
+            ' MonthCombobox_SelectedIndexChanged, which fills the day list for the selected year.
+            YearCombobox.SelectedItem = m_Date.Year
             MonthCombobox.SelectedIndex = (m_Date.Month - 1)
             DayCombobox.SelectedIndex = (m_Date.Day - 1)
-            YearCombobox.SelectedItem = m_Date.Year
 
         Else
 
@@ -89,11 +88,21 @@ Public Class DateForm
             Next
 
             If Not CurrentItem Is Nothing Then
-                DayCombobox.SelectedItem = CurrentItem
+                If CInt(CurrentItem) > DayCombobox.Items.Count Then
+                    DayCombobox.SelectedIndex = DayCombobox.Items.Count - 1
+                Else
+                    DayCombobox.SelectedItem = CurrentItem
+                End If
             End If
 
         End If
 
+    End Sub
+
+    Private Sub YearCombobox_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles YearCombobox.SelectedIndexChanged
+        If Not YearCombobox.SelectedItem Is Nothing Then
+            MonthCombobox_SelectedIndexChanged(sender, e)
+        End If
     End Sub
 
     Private Sub PopulateYearCB()
@@ -121,13 +130,17 @@ Handles MonthCombobox.DrawItem, YearCombobox.DrawItem, DayCombobox.DrawItem
         ' Open lists draw items in 20pt bold for touch; the closed box uses its own font.
         If e.Index > -1 And cb.DroppedDown Then
 
-            e.Graphics.DrawString(cb.Items(e.Index).ToString,
-            New Font(FontFamily.GenericSansSerif, 20, FontStyle.Bold),
-                New SolidBrush(cb.ForeColor), e.Bounds)
+            Using f As New Font(FontFamily.GenericSansSerif, 20, FontStyle.Bold), b As New SolidBrush(cb.ForeColor)
+                e.Graphics.DrawString(cb.Items(e.Index).ToString,
+                f,
+                    b, e.Bounds)
+            End Using
 
         ElseIf e.Index > -1 Then
-            e.Graphics.DrawString(cb.Items(e.Index).ToString, cb.Font,
-                    New SolidBrush(cb.ForeColor), e.Bounds)
+            Using b As New SolidBrush(cb.ForeColor)
+                e.Graphics.DrawString(cb.Items(e.Index).ToString, cb.Font,
+                        b, e.Bounds)
+            End Using
         End If
 
     End Sub
