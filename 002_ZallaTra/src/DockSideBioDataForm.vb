@@ -76,7 +76,7 @@ Public Class DockSideBioDataForm
         End If
 
         BiologicalDataDataGridView.Rows.Add()
-        CType(BiologicalDataDataGridView.Rows(BiologicalDataDataGridView.Rows.Count - 1).Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.AddRange(m_SpeciesUsedList.ToArray())
+        If Not m_SpeciesUsedList Is Nothing Then CType(BiologicalDataDataGridView.Rows(BiologicalDataDataGridView.Rows.Count - 1).Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.AddRange(m_SpeciesUsedList.ToArray())
         ' Mono opened an edit on the first row before its species list was filled. It is
         ' dropped, so that the list the user opens holds the species.
         BiologicalDataDataGridView.CancelEdit()
@@ -169,7 +169,7 @@ Public Class DockSideBioDataForm
                 ' species gives 2 - 1 - 1 = 0, so the species is removed.
                 For j As Integer = 0 To m_SpeciesUsedList.Count - 1
                     NumOfMarkedKept = 0
-                    tabletfish = FishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(j))
+                    tabletfish = If(m_TabletTrip Is Nothing, Nothing, FishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(j)))
                     If Not tabletfish Is Nothing Then
                         If tabletfish.KeptMarked <> -9999 Then
                             NumOfMarkedKept += tabletfish.KeptMarked
@@ -539,7 +539,8 @@ Public Class DockSideBioDataForm
         ' reaches its kept total stays off the list for the life of this form.
         For i As Integer = 0 To m_SpeciesUsedList.Count - 1
             NumOfMarkedKept = 0
-            tabletfish = TabletFishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(i))
+            tabletfish = If(m_TabletTrip Is Nothing, Nothing, TabletFishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(i)))
+            If tabletfish Is Nothing Then Continue For
             If tabletfish.KeptMarked <> -9999 Then
                 NumOfMarkedKept += tabletfish.KeptMarked
             End If
@@ -686,7 +687,11 @@ Public Class DockSideBioDataForm
         ' Read-only cells are skipped by sending Tab. The Focused test stops this from firing when
         ' the current cell moves while the grid does not have focus.
         If Not dgv.CurrentCell Is Nothing AndAlso dgv.Focused AndAlso dgv.CurrentCell.ReadOnly Then
-            SendKeys.Send("{TAB}")
+            If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
+                SendKeys.Send("+{TAB}")
+            Else
+                SendKeys.Send("{TAB}")
+            End If
         End If
     End Sub
 
@@ -700,6 +705,7 @@ Public Class DockSideBioDataForm
             RemoveHandler txtBox.KeyPress, AddressOf BioDataKeyPress
             AddHandler txtBox.KeyPress, AddressOf BioDataKeyPress
 
+            RemoveHandler txtBox.KeyPress, AddressOf DataChanged
             AddHandler txtBox.KeyPress, AddressOf DataChanged
         End If
     End Sub
@@ -813,6 +819,7 @@ Public Class DockSideBioDataForm
 
             'add the drawitem handler
             'this will set the color when painted
+            RemoveHandler cb.DrawItem, AddressOf Combobox_DrawItem
             AddHandler cb.DrawItem, AddressOf Combobox_DrawItem
 
         End If
@@ -854,7 +861,11 @@ Public Class DockSideBioDataForm
         e.DrawFocusRectangle()
 
         'Draws the appropriate background, foreground, and focus rectangle for the specified item.
-        If e.Index > -1 Then e.Graphics.DrawString(cb.Items(e.Index).ToString(), cb.Font, New SolidBrush(cb.ForeColor), e.Bounds)
+        If e.Index > -1 Then
+            Using ItemBrush As New SolidBrush(cb.ForeColor)
+                e.Graphics.DrawString(cb.Items(e.Index).ToString(), cb.Font, ItemBrush, e.Bounds)
+            End Using
+        End If
 
     End Sub
 
