@@ -572,7 +572,7 @@ Partial Public Class DocksideCatchControl2012
             NumberOfBoatsTextbox.Text = ""
             NumberOfBoatsTextbox.BackColor = System.Drawing.Color.Empty
             NumberOfGuidesTextbox.Text = ""
-            NumberOfGuidesTextbox.Text = Nothing
+            NumberOfGuidesTextbox.BackColor = System.Drawing.Color.Empty
 
 
             GuideComboBox.SelectedItem = Nothing
