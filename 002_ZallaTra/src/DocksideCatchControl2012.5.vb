@@ -38,14 +38,13 @@ Partial Public Class DocksideCatchControl2012
             Exit Sub
         End If
 
-        ' The tail taken in the ElseIf starts at the separator and includes it. For "12.3" the
-        ' tail ".3" has length 2, so a second decimal digit is refused and only one decimal place
-        ' gets in.
-        If Char.IsDigit(e.KeyChar) And mytextbox.Text.Length >= maxDigitesBeforeDecimal Then
+        ' The tail taken in the ElseIf starts just after the separator. For "12.3" the tail "3"
+        ' has length 1, so a second decimal digit is accepted and two decimal places get in.
+        If Char.IsDigit(e.KeyChar) And Not mytextbox.Text.Contains(hCalifle) And mytextbox.Text.Length >= maxDigitesBeforeDecimal Then
             ' cannot type more than max digits before decimal character
             e.Handled = True
             Exit Sub
-        ElseIf Char.IsDigit(e.KeyChar) AndAlso mytextbox.Text.Contains(hCalifle) AndAlso mytextbox.Text.Remove(0, mytextbox.Text.IndexOf(hCalifle)).Length >= maxDigitesAfterDecimal Then
+        ElseIf Char.IsDigit(e.KeyChar) AndAlso mytextbox.Text.Contains(hCalifle) AndAlso mytextbox.Text.Remove(0, mytextbox.Text.IndexOf(hCalifle) + hCalifle.Length).Length >= maxDigitesAfterDecimal Then
             ' cannot type more than the max digits after decimal character
             e.Handled = True
             Exit Sub
@@ -69,6 +68,7 @@ Partial Public Class DocksideCatchControl2012
         Else
             cb.DrawMode = DrawMode.OwnerDrawFixed
             cb.BackColor = Color.Pink
+            RemoveHandler cb.DrawItem, AddressOf Combobox_DrawItem
             AddHandler cb.DrawItem, AddressOf Combobox_DrawItem
         End If
 
@@ -106,7 +106,9 @@ Partial Public Class DocksideCatchControl2012
         If e.Index > -1 Then
             Dim itemText As String
             itemText = cb.Items(e.Index).ToString()
-            e.Graphics.DrawString(itemText, cb.Font, New SolidBrush(cb.ForeColor), e.Bounds)
+            Using itemBrush As New SolidBrush(cb.ForeColor)
+                e.Graphics.DrawString(itemText, cb.Font, itemBrush, e.Bounds)
+            End Using
         End If
 
     End Sub
@@ -162,6 +164,7 @@ Partial Public Class DocksideCatchControl2012
         bioDataForm.ShowDialog(Me)
 
         m_TabletBioDataList = bioDataForm.GetBioDataList
+        bioDataForm.Dispose()
 
         Dim tableBioDataBrocker As New TabletBioDataBroker
         Dim TabletHalibutBioDataList As List(Of TabletBioData)
@@ -317,6 +320,7 @@ Partial Public Class DocksideCatchControl2012
                 startY = startY + newAnglerTextbox.Height + 3
 
             Next
+            gfx.Dispose()
 
             Dim existingAnglerTextbox As TextBox
             Dim existingLabel As Label
@@ -360,6 +364,7 @@ Partial Public Class DocksideCatchControl2012
                         maxLabelWidth = CInt(Math.Ceiling(gfx.MeasureString(measuredLabel.Text, measuredLabel.Font).Width) + 6)
                     End If
                 Next
+                gfx.Dispose()
 
                 Dim existingAnglerTextbox As TextBox
                 Dim existingLabel As Label
