@@ -15,6 +15,7 @@ Public Class DocksideMainform
     End Sub
     Public Sub LoadDocksideDailyTripControl(TabletFish As TabletFish, TabletRelease As TabletRelease)
         ControlPanel.Controls.Remove(CurrentControl)
+        If CurrentControl IsNot Nothing Then CurrentControl.Dispose()
         CurrentControl = Nothing
         CurrentControl = Nothing
         ' The catch screen is built with the fish and release records passed in.
@@ -27,6 +28,7 @@ Public Class DocksideMainform
         ' This clears every child of the panel, while the other loaders remove only
         ' CurrentControl.
         ControlPanel.Controls.Clear()
+        If CurrentControl IsNot Nothing Then CurrentControl.Dispose()
         CurrentControl = Nothing
         CurrentControl = New DocksideSplashControl(Me)
         CurrentControl.Dock = DockStyle.Fill
@@ -35,6 +37,7 @@ Public Class DocksideMainform
     End Sub
     Public Sub LoadReviewScreen()
         ControlPanel.Controls.Remove(CurrentControl)
+        If CurrentControl IsNot Nothing Then CurrentControl.Dispose()
         CurrentControl = Nothing
         CurrentControl = New DocksideReviewControl(Me)
         CurrentControl.Dock = DockStyle.Fill
@@ -42,6 +45,7 @@ Public Class DocksideMainform
     End Sub
     Public Sub LoadTabletReportScreen()
         ControlPanel.Controls.Remove(CurrentControl)
+        If CurrentControl IsNot Nothing Then CurrentControl.Dispose()
         CurrentControl = Nothing
         CurrentControl = New DocksideReportControl(Me)
         CurrentControl.Dock = DockStyle.Fill
