@@ -33,7 +33,7 @@ Public Class DocksideReportBroker : Inherits ReportBroker
     Stb.Append("LEFT JOIN tablet_setup_species_weight ON tablet_bio_data.species_name = tablet_setup_species_weight.species_name ")
     Stb.Append("LEFT JOIN client ON tablet_fish.client_id = client.client_id ")
     ' Halibut rows are not aggregated, so every bio record yields its own row.
-    Stb.Append("WHERE tablet_trip.trip_date = @TripDate AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Pounds' AND tablet_bio_data.weight NOT NULL ")
+    Stb.Append("WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Pounds' AND tablet_bio_data.weight NOT NULL ")
     'union for halibut pieces weigh type inches
     Stb.Append("UNION ALL SELECT tag_number, license_number, client.first_name, client.last_name, tablet_fish.species_name, kept, tablet_bio_data.fork_length AS weight, tablet_setup_species_weight.weigh_type AS weigh_unit, tablet_fish.client_id ")
     Stb.Append("FROM tablet_bio_data ")
@@ -43,7 +43,7 @@ Public Class DocksideReportBroker : Inherits ReportBroker
     Stb.Append("LEFT JOIN client ON tablet_fish.client_id = client.client_id ")
     ' The species setup and the recorded unit must agree, so a length recorded in cm under an
     ' Inches setup is left out.
-    Stb.Append("WHERE tablet_trip.trip_date = @TripDate AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Inches' AND tablet_bio_data.fork_length_unit = 'in' AND tablet_bio_data.fork_length NOT NULL ")
+    Stb.Append("WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Inches' AND tablet_bio_data.fork_length_unit = 'in' AND tablet_bio_data.fork_length NOT NULL ")
     'union for halibut pieces weigh type centimeters
     Stb.Append("UNION ALL SELECT tag_number, license_number, client.first_name, client.last_name, tablet_fish.species_name, kept, tablet_bio_data.fork_length AS weight, tablet_setup_species_weight.weigh_type AS weigh_unit, tablet_fish.client_id ")
     Stb.Append("FROM tablet_bio_data ")
@@ -51,13 +51,13 @@ Public Class DocksideReportBroker : Inherits ReportBroker
     Stb.Append("LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id ")
     Stb.Append("LEFT JOIN tablet_setup_species_weight ON tablet_bio_data.species_name = tablet_setup_species_weight.species_name ")
     Stb.Append("LEFT JOIN client ON tablet_fish.client_id = client.client_id ")
-    Stb.Append("WHERE tablet_trip.trip_date = @TripDate AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Centimeters' AND tablet_bio_data.fork_length_unit = 'cm' AND tablet_bio_data.fork_length NOT NULL ")
+    Stb.Append("WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type = 'Pieces' AND tablet_fish.species_name = 'Halibut' AND tablet_setup_species_weight.weigh_type = 'Centimeters' AND tablet_bio_data.fork_length_unit = 'cm' AND tablet_bio_data.fork_length NOT NULL ")
     'weigh type, not pieces
     Stb.Append("UNION ALL SELECT tag_number, license_number, client.first_name, client.last_name, species_name, kept, SUM(weight) AS weight, weigh_type, tablet_fish.client_id ")
     Stb.Append("FROM tablet_fish ")
     Stb.Append("LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id ")
     Stb.Append("LEFT JOIN client ON tablet_fish.client_id = client.client_id ")
-    Stb.Append("WHERE tablet_trip.trip_date = @TripDate AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type <> 'Pieces' ")
+    Stb.Append("WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False AND tablet_fish.weigh_type <> 'Pieces' ")
 
     ' Rows that miss a LEFT JOIN have a null species_name, and this outer filter drops them from
     ' every branch.
@@ -144,7 +144,7 @@ Public Class DocksideReportBroker : Inherits ReportBroker
     ' casts non-numeric names to 0, so they come first, ordered by their text.
     Command.CommandText = "SELECT tablet_fish.room_number AS tag_number, ir.in_room AS license_number, client.first_name, client.last_name, species_name, kept, SUM(weight) AS weight, weigh_type, ir.in_room AS client_id " &
                           GetRoomFrom() & " LEFT JOIN (" & GetInRoom() & ") ir ON ir.fish_id = tablet_fish.fish_id " &
-                          "WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False " &
+                          "WHERE DATE(tablet_trip.trip_date) = DATE(@TripDate) AND tablet_trip.uploaded = @False AND tablet_fish.kept <> @False" & Where & " " &
                           "GROUP BY tablet_fish.room_number, tablet_fish.species_name ORDER BY CAST(tablet_fish.room_number AS INTEGER), CAST(tablet_fish.room_number AS VARCHAR)"
 
     Command.Parameters.Clear()
