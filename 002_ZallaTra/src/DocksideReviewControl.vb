@@ -695,9 +695,10 @@ Public Class DocksideReviewControl
             Me.TotalNumFishersLabel.Visible = True
             Me.TotalNumFishersTextbox.Visible = True
 
-            ' The location combobox slides 300 pixels left into the space of the hidden date
-            ' button. For example, at x = 536 it moves to x = 236.
-            Me.LocationCombobox.Location = New Point(Me.LocationCombobox.Location.X - 300, Me.LocationCombobox.Location.Y)
+            ' The location combobox slides up to 300 pixels left into the space of the hidden date
+            ' button, stopping where its label reaches the left edge. For example, at x = 536 it
+            ' moves to x = 236.
+            Me.LocationCombobox.Location = New Point(Math.Max(Me.LocationCombobox.Location.X - 300, 2), Me.LocationCombobox.Location.Y)
             Me.LocationLabel.Location = New Point(Me.LocationCombobox.Location.X - 2, Me.LocationLabel.Location.Y)
 
             ' Next Client follows the location filter at the same 25-pixel gap.
@@ -725,11 +726,10 @@ Public Class DocksideReviewControl
             Me.TotalNumFishersLabel.Visible = False
             Me.TotalNumFishersTextbox.Visible = False
 
-            ' Move right by 300 only after a check has moved it left. Otherwise an uncheck with no
-            ' earlier check would push the combobox off its base position. Because the box
-            ' alternates, every later uncheck follows exactly one check.
+            ' Move back to the base position only after a check has moved it left. The base is
+            ' 25 pixels right of the date button, as set in the constructor.
             If PreviousChecked Then
-                Me.LocationCombobox.Location = New Point(Me.LocationCombobox.Location.X + 300, Me.LocationCombobox.Location.Y)
+                Me.LocationCombobox.Location = New Point(Me.TripDateButton.Location.X + Me.TripDateButton.Width + 25, Me.LocationCombobox.Location.Y)
                 Me.LocationLabel.Location = New Point(Me.LocationCombobox.Location.X - 2, Me.LocationLabel.Location.Y)
                 Me.NextClientButton.Location = New Point(Me.LocationCombobox.Location.X + Me.LocationCombobox.Width + 25, Me.NextClientButton.Location.Y)
             End If
