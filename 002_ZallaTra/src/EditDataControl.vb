@@ -157,6 +157,7 @@ Public Class EditDataControl
             Me.Tablet_Main_TabControl.Enabled = False
             TabletCatchListView.Items.Clear()
             TabletReleaseListView.Items.Clear()
+            BioDataListview.Items.Clear()
             TabletTripIndex = -1
             DeleteTableCatchToolStripButton.Visible = False
             DeleteTableReleaseButton.Visible = False
@@ -420,6 +421,7 @@ Public Class EditDataControl
         TabletCatchResize()
         TabletReleaseResize()
         LoadTabletTrips("")
+        RemoveHandler Tablet_Main_TabControl.Click, AddressOf TabletTabClick
         AddHandler Tablet_Main_TabControl.Click, AddressOf TabletTabClick
         ' Tells the rest of the program which data panel is currently active.
         DataPanel = "Tablet".ToUpper
