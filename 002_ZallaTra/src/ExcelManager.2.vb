@@ -70,10 +70,10 @@ Partial Public Class ExcelManager
                 SW.WriteLine("</ss:Row>")
                 Rowindex = Rowindex + 1
                 SW.WriteLine("<ss:Row ss:Index=""" & Rowindex & """>")
-                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & Tripobj.LodgeName & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""2"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & Tripobj.Device & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(Tripobj.LodgeName) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""2"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(Tripobj.Device) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("<ss:Cell ss:Index=""3"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & Tripobj.TripStartTime & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & Tripobj.GuideName & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(Tripobj.GuideName) & "</ss:Data></ss:Cell>")
                 ' TotalAnglers is the only numeric cell in the on-water trip row; every other trip
                 ' value is written as a string.
                 SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""Number"">" & Tripobj.TotalAnglers & "</ss:Data></ss:Cell>")
@@ -213,19 +213,19 @@ Partial Public Class ExcelManager
                 SW.WriteLine("</ss:Row>")
                 TabletRowindex = TabletRowindex + 1
                 SW.WriteLine("<ss:Row ss:Index=""" & TabletRowindex & """>")
-                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.LodgeName & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.LodgeName) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("<ss:Cell ss:Index=""2"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""Number"">" & TabletTripobj.TripID & "</ss:Data></ss:Cell>")
-                ' The value is written as yyyy-MM-dd because a DateTime cell needs a fixed date
-                ' layout regardless of culture. The other trip values are concatenated as they
+                ' The value is written as yyyy-MM-ddTHH:mm:ss because a DateTime cell needs a fixed
+                ' date layout regardless of culture. The other trip values are concatenated as they
                 ' are.
-                SW.WriteLine("<ss:Cell ss:Index=""3"" ss:StyleID=""dateTimeFormat""><ss:Data ss:Type=""DateTime"">" & TabletTripobj.DateEntered.ToString("yyyy-MM-dd") & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.GuideName & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""3"" ss:StyleID=""dateTimeFormat""><ss:Data ss:Type=""DateTime"">" & TabletTripobj.DateEntered.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.GuideName) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.TripDate & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area1 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area2 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""8"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area3 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""9"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.RecordedBy & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""10"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Comments & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area1) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area2) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""8"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area3) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""9"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.RecordedBy) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""10"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Comments) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("</ss:Row>")
                 ' Catches are looked up by TripID. The same TripID is used again for the release
                 ' lookup.
@@ -292,7 +292,7 @@ Partial Public Class ExcelManager
                         ' Kept is written through ToString as text.
                         SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & TabletFishobj.Kept.ToString & "</ss:Data></ss:Cell>")
                         SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & TabletFishobj.Marked & "</ss:Data></ss:Cell>")
-                        SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & TabletFishobj.LocationName & "</ss:Data></ss:Cell>")
+                        SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletFishobj.LocationName) & "</ss:Data></ss:Cell>")
                         SW.WriteLine("</ss:Row>")
                     End If
                 Next
@@ -329,16 +329,16 @@ Partial Public Class ExcelManager
                 SW.WriteLine("</ss:Row>")
                 TabletRowindex = TabletRowindex + 1
                 SW.WriteLine("<ss:Row ss:Index=""" & TabletRowindex & """>")
-                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.LodgeName & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""1"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.LodgeName) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("<ss:Cell ss:Index=""2"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""Number"">" & TabletTripobj.TripID & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""3"" ss:StyleID=""dateTimeFormat""><ss:Data ss:Type=""DateTime"">" & TabletTripobj.DateEntered.ToString("yyyy-MM-dd") & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.GuideName & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""3"" ss:StyleID=""dateTimeFormat""><ss:Data ss:Type=""DateTime"">" & TabletTripobj.DateEntered.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.GuideName) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.TripDate & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area1 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area2 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""8"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Area3 & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""9"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.RecordedBy & "</ss:Data></ss:Cell>")
-                SW.WriteLine("<ss:Cell ss:Index=""10"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & TabletTripobj.Comments & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area1) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""7"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area2) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""8"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Area3) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""9"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.RecordedBy) & "</ss:Data></ss:Cell>")
+                SW.WriteLine("<ss:Cell ss:Index=""10"" ss:StyleID=""tripInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(TabletTripobj.Comments) & "</ss:Data></ss:Cell>")
                 SW.WriteLine("</ss:Row>")
                 'Loop through the releases and dump all their data into the spreadsheet
                 Tabletreleaselist = tabletreleasebrokerobj.GetRecords(TabletTripobj.TripID)
@@ -373,7 +373,7 @@ Partial Public Class ExcelManager
                     End If
                     ' Quantity is written as a Number cell with no unset-marker check.
                     SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & Tabletreleaseobj.Quantity & "</ss:Data></ss:Cell>")
-                    SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & Tabletreleaseobj.LocationName & "</ss:Data></ss:Cell>")
+                    SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String"">" & EscapeXmlText(Tabletreleaseobj.LocationName) & "</ss:Data></ss:Cell>")
                     SW.WriteLine("</ss:Row>")
                 Next
             Next
@@ -388,6 +388,15 @@ Partial Public Class ExcelManager
         ' write to it or close it again.
         SW.Close()
     End Sub
+
+    ''' <summary>
+    ''' Converts a value to text the same way concatenation does and escapes it for XML content.
+    ''' </summary>
+    Private Function EscapeXmlText(ByVal value As Object) As String
+        Dim text As String = CStr(value)
+        If text Is Nothing Then Return ""
+        Return text.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+    End Function
 
 
 #End Region
