@@ -162,7 +162,7 @@ Partial Public Class ExcelManager
 
                 ' Print all the headers for the trip data
                 file.Write("Lodge Name" & ",")
-                file.Write("Device" & ",")
+                file.Write("Trip ID" & ",")
                 file.Write("Date Entered" & ",")
                 file.Write("Guide Name" & ",")
                 file.Write("Trip Date" & ",")
@@ -174,6 +174,7 @@ Partial Public Class ExcelManager
                 file.WriteLine(",")
 
                 'Print all of the data for the trip
+                file.Write(tabletTrip.LodgeName & ",")
                 file.Write(tabletTrip.TripID & ",")
                 file.Write(tabletTrip.DateEntered & ",")
                 file.Write(tabletTrip.GuideName & ",")
@@ -243,7 +244,7 @@ Partial Public Class ExcelManager
 
                 ' Print all the headers for the trip data
                 file.Write("Lodge Name" & ",")
-                file.Write("Device" & ",")
+                file.Write("Trip ID" & ",")
                 file.Write("Date Entered" & ",")
                 file.Write("Guide Name" & ",")
                 file.Write("Trip Date" & ",")
@@ -255,6 +256,7 @@ Partial Public Class ExcelManager
                 file.WriteLine(",")
 
                 'Print all of the data for the trip
+                file.Write(tabletTrip.LodgeName & ",")
                 file.Write(tabletTrip.TripID & ",")
                 file.Write(tabletTrip.DateEntered & ",")
                 file.Write(tabletTrip.GuideName & ",")
@@ -313,6 +315,9 @@ Partial Public Class ExcelManager
 
     Public Function ImportPelnelioClients(Path As String) As String
         If ExcelInstalled() = True Then
+            Dim xlApp As Microsoft.Office.Interop.Excel.Application = Nothing
+            Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
+            Dim xlWorkSheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
             Try
                 Dim clientBroker As New ClientBroker
                 Dim clientID As Integer
@@ -329,9 +334,6 @@ Partial Public Class ExcelManager
                 Dim sSQL As String = ""
                 Dim sqlUpdate As String = ""
                 Dim groupName As String = ""
-                Dim xlApp As Microsoft.Office.Interop.Excel.Application
-                Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook
-                Dim xlWorkSheet As Microsoft.Office.Interop.Excel.Worksheet
 
                 xlApp = New Microsoft.Office.Interop.Excel.Application
                 xlWorkBook = xlApp.Workbooks.Open(Path)
@@ -386,6 +388,9 @@ Partial Public Class ExcelManager
                 releaseObject(xlApp)
                 releaseObject(xlWorkBook)
                 releaseObject(xlWorkSheet)
+                xlWorkSheet = Nothing
+                xlWorkBook = Nothing
+                xlApp = Nothing
                 Dim importBroker As New ImportBroker
 
                 addScript = importBroker.ManageUpgrade(ImportList)
@@ -398,6 +403,11 @@ Partial Public Class ExcelManager
 
             Catch ex As Exception
                 LogManager.LogException(ex.Message)
+                If xlWorkBook IsNot Nothing Then xlWorkBook.Close(False)
+                If xlApp IsNot Nothing Then xlApp.Quit()
+                If xlApp IsNot Nothing Then releaseObject(xlApp)
+                If xlWorkBook IsNot Nothing Then releaseObject(xlWorkBook)
+                If xlWorkSheet IsNot Nothing Then releaseObject(xlWorkSheet)
                 Return "False"
             End Try
         Else
