@@ -46,8 +46,19 @@ Partial Public Class ExcelManager
             Dim quietCount As Integer
 
             ExcelApp = New Microsoft.Office.Interop.Excel.ApplicationClass
-            ExcelWorkBook = ExcelApp.Workbooks.Open(Path)
-            ExcelWorkSheet = CType(ExcelWorkBook.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+            ExcelWorkBook = Nothing
+            Try
+                ExcelWorkBook = ExcelApp.Workbooks.Open(Path)
+                ExcelWorkSheet = CType(ExcelWorkBook.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+            Catch
+                If ExcelWorkBook IsNot Nothing Then
+                    ExcelWorkBook.Close(False)
+                    releaseObject(ExcelWorkBook)
+                End If
+                ExcelApp.Quit()
+                releaseObject(ExcelApp)
+                Throw
+            End Try
 
             query = ""
             updateQuery = ""
@@ -81,7 +92,7 @@ Partial Public Class ExcelManager
                             firstNameTemp = cellValue.Split(" "c)(0).Trim
                             Dim i As Integer
                             For i = 1 To cellValue.Split(" "c).Length - 1
-                                lastNameTemp &= cellValue.Split(" "c)(i).Trim
+                                lastNameTemp = (lastNameTemp & " " & cellValue.Split(" "c)(i).Trim).Trim
                             Next
                         Else
                             firstNameTemp = cellValue
@@ -176,10 +187,21 @@ Partial Public Class ExcelManager
             Dim rowCount As Integer
 
             ExcelApp = New Microsoft.Office.Interop.Excel.ApplicationClass
-            ExcelWorkBook = ExcelApp.Workbooks.Open(path)
-            ' A workbook with no "Address Book" sheet throws here. The outer Catch then returns
-            ' without importing anything.
-            ExcelWorkSheet = CType(ExcelWorkBook.Worksheets("Address Book"), Microsoft.Office.Interop.Excel.Worksheet)
+            ExcelWorkBook = Nothing
+            Try
+                ExcelWorkBook = ExcelApp.Workbooks.Open(path)
+                ' A workbook with no "Address Book" sheet throws here. Excel is closed and the
+                ' outer Catch then returns without importing anything.
+                ExcelWorkSheet = CType(ExcelWorkBook.Worksheets("Address Book"), Microsoft.Office.Interop.Excel.Worksheet)
+            Catch
+                If ExcelWorkBook IsNot Nothing Then
+                    ExcelWorkBook.Close(False)
+                    releaseObject(ExcelWorkBook)
+                End If
+                ExcelApp.Quit()
+                releaseObject(ExcelApp)
+                Throw
+            End Try
 
             query = ""
             updateQuery = ""
