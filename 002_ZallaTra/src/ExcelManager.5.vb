@@ -15,9 +15,8 @@ Partial Public Class ExcelManager
         ' should be at least 1. Example: row 3, col 2, ColRange 4, RowRange 1 gives B3:E3.
         sheet.Cells(row, col) = str
         sheet.Cells(row, col).Columns.Font.Bold = True
-        ' Width is the text length plus 5 (for example, "Species" gives 12). It is set on every
-        ' call, so the last header written in a column decides that column's width.
-        sheet.Cells(row, col).Columns.ColumnWidth = str.Length + 5
+        ' Width is the text length plus 5 (for example, "Species" gives 12). It only ever grows,
+        ' so the longest header written in a column decides that column's width.
         If sheet.Cells(row, col).ColumnWidth < str.Length + 5 Then
             sheet.Cells(row, col).ColumnWidth = str.Length + 5
         End If
@@ -50,8 +49,8 @@ Partial Public Class ExcelManager
             ExcelApp.Range("B" & row & ":" & "E" & row).Interior.Color = System.Drawing.Color.LightGray.ToArgb
         ElseIf type = "BIOSAMPLE" Then
             'Biosampler header
-            sheet.Range(sheet.Cells(row, col), sheet.Cells(row + RowRange - 1, col + ColRange - 1)).Borders(Excel.XlBordersIndex.xlDiagonalDown).LineStyle = Excel.XlLineStyle.xlContinuous
-            sheet.Range(sheet.Cells(row, col), sheet.Cells(row + RowRange - 1, col + ColRange - 1)).Borders(Excel.XlBordersIndex.xlDiagonalUp).LineStyle = Excel.XlLineStyle.xlContinuous
+            sheet.Range(sheet.Cells(row, col), sheet.Cells(row + RowRange - 1, col + ColRange - 1)).Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlContinuous
+            sheet.Range(sheet.Cells(row, col), sheet.Cells(row + RowRange - 1, col + ColRange - 1)).Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = Excel.XlLineStyle.xlContinuous
             sheet.Range(sheet.Cells(row, col), sheet.Cells(row + RowRange - 1, col + ColRange - 1)).Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlContinuous
             ' The hex pairs give RGB(230, 230, 250). VB's RGB packs red into the low byte, which
             ' is the order Excel's Interior.Color reads.
