@@ -104,6 +104,11 @@ Partial Public Class ExcelManager
 
     Catch ex As Exception
       LogManager.LogException(ex.Message)
+      Try
+        ExcelWorkBook.Close(False, Type.Missing, Type.Missing)
+      Catch
+      End Try
+      ExcelApp.Quit()
     End Try
     ' Nothing converts to False in a Boolean function, so any failure is logged and then reported
     ' as False.
