@@ -30,6 +30,7 @@ Partial Public Class ExcelManager
             Dim Total As Integer = 0
             BoatSamplesDataReader = TbltReportBroker.GetPrivelixGuestReport(Filter)
             Total = TbltReportBroker.GetPrivelixGuestReportCount(Filter)
+            If BoatSamplesDataReader IsNot Nothing AndAlso Not BoatSamplesDataReader.IsClosed Then BoatSamplesDataReader.Close()
             ParentForm.Enabled = False
             ParentForm.ProgressBar.Visible = True
             ParentForm.ProgressBar.BringToFront()
@@ -133,10 +134,10 @@ Partial Public Class ExcelManager
                             AddInfo(ExcelWorksheet, ExcelRow, ColumnLocation, "", "CATCHBOARDINFO", CInt(RowJumpCount / 2), 1)
                             ' The guest block is split in half: Lg takes the upper rows and Sm/Ss
                             ' the lower. For example, RowJumpCount 4 puts Lg on rows +0..+1 and
-                            ' Sm/Ss from +2. Halves of odd counts round to even (3 gives 2, 5
-                            ' gives 2).
-                            AddInfo(ExcelWorksheet, ExcelRow + (RowJumpCount / 2), ColumnLocation - 1, "Sm", "CATCHBOARDINFO", CInt(RowJumpCount / 2), 1)
-                            AddInfo(ExcelWorksheet, ExcelRow + (RowJumpCount / 2), ColumnLocation, "Ss", "CATCHBOARDINFO", CInt(RowJumpCount / 2), 1)
+                            ' Sm/Ss from +2. Lg's half of an odd count rounds to even (3 gives 2, 5
+                            ' gives 2) and Sm/Ss take the rows left.
+                            AddInfo(ExcelWorksheet, ExcelRow + CInt(RowJumpCount / 2), ColumnLocation - 1, "Sm", "CATCHBOARDINFO", RowJumpCount - CInt(RowJumpCount / 2), 1)
+                            AddInfo(ExcelWorksheet, ExcelRow + CInt(RowJumpCount / 2), ColumnLocation, "Ss", "CATCHBOARDINFO", RowJumpCount - CInt(RowJumpCount / 2), 1)
 
                             Dim BoatColumnCount As Integer = 0
                             Dim BoatDaysCurRowCount As Integer = 0
@@ -348,7 +349,7 @@ Partial Public Class ExcelManager
                         'Ready with pagination 
                         If (idx + 1 < BoardClientList.Count) AndAlso (TableLenght + TbltReportBroker.GetFishBoardRows(BoardClientList(idx + 1).ClientID, Filter) + 1 > 55) Then
                             TableLenght = 0
-                            ExcelWorksheet = ExcelWorkBook.Sheets.Add()
+                            ExcelWorksheet = ExcelWorkBook.Sheets.Add(After:=ExcelWorksheet)
                             ExcelWorksheet.PageSetup.Zoom = False
                             ExcelWorksheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
                             ExcelWorksheet.PageSetup.FitToPagesTall = 1
@@ -373,6 +374,7 @@ Partial Public Class ExcelManager
             ' Every sheet of the workbook is printed.
             ExcelWorkBook.PrintOut()
             ExcelWorkBook.Close()
+            ExcelApp.Quit()
             ParentForm.ProgressBar.Visible = False
             ParentForm.Enabled = True
             Return True
@@ -380,6 +382,8 @@ Partial Public Class ExcelManager
             ' On any failure the message is logged, an open reader is closed, Excel is quit, and
             ' False is returned.
             LogManager.LogException(ex.Message)
+            ParentForm.ProgressBar.Visible = False
+            ParentForm.Enabled = True
             If BoatSamplesDataReader IsNot Nothing AndAlso Not BoatSamplesDataReader.IsClosed Then BoatSamplesDataReader.Close()
             If ExcelApp IsNot Nothing Then
                 ExcelApp.Quit()

@@ -158,10 +158,10 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly All As New List(Of Worksheet)
         Friend Active As Worksheet
 
-        ''' <summary>The new sheet becomes the active one; it is kept after the others.</summary>
-        Public Function Add() As Object
+        ''' <summary>The new sheet becomes the active one; it is kept after the others, or right after the sheet given as After.</summary>
+        Public Function Add(Optional Before As Object = Nothing, Optional After As Object = Nothing, Optional Count As Object = Nothing, Optional Type As Object = Nothing) As Object
             Active = New Worksheet With {.Name = "Sheet" & (All.Count + 1)}
-            All.Add(Active)
+            All.Insert(If(After Is Nothing, All.Count, All.IndexOf(CType(After, Worksheet)) + 1), Active)
             Return Active
         End Function
 
