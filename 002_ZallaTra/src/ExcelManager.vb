@@ -176,6 +176,9 @@ Partial Public Class ExcelManager
             Return True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
             ' Quitting here stops a failed export from leaving Excel running.
             If objxlApp IsNot Nothing Then
                 objxlApp.DisplayAlerts = False
