@@ -255,11 +255,11 @@ Public Class ExcelXMLManager
         Dim _file As New System.IO.StreamWriter(Filename)
         _file.WriteLine(ExcelXMLManager.GetExcelHeader())
 
+        Dim DR As SQLiteDataReader = Nothing
+
         Try
             Dim _tabletReportBroker As New TabletReportBroker
             Dim _reportBroker As New ReportBroker
-
-            Dim DR As SQLiteDataReader = Nothing
 
             Dim _weighType As String = "Size"
 
@@ -302,6 +302,7 @@ Public Class ExcelXMLManager
             Dim _lodgeList = _lodgeBroker.GetRecords()
             ' The title uses the first lodge's name, so an empty lodge list ends the export.
             If _lodgeList.Count < 1 Then
+                ParentForm.ProgressBar.Visible = False
                 Return False
             End If
 
@@ -324,9 +325,9 @@ Public Class ExcelXMLManager
                 _file.WriteLine("<ss:Table>")
                 _file.WriteLine("<ss:Row>")
                 If _titleRangeName.Trim = "" Then
-                    _file.WriteLine("<ss:Cell ss:StyleID=""BioSampleTitle"" ss:MergeAcross=""10""><ss:Data ss:Type=""String"">Catch Biosample Report (" & _lodgeList(0).LodgeName & ")</ss:Data></ss:Cell>")
+                    _file.WriteLine("<ss:Cell ss:StyleID=""BioSampleTitle"" ss:MergeAcross=""10""><ss:Data ss:Type=""String"">Catch Biosample Report (" & System.Security.SecurityElement.Escape(_lodgeList(0).LodgeName) & ")</ss:Data></ss:Cell>")
                 Else
-                    _file.WriteLine("<ss:Cell ss:StyleID=""BioSampleTitle"" ss:MergeAcross=""10""><ss:Data ss:Type=""String"">Catch Biosample Report (" & _lodgeList(0).LodgeName & ") - " & _titleRangeName.Trim() & "</ss:Data></ss:Cell>")
+                    _file.WriteLine("<ss:Cell ss:StyleID=""BioSampleTitle"" ss:MergeAcross=""10""><ss:Data ss:Type=""String"">Catch Biosample Report (" & System.Security.SecurityElement.Escape(_lodgeList(0).LodgeName) & ") - " & System.Security.SecurityElement.Escape(_titleRangeName.Trim()) & "</ss:Data></ss:Cell>")
                 End If
                 _file.WriteLine("</ss:Row>")
 
@@ -361,8 +362,8 @@ Public Class ExcelXMLManager
                         End If
                         ' Example: ColumnCount 0 gives row 5, and ColumnCount 28 gives row 33, the
                         ' last row of a 29-row sheet.
-                        _file.WriteLine("<ss:Row ss:index=""" & ColumnCount + 5 & """>")
-                        _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 1 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""String"">" & CDate(DR("trip_date")).ToShortDateString() & "</ss:Data></ss:Cell>")
+                        _file.WriteLine("<ss:Row ss:Index=""" & ColumnCount + 5 & """>")
+                        _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 1 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""String"">" & CDate(DR("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "</ss:Data></ss:Cell>")
                         _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 2 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""Number"">" & LineCounter & "</ss:Data></ss:Cell>")
                         ' A missing weight becomes an empty text cell rather than 0.
                         If CType(DR("weight"), System.Object) Is DBNull.Value Then
@@ -402,6 +403,9 @@ Public Class ExcelXMLManager
             ' The progress bar is hidden on both the failure and the success path.
             ParentForm.ProgressBar.Visible = False
             Return False
+        Finally
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
+            _file.Close()
         End Try
 
         ParentForm.ProgressBar.Visible = False
@@ -469,9 +473,10 @@ Public Class ExcelXMLManager
 
     Public Function GenerateShellfishEffort(ByVal Filename As String) As Boolean
 
+        Dim _file As System.IO.StreamWriter = Nothing
         Try
 
-            Dim _file As New System.IO.StreamWriter(Filename)
+            _file = New System.IO.StreamWriter(Filename)
 
             _file.WriteLine(ExcelXMLManager.GetExcelHeader())
 
@@ -527,7 +532,7 @@ Public Class ExcelXMLManager
                     _style = "ss:StyleID=""ShellfishEffortInfoLeft"""
                 End If
 
-                _file.WriteLine("<ss:Cell ss:Index=""1"" " & _style & "><ss:Data ss:Type=""String"">" & _effortRecord.LodgeName & "</ss:Data></ss:Cell>")
+                _file.WriteLine("<ss:Cell ss:Index=""1"" " & _style & "><ss:Data ss:Type=""String"">" & System.Security.SecurityElement.Escape(_effortRecord.LodgeName) & "</ss:Data></ss:Cell>")
 
                 If i = (_locationList.Count - 1) Then
                     _style = "ss:StyleID=""ShellfishEffortInfoBottom"""
@@ -535,7 +540,7 @@ Public Class ExcelXMLManager
                     _style = "ss:StyleID=""ShellfishEffortInfo"""
                 End If
 
-                _file.WriteLine("<ss:Cell ss:Index=""2"" " & _style & "><ss:Data ss:Type=""String"">" & _effortRecord.Device & "</ss:Data></ss:Cell>")
+                _file.WriteLine("<ss:Cell ss:Index=""2"" " & _style & "><ss:Data ss:Type=""String"">" & System.Security.SecurityElement.Escape(_effortRecord.Device) & "</ss:Data></ss:Cell>")
                 ' The date and time text follow the current culture, and the cell is typed String,
                 ' so the sheet does not parse it as a date.
                 _file.WriteLine("<ss:Cell ss:Index=""3"" " & _style & "><ss:Data ss:Type=""String"">" & _effortRecord.StartTime.ToShortDateString() & " " & _effortRecord.StartTime.ToLongTimeString() & "</ss:Data></ss:Cell>")
@@ -558,7 +563,7 @@ Public Class ExcelXMLManager
 
                 _file.WriteLine("<ss:Cell ss:Index=""6"" " & _style & "><ss:Data ss:Type=""String"">" & _locationRecord.Time.ToLongTimeString() & "</ss:Data></ss:Cell>")
 
-                _file.WriteLine("<ss:Cell ss:Index=""7"" " & _style & "><ss:Data ss:Type=""String"">" & _locationRecord.SpeciesName & "</ss:Data></ss:Cell>")
+                _file.WriteLine("<ss:Cell ss:Index=""7"" " & _style & "><ss:Data ss:Type=""String"">" & System.Security.SecurityElement.Escape(_locationRecord.SpeciesName) & "</ss:Data></ss:Cell>")
                 _file.WriteLine("<ss:Cell ss:Index=""8"" " & _style & "><ss:Data ss:Type=""String"">" & _locationRecord.Kind & "</ss:Data></ss:Cell>")
                 _file.WriteLine("<ss:Cell ss:Index=""9"" " & _style & "><ss:Data ss:Type=""String"">" & _locationRecord.Latitude & "</ss:Data></ss:Cell>")
 
@@ -583,6 +588,7 @@ Public Class ExcelXMLManager
             Return True
         Catch ex As Exception
             Call LogManager.LogException(ex.Message)
+            If _file IsNot Nothing Then _file.Close()
         End Try
         Return False
     End Function
