@@ -24,7 +24,7 @@ Public Class ExitForm
             .AppendLine("               " & GUIBuilder.GetButtonHTML("YesButton", "Yes", "onClick=""Exit_YesButtonClick()""", True, False, False, ""))
             .AppendLine("               " & GUIBuilder.GetButtonHTML("NoButton", "No", "", True, False, False, ""))
             .AppendLine("               " & GUIBuilder.GetButtonHTML("EF_BackButton", "Back", "", True, False, False, ""))
-            .AppendLine("               <div id=""Status"">&nbsp;</div>")
+            .AppendLine("               <div id=""EF_Status"">&nbsp;</div>")
             .AppendLine("           </DIV>")
             .AppendLine("       </DIV>")
             .AppendLine("   </BODY>")
