@@ -256,7 +256,7 @@ Public Class ExportControl
                         Dim ExportDirectory As String = GetApplicationPath() & "Exports"
                         ' Every file in Exports is deleted first, so the one attachment below is
                         ' the only file there. GetFiles throws if the directory is missing; the
-                        ' Catch only logs that.
+                        ' Catch logs that and shows the failure label.
                         For Each File As String In IO.Directory.GetFiles(ExportDirectory)
                             IO.File.Delete(File)
                         Next
@@ -383,9 +383,15 @@ Public Class ExportControl
             End If
             Exit Sub
         Catch ex As Exception
-            ' Only the message is logged. The user sees no dialog, and Finally re-enables the
+            ' The message is logged and the failure label is shown. Finally re-enables the
             ' control and hides the bar.
             LogManager.LogException(ex.Message)
+            ExportSuccessLabel.Visible = False
+            ExportFailureLabel.Visible = True
+            ExportFailureLabel.Text = "The report could not be sent"
+            Me.Location = New Point(Me.Location.X, 100)
+            Me.Height = ExportControlWithPanelSize
+            ExportSuccessPanel.Visible = True
         Finally
             Me.Enabled = True
             ProgressBar.Visible = False
@@ -602,6 +608,12 @@ Public Class ExportControl
             Exit Sub
         Catch ex As Exception
             LogManager.LogException(ex.Message)
+            ExportSuccessLabel.Visible = False
+            ExportFailureLabel.Visible = True
+            ExportFailureLabel.Text = "The data export could not be sent"
+            Me.Location = New Point(Me.Location.X, 100)
+            Me.Height = ExportControlWithPanelSize
+            ExportSuccessPanel.Visible = True
         Finally
             Me.Enabled = True
             ProgressBar.Visible = False
