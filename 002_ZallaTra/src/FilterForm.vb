@@ -276,6 +276,8 @@ Public Class FilterForm
                 ValueTextBox.Visible = True
                 ValueDateTimePicker.Visible = False
                 ValueTextBox.Text = ""
+            ElseIf ValueTextBox.Enabled = False And ValueTextBox.Visible And FilterComboBox.SelectedIndex >= 0 Then
+                ManageReportFilters()
             End If
         End If
     End Sub
@@ -315,15 +317,27 @@ Public Class FilterForm
         End If
 
         If DataType = "INTEGER" Or DataType = "DECIMAL" Then
-            OperatorComboBox.Items.Remove("LIKE")
+            Dim a_LikeIndex As Integer = FindOperatorIndex("LIKE")
+            If a_LikeIndex >= 0 Then
+                OperatorComboBox.Items.RemoveAt(a_LikeIndex)
+            End If
         Else
-            If OperatorComboBox.Items.Contains("LIKE") = False Then
+            If FindOperatorIndex("LIKE") < 0 Then
                 Dim LikeEquals As String = "Like"
                 OperatorComboBox.Items.Insert(OperatorComboBox.Items.Count, New VariableStructure(LikeEquals.ToString, "LIKE"))
             End If
         End If
 
     End Sub
+
+    Private Function FindOperatorIndex(ByVal Value As String) As Integer
+        For iIndex As Integer = 0 To OperatorComboBox.Items.Count - 1
+            If CType(OperatorComboBox.Items(iIndex), VariableStructure).GetValue = Value Then
+                Return iIndex
+            End If
+        Next
+        Return -1
+    End Function
 
     Private Sub ReportLookup()
         Dim LookupValue As VariableStructure
@@ -342,6 +356,7 @@ Public Class FilterForm
         a_locationLookupForm = New LookupForm(ColumnInfo.GetText, ColumnInfo.GetText, a_Broker.GetLookupList(LookupValue.GetText, LookupValue.GetValue), ValueTextBox)
 
         a_locationLookupForm.ShowDialog()
+        a_locationLookupForm.Dispose()
     End Sub
     Public Function GetFilter() As String
         Return m_ReportSettings.GetFilter
