@@ -400,10 +400,10 @@ Public Class FishBroker
         unmarkedReleasedQuery = "SELECT fish.trip_id, fish.species_name, 0 AS kept_adipose_present, 0 AS kept_adipose_absent, COUNT(fish.fish_id) As released_adipose_present, 0 AS released_adipose_absent, 0 AS released_adipose_unknown FROM fish WHERE (pieces = 0 OR pieces IS NULL) AND (pounds = 0 OR pounds IS NULL) AND released = @True AND (marked = 'Unmarked') GROUP BY fish.trip_id, fish.species_name"
         markedReleasedQuery = "SELECT fish.trip_id, fish.species_name, 0 AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, COUNT(fish.fish_id) AS released_adipose_absent, 0 AS released_adipose_unknown FROM fish WHERE (pieces = 0 OR pieces IS NULL) AND (pounds = 0 OR pounds IS NULL) AND released = @True AND (marked = 'Marked') GROUP BY fish.trip_id, fish.species_name"
         unknownReleasedQuery = "SELECT fish.trip_id, fish.species_name, 0 AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, 0 As released_adipose_absent, COUNT(fish.fish_id) AS released_adipose_unknown FROM fish WHERE (pieces = 0 OR pieces IS NULL) AND (pounds = 0 OR pounds IS NULL) AND released = @True AND (marked IS NULL OR marked = '' OR marked = 'Unknown' OR marked = 'Undetermined') GROUP BY fish.trip_id, fish.species_name"
-        keptPiecesQuery = "SELECT fish.trip_id, fish.species_name, SUM(pieces) AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, 0 AS released_adipose_absent, 0 AS released_adipose_unknown FROM fish WHERE pieces <> 0 AND pounds = 0 AND released = @False GROUP BY fish.trip_id, fish.species_name"
-        releasedPiecesQuery = "SELECT fish.trip_id, fish.species_name, 0 AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, 0 AS released_adipose_absent, SUM(pieces) AS released_adipose_unknown FROM fish WHERE pieces <> 0 AND pounds = 0 AND released = @True GROUP BY fish.trip_id, fish.species_name"
+        keptPiecesQuery = "SELECT fish.trip_id, fish.species_name, SUM(pieces) AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, 0 AS released_adipose_absent, 0 AS released_adipose_unknown FROM fish WHERE pieces <> 0 AND (pounds = 0 OR pounds IS NULL) AND released = @False GROUP BY fish.trip_id, fish.species_name"
+        releasedPiecesQuery = "SELECT fish.trip_id, fish.species_name, 0 AS kept_adipose_present, 0 AS kept_adipose_absent, 0 AS released_adipose_present, 0 AS released_adipose_absent, SUM(pieces) AS released_adipose_unknown FROM fish WHERE pieces <> 0 AND (pounds = 0 OR pounds IS NULL) AND released = @True GROUP BY fish.trip_id, fish.species_name"
 
-        command.CommandText = "SELECT species_name, NULLIF(SUM(kept_adipose_present), 0) AS kept_adipose_present, NULLIF(SUM(kept_adipose_absent), 0) AS kept_adipose_absent, NULLIF(SUM(released_adipose_present), 0) AS released_adipose_present, NULLIF(SUM(released_adipose_absent), 0) AS released_adipose_absent, NULLIF(SUM(released_adipose_unknown), 0) AS released_adipose_unknown FROM (" + markedKeptQuery + " UNION " + unmarkedKeptQuery + " UNION " + markedReleasedQuery + " UNION " + unmarkedReleasedQuery + " UNION " + unknownReleasedQuery + " UNION " + keptPiecesQuery + " UNION " + releasedPiecesQuery + ") tmp LEFT JOIN trip ON tmp.trip_id = trip.trip_id WHERE tmp.trip_id = @TripID GROUP BY tmp.trip_id, species_name"
+        command.CommandText = "SELECT species_name, NULLIF(SUM(kept_adipose_present), 0) AS kept_adipose_present, NULLIF(SUM(kept_adipose_absent), 0) AS kept_adipose_absent, NULLIF(SUM(released_adipose_present), 0) AS released_adipose_present, NULLIF(SUM(released_adipose_absent), 0) AS released_adipose_absent, NULLIF(SUM(released_adipose_unknown), 0) AS released_adipose_unknown FROM (" + markedKeptQuery + " UNION ALL " + unmarkedKeptQuery + " UNION ALL " + markedReleasedQuery + " UNION ALL " + unmarkedReleasedQuery + " UNION ALL " + unknownReleasedQuery + " UNION ALL " + keptPiecesQuery + " UNION ALL " + releasedPiecesQuery + ") tmp LEFT JOIN trip ON tmp.trip_id = trip.trip_id WHERE tmp.trip_id = @TripID GROUP BY tmp.trip_id, species_name"
 
         command.Parameters.AddWithValue("True", True)
         command.Parameters.AddWithValue("False", False)
@@ -498,7 +498,7 @@ Public Class FishBroker
                           "0 AS released_adipose_unknown " &
                           "FROM fish " &
                           "WHERE pieces <> 0 AND " &
-                          "pounds = 0 AND " &
+                          "(pounds = 0 OR pounds IS NULL) AND " &
                           "released = @False " &
                           "GROUP BY fish.trip_id, fish.species_name"
         releasedPiecesQuery = "SELECT " &
@@ -511,7 +511,7 @@ Public Class FishBroker
                               "0 AS released_adipose_unknown " &
                               "FROM fish " &
                               "WHERE pieces <> 0 AND " &
-                              "pounds = 0 AND " &
+                              "(pounds = 0 OR pounds IS NULL) AND " &
                               "released = @True " &
                               "GROUP BY fish.trip_id, fish.species_name"
 
