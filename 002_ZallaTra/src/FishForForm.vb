@@ -43,7 +43,7 @@ Public Class FishForForm
                 .AppendLine("       " & GUIBuilder.GetButtonHTML("MammalButton", "Mammal", "onClick=""FishButtonClick('Mammal')""", False, False, False, ""))
             End If
             .AppendLine("       <DIV ID=""StatusLabel"">&nbsp;</DIV>")
-            .AppendLine("       " & GUIBuilder.GetButtonHTML("FFF_BackButton", "Back", "FishFor_Load()", True, False, False, ""))
+            .AppendLine("       " & GUIBuilder.GetButtonHTML("FFF_BackButton", "Back", "onClick=""FishFor_Load()""", True, False, False, ""))
             .AppendLine("   </DIV>")
             .AppendLine("</DIV>")
             .AppendLine("</BODY>")
@@ -268,7 +268,8 @@ Public Class FishForForm
             .AppendLine("   localStorage.FisheryType = FisheryType;")
             .AppendLine("   if (localStorage.FisheryType == 'Mammal'){")
             ' ActionsDisabled blocks repeat taps while a GPS read or database write is pending. It
-            ' is reset to 0 on the same-fishery path, in FFF_GoodInsert and in FFF_BadInsert.
+            ' is reset to 0 on the same-fishery path, in FFF_GoodInsert, in FFF_BadInsert and in
+            ' FFF_BadGPSRead.
             .AppendLine("       if(ActionsDisabled) {")
             .AppendLine("           return false;")
             .AppendLine("       }")
@@ -294,6 +295,7 @@ Public Class FishForForm
             .AppendLine("function FFF_BadGPSRead(error) {")
             .AppendLine("   HideProgress();")
             .AppendLine("   document.getElementById('FFF_StatusLabel').innerHTML = 'GPS Error: ' + error.message;")
+            .AppendLine("   ActionsDisabled = 0;")
             .AppendLine("}")
 
             .AppendLine("function FFF_GoodGPSRead(position) {")
@@ -351,7 +353,7 @@ Public Class FishForForm
             ' IntendedFishery changes only after the write succeeds, so a failed insert never
             ' marks the new fishery as the current one.
             .AppendLine("   localStorage.IntendedFishery = localStorage.FisheryType;")
-            .AppendLine("   localStorage.removeItem('FFF_FisheryType');")
+            .AppendLine("   localStorage.removeItem('FisheryType');")
             .AppendLine("   if(localStorage.IntendedFishery != 'Mammal') {")
             .AppendLine("       document.getElementById('FFF_StatusLabel').innerHTML = 'Go Fish ' + localStorage.IntendedFishery;")
             .AppendLine("   } else {")
