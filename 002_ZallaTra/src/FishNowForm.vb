@@ -17,7 +17,7 @@ Public Class FishNowForm
             .AppendLine("<DIV id=""content""><link rel=""stylesheet"" href=""" + GetName() + ".css"" type=""text/css"" media=""screen"" />")
             .AppendLine("   <div id=""" + "FNF" + "_" + "FishNowForm" + """>")
 
-            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_FishForButton", "Fishing For...", "onClick=""FishForButtonClick()""", True, False, False, ""))
+            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_FishForButton", "Fishing For...", "onClick=""FNF_FishForButtonClick()""", True, False, False, ""))
             .AppendLine("       <div id=""" + "FNF" + "_" + "GroundFishing" + """>&nbsp;</div>")
             .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_FishButton", "Fish !!", "onClick=""FNF_FishButtonClick()""", True, False, False, ""))
             .AppendLine("       <div id=""" + "FNF" + "_" + "TicToc" + """>&nbsp;</div>")
@@ -29,8 +29,8 @@ Public Class FishNowForm
             .AppendLine("       <div id=""" + "FNF" + "_" + "Longitude" + """>Longitude:</div>")
             .AppendLine("       <div id=""" + "FNF" + "_" + "LongitudeValue" + """>&nbsp;</div>")
             .AppendLine("       <div id=""" + "FNF" + "_" + "LocationNameValue" + """>&nbsp;</div>")
-            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_CatchSummaryButton", "Catch Summary", "onClick=""CatchSummaryButtonClick()""", True, False, False, ""))
-            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_DoneFishingButton", "Done Fishing", "onClick=""DoneFishingClick()""", True, False, False, ""))
+            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_CatchSummaryButton", "Catch Summary", "onClick=""FNF_CatchSummaryButtonClick()""", True, False, False, ""))
+            .AppendLine("       " + GUIBuilder.GetButtonHTML("FNF_DoneFishingButton", "Done Fishing", "onClick=""FNF_DoneFishingClick()""", True, False, False, ""))
 
             .AppendLine("       <div id=""" + "FNF" + "_" + "Status1" + """>&nbsp;</div>")
             .AppendLine("       <div id=""" + "FNF" + "_" + "Status2" + """>&nbsp;</div>")
@@ -467,6 +467,8 @@ Public Class FishNowForm
             .AppendLine("                       FishNowTimer = setTimeout(doTimer, 1000);")
             .AppendLine("                   }, null")
             .AppendLine("               );")
+            .AppendLine("           } else {")
+            .AppendLine("               FishNowTimer = setTimeout(doTimer, 1000);")
             .AppendLine("           }")
             .AppendLine("       } else if(Ticks % 2 == 0){")
             .AppendLine("           document.getElementById('" + "FNF" + "_" + "TicToc" + "').innerHTML = '|';")
