@@ -9,6 +9,10 @@ Public Class FishPiecesControl
     ''' </summary>
     Private m_ErrorMessage As String = ""
     Private m_SuccessMessage As String = ""
+    ''' <summary>
+    ''' Fonts created for the current table contents, released when the table is cleared.
+    ''' </summary>
+    Private m_TableFonts As New List(Of Font)
 
     ''' <summary>
     ''' Holds the pieces of the current page only. It is Nothing until the first load, which both
@@ -226,6 +230,7 @@ Public Class FishPiecesControl
     ''' <remarks></remarks>
     Public Sub LoadClientTrip(ByVal Filter As String, ByVal LowerBound As Integer, ByVal UpperBound As Integer)
         'Clear the fish pieces table
+        DisposeTableContents()
         Me.FishPieces_Table.Controls.Clear()
 
         ' An empty filter means no trips matched. The table is left empty and Save and Print are
@@ -249,6 +254,8 @@ Public Class FishPiecesControl
             Dim FontName As String = "Microsoft Sans Serif"
             Dim RegularFont As New Font(FontName, 10, Style)
             Dim BoldFont As New Font(FontName, 10, FontStyle.Bold)
+            m_TableFonts.Add(RegularFont)
+            m_TableFonts.Add(BoldFont)
 
             ' There are 13 slots per row plus the header row, which covers the 13-column client
             ' layout.
@@ -576,6 +583,7 @@ Public Class FishPiecesControl
     ''' <remarks></remarks>
     Public Sub LoadRoomTrip(ByVal Filter As String, ByVal LowerBound As Integer, ByVal UpperBound As Integer)
         'Clear the fish pieces table
+        DisposeTableContents()
         Me.FishPieces_Table.Controls.Clear()
 
         If Filter <> "" Then
@@ -597,6 +605,8 @@ Public Class FishPiecesControl
             Dim FontName As String = "Microsoft Sans Serif"
             Dim RegularFont As New Font(FontName, 10, Style)
             Dim BoldFont As New Font(FontName, 10, FontStyle.Bold)
+            m_TableFonts.Add(RegularFont)
+            m_TableFonts.Add(BoldFont)
 
             Dim Controls(13 * (TabletFishList.Count + 1)) As Control
             Dim Index As Integer = 0
@@ -838,11 +848,11 @@ Public Class FishPiecesControl
                     NameIndex = Me.FishPieces_Table.Controls.Item(Index1).Width + 8
                 ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 2 And Me.FishPieces_Table.Controls.Item(Index1).Width > SpeciesWidth Then
                     SpeciesWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > CopyIDWidth Then
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 4 And Me.FishPieces_Table.Controls.Item(Index1).Width > CopyIDWidth Then
                     CopyIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAIDWidth Then
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAIDWidth Then
                     SideAIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 10 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBIDWidth Then
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBIDWidth Then
                     SideBIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
                 End If
             Next
@@ -917,6 +927,19 @@ Public Class FishPiecesControl
         End Set
     End Property
 
+
+    ''' <summary>
+    ''' Dispose the table's controls and the fonts created for them.
+    ''' </summary>
+    Private Sub DisposeTableContents()
+        For Index As Integer = Me.FishPieces_Table.Controls.Count - 1 To 0 Step -1
+            Me.FishPieces_Table.Controls(Index).Dispose()
+        Next
+        For Each TableFont As Font In m_TableFonts
+            TableFont.Dispose()
+        Next
+        m_TableFonts.Clear()
+    End Sub
 
     'This subroutine is used to accept only numeric characters in text boxes
     Private Sub OnlyDigits(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
@@ -1213,7 +1236,9 @@ Public Class FishPiecesControl
         End Try
 
         Dim TabletFishBroker As New TabletFishBroker
-        FishPieceCount = TabletFishBroker.GetRecordCount(FishPieceWhereClause)
+        If FishPieceWhereClause <> "" Then
+            FishPieceCount = TabletFishBroker.GetRecordCount(FishPieceWhereClause)
+        End If
 
         ' Up to 25 pieces fit on one page, so the paging controls are hidden. The Tag is set to -1
         ' so a later paged load starts again at page 1.
