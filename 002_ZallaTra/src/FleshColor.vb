@@ -50,7 +50,7 @@ Public Class FleshColor
     ''' IDs are not equal.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj.GetType Is GetType(FleshColor) Then
+        If obj IsNot Nothing AndAlso obj.GetType Is GetType(FleshColor) Then
             If m_flesh_color_id = 0 OrElse CType(obj, FleshColor).FleshColorID = 0 Then
                 Return m_display_text = CType(obj, FleshColor).DisplayText
             Else
