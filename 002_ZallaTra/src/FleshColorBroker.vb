@@ -44,6 +44,7 @@ Public Class FleshColorBroker
             LogManager.LogException(ex.Message)
             Throw ex
         Finally
+            Command.Dispose()
             Connection.Close()
         End Try
 
