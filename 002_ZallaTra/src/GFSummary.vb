@@ -48,7 +48,7 @@ Public Class GfSummary
             .AppendLine("TD.borderbottom{")
             .AppendLine("border-bottom: 1px solid white;")
             .AppendLine("}")
-            .AppendLine("TD.borderLeft{")
+            .AppendLine("TD.borderleft{")
             .AppendLine("border-left: 1px solid white;")
             .AppendLine("}")
             .AppendLine("TD.borderright{")
@@ -63,7 +63,7 @@ Public Class GfSummary
             ' the catch table.
             .AppendLine(GUIBuilder.GetButtonCSS("GFS_BackButton", Color.LightBlue, Color.Black, New Point(0, 243), New Size(83, 32), False, 11, True))
 
-            .AppendLine("#Status {")
+            .AppendLine("#GFS_StatusLabel {")
             .AppendLine("position:relative;")
             .AppendLine("left:0px;")
             .AppendLine("top:50px;")
@@ -87,10 +87,10 @@ Public Class GfSummary
             .AppendLine("   <BODY>")
             .AppendLine("       <DIV id=""content""><link rel=""stylesheet"" href=""" & GetName() & ".css"" type=""text/css"" media=""screen""/>")
             .AppendLine("           <div id=""GfSummaryForm"">")
-            .AppendLine("               <div id=""TripLabel"">&nbsp;</div>")
-            .AppendLine("               <div id=""CatchSummaryPanel"">")
+            .AppendLine("               <div id=""GFS_TripLabel"">&nbsp;</div>")
+            .AppendLine("               <div id=""GFS_CatchSummaryPanel"">")
             .AppendLine("               " & GUIBuilder.GetButtonHTML("GFS_BackButton", "Back", "OnClick=""GFS_BackButtonClick()"""))
-            .AppendLine("               <div id=""StatusLabel""></div>")
+            .AppendLine("               <div id=""GFS_StatusLabel""></div>")
             .AppendLine("               </div>")
             .AppendLine("           </div>")
             .AppendLine("       </DIV>")
@@ -156,8 +156,8 @@ Public Class GfSummary
             .AppendLine("function GfSummary_Load2(CurrentTrip) {")
             .AppendLine("   var fishBroker = new FishBroker();")
             ' localStorage keeps only strings, so the id is read back through parseInt below.
-            .AppendLine("   localStorage.CurrentTripID = CurrentTrip.TripID;")
-            .AppendLine("   if (localStorage.CurrentTripID != null) {")
+            .AppendLine("   if (CurrentTrip != null && CurrentTrip.TripID != null) {")
+            .AppendLine("       localStorage.CurrentTripID = CurrentTrip.TripID;")
 
             .AppendLine("       var TripDate = CurrentTrip.TripStartTime;")
             .AppendLine("       localStorage.TripInfo = new String();")
@@ -279,7 +279,6 @@ Public Class GfSummary
             .AppendLine("                   }")
             .AppendLine("                   newKeptCell.style.textAlign = 'center';")
             .AppendLine("                   newRelCell.style.textAlign = 'center';")
-            .AppendLine("               }")
             .AppendLine("               newButton = GetNewButton(""GFS_SpeciesButton"" + i,22,81,5,5, 13,true,false, '" & GUIBuilder.ColorToHexStr(Color.LightBlue) & "', '" & GUIBuilder.ColorToHexStr(Color.Black()) & "', btnText, 'data-mini=""true""');")
             .AppendLine("               newButton.style.position = 'relative';")
             .AppendLine("               newRow = document.createElement('TR');")
@@ -305,6 +304,7 @@ Public Class GfSummary
             ' Set before SpeciesName moves on to the current record, so the button carries the
             ' name of the species its row shows.
             .AppendLine("   $('#' + newButton.id.replace('_div', '')).attr('SpeciesName', localStorage.SpeciesName);")
+            .AppendLine("               }")
             .AppendLine("               localStorage.SpeciesName = FishList[i].SpeciesName;")
             .AppendLine("               newRow = null;")
             .AppendLine("               newSpeciesCell = null;")
@@ -364,7 +364,6 @@ Public Class GfSummary
             .AppendLine("           newKeptCell.style.color = '" & GUIBuilder.ColorToHexStr(Color.Black()) & "';")
             .AppendLine("           newRelCell.style.color = '" & GUIBuilder.ColorToHexStr(Color.Black()) & "';")
             .AppendLine("       }")
-            .AppendLine("   }")
             ' i is function-scoped, so here it equals FishList.length.
             .AppendLine("   newButton = GetNewButton(""SpeciesButton"" + i,22,81,5,5, 13,true,false, '" & GUIBuilder.ColorToHexStr(Color.LightBlue) & "', '" & GUIBuilder.ColorToHexStr(Color.Black()) & "', btnText, 'data-mini=""true""');")
             .AppendLine("   newButton.style.position = 'relative';")
@@ -388,14 +387,14 @@ Public Class GfSummary
             .AppendLine("   newKeptCell= null;")
             .AppendLine("   newRelCell = null;")
             ' Clears the running totals so the next load starts from nothing.
-            .AppendLine("   localStorage.SpeciesName = '';")
             .AppendLine("   localStorage.Kept = 0;")
             .AppendLine("   localStorage.Rel = 0;")
             .AppendLine("   $('#' + newButton.id.replace('_div', '')).bind('click', function() {GFS_SpeciesButtonClick($(this).get(0));});")
             .AppendLine("   $('#' + newButton.id.replace('_div', '')).button();")
-            ' The attribute comes from the last record in the list, which belongs to the group
-            ' written just above.
-            .AppendLine("   $('#' + newButton.id.replace('_div', '')).attr('SpeciesName', FishList[FishList.length - 1].SpeciesName);")
+            ' The attribute comes from the stored name of the group written just above.
+            .AppendLine("   $('#' + newButton.id.replace('_div', '')).attr('SpeciesName', localStorage.SpeciesName);")
+            .AppendLine("   }")
+            .AppendLine("   localStorage.SpeciesName = '';")
             ' Each species row takes about 34px, plus 60px for the header and top offset. The back
             ' button moves below the table only when that passes its usual 243px. 5 rows give 230,
             ' so it stays at 243. 6 rows give 264px.
