@@ -41,6 +41,11 @@ Public Class GUIBuilder
             If BackColor <> Color.White Then
                 .AppendLine("   background: " & ColorToHexStr(BackColor) & ";")
             End If
+            .AppendLine("   color: " & ColorToHexStr(ForeColor) & ";")
+            If Center Then .AppendLine("   text-align: center;")
+            .AppendLine("   font-size: " & FontSize & "px;")
+            If Bold Then .AppendLine("   font-weight: bold;")
+            If Italized Then .AppendLine("   font-style: italic;")
             .AppendLine("}")
         End With
 
