@@ -93,7 +93,7 @@ Module Globals
     ''' <summary>
     ''' Empty input matches, as does "1234.56"; "12." and ".5" do not.
     ''' </summary>
-    Public ReadOnly WeightRegex As New Regex("^$|(^\d{1,4}($|\.\d{1,2}))")
+    Public ReadOnly WeightRegex As New Regex("^$|(^\d{1,4}($|\.\d{1,2}$))")
     ''' <summary>
     ''' 24-hour HH:MM from 00:00 to 23:59. The hour needs two digits, so "9:30" fails. GetHour and
     ''' GetMinute rely on this shape.
@@ -322,6 +322,7 @@ Module Globals
             End If
         Next
 
+        g.Dispose()
         senderComboBox.DropDownWidth = width
     End Sub
     ''' <summary>
