@@ -54,7 +54,9 @@ Public Class Guide
     ''' A plain String is compared with GuideName, so a guide can be found in a list by its name.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj.GetType Is GetType(Guide) Then
+        If obj Is Nothing Then
+            Return False
+        ElseIf obj.GetType Is GetType(Guide) Then
             Return CType(obj, Guide).GuideName = m_guide_name
         ElseIf obj.GetType Is GetType(String) Then
             Return CStr(obj) = m_guide_name
