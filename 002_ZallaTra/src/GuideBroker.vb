@@ -281,7 +281,7 @@ Public Class GuideBroker
             GuideTran.Commit()
             success = True
         Catch ex As Exception
-            GuideTran.Rollback()
+            If GuideTran IsNot Nothing Then GuideTran.Rollback()
         Finally
             Connection.Close()
         End Try
@@ -297,7 +297,7 @@ Public Class GuideBroker
         GuideCommand.CommandText = "INSERT INTO guide(guide_name) VALUES(@GuideName)"
         GuideCommand.Parameters.Clear()
         GuideCommand.Parameters.Add(New SQLite.SQLiteParameter("GuideName", GuideName))
-        GuideCommand.ExecuteNonQuery()
+        Return GuideCommand.ExecuteNonQuery() > 0
     End Function
 
     Public Function GetInsertCommand(ByVal Content() As String) As SQLite.SQLiteCommand
