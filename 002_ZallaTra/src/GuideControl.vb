@@ -51,9 +51,9 @@ Public Class GuideControl
 
                     'Update Unknown if requested before updating anything else
                     If GuideOld.GuideName = "Unknown" And GuideNameTextBox.Text.Trim.ToUpper() = "UNKNOWN" Then
-                        ' Saving "Unknown" under its own name, in any case, writes nothing, so
-                        ' phone and comment edits to it are not stored, yet success is reported.
-                        blnSuccess = True
+                        ' Saving "Unknown" under its own name, in any case, keeps the stored name
+                        ' and updates only its phone and comments.
+                        blnSuccess = GuideObj.UpdateRecord(GuideOld.GuideName, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
                     ElseIf GuideOld.GuideName <> "Unknown" Then
                         'Update record in database
                         blnSuccess = GuideObj.UpdateRecord(GuideNameTextBox.Text.Trim, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
