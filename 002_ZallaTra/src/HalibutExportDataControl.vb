@@ -12,7 +12,7 @@ Public Class HalibutExportDataControl
 
         ' This call is required by the designer.
         InitializeComponent()
-        m_HomePage = HomePageForm
+        m_HomePage = HomePage
         m_Mainform = Mainform
         BackToolStripButton.Visible = ShowBack
         m_HalibutTrip = HalibutTrip
@@ -163,8 +163,8 @@ Public Class HalibutExportDataControl
                         Path = Globals.GetApplicationPath() & "Exports"
 
                         ' Empties the Exports folder so it holds only the file being sent. The
-                        ' folder must already exist, or GetFiles throws and the outer Catch only
-                        ' logs it.
+                        ' folder must already exist, or GetFiles throws and the outer Catch shows
+                        ' the error.
                         For Each File In IO.Directory.GetFiles(Path)
                             IO.File.Delete(File)
                         Next
@@ -182,8 +182,8 @@ Public Class HalibutExportDataControl
 
                         m_HomePage.ProgressBar.Value = 50
 
-                        ' An empty result is treated as failure, and nothing is sent or marked.
-                        If XML = "" Then
+                        ' A False result is treated as failure, and nothing is sent or marked.
+                        If Not CBool(XML) Then
                             m_HomePage.ProgressBar.EndProgressBar()
                             Globals.MessageForm.Message = "The export file could not be created"
                             Globals.MessageForm.Details = ""
@@ -270,7 +270,8 @@ Public Class HalibutExportDataControl
                 Globals.MessageForm.ShowDialog(Me)
             End If
         Catch ex As Exception
-            LogManager.LogException(ex.Message)
+            Globals.MessageForm.SetupException(ex)
+            Globals.MessageForm.ShowDialog(Me)
             LogManager.LogException(ex.Message)
         Finally
             ' This runs on every exit, including the early Exit Sub paths, so the control is never
@@ -319,9 +320,15 @@ Public Class HalibutExportDataControl
 
                     Exporter = New HalibutExporter
 
-                    ' The returned XML is not checked here, so the trips are marked uploaded
-                    ' whenever this call does not throw.
-                    Exporter.GetHalibutXML(ExportData, HomePageForm.SaveFileDialog1.FileName)
+                    ' A False result is treated as failure, and nothing is marked uploaded.
+                    If Not Exporter.GetHalibutXML(ExportData, HomePageForm.SaveFileDialog1.FileName) Then
+                        Globals.MessageForm.Message = "The export file could not be created"
+                        Globals.MessageForm.Details = ""
+                        Globals.MessageForm.Icon = SystemIcons.Error
+                        Globals.MessageForm.Text = ""
+                        Globals.MessageForm.ShowDialog(Me)
+                        Exit Sub
+                    End If
                     TripInfoBroker = New HalibutTripInfoBroker
                     TripInfoBroker.UpdateUploaded(GetExportTrips)
                     PopulateExportDataGrid()
