@@ -55,6 +55,7 @@ Public Class HalibutExporter
             Dim Reader As SQLiteDataReader = Nothing
             Dim XMLManager As New XMLManager
             Reader = ReportBroker.GetReport(SelectCommand)
+            Try
             ' Each trip becomes one header_info element holding its catch_info and bio_data rows.
             XML.AppendLine("<RED2>")
             While Reader.Read()
@@ -91,6 +92,9 @@ Public Class HalibutExporter
                 XML.AppendLine("</header_info>")
             End While
             XML.AppendLine("</RED2>")
+            Finally
+                Reader.Close()
+            End Try
 
             'Save file
             Dim Writer As New StreamWriter(Filename, False)
