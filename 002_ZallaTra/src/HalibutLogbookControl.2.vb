@@ -243,6 +243,7 @@ Partial Public Class HalibutLogbookControl
         Dim Filter As String = ""
         Dim OrderBy As String = ""
         GetSpeciesFilterOrderBy(Species, "<>", Filter, OrderBy, False)
+        GetSpeciesFilterOrderBy(OtherSpecies.ToList(), "<>", Filter, OrderBy, True)
 
         Dim SpeciesBrkr As SpeciesBroker = New SpeciesBroker
         Dim OtherSpeciesList As List(Of Species) = SpeciesBrkr.GetRecordsByModule("HALIBUTLOGBOOK", Filter, OrderBy)
