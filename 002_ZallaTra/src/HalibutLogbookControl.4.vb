@@ -384,10 +384,10 @@ Partial Public Class HalibutLogbookControl
                 End If
 
                 'Flesh color.
-                If bioDataGridRow.Cells(10).Value Is Nothing Then
+                If bioDataGridRow.Cells(10).Value Is Nothing OrElse bioDataGridRow.Cells(10).Value.ToString() = "" Then
                     CType(singleBioData, HalibutBioData).FleshColor = -9999
                 Else
-                    ' A non-Nothing flesh colour value must be a FleshColor object; its ID is what
+                    ' A non-empty flesh colour value must be a FleshColor object; its ID is what
                     ' gets saved.
                     CType(singleBioData, HalibutBioData).FleshColor = CType(bioDataGridRow.Cells(Me.FleshColorColumn.Index).Value, FleshColor).FleshColorID
                 End If
