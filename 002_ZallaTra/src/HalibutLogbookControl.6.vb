@@ -84,7 +84,7 @@ Partial Public Class HalibutLogbookControl
                             unitWt = "kg"
                             decWt = (Math.Round(0.0009166 * (decLen) ^ 3.24)) / 100 * 0.453592
                         End If
-                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = RoundWtValueType.AutoPopulated
+                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(5).Tag = RoundWtValueType.AutoPopulated
 
                     ElseIf decLen <> -9999.9999 AndAlso unitLen <> "" AndAlso unitWt = "kg" Then
                         If unitLen = "in" Then
@@ -96,7 +96,7 @@ Partial Public Class HalibutLogbookControl
                             decWt = (Math.Round(0.0009166 * (decLen) ^ 3.24)) / 100 * 0.453592
                         End If
 
-                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = RoundWtValueType.AutoPopulated
+                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(5).Tag = RoundWtValueType.AutoPopulated
 
                     ElseIf decLen <> -9999.9999 AndAlso unitLen <> "" AndAlso unitWt = "lbs" Then
                         If unitLen = "in" Then
@@ -108,7 +108,7 @@ Partial Public Class HalibutLogbookControl
                             decWt = (Math.Round(0.0009166 * (decLen) ^ 3.24)) / 100
                         End If
 
-                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = RoundWtValueType.AutoPopulated
+                        Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(5).Tag = RoundWtValueType.AutoPopulated
 
                     End If
 
@@ -480,7 +480,11 @@ Partial Public Class HalibutLogbookControl
         ' Tab moves the user past read-only cells. The Focused check keeps this to moves made
         ' while the grid has focus, so the keystroke lands in the grid.
         If grid.CurrentCell IsNot Nothing AndAlso grid.Focused AndAlso grid.CurrentCell.ReadOnly Then
-            System.Windows.Forms.SendKeys.Send("{TAB}")
+            If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
+                System.Windows.Forms.SendKeys.Send("+{TAB}")
+            Else
+                System.Windows.Forms.SendKeys.Send("{TAB}")
+            End If
         End If
     End Sub
 
