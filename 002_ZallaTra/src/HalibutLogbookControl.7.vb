@@ -364,7 +364,7 @@ Partial Public Class HalibutLogbookControl
                     m_HalibutTripInfo = m_TripVesselLogs.Item(m_LogIndex)
                     If Me.VesselSummaryInfoSuccessPanel.Visible Then
                         For i = 0 To Me.Controls.Count - 1
-                            Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y + Me.VesselSummaryInfoSuccessPanel.Height)
+                            Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y - Me.VesselSummaryInfoSuccessPanel.Height)
                         Next
                         Me.VesselSummaryInfoSuccessPanel.Visible = False
                     End If
@@ -379,8 +379,8 @@ Partial Public Class HalibutLogbookControl
                         Next
                         Me.VesselSummaryInfoSuccessPanel.Visible = True
                     End If
-                    Me.VesselSummaryInfoSuccessPanel.Visible = False
-                    Me.VesselSummaryInfoSuccessPanel.Visible = True
+                    Me.VesselSummaryInfoSuccessLabel.Visible = False
+                    Me.VesselSummaryInfoFailureLabel.Visible = True
                     Exit Sub
                 End If
             ElseIf DResult = DialogResult.No Then
@@ -388,7 +388,7 @@ Partial Public Class HalibutLogbookControl
                 m_HalibutTripInfo = m_TripVesselLogs.Item(m_LogIndex)
                 If Me.VesselSummaryInfoSuccessPanel.Visible Then
                     For i = 0 To Me.Controls.Count - 1
-                        Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y + Me.VesselSummaryInfoSuccessPanel.Height)
+                        Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y - Me.VesselSummaryInfoSuccessPanel.Height)
                     Next
                     Me.VesselSummaryInfoSuccessPanel.Visible = False
                 End If
@@ -440,8 +440,8 @@ Partial Public Class HalibutLogbookControl
                         Next
                         Me.VesselSummaryInfoSuccessPanel.Visible = True
                     End If
-                    Me.VesselSummaryInfoSuccessPanel.Visible = False
-                    Me.VesselSummaryInfoSuccessPanel.Visible = True
+                    Me.VesselSummaryInfoSuccessLabel.Visible = False
+                    Me.VesselSummaryInfoFailureLabel.Visible = True
                     Exit Sub
                 End If
             ElseIf DResult = DialogResult.No Then
@@ -455,7 +455,7 @@ Partial Public Class HalibutLogbookControl
                 End If
                 If Me.VesselSummaryInfoSuccessPanel.Visible Then
                     For i = 0 To Me.Controls.Count - 1
-                        Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y + Me.VesselSummaryInfoSuccessPanel.Height)
+                        Me.Controls(i).Location = New System.Drawing.Point(Me.Controls(i).Location.X, Me.Controls(i).Location.Y - Me.VesselSummaryInfoSuccessPanel.Height)
                     Next
                     Me.VesselSummaryInfoSuccessPanel.Visible = False
                 End If
