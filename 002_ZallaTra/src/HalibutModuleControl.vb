@@ -125,6 +125,10 @@ Public Class HalibutModuleControl
         ' ShowBack decides the final visibility of the Back button.
         MyReportControl.BackToolStripButton.Visible = ShowBack
         MyReportControl.Dock = DockStyle.Fill
+        For i = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls(i).Dispose()
+        Next
+
         Me.Controls.Clear()
         Me.Controls.Add(MyReportControl)
         MyReportControl.LoadReport()
