@@ -671,11 +671,13 @@ Public Class HalibutTripInfoBroker
             dbTransaction.Commit()
             transactionSuccess = True
         Catch ex As SQLite.SQLiteException
-            ' A failed update is reported only through the False return. Unlike insert and
-            ' delete, nothing is logged here.
+            ' A failed update is reported through the False return and logged, as with
+            ' insert and delete.
             If Not dbTransaction Is Nothing Then
                 dbTransaction.Rollback()
             End If
+
+            LogManager.LogException(ex.Message)
         Finally
             connection.Close()
         End Try
