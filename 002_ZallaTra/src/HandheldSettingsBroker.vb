@@ -138,7 +138,11 @@ Public Class HandheldSettingsBroker
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            speciesTran.Rollback()
+            Try
+                If speciesTran IsNot Nothing Then speciesTran.Rollback()
+            Catch rollbackEx As Exception
+                LogManager.LogException(rollbackEx.Message)
+            End Try
         Finally
             SQLiteConn.Close()
         End Try
