@@ -99,7 +99,7 @@ Partial Public Class HomePageForm
 
 
         ' Index 0 is the "-- All --" entry, so only a real trip adds a clause. For the biosample
-        ' form, each pick appends another AND trip_name clause to LastFilter.
+        ' form, each pick replaces any trip_name clause in LastFilter, or else appends one.
         If TripNameComboBox.SelectedIndex > 0 And CurrentReportName = "Halibut Catch Biosample Form" Then
             r = New ReportManager(Me)
 
@@ -109,6 +109,8 @@ Partial Public Class HomePageForm
                 ' Single quotes are doubled to keep the trip name a valid SQL literal, so King's
                 ' Bay becomes 'King''s Bay'.
                 LastFilter = "WHERE trip_name = '" & TripNameComboBox.Text.Replace("'", "''") & "' "
+            ElseIf LastFilter.Contains("trip_name = '") Then
+                LastFilter = System.Text.RegularExpressions.Regex.Replace(LastFilter, "trip_name = '(?:[^']|'')*' ", Function(m) "trip_name = '" & TripNameComboBox.Text.Replace("'", "''") & "' ")
             Else
 
                 LastFilter = LastFilter & " AND trip_name = '" & TripNameComboBox.Text.Replace("'", "''") & "' "
@@ -837,7 +839,7 @@ Partial Public Class HomePageForm
         TripCatchReportToolStripButton.Font = NormalFont
         GuestCatchReportToolStripButton.Font = NormalFont
 
-        MammalToolStripMenuItem.Font = SelectedFont
+        MammalReportToolStripButton.Font = SelectedFont
 
         Dim r As New ReportManager(Me)
 
