@@ -35,6 +35,7 @@ Partial Public Class HomePageForm
     'http://www.codeproject.com/KB/edit/thread_safe_ctrl_access.aspx
     Private Delegate Sub SetupProgressBarDelegate(ByVal Maximum As Integer)
     Private Delegate Sub StepProgressBarDelegate()
+    Private Delegate Function StepProgressBarFunction() As Boolean
 #Region "Private Methods"
     ''' <summary>
     ''' One handler serves all four tracking modes. CatchBy is set from the clicked item's Text, so
@@ -258,6 +259,7 @@ Partial Public Class HomePageForm
     ''' </summary>
     Public Function StepProgressBar() As Boolean
         If Me.InvokeRequired Then
+            Return CType(Me.Invoke(New StepProgressBarFunction(AddressOf StepProgressBar)), Boolean)
         Else
             If ProgressBar.Value + 1 <= ProgressBar.Maximum Then
                 ProgressBar.Value += 1
@@ -307,7 +309,7 @@ Partial Public Class HomePageForm
                     HalibutControl.Dock = DockStyle.Fill
                     HalibutLogbookPanel.Controls.Add(HalibutControl)
                 Else
-                    HalibutControl.LoadHalibutLogBook()
+                    HalibutControl.LoadLogbook()
                 End If
                 HalibutControl.Location = New Point(0, 0)
                 BringControlToFront(HalibutLogbookPanel)
