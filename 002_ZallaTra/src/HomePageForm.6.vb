@@ -68,7 +68,7 @@ Partial Public Class HomePageForm
                 If result = "True" Then
                     SynchSuccessLabel.Visible = True
                     SynchFailureLabel.Visible = False
-                    SynchFailureLabel.Text = "The data export was successful"
+                    SynchSuccessLabel.Text = "The data export was successful"
                     SynchSuccessPanel.Visible = True
                 Else
                     SynchSuccessLabel.Visible = False
@@ -97,7 +97,9 @@ Partial Public Class HomePageForm
             ' the tablet can connect for the next export. Any exception before the thread starts
             ' leaves no listener running.
             TabletSyncThread.Abort()
-            tcpClient.Close()
+            If Not (tcpClient Is Nothing) Then
+                tcpClient.Close()
+            End If
             tcpListener.Stop()
             TabletSyncThread = New System.Threading.Thread(AddressOf Me.WaitForConnection)
             TabletSyncThread.Start()
@@ -313,12 +315,16 @@ Partial Public Class HomePageForm
             Catch err As Exception
                 LogManager.LogException(err.Message)
             Finally
+                ' Being in Finally, the preview opens even when registry access fails, and always
+                ' before the saved margins are written back and the key is closed.
+                ReportWebBrowser.ShowPrintPreviewDialog()
                 If Not RegKey Is Nothing Then
+                    RestorePageMargin(RegKey, "margin_bottom", marginBottom)
+                    RestorePageMargin(RegKey, "margin_top", marginTop)
+                    RestorePageMargin(RegKey, "margin_left", marginLeft)
+                    RestorePageMargin(RegKey, "margin_right", marginRight)
                     RegKey.close()
                 End If
-                ' Being in Finally, the preview opens even when registry access fails, and always
-                ' after the key is closed.
-                ReportWebBrowser.ShowPrintPreviewDialog()
             End Try
 
         ElseIf CurrentReportName = "Fish Board Report" Then
@@ -376,10 +382,14 @@ Partial Public Class HomePageForm
                 Catch err As Exception
                     LogManager.LogException(err.Message)
                 Finally
+                    ReportWebBrowser.ShowPrintPreviewDialog()
                     If Not RegKey Is Nothing Then
+                        RestorePageMargin(RegKey, "margin_bottom", marginBottom)
+                        RestorePageMargin(RegKey, "margin_top", marginTop)
+                        RestorePageMargin(RegKey, "margin_left", marginLeft)
+                        RestorePageMargin(RegKey, "margin_right", marginRight)
                         RegKey.close()
                     End If
-                    ReportWebBrowser.ShowPrintPreviewDialog()
                 End Try
             End If
 
@@ -511,6 +521,18 @@ Partial Public Class HomePageForm
     Private Sub PrintSubToolStripButton_Click(sender As System.Object, e As System.EventArgs) Handles PrintSubToolStripButton.Click
         ' Sub-reports always print through browser preview, with no change to the page margins.
         ReportWebBrowser.ShowPrintPreviewDialog()
+    End Sub
+
+    Private Sub RestorePageMargin(ByVal RegKey As Object, ByVal name As String, ByVal value As String)
+        Try
+            If value Is Nothing Then
+                RegKey.DeleteValue(name, False)
+            Else
+                RegKey.SetValue(name, value)
+            End If
+        Catch err As Exception
+            LogManager.LogException(err.Message)
+        End Try
     End Sub
 
 End Class
