@@ -215,6 +215,7 @@ Partial Public Class HomePageForm
             LoadTrips("")
 
             'Add an event handler to keep the datapanel at the top
+            RemoveHandler Main_TabControl.Click, AddressOf TabClick
             AddHandler Main_TabControl.Click, AddressOf TabClick
             ' Records which data panel is active for TabClick.
             DataPanel = "Handheld"
@@ -394,8 +395,12 @@ Partial Public Class HomePageForm
                     End If
                 End If
             Catch ex As Exception
-                ' Exceptions are only logged, so the user sees no message for them.
+                ' Exceptions are logged and the user is told the import failed.
                 LogManager.LogException(ex.Message)
+                MessageForm.Message = "The client data failed to import"
+                MessageForm.Details = ""
+                MessageForm.Icon = SystemIcons.Error
+                MessageForm.ShowDialog(Me)
             Finally
 
                 Me.Enabled = True
@@ -485,6 +490,10 @@ Partial Public Class HomePageForm
                 End If
             Catch ex As Exception
                 LogManager.LogException(ex.Message)
+                MessageForm.Message = "The staff data failed to import"
+                MessageForm.Details = ""
+                MessageForm.Icon = SystemIcons.Error
+                MessageForm.ShowDialog(Me)
             Finally
 
                 Me.Enabled = True
