@@ -17,6 +17,7 @@ Public Class ImportBroker
 
         Try
 
+            ImportTran = Nothing
             StartTransaction(SQLiteConn, ImportCommand, ImportTran)
 
             Dim strSQL As String
@@ -30,7 +31,7 @@ Public Class ImportBroker
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            ImportTran.Rollback()
+            If ImportTran IsNot Nothing Then ImportTran.Rollback()
             Throw ex
         Finally
             SQLiteConn.Close()
