@@ -28,7 +28,7 @@ Public Class LabelClientSelectForm
         Dim clientBkr As New ClientBroker()
         Dim clientCol As System.Collections.Generic.List(Of Client) = Nothing
         'At the moment there is no by trip label, there is a by room label
-        If (Globals.CatchBy = "By Client" Or Globals.CatchBy = "By Room") And TripName = "" Then
+        If Globals.CatchBy = "By Client" And TripName = "" Then
             clientCol = clientBkr.GetRecordsWithFish()
         ElseIf Globals.CatchBy = "By Client" Then
             clientCol = clientBkr.GetRecordsByTripWithFish(TripName)
