@@ -352,7 +352,7 @@ Implements MobileFormInterface
             .AppendLine("   localStorage.removeItem('Len_FishIDs');")
             .AppendLine("   localStorage.removeItem('Len_FoundChinook');")
             .AppendLine("   localStorage.removeItem('Len_FoundCoho');")
-            .AppendLine("   localStorage.removeItem('Len_LFWeight');")
+            .AppendLine("   localStorage.removeItem('LFWeight');")
             .AppendLine("}")
 
             .AppendLine("function Lengths_Load2(FishList) {")
