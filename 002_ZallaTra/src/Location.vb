@@ -49,7 +49,9 @@ Public Class Location
     ''' with the same name and different areas are equal.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj.GetType Is GetType(Location) Then
+        If obj Is Nothing Then
+            Return False
+        ElseIf obj.GetType Is GetType(Location) Then
             Return CType(obj, Location).LocationName = m_location_name
         ElseIf obj.GetType Is GetType(String) Then
             Return CStr(obj) = m_location_name
