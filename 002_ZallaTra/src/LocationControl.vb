@@ -171,7 +171,7 @@ Public Class LocationControl
     Public Function OpenLocation() As Boolean
 
         'Create an instance of open form
-        Dim objOpenForm As New LocationOpenForm
+        Using objOpenForm As New LocationOpenForm
 
         'Show the openform
         If objOpenForm.ShowDialog(Me) <> System.Windows.Forms.DialogResult.Cancel Then
@@ -218,6 +218,7 @@ Public Class LocationControl
         Else
             Return False
         End If
+        End Using
 
 
     End Function
@@ -411,8 +412,9 @@ Public Class LocationControl
     Private Sub ManageToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ManageToolStripButton.Click
 
         'Show the manage locations window
-        Dim objManageLocationsForm As New ManageLocationsForm()
-        objManageLocationsForm.ShowDialog(Me)
+        Using objManageLocationsForm As New ManageLocationsForm()
+            objManageLocationsForm.ShowDialog(Me)
+        End Using
 
     End Sub
 End Class
