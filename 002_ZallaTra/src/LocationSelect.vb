@@ -92,8 +92,8 @@ Public Class LocationSelect
             Dim endlocation As Integer = CInt(m_StatAreas(m_RangeNumber).Split("-"c)(1).Trim)
 
             ' -1 means no location has matched yet. After the first match this counts matches from
-            ' 0, so checkbox ids run without gaps. For range 2 they are LocSel_Location20,
-            ' LocSel_Location21 and so on, which the script's id walk depends on.
+            ' 0, so checkbox ids run without gaps. For range 2 they are LocSel_Location2_0,
+            ' LocSel_Location2_1 and so on, which the script's id walk depends on.
             Dim index As Integer = -1
             For i = 0 To locationList.Count - 1
                 If locationList(i).StatArea >= startlocation AndAlso locationList(i).StatArea <= endlocation Then
@@ -112,7 +112,7 @@ Public Class LocationSelect
                     End If
                     ' The attributes carry the record's fields back to the script. Saving reads
                     ' them by id, and reloading matches boxes by LocationName.
-                    .AppendLine("<input type=""checkbox"" name=""LocSel_Location" & m_RangeNumber & index & """ id=""LocSel_Location" & m_RangeNumber & index & """ class=""custom"" data-mini=""true"" LocationName=""" & locationList(i).LocationName & """ StatArea=""" & locationList(i).StatArea & """ SubArea=""" & locationList(i).SubArea & """ /><label for=""LocSel_Location" & m_RangeNumber & index & """>" & locationList(i).LocationName & "</label>")
+                    .AppendLine("<input type=""checkbox"" name=""LocSel_Location" & m_RangeNumber & "_" & index & """ id=""LocSel_Location" & m_RangeNumber & "_" & index & """ class=""custom"" data-mini=""true"" LocationName=""" & locationList(i).LocationName & """ StatArea=""" & locationList(i).StatArea & """ SubArea=""" & locationList(i).SubArea & """ /><label for=""LocSel_Location" & m_RangeNumber & "_" & index & """>" & locationList(i).LocationName & "</label>")
 
 
                     CurrentStatArea = locationList(i).StatArea
@@ -157,7 +157,7 @@ Public Class LocationSelect
             .AppendLine("   for(var i = 0; i < LocationList.length; i++) {")
             ' The selector is not limited to this range, so every box on the page with that
             ' LocationName gets checked.
-            .AppendLine("       $(""[LocationName='"" + LocationList[i].LocationName + ""']"").attr(""checked"", true);")
+            .AppendLine("       $(""[LocationName]"").filter(function() { return $(this).attr(""LocationName"") == LocationList[i].LocationName; }).attr(""checked"", true);")
             .AppendLine("   }")
             ' Changing the attribute alone does not redraw jQuery Mobile's enhanced checkboxes, so
             ' all of them are refreshed.
@@ -182,18 +182,18 @@ Public Class LocationSelect
             .AppendLine("   var k = 0;")
             .AppendLine("   var loc;")
             ' Stops at the first missing id, so it only sees boxes numbered contiguously from 0.
-            .AppendLine("   while(document.getElementById('LocSel_Location" & m_RangeNumber & "' + i) != null) {")
-            .AppendLine("       if ($('#LocSel_Location" & m_RangeNumber & "' + i).is(':checked')) {")
+            .AppendLine("   while(document.getElementById('LocSel_Location" & m_RangeNumber & "_' + i) != null) {")
+            .AppendLine("       if ($('#LocSel_Location" & m_RangeNumber & "_' + i).is(':checked')) {")
             .AppendLine("           loc = new Object();")
-            .AppendLine("           loc.LocationName = $('#LocSel_Location" & m_RangeNumber & "' + i).attr('LocationName');")
-            .AppendLine("           loc.StatArea = $('#LocSel_Location" & m_RangeNumber & "' + i).attr('StatArea');")
-            .AppendLine("           loc.SubArea = $('#LocSel_Location" & m_RangeNumber & "' + i).attr('SubArea');")
+            .AppendLine("           loc.LocationName = $('#LocSel_Location" & m_RangeNumber & "_' + i).attr('LocationName');")
+            .AppendLine("           loc.StatArea = $('#LocSel_Location" & m_RangeNumber & "_' + i).attr('StatArea');")
+            .AppendLine("           loc.SubArea = $('#LocSel_Location" & m_RangeNumber & "_' + i).attr('SubArea');")
             .AppendLine("           LocationList[j] = loc;")
             .AppendLine("           j++;")
             .AppendLine("       } else {")
             ' Deletion needs only the name, so the other attributes are not copied.
             .AppendLine("           loc = new Object();")
-            .AppendLine("           loc.LocationName = $('#LocSel_Location" & m_RangeNumber & "' + i).attr('LocationName');")
+            .AppendLine("           loc.LocationName = $('#LocSel_Location" & m_RangeNumber & "_' + i).attr('LocationName');")
             .AppendLine("           UncheckedList[k] = loc;")
             .AppendLine("           k++;")
             .AppendLine("       }")
