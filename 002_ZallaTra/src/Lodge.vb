@@ -92,7 +92,9 @@ Public Class Lodge
     ''' A plain String is compared with LodgeName, so a lodge can be found in a list by its name.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj.GetType Is GetType(Lodge) Then
+        If obj Is Nothing Then
+            Return False
+        ElseIf obj.GetType Is GetType(Lodge) Then
             Return CType(obj, Lodge).LodgeName = m_lodge_name
         ElseIf obj.GetType Is GetType(String) Then
             Return CStr(obj) = m_lodge_name
