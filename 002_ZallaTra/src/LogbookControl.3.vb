@@ -395,7 +395,7 @@ Partial Public Class LogbookControl
                     End If
                 Else
                     row.Cells(1).Style.BackColor = Nothing
-                    row.Cells(1).Style.BackColor = Nothing
+                    row.Cells(1).Style.SelectionBackColor = Nothing
                 End If
                 If IntCoalesce(row.Cells(2).Value) < CohoKCount Then
                     row.Cells(2).Style.BackColor = Color.Pink
@@ -406,7 +406,7 @@ Partial Public Class LogbookControl
                     End If
                 Else
                     row.Cells(2).Style.BackColor = Nothing
-                    row.Cells(2).Style.BackColor = Nothing
+                    row.Cells(2).Style.SelectionBackColor = Nothing
                 End If
 
                 'salmon released
@@ -419,7 +419,7 @@ Partial Public Class LogbookControl
                     End If
                 Else
                     row.Cells(3).Style.BackColor = Nothing
-                    row.Cells(3).Style.BackColor = Nothing
+                    row.Cells(3).Style.SelectionBackColor = Nothing
                 End If
                 If IntCoalesce(row.Cells(4).Value) < CohoRCount Then
                     row.Cells(4).Style.BackColor = Color.Pink
@@ -430,7 +430,7 @@ Partial Public Class LogbookControl
                     End If
                 Else
                     row.Cells(4).Style.BackColor = Nothing
-                    row.Cells(4).Style.BackColor = Nothing
+                    row.Cells(4).Style.SelectionBackColor = Nothing
                 End If
                 ' Column 5 is compared with released biological rows of any code.
                 If IntCoalesce(row.Cells(5).Value) < RCount Then
@@ -442,7 +442,7 @@ Partial Public Class LogbookControl
                     End If
                 Else
                     row.Cells(5).Style.BackColor = Nothing
-                    row.Cells(5).Style.BackColor = Nothing
+                    row.Cells(5).Style.SelectionBackColor = Nothing
                 End If
 
             End If
