@@ -78,7 +78,7 @@ Partial Public Class LogbookControl
                     R.Cells(5).Style.SelectionBackColor = normalBackColor
                 End If
 
-                ' Recreational halibut rows skip this lookup. Any other species that is neither
+                ' Recreational halibut rows skip this lookup. Any other listed species that is neither
                 ' salmon nor in OtherSpeciesCodes gets added to the other catch grid if it is not
                 ' already there, so each sampled species also has a catch row.
                 If Not R.Cells(0).Value.ToString = HALIBUT_REC_STRING Then
@@ -90,7 +90,7 @@ Partial Public Class LogbookControl
                             selectedSpecies = CType(CType(R.Cells(0), DataGridViewComboBoxCell).Items(i), Species)
                         End If
                     Next
-                    If Not SalmonSpecies.Contains(selectedSpecies.SpeciesName) And Not OtherSpeciesCodes.Contains(selectedSpecies.SpeciesName) Then
+                    If Not selectedSpecies Is Nothing AndAlso (Not SalmonSpecies.Contains(selectedSpecies.SpeciesName) And Not OtherSpeciesCodes.Contains(selectedSpecies.SpeciesName)) Then
                         If Not OtherCatchContains(R.Cells(0).Value.ToString) Then
                             SelectOtherSpecies(R.Cells(0).Value.ToString)
                         End If
