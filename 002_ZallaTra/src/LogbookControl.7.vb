@@ -174,16 +174,46 @@ Partial Public Class LogbookControl
 
         ElseIf e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso e.RowIndex <> OtherCatchDataGridView.RowCount - 1 AndAlso OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value IsNot Nothing AndAlso OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString <> "" Then
             'refresh the tag when the species is changed
+            RemoveOtherCatchHalibutRows(e.RowIndex)
             OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = New Species(OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString, "")
 
         ElseIf e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso e.RowIndex <> OtherCatchDataGridView.RowCount - 1 AndAlso (OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing OrElse OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "") Then
             ' Clearing the species on any row but the last deletes that row.
+            RemoveOtherCatchHalibutRows(e.RowIndex)
             OtherCatchDataGridView.Rows.RemoveAt(e.RowIndex)
         ElseIf e.ColumnIndex = 0 AndAlso e.RowIndex > -1 AndAlso (OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing OrElse OtherCatchDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "") Then
             ' The last row is kept as the entry row, so only its other cells are blanked.
             OtherCatchDataGridView.Rows(e.RowIndex).Cells(1).Value = ""
             OtherCatchDataGridView.Rows(e.RowIndex).Cells(2).Value = ""
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Removes the auto-added halibut biological rows that belong to an other-catch row whose
+    ''' halibut species is going away. Rows marked "R" are kept, as in the count branches.
+    ''' </summary>
+    Private Sub RemoveOtherCatchHalibutRows(ByVal rowIndex As Integer)
+        Dim oldTag As Object = OtherCatchDataGridView.Rows(rowIndex).Cells(0).Tag
+        If oldTag Is Nothing OrElse (oldTag.ToString <> HALIBUT_QUOTA_STRING AndAlso oldTag.ToString <> HALIBUT_REC_STRING) Then
+            Return
+        End If
+        Dim oldCount As Integer = 0
+        Dim countValue As Object = OtherCatchDataGridView.Rows(rowIndex).Cells(1).Value
+        If countValue IsNot Nothing AndAlso countValue.ToString <> "" AndAlso IntRegex.IsMatch(countValue.ToString) Then
+            oldCount = CInt(countValue.ToString)
+        End If
+        Dim removedCount As Integer = 0
+        For index As Integer = BiologicalDataDataGridView.RowCount - 1 To 0 Step -1
+            If removedCount >= oldCount Then
+                Exit For
+            End If
+            If BiologicalDataDataGridView.Rows(index).Cells(0).Value IsNot Nothing AndAlso BiologicalDataDataGridView.Rows(index).Cells(0).Value.ToString = oldTag.ToString Then
+                If BiologicalDataDataGridView.Rows(index).Cells(2).Value Is Nothing OrElse BiologicalDataDataGridView.Rows(index).Cells(2).Value.ToString <> "R" Then
+                    BiologicalDataDataGridView.Rows.RemoveAt(index)
+                    removedCount += 1
+                End If
+            End If
+        Next
     End Sub
 
     ''' <summary>
@@ -318,7 +348,11 @@ Partial Public Class LogbookControl
         Dim dgv As DataGridView = DirectCast(sender, DataGridView)
 
         If dgv.CurrentCell IsNot Nothing AndAlso dgv.Focused AndAlso dgv.CurrentCell.ReadOnly Then
-            SendKeys.Send("{TAB}")
+            If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
+                SendKeys.Send("+{TAB}")
+            Else
+                SendKeys.Send("{TAB}")
+            End If
         End If
 
     End Sub
