@@ -145,7 +145,7 @@ Partial Public Class LogbookControl
                 End If
                 If LogbookSummaryInfoSuccessPanel.Visible Then
                     For Each c As Control In Me.Controls
-                        c.Location = New Point(c.Location.X, c.Location.Y + LogbookSummaryInfoSuccessPanel.Height)
+                        c.Location = New Point(c.Location.X, c.Location.Y - LogbookSummaryInfoSuccessPanel.Height)
                     Next
                     LogbookSummaryInfoSuccessPanel.Visible = False
                 End If
@@ -193,7 +193,7 @@ Partial Public Class LogbookControl
                     m_HalibutTripInfo = m_TripVesselLogs(m_LogIndex)
                     If LogbookSummaryInfoSuccessPanel.Visible Then
                         For Each c As Control In Me.Controls
-                            c.Location = New Point(c.Location.X, c.Location.Y + LogbookSummaryInfoSuccessPanel.Height)
+                            c.Location = New Point(c.Location.X, c.Location.Y - LogbookSummaryInfoSuccessPanel.Height)
                         Next
                         LogbookSummaryInfoSuccessPanel.Visible = False
                     End If
@@ -217,7 +217,7 @@ Partial Public Class LogbookControl
                 m_HalibutTripInfo = m_TripVesselLogs(m_LogIndex)
                 If LogbookSummaryInfoSuccessPanel.Visible Then
                     For Each c As Control In Me.Controls
-                        c.Location = New Point(c.Location.X, c.Location.Y + LogbookSummaryInfoSuccessPanel.Height)
+                        c.Location = New Point(c.Location.X, c.Location.Y - LogbookSummaryInfoSuccessPanel.Height)
                     Next
                     LogbookSummaryInfoSuccessPanel.Visible = False
                 End If
