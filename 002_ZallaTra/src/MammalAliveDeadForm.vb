@@ -58,12 +58,12 @@ Public Class MammalAliveDeadForm
         Dim sb As New System.Text.StringBuilder("")
         With sb
             .AppendLine("<HTML>")
-            .AppendLine("<HEAD><TITTLE>Marine Mammals Alive/Dead</TITLE></HEAD>")
+            .AppendLine("<HEAD><TITLE>Marine Mammals Alive/Dead</TITLE></HEAD>")
             .AppendLine("<BODY>")
             .AppendLine("   <DIV id=""content""><link rel=""stylesheet"" href=""" & GetName() & ".css"" type=""text/css"" media=""screen"" />")
             .AppendLine("       <DIV id=""AliveDeadForm"">")
-            .AppendLine("           <DIV ID=""TitleLabel1"">Marine Mammal</DIV>")
-            .AppendLine("           <DIV ID=""TitleLabel2"">Sightings AND incidents</DIV>")
+            .AppendLine("           <DIV ID=""ADF_TitleLabel1"">Marine Mammal</DIV>")
+            .AppendLine("           <DIV ID=""ADF_TitleLabel2"">Sightings AND incidents</DIV>")
 
             .AppendLine("           " & GUIBuilder.GetButtonHTML("ADF_AliveButton", "Alive & Healthy", "onClick=""ADF_AliveDeadClick('Alive')""", True))
             .AppendLine("           " & GUIBuilder.GetButtonHTML("ADF_DeadButton", "Dead / Injured / Sick", "onClick=""ADF_AliveDeadClick('Dead')""", True))
