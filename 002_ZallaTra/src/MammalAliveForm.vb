@@ -259,6 +259,7 @@ Public Class MammalAliveForm
             .AppendLine("   MAF_ClearButtonClick();")
             .AppendLine("   document.getElementById('MAF_AddOrSubtractLabel').innerHTML = 'Add';")
             .AppendLine("   document.getElementById('MAF_AddingScaleLabel').innerHTML = '1';")
+            .AppendLine("   SetButtonText(document.getElementById('MAF_NumberOptionButton'), '1');")
             .AppendLine("   document.getElementById('MAF_KillerWhaleKinds4Combobox').selectedIndex = 0;")
             .AppendLine("   $('#MAF_KillerWhaleKinds4Combobox').selectmenu('refresh');")
             .AppendLine("}")
@@ -372,7 +373,7 @@ Public Class MammalAliveForm
             ' The list is placed 7px above the label's top, matching the CSS for row 4 (141 - 7 =
             ' 134).
             .AppendLine("       SetCBPosition(document.getElementById(SpeciesButton.id.replace('MAF_Species', 'MAF_KillerWhaleKinds').replace('Button', 'Combobox')), parseInt(GetStyle(SpeciesLabel, 'top').replace('px', '')) - 7 + 'px');")
-            .AppendLine("   } else if(SpeciesLabel.value.toLowerCase() == 'killer whale' && GetButtonText(SpeciesButton) == '') {")
+            .AppendLine("   } else if(SpeciesLabel.value.toLowerCase() == 'killer whale' && GetButtonText(SpeciesButton).charCodeAt(0) == 160) {")
             .AppendLine("       document.getElementById(SpeciesButton.id.replace('MAF_Species', 'MAF_KillerWhaleKinds').replace('Button', 'Combobox') + '_DIV').style.visibility = 'hidden';")
             .AppendLine("   }")
             .AppendLine("}")
@@ -571,9 +572,9 @@ Public Class MammalAliveForm
             .AppendLine("       var SubType = '';")
             .AppendLine("       for(var i = 0; i < Rows; i++) {")
             .AppendLine("           if (GetButtonText(document.getElementById('MAF_Species' + (i + 1) + 'Button')).charCodeAt(0) != 160) {")
-            ' A row's text box, when present, gives the species name in place of the label's
-            ' value.
-            .AppendLine("               if(document.getElementById('MAF_OtherTextbox' + (i + 1)) != null && document.getElementById('MAF_OtherTextbox' + (i + 1)) != '') {")
+            ' A row's text box, when present and filled, gives the species name in place of the
+            ' label's value.
+            .AppendLine("               if(document.getElementById('MAF_OtherTextbox' + (i + 1)) != null && document.getElementById('MAF_OtherTextbox' + (i + 1)).value != '') {")
             .AppendLine("                   SpeciesName = document.getElementById('MAF_OtherTextbox' + (i + 1)).value;")
             .AppendLine("               } else {")
             .AppendLine("                   SpeciesName = document.getElementById('MAF_Species' + (i + 1) + 'Label').value;")
