@@ -151,7 +151,7 @@ Public Class MammalComments
       Dim result As New StringBuilder("")
       With result
          .AppendLine("<HTML>")
-         .AppendLine("<HEAD><TITTLE>Marine Mammals Comments</TITLE></HEAD>")
+         .AppendLine("<HEAD><TITLE>Marine Mammals Comments</TITLE></HEAD>")
          .AppendLine("<BODY>")
          ' GetName() gives the stylesheet name, here MammalComments.css.
          .AppendLine("   <DIV id=""content""><link rel=""stylesheet"" href=""" & GetName() & ".css"" type=""text/css"" media=""screen"" />")
@@ -164,16 +164,16 @@ Public Class MammalComments
          .AppendLine("           <DIV ID=""MCom_CertaintyLabel"" CLASS=""CertaintyLabel"">Certainty</DIV>")
          .AppendLine("           " & GUIBuilder.GetComboboxHTML("MCom_CertaintyCombobox1"))
          .AppendLine("           <DIV ID=""MCom_BehaviourIncidentTypeLabel"" CLASS=""BehaviourLabel""></DIV>")
-         .AppendLine("           " & GUIBuilder.GetComboboxHTML("BehaviourIncidentTypeCombobox1"))
+         .AppendLine("           " & GUIBuilder.GetComboboxHTML("MCom_BehaviourIncidentTypeCombobox1"))
          .AppendLine("           <DIV ID=""MCom_CommentsLabel"" CLASS=""CommentsLabel"">Comments</DIV>")
          .AppendLine("           " & GUIBuilder.GetComboboxHTML("MCom_CommentsCombobox", "onChange=""MCom_CommentsValueChanged(this)"""))
          .AppendLine("           " & GUIBuilder.GetTextAreaHTML("MCom_CommentsTextbox"))
          .AppendLine("           " & GUIBuilder.GetButtonHTML("MCom_BackButton", "Back", "onClick=""HistBack(1)""", True))
          .AppendLine("           " & GUIBuilder.GetButtonHTML("MCom_DeleteButton", "Delete", "onClick=""MCom_DeleteButtonClick()"""))
          .AppendLine("           " & GUIBuilder.GetButtonHTML("MCom_DoneButton", "Done", "onClick=MCom_DoneClick(true)", True))
-         .AppendLine("           <DIV ID=""MComPageNumContainer""></DIV>")
-         .AppendLine("           <DIV ID=MComPageNumNextButton onClick=MCom_PageNumButtonClick('left')></div>")
-         .AppendLine("           <DIV ID=MComPageNumBackButton onclick=MCom_PageNumButtonClick('right')></div>")
+         .AppendLine("           <DIV ID=""MCom_PageNumContainer""></DIV>")
+         .AppendLine("           <DIV ID=MCom_PageNumNextButton onClick=MCom_PageNumButtonClick('left')></div>")
+         .AppendLine("           <DIV ID=MCom_PageNumBackButton onclick=MCom_PageNumButtonClick('right')></div>")
          .AppendLine("       </DIV>")
          .AppendLine("   </DIV>")
          .AppendLine("</BODY>")
@@ -284,7 +284,7 @@ Public Class MammalComments
          .AppendLine("   for(var i = 0; i < MammalList.length; i++) {")
          .AppendLine("       MammalIDs += '' + MammalList[i].MammalID + ',';")
          .AppendLine("   }")
-         .AppendLine("   localStorage.MComMammalIDs = MammalIDs.trim(',');")
+         .AppendLine("   localStorage.MComMammalIDs = MammalIDs.replace(/,$/, '');")
          .AppendLine("}")
 
          ' The species label must start with the count followed by a space, because SaveForm and
