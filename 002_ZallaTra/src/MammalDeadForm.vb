@@ -225,14 +225,14 @@ Public Class MammalDeadForm
          .AppendLine("   MDF_PopulateSpecies();")
          .AppendLine("}")
 
-         ' Only the Add label and step label are reset here. The step button text is left as it
-         ' is.
+         ' The Add label, the step label and the step button text are reset here.
          .AppendLine("function MammalDead_CleanUp() {")
          .AppendLine("   localStorage.removeItem('CurrentRow');")
          .AppendLine("   localStorage.removeItem('MammalAdd');")
          .AppendLine("   MDF_ClearButtonClick();")
          .AppendLine("   document.getElementById('MDF_AddOrSubtractLabel').innerHTML = 'Add';")
          .AppendLine("   document.getElementById('MDF_AddingScaleLabel').innerHTML = '1';")
+         .AppendLine("   SetButtonText(document.getElementById('MDF_NumberOptionButton'), '1');")
          .AppendLine("}")
 
          .AppendLine("function MDF_PopulateSpecies() {")
@@ -452,7 +452,7 @@ Public Class MammalDeadForm
          .AppendLine("   SetButtonText(document.getElementById('MDF_Species7Button'), String.fromCharCode(160));")
          .AppendLine("   HideButton(document.getElementById('MDF_Species7Button'));")
          .AppendLine("   document.getElementById('MDF_Species7Label').innerHTML = '';")
-         .AppendLine("   document.getElementById('MDF_OtherSpeciesCombobox_DIV').style.top = '163px';")
+         .AppendLine("   document.getElementById('MDF_OtherSpeciesCombobox_DIV').style.top = '176px';")
          .AppendLine("   var OtherSpecies = [""Harbour porpoise"", ""Dall's porpoise"", ""Pacific white-sided dolphin"", ""Killer whale"", ""Gray whale"", ""Humpback whale"", ""Minke whale"", ""Fin or Blue whale"", ""Sperm whale"", ""Sea otter"", ""Leatherback turtle"", ""Hard shelled sea turtle"", ""Other""];")
          ' Assigning options[i + 1] rewrites slots 1 to 13. This brings back the species that
          ' MDF_OtherChange removed once they were placed.
@@ -477,8 +477,8 @@ Public Class MammalDeadForm
          .AppendLine("       }")
          .AppendLine("   }")
          .AppendLine("   document.getElementById('MDF_AddingPanel').style.top = '260px';")
-         .AppendLine("   document.getElementById('MDF_BackButton_div').style.top = '320px';")
-         .AppendLine("   document.getElementById('MDF_DoneButton_div').style.top = '320px';")
+         .AppendLine("   document.getElementById('MDF_BackButton_div').style.top = '325px';")
+         .AppendLine("   document.getElementById('MDF_DoneButton_div').style.top = '325px';")
          .AppendLine("}")
 
          ' Each record gets the trip's single stored time and position from localStorage, taken
@@ -498,7 +498,7 @@ Public Class MammalDeadForm
          ' advances only for kept rows, so the list has no gaps.
          .AppendLine("       for(var i = 0; i < Rows; i++) {")
          .AppendLine("           if (GetButtonText(document.getElementById('MDF_Species' + (i + 1) + 'Button')).charCodeAt(0) != 160) {")
-         .AppendLine("               if(document.getElementById('MDF_OtherTextbox' + (i + 1)) != null && document.getElementById('MDF_OtherTextbox' + (i + 1)) != '') {")
+         .AppendLine("               if(document.getElementById('MDF_OtherTextbox' + (i + 1)) != null && document.getElementById('MDF_OtherTextbox' + (i + 1)).value != '') {")
          .AppendLine("                   SpeciesName = document.getElementById('MDF_OtherTextbox' + (i + 1)).value;")
          .AppendLine("               } else {")
          .AppendLine("                   SpeciesName = document.getElementById('MDF_Species' + (i + 1) + 'Label').value;")
