@@ -147,8 +147,12 @@ Public Class ManageSpeciesForm
 
         If AssignedDataGridView.SelectedCells.Count > 0 Then
             UnassignedListView.BeginUpdate()
-            For rowIndex As Integer = AssignedDataGridView.SelectedCells.Count - 1 To 0 Step -1
-                row = AssignedDataGridView.Rows(AssignedDataGridView.SelectedCells(rowIndex).RowIndex)
+            Dim selectedRows As List(Of DataGridViewRow) = New List(Of DataGridViewRow)
+            For Each cell As DataGridViewCell In AssignedDataGridView.SelectedCells
+                If Not selectedRows.Contains(cell.OwningRow) Then selectedRows.Add(cell.OwningRow)
+            Next
+            For rowIndex As Integer = selectedRows.Count - 1 To 0 Step -1
+                row = selectedRows(rowIndex)
                 ' The removed row still holds its cells, so its tag can be read after removal.
                 AssignedDataGridView.Rows.Remove(row)
                 weighRecordSelected = row.Cells(0).Tag
