@@ -326,6 +326,14 @@ Partial Public Class MapManager
 
             Dim Sec As Double = tmpSec * 60
             Dim intSec As Integer = Math.Round(Sec)
+            If intSec >= 60 Then
+                intSec = 0
+                intMin += 1
+            End If
+            If intMin >= 60 Then
+                intMin = 0
+                Deg += 1
+            End If
             Return Deg & "° " & intMin & "' " & intSec & """ " & strMajDir
         Catch ex As Exception
             LogManager.LogException(ex.Message)
@@ -350,6 +358,14 @@ Partial Public Class MapManager
 
             Dim Sec As Double = tmpSec * 60
             Dim intSec As Integer = Math.Round(Sec)
+            If intSec >= 60 Then
+                intSec = 0
+                intMin += 1
+            End If
+            If intMin >= 60 Then
+                intMin = 0
+                Deg += 1
+            End If
 
             Return Deg & "° " & intMin & "' " & intSec & """ " & strMinDir
         Catch ex As Exception
