@@ -42,7 +42,7 @@ Public Class MarkedChinook
             .AppendLine("               " & GUIBuilder.GetButtonHTML("MarkChi_BackButton", "Back", "", True, False, False, ""))
             .AppendLine("               " & GUIBuilder.GetButtonHTML("DoneButton", "Done", "onClick=""MarkChi_DoneBtnClick()""", True, False, False, ""))
             .AppendLine("           </div>")
-            .AppendLine("       <DIV>")
+            .AppendLine("       </DIV>")
             .AppendLine("   </BODY>")
             .AppendLine("</HTML>")
 
@@ -185,8 +185,8 @@ Public Class MarkedChinook
             .AppendLine("   text-align: center;")
             .AppendLine("   background-color: " & GUIBuilder.ColorToHexStr(Color.Gainsboro) & ";")
             .AppendLine("   color: black;")
-            .AppendLine("   font-size: 18px;")
             .AppendLine("   " & GUIBuilder.GetCSSFont(12, True, False))
+            .AppendLine("   font-size: 18px;")
             .AppendLine("}")
             .AppendLine("#MarkedChi_ReleasedChinookLbs {")
             .AppendLine("position:absolute;")
@@ -320,6 +320,8 @@ Public Class MarkedChinook
             .AppendLine("   var ChinookRelAlready = false;")
             .AppendLine("    for(var i = 0; i < FishList.length; i++) {")
             .AppendLine("       fish = FishList[i];")
+            .AppendLine("       lbs = 'not<BR />measured';")
+            .AppendLine("       inch = '';")
             .AppendLine("       if(fish.Length != null) {")
             ' Values are rounded to whole inches. For example, Length 31.6 and Girth 18.2 display
             ' as "Length: 32in Girth: 18in".
