@@ -106,10 +106,10 @@ Public Class MessageForm
         End If
 
 
-        ' This runs after ManageMessageBox and overrides its OK layout. It centres OK by its
-        ' actual width, so it also covers the 156 px panel used by UseBiggerOK, then trims the
-        ' height to 45 px below the panel.
-        If m_YesNo <> "YesNo" AndAlso Me.Icon IsNot SystemIcons.Error Then
+        ' When OK stands alone, this runs after ManageMessageBox and overrides its OK layout. It
+        ' centres OK by its actual width, so it also covers the 156 px panel used by UseBiggerOK,
+        ' then trims the height to 45 px below the panel.
+        If m_YesNo <> "YesNo" AndAlso Me.Icon IsNot SystemIcons.Error AndAlso m_Details.Trim = "" Then
             Me.OK_pnl.Location = New Point(CInt((Me.Width / 2) - (OK_pnl.Width / 2)), Me.OK_pnl.Location.Y)
             Me.MaximumSize = New Size(Me.MaximumSize.Width, (Me.OK_pnl.Location.Y + Me.OK_pnl.Height + 45))
             Me.Size = Me.MaximumSize
@@ -264,9 +264,10 @@ Public Class MessageForm
             Message = "Error Message: " & vbNewLine & m_Message & vbNewLine
         End If
 
-        Dim form As New HelpForm(Message)
+        Using form As New HelpForm(Message)
 
-        form.ShowDialog(Me)
+            form.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>
@@ -287,21 +288,23 @@ Public Class MessageForm
 
             Return MyBase.ShowDialog(owner)
         Else
-            Dim newform As New MessageForm(Me.Message, Details)
-            newform.Icon = Me.Icon
-            newform.YesNo = Me.YesNo
-            Return newform.ShowDialog(owner)
+            Using newform As New MessageForm(Me.Message, Details)
+                newform.Icon = Me.Icon
+                newform.YesNo = Me.YesNo
+                Return newform.ShowDialog(owner)
+            End Using
         End If
     End Function
 
     Public Overloads Function ShowDialog() As DialogResult
         If Me.Visible = False Then
-            Return MyBase.ShowDialog()
+            Return Me.ShowDialog(CType(Nothing, IWin32Window))
         Else
-            Dim newform As New MessageForm(Me.Message, Details)
-            newform.Icon = Me.Icon
-            newform.YesNo = Me.YesNo
-            Return newform.ShowDialog()
+            Using newform As New MessageForm(Me.Message, Details)
+                newform.Icon = Me.Icon
+                newform.YesNo = Me.YesNo
+                Return newform.ShowDialog()
+            End Using
         End If
     End Function
 
