@@ -56,7 +56,7 @@ Public Class MobileConfigForm
         Dim bIsSuccess As Boolean = False
 
         If IsValid() Then
-            bIsSuccess = oMobileConfigBroker.InsertRecord(IpAddressTextBox.Text, PortTextBox.Text)
+            bIsSuccess = oMobileConfigBroker.InsertRecord(IpAddressTextBox.Text.Trim(), PortTextBox.Text.Trim())
             If bIsSuccess Then
                 ' Keeps the in-memory copy in step with the store, so Restore Defaults can delete
                 ' the record by its address.
@@ -115,5 +115,9 @@ Public Class MobileConfigForm
             e.Handled = True
         End If
 
+    End Sub
+
+    Private Sub ConfigTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles IpAddressTextBox.TextChanged, PortTextBox.TextChanged
+        SaveToolStripButton.Enabled = True
     End Sub
 End Class
