@@ -29,7 +29,7 @@ Public Class MobileCrestManager
             .AppendLine("       if(!fnError) fnError = this._defaultErrorHandler;")
             ' "callback=?" with dataType jsonp makes jQuery put its own callback name in the URL.
             ' JSONP is always loaded as a GET request.
-            .AppendLine("       $.ajax({type: 'GET', url: this._baseURL + '/' + method + '?callback=?', contentType: ""application/jsonp; charset=utf-8"", dataType: ""jsonp"", UserName: ""demo_user"", Password: ""YOUR_PASSWORD"", success: function(text) {alert(text);}, error: fnError } );")
+            .AppendLine("       $.ajax({type: 'GET', url: this._baseURL + '/' + method + '?callback=?', contentType: ""application/jsonp; charset=utf-8"", dataType: ""jsonp"", UserName: ""demo_user"", Password: ""YOUR_PASSWORD"", success: fnSuccess, error: fnError } );")
             .AppendLine("   }")
 
             .AppendLine("};")
