@@ -91,8 +91,8 @@ Public Class MobileFish
         With ret
             .AppendLine("function(fish) {")
             ' Writes each property as name:value; in turn. Example: {TripID: 3, Released: false}
-            ' becomes 'TripID:3;Released:false;'. Names and values must not contain ':' or ';', or
-            ' Unserialize splits them in the wrong place.
+            ' becomes 'TripID:3;Released:false;'. Names must not contain ':' or ';', and values
+            ' must not contain ';', or Unserialize splits them in the wrong place.
             .AppendLine("   var str = '';")
             .AppendLine("   for(var propertyName in fish) {")
             .AppendLine("       str += propertyName + ':' + fish[propertyName] + ';';")
@@ -116,8 +116,8 @@ Public Class MobileFish
             .AppendLine("   var SplitStr = str.split(';');")
             .AppendLine("   var Split2;")
             .AppendLine("   for(var i = 0; i < SplitStr.length; i++) {")
-            .AppendLine("       Split2 = SplitStr[i].split(':');")
-            .AppendLine("       fish[Split2[0]] = Split2[1];")
+            .AppendLine("       Split2 = SplitStr[i].indexOf(':');")
+            .AppendLine("       fish[SplitStr[i].substring(0, Split2)] = SplitStr[i].substring(Split2 + 1);")
             .AppendLine("   }")
             .AppendLine("   return fish;")
             .AppendLine("}")
@@ -675,7 +675,7 @@ Public Class MobileFish
             ' strings. Example: two kept Chinook without pieces plus one kept Chinook record of 3
             ' pieces give kept_adipose_present 5.
             .AppendLine("               'SELECT species_name, SUM(kept_adipose_present) AS kept_adipose_present, \'\' AS kept_adipose_absent, SUM(released_adipose_present) AS released_adipose_present, \'\' AS released_adipose_absent, \'\' AS released_adipose_unknown FROM (" _
-                        + KeptAdiposePresent + " UNION " + ReleasedAdiposePresent + " UNION " + KeptAdiposeAbsent + " UNION " + ReleasedAdiposeAbsent _
+                        + KeptAdiposePresent + " UNION ALL " + ReleasedAdiposePresent + " UNION ALL " + KeptAdiposeAbsent + " UNION ALL " + ReleasedAdiposeAbsent _
                         + ") tmp LEFT JOIN trip ON tmp.trip_id = trip.trip_id WHERE tmp.trip_id = ? GROUP BY tmp.trip_id, species_name',")
             ' Bound in the order the placeholders appear: the released value for each of the four
             ' subqueries in turn (kept, released, kept, released), then the trip for the outer
