@@ -164,13 +164,15 @@ Public Class MobileGPS : Implements MobileBrokerInterface
             ' Degrees are taken as the text before the decimal point. For example, 49.26 gives Deg
             ' '49' and minutes 15.59..., which truncates to '15'; the remainder times 60 rounds to
             ' 36 seconds, so the result is 49° 15' 36" N.
-            .AppendLine("   var LatStr = '' + Latitude;")
-            .AppendLine("   var Deg = LatStr.substr(0, LatStr.indexOf('.'));")
-            .AppendLine("   var Dec = Latitude - parseInt(Deg);")
+            .AppendLine("   var LatStr = '' + Math.abs(Latitude);")
+            .AppendLine("   var Deg = LatStr.indexOf('.') < 0 ? LatStr : LatStr.substr(0, LatStr.indexOf('.'));")
+            .AppendLine("   var Dec = Math.abs(Latitude) - parseInt(Deg);")
             .AppendLine("   var MinStr = '' + (Dec * 60);")
-            .AppendLine("   var Min = MinStr.substr(0, MinStr.indexOf('.'));")
+            .AppendLine("   var Min = MinStr.indexOf('.') < 0 ? MinStr : MinStr.substr(0, MinStr.indexOf('.'));")
             .AppendLine("   Dec = parseFloat(MinStr) - parseInt(Min);")
             .AppendLine("   var Sec = Math.round(Dec * 60);")
+            .AppendLine("   if(Sec == 60) { Sec = 0; Min = parseInt(Min) + 1; }")
+            .AppendLine("   if(Min == 60) { Min = 0; Deg = parseInt(Deg) + 1; }")
             ' The doubled quote in the VB literal emits one double-quote character, which is the
             ' seconds mark. The output is HTML, so it uses entities.
             .AppendLine("   return Deg + '&deg;&nbsp;' + Min + '\'&nbsp;' + Sec + '""&nbsp;' + Dir;")
@@ -190,12 +192,14 @@ Public Class MobileGPS : Implements MobileBrokerInterface
             ' The absolute value is formatted so the sign does not enter the degree text; the
             ' hemisphere letter carries it instead. For example, -123.51 gives 123° 30' 36" W.
             .AppendLine("   var LongStr = '' + Math.abs(Longitude);")
-            .AppendLine("   var Deg = LongStr.substr(0, LongStr.indexOf('.'));")
+            .AppendLine("   var Deg = LongStr.indexOf('.') < 0 ? LongStr : LongStr.substr(0, LongStr.indexOf('.'));")
             .AppendLine("   var Dec = Math.abs(Longitude) - parseInt(Deg);")
             .AppendLine("   var MinStr = '' + (Dec * 60);")
-            .AppendLine("   var Min = MinStr.substr(0, MinStr.indexOf('.'));")
+            .AppendLine("   var Min = MinStr.indexOf('.') < 0 ? MinStr : MinStr.substr(0, MinStr.indexOf('.'));")
             .AppendLine("   Dec = parseFloat(MinStr) - parseInt(Min);")
             .AppendLine("   var Sec = Math.round(Dec * 60);")
+            .AppendLine("   if(Sec == 60) { Sec = 0; Min = parseInt(Min) + 1; }")
+            .AppendLine("   if(Min == 60) { Min = 0; Deg = parseInt(Deg) + 1; }")
             .AppendLine("   return Deg + '&deg;&nbsp;' + Min + '\'&nbsp;' + Sec + '""&nbsp;' + Dir;")
             .AppendLine("}")
         End With
