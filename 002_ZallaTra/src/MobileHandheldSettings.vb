@@ -84,7 +84,7 @@ Public Class MobileHandheldSettings : Implements MobileBrokerInterface
                                                 "track_condition) " & _
                                             "VALUES (?,?);',")
             .AppendLine("               [TrackDNA, TrackCondition],")
-            .AppendLine("               GoodInsert(),")
+            .AppendLine("               GoodInsert,")
             .AppendLine("               BadInsert")
             .AppendLine("           );")
             .AppendLine("       }")
