@@ -99,11 +99,11 @@ Public Class MobileLodge : Implements MobileBrokerInterface
             .AppendLine("   db.transaction(")
             .AppendLine("       function(transaction) {")
             .AppendLine("           transaction.executeSql(")
-            ' Errors from this update are shown in an alert.
+            ' Errors from this update are shown in an alert, then BadUpdate runs.
             .AppendLine("               'UPDATE lodge SET party_code = ? WHERE lodge_name = ?;', ")
             .AppendLine("               [PartyCode, LodgeName], ")
             .AppendLine("               GoodUpdate, ")
-            .AppendLine("               function(transaction, error){alert(error.message);}")
+            .AppendLine("               function(transaction, error){alert(error.message); BadUpdate();}")
             .AppendLine("           );")
             .AppendLine("       }")
             .AppendLine("   );")
@@ -149,7 +149,7 @@ Public Class MobileLodge : Implements MobileBrokerInterface
             .AppendLine("                       }")
             .AppendLine("                   }")
             .AppendLine("               },")
-            .AppendLine("               function(transaction, error){alert('Get error:' + error.message);}")
+            .AppendLine("               function(transaction, error){alert('Get error:' + error.message); BadUpdate();}")
             .AppendLine("           );")
             .AppendLine("       }")
             .AppendLine("   );")
