@@ -380,8 +380,8 @@ Implements MobileBrokerInterface
             ' An empty list runs no statement, so neither GoodInsert nor BadInsert is ever called.
             .AppendLine("           if(MammalList.length > 0) {")
             ' Runs first within the same transaction. Only the first entry's trip_id and its Time
-            ' value, as passed, select the rows removed.
-            .AppendLine("               transaction.executeSql('DELETE FROM mammal WHERE trip_id = ? AND time = ?;', [MammalList[0].TripID, MammalList[0].Time], null, null);")
+            ' value, converted as on insert, select the rows removed.
+            .AppendLine("               transaction.executeSql('DELETE FROM mammal WHERE trip_id = ? AND time = ?;', [MammalList[0].TripID, ToDBDateTime(MammalList[0].Time)], null, null);")
             .AppendLine("           }")
             .AppendLine("           for(var i = 0; i < MammalList.length; i++){")
             ' Only the last insert gets GoodInsert, so it fires once, after the final statement
