@@ -45,7 +45,7 @@ Public Class MobileSettings
             .AppendLine("               'INSERT INTO setting(use_gps_clock,hours_from_greenwich_mean_time,date_time_stamp, location_name,gps_required) ' + ")
             .AppendLine("               'VALUES(?,?,DATETIME(?),?,?);', ")
             .AppendLine("               [UseGPSClock,HoursFromGreenwichMeanTime,ToDBDateTime(DateTimeStamp), LocationName, GPSRequired],")
-            .AppendLine("               GoodInsert(),")
+            .AppendLine("               GoodInsert,")
             .AppendLine("               BadInsert")
             .AppendLine("           );")
             .AppendLine("       }")
@@ -69,7 +69,7 @@ Public Class MobileSettings
             ' values.
             .AppendLine("               'UPDATE setting SET use_gps_clock = ?,hours_from_greenwich_mean_time = ?, date_time_stamp = ?, location_name = ?, gps_required = ?;',")
             .AppendLine("               [UseGPSClock,HoursFromGreenwichMeanTime,ToDBDateTime(DateTimeStamp),LocationName, GPSRequired],")
-            .AppendLine("               GoodUpdate(),")
+            .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
             .AppendLine("           );")
             .AppendLine("       }")
@@ -90,7 +90,7 @@ Public Class MobileSettings
             ' Applies to every row in setting, since there is no WHERE clause.
             .AppendLine("               'UPDATE setting SET gps_required = ?;',")
             .AppendLine("               [GPSRequired],")
-            .AppendLine("               GoodUpdate(),")
+            .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
             .AppendLine("           );")
             .AppendLine("       }")
@@ -111,7 +111,7 @@ Public Class MobileSettings
             ' Applies to every row in setting, since there is no WHERE clause.
             .AppendLine("               'UPDATE setting SET location_name = ?;',")
             .AppendLine("               [LocationName],")
-            .AppendLine("               GoodUpdate(),")
+            .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
             .AppendLine("           );")
             .AppendLine("       }")
