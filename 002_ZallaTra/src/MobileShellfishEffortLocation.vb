@@ -107,7 +107,7 @@ Public Class MobileShellfishEffortLocation
             ' Parameter order follows the placeholders: the four SET values come first, then
             ' the four key values. This differs from the order of the function's own
             ' arguments.
-            .AppendLine("               [SpeciesName, Kind, Latitude, Longitude,LodgeName, Device, StartTime, Time],")
+            .AppendLine("               [SpeciesName, Kind, Latitude, Longitude,LodgeName, Device, ToDBDateTime(StartTime), ToDBDateTime(Time)],")
             .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
             .AppendLine("           );")
