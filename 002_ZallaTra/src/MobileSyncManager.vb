@@ -210,9 +210,10 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                     ElseIf Values <> "" AndAlso TableName.ToUpper = "LODGE" AndAlso reader.GetName(idx).ToUpper = "UNIQUE_KEY" Then
                         Values &= ", """ & System.Guid.NewGuid.ToString & """"
                     ElseIf Values = "" AndAlso Not reader.GetValue(idx) Is System.DBNull.Value AndAlso reader.GetDataTypeName(idx).ToUpper <> "DATETIME" Then
-                        ' Text values go in double quotes, with ' escaped as \' because the
-                        ' whole statement sits inside a single-quoted JavaScript string.
-                        Values = """" & reader.GetValue(idx).ToString.Replace("'", "\'") & """"
+                        ' Text values go in double quotes (a " inside doubled for SQL), with \
+                        ' and ' escaped as \\ and \' because the whole statement sits inside a
+                        ' single-quoted JavaScript string.
+                        Values = """" & reader.GetValue(idx).ToString.Replace("\", "\\").Replace("""", """""").Replace("'", "\'") & """"
                     ElseIf Values = "" AndAlso Not reader.GetValue(idx) Is System.DBNull.Value Then
                         Dim dt As DateTime = reader.GetValue(idx)
                         ' DATETIME values are written as yyyy-MM-dd HH:mm:ss with two-digit
@@ -227,7 +228,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                     ElseIf Values = "" Then
                         Values = "NULL"
                     ElseIf Not reader.GetValue(idx) Is System.DBNull.Value Then
-                        Values = Values & ", """ & reader.GetValue(idx).ToString.Replace("'", "\'") & """"
+                        Values = Values & ", """ & reader.GetValue(idx).ToString.Replace("\", "\\").Replace("""", """""").Replace("'", "\'") & """"
                     Else
                         Values &= ", NULL"
                     End If
@@ -281,9 +282,9 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("           transaction.executeSql(")
             .AppendLine("               'SELECT SUM(count) AS count FROM (' + ")
             .AppendLine("                   'SELECT COUNT(trip_id) AS count FROM trip ' + ")
-            .AppendLine("                   'UNION ' + ")
+            .AppendLine("                   'UNION ALL ' + ")
             .AppendLine("                   'SELECT COUNT(trip_id) AS count FROM trip_fishery ' + ")
-            .AppendLine("                   'UNION ' + ")
+            .AppendLine("                   'UNION ALL ' + ")
             .AppendLine("                   'SELECT COUNT(fish_id) AS count FROM fish ' +")
             .AppendLine("                   ');', ")
             .AppendLine("               [], ")
@@ -381,7 +382,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("   var PerCom = 0;")
             .AppendLine("   var str;")
             ' SyncData accumulates across all four stages and is created only when empty. It
-            ' is cleared only in SBF_GoodDelete.
+            ' is cleared in SBF_GoodDelete and when SY_Response gets a false result.
             .AppendLine("   if(SyncData == null || SyncData == undefined) {")
             .AppendLine("       SyncData = new Array();")
             .AppendLine("   }")
@@ -517,6 +518,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("       tripBroker.AfterSync(SBF_GoodDelete, SBF_BadDelete);")
             .AppendLine("   } else {")
             .AppendLine("       alert('The data was not successfully imported into ');")
+            .AppendLine("       SyncData = null;")
             .AppendLine("   }")
             .AppendLine("}")
             .AppendLine("function SBF_GoodDelete() {")
@@ -823,7 +825,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
         Dim Script As New Text.StringBuilder("")
         With Script
             .AppendLine("transaction.executeSql('ALTER TABLE lodge ADD COLUMN party_code INTEGER;', [], null, function(transaction, error){alert(error.message); });")
-            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000047\', version_label = \'1.00.0047\', date_updated = ?;', [], null, function(transaction, error){alert(error.message);});")
+            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000047\', version_label = \'1.00.0047\', date_updated = ?;', [ToDBDateTime(new Date())], null, function(transaction, error){alert(error.message);});")
         End With
         Return Script.ToString
     End Function
@@ -853,13 +855,13 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             For idx As Integer = 0 To SpeciesList.Count - 1
                 .AppendLine("transaction.executeSql('INSERT OR IGNORE INTO species(species_name, species_code, species_group)' +")
                 .AppendLine("                       'VALUES(?, ?, ?);', ")
-                .AppendLine("                       ['" & SpeciesList(idx).SpeciesName & "', '" & SpeciesList(idx).SpeciesCode & "', '" & SpeciesList(idx).SpeciesGroup & "'], ")
+                .AppendLine("                       ['" & SpeciesList(idx).SpeciesName.Replace("'", "\'") & "', '" & SpeciesList(idx).SpeciesCode.Replace("'", "\'") & "', '" & SpeciesList(idx).SpeciesGroup.Replace("'", "\'") & "'], ")
                 .AppendLine("                       null, ")
                 .AppendLine("                       function(transaction, error) {alert('Error inserting species: ' + error.message); }")
                 .AppendLine("                       );")
             Next
 
-            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000048\', version_label = \'1.00.0048\', date_updated = ?;', [], null, function(transaction, error){alert(error.message);});")
+            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000048\', version_label = \'1.00.0048\', date_updated = ?;', [ToDBDateTime(new Date())], null, function(transaction, error){alert(error.message);});")
 
         End With
         Return Script.ToString
@@ -868,7 +870,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
     Public Shared Function Version_1_0_0_52(ByVal OutputFiles As Boolean) As String
         Dim Script As New Text.StringBuilder("")
         With Script
-            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000052\', version_label = \'1.00.0052\', date_updated = ?;', [], null, function(transaction, error){alert(error.message);});")
+            .AppendLine("transaction.executeSql('UPDATE version SET version_number = \'1000052\', version_label = \'1.00.0052\', date_updated = ?;', [ToDBDateTime(new Date())], null, function(transaction, error){alert(error.message);});")
         End With
         Return Script.ToString
     End Function
@@ -948,7 +950,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                 .AppendLine("   function(transaction) {")
                 .AppendLine("       transaction.executeSql('INSERT OR IGNORE INTO species(species_name, species_code, species_group)' +")
                 .AppendLine("                              'VALUES(?, ?, ?);', ")
-                .AppendLine("                              ['" & SpeciesList(idx).SpeciesName & "', '" & SpeciesList(idx).SpeciesCode & "', '" & SpeciesList(idx).SpeciesGroup & "'], ")
+                .AppendLine("                              ['" & SpeciesList(idx).SpeciesName.Replace("'", "\'") & "', '" & SpeciesList(idx).SpeciesCode.Replace("'", "\'") & "', '" & SpeciesList(idx).SpeciesGroup.Replace("'", "\'") & "'], ")
                 .AppendLine("                              null, ")
                 .AppendLine("                              function(transaction, error) {alert('Error inserting species: ' + error.message); }")
                 .AppendLine("                              );")
