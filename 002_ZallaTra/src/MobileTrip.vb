@@ -371,7 +371,7 @@ Public Class MobileTrip
             ' have an end_time keep it.
             .AppendLine("               'WHERE trip_id = (SELECT MAX(trip_id) FROM trip) AND end_time IS NULL;', ")
             .AppendLine("               [ToDBDateTime(EndTime),EndLatitude,EndLongitude],")
-            .AppendLine("               GoodInsert(), ")
+            .AppendLine("               GoodInsert, ")
             .AppendLine("               BadInsert")
             .AppendLine("           );")
             .AppendLine("        }")
@@ -413,7 +413,7 @@ Public Class MobileTrip
             ' Setting uploaded back to false makes this trip match the not-sent filter again, so
             ' it reappears in GetNotUploadedCount, GetRecordsToSend and GetExportRecordsXML.
             .AppendLine("               [false, TripID],")
-            .AppendLine("               GoodUpdate(),")
+            .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
             .AppendLine("           );")
             .AppendLine("       }")
@@ -592,8 +592,7 @@ Public Class MobileTrip
             .AppendLine("           transaction.executeSql(")
             .AppendLine("               'DELETE FROM mammal;', ")
             .AppendLine("               [],")
-            .AppendLine("               ResultFunction(), ")
-            .AppendLine("               null, ")
+            .AppendLine("               ResultFunction, ")
             .AppendLine("               errorHandler")
             .AppendLine("           );")
             .AppendLine("       }")
