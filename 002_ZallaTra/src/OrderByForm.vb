@@ -76,7 +76,7 @@ Public Class OrderByForm
         Me.Text = m_Title
 
         'Fill in Column Names
-        For INC As Integer = 0 To m_ReportSettings.OrderByColumns.Count - 1
+        For INC As Integer = 0 To If(m_ReportSettings Is Nothing, -1, m_ReportSettings.OrderByColumns.Count - 1)
             ColumnComboBox.Items.Add(m_ReportSettings.OrderByColumns(INC))
         Next
 
@@ -162,14 +162,14 @@ Skip:
     Private Sub CloneOrderByList()
         ' This runs after every add and remove and on close, so the settings follow what the list
         ' view shows even when the dialog is closed without Apply.
-        m_ReportSettings.OrderByListViewItems = OrderByListView.Items
+        If m_ReportSettings IsNot Nothing Then m_ReportSettings.OrderByListViewItems = OrderByListView.Items
     End Sub
 
     Private Sub RefreshAllToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyToolStripButton.Click
         ' Only Apply returns Yes and marks the order as used. Closing any other way leaves
         ' OrderByUsed as it was.
         Me.DialogResult = Windows.Forms.DialogResult.Yes
-        m_ReportSettings.OrderByUsed = True
+        If m_ReportSettings IsNot Nothing Then m_ReportSettings.OrderByUsed = True
         Me.Close()
     End Sub
 
