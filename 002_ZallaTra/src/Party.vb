@@ -38,6 +38,7 @@ Public Class Party
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         'This is used by the combo boxes on the UIs.
+        If obj Is Nothing Then Return False
         If obj.GetType Is GetType(Party) Then
             Return CType(obj, Party).Code = m_code
         End If
@@ -45,6 +46,6 @@ Public Class Party
         If obj.GetType Is GetType(String) Then
             Return CType(obj, String) = m_code
         End If
-        MyBase.Equals(obj)
+        Return MyBase.Equals(obj)
     End Function
 End Class
