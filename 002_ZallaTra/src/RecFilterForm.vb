@@ -74,7 +74,7 @@ Public Class RecFilterForm
         If ValueTextBox.Text = "" And ValueTextBox.Visible And Not (FilterText = "Hide Fish" Or FilterText = "Hide Mammal") Then
             ValueTextBox.BackColor = Color.Pink
             HasErrors = True
-        ElseIf (FilterText = "Weight" Or FilterText = "Length" Or FilterText = "Girth") And ValueTextBox.Visible And Not IsNumeric(ValueTextBox.Text) Then
+        ElseIf (FilterText = "Weight" Or FilterText = "Weight/Pieces" Or FilterText = "Total Weight" Or FilterText = "Length" Or FilterText = "Girth") And ValueTextBox.Visible And Not IsNumeric(ValueTextBox.Text) Then
             ValueTextBox.BackColor = Color.Pink
             HasErrors = True
         Else
@@ -100,7 +100,7 @@ Public Class RecFilterForm
             Dim ConditionText As String = ""
             ' While the list is empty the condition box is disabled, so the first row gets a blank
             ' condition.
-            If ConditionComboBox.Enabled Then
+            If ConditionComboBox.Enabled AndAlso ConditionComboBox.SelectedItem IsNot Nothing Then
                 ConditionText = ConditionComboBox.SelectedItem.ToString
             Else
                 ConditionText = ""
@@ -525,6 +525,7 @@ Public Class RecFilterForm
             ValueTextBox.Visible = False
             ValueDateTimePicker.Visible = True
             ValueDateTimePicker.Value = Now
+            ValueDateTimePicker.Enabled = True
             OperatorComboBox.Enabled = True
         ElseIf FilterText = "Hide Fish" Or FilterText = "Hide Mammal" Then
             BrowseButton.Enabled = False
