@@ -286,7 +286,7 @@ Public Class RelationalBroker
         Public Overloads Overrides Function Invoke(ByVal args() As Object) As Object
             Dim MinuteDiff As Integer
             Dim HourDiff As Decimal = -9999.9999D
-            If args(1) <> "" AndAlso args(2) <> "" Then
+            If args(1).ToString <> "" AndAlso args(2).ToString <> "" Then
                 Dim dti As Date
                 Dim dto As Date
 
