@@ -257,7 +257,10 @@ Public Class ReportControl
     End Sub
 
     Private Sub ReportOrderByToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReportOrderByToolStripButton.Click
-        ' This reads ReportTitle from m_ReportSettings, so it throws in multi-report mode.
+        ' This reads ReportTitle from m_ReportSettings, so it does nothing in multi-report mode.
+        If m_ReportSettings Is Nothing Then
+            Exit Sub
+        End If
         Dim orderByForm As New OrderByForm(Me.m_ReportSettings.ReportTitle, Me.ParentForm, m_ReportSettings)
         If orderByForm.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
             m_OrderBy = orderByForm.GetOrderBy()
