@@ -12,6 +12,7 @@ Partial Public Class ReportManager
     Public Sub writeFishBoardReport(ByVal ReportName As String, ByVal Filter As String, ByVal SW As StreamWriter)
         'Write the HTML Code for the FishBoardTable
         Dim FS As FileStream = Nothing
+        Dim RDR As SQLiteDataReader = Nothing
         ' Every board gets exactly this many day columns. Trip days in VList past the fifth are
         ' never written, and days that are missing get an empty cell.
         Dim IntDayNum As Integer = 5
@@ -47,7 +48,7 @@ Partial Public Class ReportManager
             ' are left untouched.
             If Filter <> "NOFILTER" Then
                 'Initialize Result Set/Reader
-                Dim RDR As SQLiteDataReader = Nothing
+                RDR = Nothing
                 'Create Broker
                 Dim TRBroker As New TabletReportBroker
                 'Get Client List
@@ -281,6 +282,7 @@ Partial Public Class ReportManager
                                                 ' group.
                                                 LastValue = CType(RDR(2), Decimal)
                                                 SW.WriteLine(TDString)
+                                                SW.WriteLine("</TD>")
                                                 If Counter = 1 Then
                                                     SW.WriteLine("</TR>")
                                                 End If
@@ -461,7 +463,6 @@ Partial Public Class ReportManager
                                 End If
 
                             Next
-                            SW.WriteLine("</TD>")
                             ' The first board row ends with the Lg cell and an empty cell under
                             ' the last two header columns. The second row supplies Sm and Ss.
                             SW.WriteLine("<TD class='borderright borderbottom'>&nbsp;Lg&nbsp;</TD>")
@@ -505,7 +506,8 @@ Partial Public Class ReportManager
             ' Only the message is logged, and the exception is not rethrown. A caller sees no
             ' failure and may get a partial page.
             LogManager.LogException(ex.Message)
-            SW.Close()
+            If RDR IsNot Nothing AndAlso Not RDR.IsClosed Then RDR.Close()
+            If SW IsNot Nothing Then SW.Close()
         Finally
             ' The Finally block always restores the form, and the progress bar's maximum is set
             ' back to 100 for other uses.
