@@ -320,7 +320,7 @@ Partial Public Class ReportManager
                         GoTo WriteTotals
                     End If
 
-                    If PreviousSubAreaName <> "" AndAlso PreviousSubAreaName <> myDR.Item("sub_area").ToString Then
+                    If PreviousTripDate <> Nothing AndAlso PreviousSubAreaName <> myDR.Item("sub_area").ToString Then
                         GoTo WriteTotals
                     End If
 
@@ -476,7 +476,7 @@ FirstModification:
                                     GrandCohoKeptMarked += myKept
                                 End If
                                 If myReleased <> 0 Then
-                                    CohoReleasedMarked += myReleased
+                                    CohoReleasedMarked = CStr(CInt(Val(CohoReleasedMarked)) + CInt(myReleased))
                                     GrandCohoReleasedMarked += myReleased
                                 End If
                             Else
@@ -671,6 +671,7 @@ FirstModification:
                 SW.WriteLine("</HTML>")
             End If
 
+            If Not myDR Is Nothing AndAlso Not myDR.IsClosed Then myDR.Close()
             SW.Flush()
             SW.Close()
 
