@@ -87,8 +87,8 @@ Partial Public Class ReportManager
                     ' without counting them. Any other value draws only that page.
                     If PageCount = PageNumber Or PageNumber = 0 Or PageNumber = -1 Then
                         ' A page break is written only when all pages are drawn and more than
-                        ' Columns * Rows records are still unread by the progress count.
-                        If (Me.m_ParentForm.ProgressBar.Maximum - Me.m_ParentForm.ProgressBar.Value) > (Columns * Rows) And PageNumber = 0 Then
+                        ' (Columns + 1) * Rows records are still unread by the progress count.
+                        If (Me.m_ParentForm.ProgressBar.Maximum - Me.m_ParentForm.ProgressBar.Value) > ((Columns + 1) * Rows) And PageNumber = 0 Then
                             If Not ForExcel Then SW.WriteLine("<P STYLE='page-break-after: ""always""'>")
                         ElseIf Not ForExcel Then
                             SW.WriteLine("<P>")
@@ -144,12 +144,12 @@ Partial Public Class ReportManager
                                 If DataReader.Read Then
                                     Me.m_ParentForm.ProgressBar.Value = Me.m_ParentForm.ProgressBar.Value + 1
 
-                                    ' The fish number restarts at 1 whenever the short date string
-                                    ' changes, so numbers stay consecutive per day only if rows of
-                                    ' the same date arrive together.
-                                    If Date1 <> CDate(DataReader.Item("trip_date")).ToShortDateString Then
+                                    ' The fish number restarts at 1 whenever the day/month/year
+                                    ' text changes, so numbers stay consecutive per day only if rows
+                                    ' of the same date arrive together.
+                                    If Date1 <> CDate(DataReader.Item("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then
                                         Count = 1
-                                        Date1 = CType(DataReader.Item("trip_date"), Date).ToShortDateString
+                                        Date1 = CType(DataReader.Item("trip_date"), Date).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                                     Else
                                         Count = Count + 1
                                     End If
@@ -214,9 +214,9 @@ Partial Public Class ReportManager
                         For I As Integer = 0 To Rows - 1
                             For K As Integer = 0 To Columns
                                 If DataReader.Read Then
-                                    If Date1 <> CDate(DataReader.Item("trip_date")).ToShortDateString Then
+                                    If Date1 <> CDate(DataReader.Item("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then
                                         Count = 1
-                                        Date1 = CType(DataReader.Item("trip_date"), Date).ToShortDateString
+                                        Date1 = CType(DataReader.Item("trip_date"), Date).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                                         Continue For
                                     End If
                                 End If
@@ -292,7 +292,7 @@ Partial Public Class ReportManager
 
         Try
             Dim value As Object = DataReader(0)
-            If value Is System.DBNull.Value Then
+            If DataReader.StepCount >= Me.m_ParentForm.ProgressBar.Maximum Then
                 Return False
             Else
                 Return True
