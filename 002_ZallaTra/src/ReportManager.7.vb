@@ -140,10 +140,10 @@ Partial Public Class ReportManager
 
                 Next
                 'Arrival Column
-                If TypeOf (GuestReader.Item(GuestReader.FieldCount - 1)) Is DateTime Then
+                If TypeOf (GuestReader.Item(GuestReader.FieldCount - 3)) Is DateTime Then
                     'Appends data with a datetime formatted string, used in html tooltip (Alt Text)
-                    SW.Write("<TD class='data_background celldata'>" & CDate(GuestReader.Item(GuestReader.FieldCount - 1)).ToString.Replace(" ", "&nbsp;"))
-                ElseIf GuestReader.Item(GuestReader.FieldCount - 1) Is DBNull.Value Or GuestReader.Item(GuestReader.FieldCount - 3).ToString = "" Then
+                    SW.Write("<TD class='data_background celldata'>" & CDate(GuestReader.Item(GuestReader.FieldCount - 3)).ToString.Replace(" ", "&nbsp;"))
+                ElseIf GuestReader.Item(GuestReader.FieldCount - 3) Is DBNull.Value Or GuestReader.Item(GuestReader.FieldCount - 3).ToString = "" Then
                     SW.Write("<TD class='data_background'>&nbsp;")
                 Else
                     'Appends data with tooltip data if available (find all special chars and replace with non-break spaces to prevent wrapping)
@@ -205,6 +205,7 @@ Partial Public Class ReportManager
             SW.Flush()
             ' Closing the StreamWriter also closes FS, so FS is not closed separately.
             SW.Close()
+            WriteGuestReport = True
             '*****************************************End HTML OUTPUT*****************************************
         Catch ex As Exception
             LogManager.LogException(ex.Message)
@@ -388,6 +389,7 @@ Partial Public Class ReportManager
             SW.WriteLine("</HTML>")
             SW.Flush()
             SW.Close()
+            WriteTripWeightReport = True
             '*****************************************End HTML OUTPUT*****************************************
         Catch ex As Exception
             LogManager.LogException(ex.Message)
