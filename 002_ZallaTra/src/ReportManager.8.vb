@@ -132,7 +132,7 @@ Partial Public Class ReportManager
             Dim weigh_type As String = ""
 
             While FinalDataReader.Read()
-                m_ParentForm.ProgressBar.Increment(True)
+                m_ParentForm.ProgressBar.Increment(1)
 
                 ' These are reset for every row, so each row fills only its own species column and
                 ' leaves the others blank.
@@ -251,7 +251,7 @@ Partial Public Class ReportManager
                         End If
                     Case "Rockfish"
                         If weigh_type = "Inches" Then
-                            Rock = FinalDataReader("weight").ToString() & "&nbsp;"
+                            Rock = FinalDataReader("weight").ToString() & "&nbsp;in"
                             RockTotal += 1
                         ElseIf weigh_type = "Pounds" Then
                             Rock = FinalDataReader("weight").ToString() & "&nbsp;lbs"
@@ -264,7 +264,7 @@ Partial Public Class ReportManager
                         End If
                     Case Else
                         If weigh_type = "Inches" Then
-                            Other = FinalDataReader("weight").ToString() & "&nbsp;"
+                            Other = FinalDataReader("weight").ToString() & "&nbsp;in"
                             OtherTotal += 1
                         ElseIf weigh_type = "Pounds" Then
                             Other = FinalDataReader("weight").ToString() & "&nbsp;lbs"
@@ -365,9 +365,13 @@ Partial Public Class ReportManager
             ' The writer is closed here, so nothing can be appended after the report.
             SW.Flush()
             SW.Close()
+            If FinalDataReader IsNot Nothing AndAlso Not FinalDataReader.IsClosed Then
+                FinalDataReader.Close()
+            End If
+            WriteLodgeGuestReport = True
         Catch ex As Exception
             ' Only the exception message is logged. The exception is not rethrown, so the caller
-            ' sees no error.
+            ' sees only a False result.
             LogManager.LogException(ex.Message)
             If FinalDataReader IsNot Nothing AndAlso Not FinalDataReader.IsClosed Then
                 FinalDataReader.Close()
