@@ -78,12 +78,13 @@ Partial Public Class ReportManager
 
             While SQLDR.Read
 
-                m_ParentForm.ProgressBar.Increment(True)
+                m_ParentForm.ProgressBar.Increment(1)
                 ' Everything is reset per guest so counts and cell text never carry over from the
                 ' previous sheet.
                 DayCount = 0
                 CatchDate = Nothing
                 CurrentDate = Nothing
+                DayString = GetDayStr(DayCount + 1)
 
                 ChinookKept = ""
                 CohoKept = ""
@@ -337,7 +338,7 @@ Partial Public Class ReportManager
                 SW.WriteLine("<TD CLASS='zaldaren_header label_background borderbottom borderright' sType='Number'>" & TotalHalibut & "</TD>")
                 SW.WriteLine("<TD CLASS='zaldaren_header label_background borderbottom borderright' sType='Number'>" & TotalLingcod & "</TD>")
                 SW.WriteLine("<TD CLASS='zaldaren_header label_background borderbottom borderright' sType='Number'>" & TotalRockfish & "</TD>")
-                SW.WriteLine("<TD CLASS='zaldaren_header label_background borderbottom borderright' sType='Number'>" & TotalRockfish & "</TD>")
+                SW.WriteLine("<TD CLASS='zaldaren_header label_background borderbottom borderright'>&nbsp;&nbsp;&nbsp;</TD>")
                 SW.WriteLine("</TR>")
                 SW.WriteLine("</TABLE>")
                 If ForExcel = False Then
@@ -350,6 +351,7 @@ Partial Public Class ReportManager
                 ' Closes each guest's catch reader before the next guest opens a new one.
                 SQLDRCatch.Close()
             End While
+            SQLDR.Close()
             If ForExcel = False Then
                 SW.WriteLine("</BODY>")
                 SW.WriteLine("</HTML>")
@@ -367,6 +369,7 @@ Partial Public Class ReportManager
                 SQLDRCatch.Close()
             End If
             SW.Close()
+            Return False
         Finally
             m_ParentForm.Enabled = True
             m_ParentForm.ProgressBar.Visible = False
