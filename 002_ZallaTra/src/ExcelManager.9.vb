@@ -33,8 +33,19 @@ Partial Public Class ExcelManager
             Dim ExcelWorkSheet As Excel.Worksheet
 
             ExcelApp = New Microsoft.Office.Interop.Excel.ApplicationClass
-            ExcelWorkBook = ExcelApp.Workbooks.Open(Path)
-            ExcelWorkSheet = CType(ExcelWorkBook.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+            ExcelWorkBook = Nothing
+            Try
+                ExcelWorkBook = ExcelApp.Workbooks.Open(Path)
+                ExcelWorkSheet = CType(ExcelWorkBook.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+            Catch
+                If ExcelWorkBook IsNot Nothing Then
+                    ExcelWorkBook.Close(False)
+                    releaseObject(ExcelWorkBook)
+                End If
+                ExcelApp.Quit()
+                releaseObject(ExcelApp)
+                Throw
+            End Try
 
             For rowCount As Integer = 2 To ExcelWorkSheet.Rows.Count - 1
                 Try
