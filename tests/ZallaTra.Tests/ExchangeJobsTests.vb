@@ -227,6 +227,33 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A tablet trip whose guide, comments and catch location hold "&amp;" and "&lt;" is written so
+    ''' the workbook still reads, its entry date with the time part a DateTime cell needs.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportForHeadOfficeWritesTabletTripTextAndEntryTimeAsTheWorkbookReadsThem()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = OpenMainWindow()
+            form.TabletToolStripMenuItem2.PerformClick()
+            Assert.True(New LodgeBroker().InsertRecord("Example Cove Resort", "Ann", "", Guid.NewGuid.ToString, "", "", "RECELOG"))
+            Dim entered As Date = Today.AddHours(7.5)
+            Assert.True(New TabletTripBroker().InsertRecord(entered, "Ann & Bob", False, Today, "AM", "", "Sub Area 12-3", "", "", "Fog < 1 mile", "Example Cove Resort", "lodge", 2, 1, 1, False, Today.AddHours(6), Today.AddHours(11), "Chinook"))
+            Assert.True(New TabletFishBroker().InsertRecord(1, 2, 1, 1, False, entered, -9999, "Chinook", 9D, True, "Unmarked", "Bay & Point", -9999, -9999, "Pounds", "", "", -9999, -9999))
+            form.ExportToolStripButton.PerformClick()
+            form.ExportControl.ExportTabletDataGridView.Rows(0).Selected = True
+            Dim file As String = folder.Path & "report.xls"
+            Press(Sub() form.ExportHOToolStripButton.PerformClick(), {file})
+            Assert.Equal("The report was exported successfully", form.ExportSuccessLabel.Text)
+            form.Close()
+            Dim cells As List(Of String) = XDocument.Load(file).Descendants(XName.Get("Data", "urn:schemas-microsoft-com:office:spreadsheet")).Select(Function(d) d.Value).ToList()
+            Assert.Contains("Ann & Bob", cells)
+            Assert.Contains("Fog < 1 mile", cells)
+            Assert.Contains("Bay & Point", cells)
+            Assert.Contains(entered.ToString("yyyy-MM-dd'T'HH:mm:ss"), cells)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ExportForBravetraFromTheLogbookWritesTheTicksPastTheActivationCheck()
         Using folder As New ProgramFolder
