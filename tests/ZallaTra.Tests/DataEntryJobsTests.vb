@@ -257,6 +257,38 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The catch board's date is picked in the date dialog: a day that the month or year then chosen
+    ''' has not becomes that month's last day, and a February 29 opens the dialog again.
+    ''' </summary>
+    <Fact>
+    Public Sub CatchBoardDateIsPickedWhenTheMonthOrYearChosenIsShorter()
+        Using folder As New ProgramFolder
+            SeedDockside()
+            CatchBy = "By Lodge"
+            Dim dockside As New DocksideMainform
+            dockside.Show()
+            Press(Find(Of DocksideSplashControl)(dockside).CatchBoardButton)
+            Dim board As DocksideReportControl = Find(Of DocksideReportControl)(dockside)
+            WithDialog(Of DateForm)(board.TripDateButton,
+                Sub(d)
+                    d.YearCombobox.SelectedItem = 2024
+                    d.MonthCombobox.SelectedIndex = 0
+                    d.DayCombobox.SelectedItem = 31
+                    d.MonthCombobox.SelectedIndex = 1
+                    d.OKButton.PerformClick()
+                End Sub)
+            Assert.Equal("Feb 29, 2024", board.TripDateButton.Text)
+            WithDialog(Of DateForm)(board.TripDateButton,
+                Sub(d)
+                    d.YearCombobox.SelectedItem = 2023
+                    d.OKButton.PerformClick()
+                End Sub)
+            Assert.Equal("Feb 28, 2023", board.TripDateButton.Text)
+            dockside.Close()
+        End Using
+    End Sub
     ''' <summary>
     ''' A daily trip entered on the catch screen of the Dockside window as a user would: a marked
     ''' Chinook, two unmarked Coho, a Lingcod picked in the new row of the other-catch grid with its
