@@ -171,6 +171,55 @@ Public Class DeviceSynchJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The client picker of the export sorted by first name, descending (two clicks on the header),
+    ''' and Bob picked: Bob is sent, not Ann. Of the areas, only those that a location lies in go.
+    ''' </summary>
+    <Fact>
+    Public Sub TabletExportSendsTheClientPickedInASortedListAndTheAreasOfTheLocations()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "8081"))
+            Dim clients As New ClientBroker
+            Assert.True(clients.InsertRecord(7, "Ann", "Angler", "T7", Today, Today, "", "", Nothing))
+            Assert.True(clients.InsertRecord(8, "Bob", "Caster", "T8", Today, Today, "", "", Nothing))
+            Assert.True(New AreaBroker().InsertRecord(12, "12-1"))
+            Assert.True(New LocationBroker().InsertRecord(12, "12-3", "Bay A"))
+            Dim tablet As New TabletPeer("127.0.0.1", 8000, "")
+            Dim form As HomePageForm = StartMainWindow()
+            Dim headerClick = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim picker As New Timer With {.Interval = 20}
+            AddHandler picker.Tick, Sub()
+                                        For Each open As ClientOpenForm In Application.OpenForms.OfType(Of ClientOpenForm)().Where(Function(f) f.Visible).ToList()
+                                            If open.ClientListView.Items.Count = 0 Then
+                                                open.DialogResult = DialogResult.Cancel
+                                            Else
+                                                headerClick.Invoke(open.ClientListView, {New ColumnClickEventArgs(0)})
+                                                headerClick.Invoke(open.ClientListView, {New ColumnClickEventArgs(0)})
+                                                open.ClientListView.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Bob").Selected = True
+                                                open.SelectToolStripButton.PerformClick()
+                                            End If
+                                        Next
+                                    End Sub
+            Try
+                Dim exchange = ConnectTablet(form, tablet)
+                picker.Start()
+                form.ExportToTabletToolStripButton.PerformClick()
+                picker.Stop()
+                Assert.True(exchange.Wait(10000))
+                Assert.Equal("The data export was successful", form.SynchSuccessLabel.Text)
+                Assert.Contains("<first_name>Bob</first_name>", tablet.Received)
+                Assert.DoesNotContain("<first_name>Ann</first_name>", tablet.Received)
+                Assert.Contains("<sub_area>12-3</sub_area>", tablet.Received)
+                Assert.DoesNotContain("<sub_area>12-1</sub_area>", tablet.Received)
+            Finally
+                picker.Dispose()
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TabletSynchWaitsForADeviceAndRefusesAnImportWithoutALodge()
         Using folder As New ProgramFolder
