@@ -46,7 +46,7 @@ Public Class Programs
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         'This is used by the combo boxes on the UIs.
-        If obj.GetType Is GetType(String) Then
+        If obj IsNot Nothing AndAlso obj.GetType Is GetType(String) Then
             Return m_code = CType(obj, String)
         End If
         Return MyBase.Equals(obj)
