@@ -65,6 +65,7 @@ Public Class SetupTabletWeigh
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         'This is used by the combo boxes on the UIs.
+        If obj Is Nothing Then Return False
         If obj.GetType Is GetType(SetupTabletWeigh) Then
             Return CType(obj, SetupTabletWeigh).SpeciesName = m_species_name
         ElseIf obj.GetType() Is GetType(String) Then
