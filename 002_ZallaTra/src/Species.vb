@@ -143,6 +143,7 @@ Public Class Species
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         'This is used by the combo boxes on the UIs.
+        If obj Is Nothing Then Return False
         If obj.GetType Is GetType(Species) Then
             Return CType(obj, Species).SpeciesName = m_species_name
         ElseIf obj.GetType Is GetType(SpeciesOther) Then
