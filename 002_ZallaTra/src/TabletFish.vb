@@ -220,7 +220,7 @@ Public Class TabletFish
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         ' Two fish are equal when their FishID matches, whatever their other fields hold. Two fish
         ' not yet given an ID both hold 0 and so compare equal.
-        If obj.GetType Is GetType(TabletFish) Then
+        If obj IsNot Nothing AndAlso obj.GetType Is GetType(TabletFish) Then
             Return CType(obj, TabletFish).FishID = m_fish_id
         End If
         ' Any other type falls back to reference equality.
