@@ -86,6 +86,7 @@ Public Class VesselInfo
     ''' is 5.
     ''' </summary>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        If obj Is Nothing Then Return False
         If obj.GetType() Is GetType(VesselInfo) Then
             Dim vessel_info As VesselInfo = obj
             Return vessel_info.VesselID = Me.m_vessel_id
