@@ -610,6 +610,33 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PaperLogbookFilterTakesAValueAgainAfterANullOperatorAndListsLikeOnce()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartMainWindow()
+            form.PaperLogbookToolStripMenuItem.PerformClick()
+            form.ReportsToolStripButton.PerformClick()
+            Dim control As ReportControl = form.HalibutControl.Controls.OfType(Of ReportControl)().Single()
+            Dim typable As Boolean, likes As Integer
+            Answering(Function(dialog)
+                          Dim filter As FilterForm = DirectCast(dialog, FilterForm)
+                          ' Each column picked in turn, the text column last.
+                          For i As Integer = 0 To filter.FilterComboBox.Items.Count - 1
+                              filter.FilterComboBox.SelectedIndex = i
+                          Next
+                          filter.FilterComboBox.SelectedIndex = filter.FilterComboBox.FindStringExact("Vessel/Lodge/Marina Name")
+                          likes = filter.OperatorComboBox.Items.Cast(Of Object).Count(Function(o) o.ToString() = "Like")
+                          filter.OperatorComboBox.SelectedIndex = filter.OperatorComboBox.FindStringExact("Is Null")
+                          filter.OperatorComboBox.SelectedIndex = 0
+                          typable = filter.ValueTextBox.Enabled
+                          Return False
+                      End Function, AddressOf control.ReportFilterToolStripButton.PerformClick)
+            Assert.Equal(1, likes)
+            Assert.True(typable)
+            form.Close()
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("ConvertWeight(10, 'LBS', 'KG', 2)", "4.54")>
     <InlineData("ConvertWeight(2, 'KG', 'LBS', 1)", "4.4")>
