@@ -312,10 +312,29 @@ Public Class ReportJobsTests
             Assert.Equal("The Sportfish Catch report was saved successfully", form.ExportSuccessLabel.Text)
 
             form.BioSampleToolStripButton.PerformClick()
-            Assert.Contains($"Date (DD/MM/YYYY) Fish No. Halibut Size 07/02/{Y} 1 22 lbs 08/02/{Y} 1 40 lbs", Shown())
+            Assert.Contains($"Date (DD/MM/YYYY) Fish No. Halibut Size 02/07/{Y} 1 22 lbs 02/08/{Y} 1 40 lbs", Shown())
             form.YearComboBox.SelectedItem = Y - 1
             form.ApplyFilterSubToolStripButton.PerformClick()
             Assert.DoesNotContain(" lbs", Shown())
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BiosampleSaveWritesAWorkbookOfItsRowsWithTheDatesDayFirst()
+        Using folder As New ProgramFolder
+            AddHandheldTrip("Dev1", New Date(Y, 7, 2, 6, 0, 0), 3, "Halibut|false|22|")
+            AddHandheldTrip("Dev1", New Date(Y, 8, 2, 6, 0, 0), 3, "Halibut|false|40|")
+            Execute("UPDATE lodge SET lodge_name = 'Lodge A & Sons'")
+            Dim form As HomePageForm = StartMainWindow()
+            form.HandheldToolStripMenuItem2.PerformClick()
+            form.HandheldTripReportToolStripButton.PerformClick()
+            form.BioSampleToolStripButton.PerformClick()
+            Press(AddressOf form.SaveToolStripButton.PerformClick, {folder.Path & "bio.xls"})
+            Assert.Equal("The Halibut Biosample report was saved successfully", form.ExportSuccessLabel.Text)
+            Dim ss As Xml.Linq.XNamespace = "urn:schemas-microsoft-com:office:spreadsheet"
+            Dim rows = Xml.Linq.XDocument.Load(folder.Path & "bio.xls").Descendants(ss + "Row").Select(Function(r) r.Attribute(ss + "Index")?.Value & "|" & String.Join("|", r.Elements().Select(Function(c) c.Value.Trim())))
+            Assert.Equal({"|Catch Biosample Report (Lodge A & Sons)", "3|Date|Fish No.|Halibut", "4|(DD/MM/YYYY)||Pounds", $"5|02/07/{Y}|1|22", $"6|02/08/{Y}|1|40"}, rows)
             form.Close()
         End Using
     End Sub
