@@ -173,6 +173,24 @@ Public Class ExchangeJobsTests
     End Sub
 
     <Fact>
+    Public Sub ExportForBravetraCountsFishKeptAsPiecesWithNoPounds()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = OpenMainWindow()
+            form.HandheldToolStripMenuItem2.PerformClick()
+            AddLodgeAndTwoTrips()
+            ' The first trip also kept a whole Lingcod and one Lingcod as a single piece, its pounds left empty.
+            Execute("INSERT INTO fish (trip_id, fish_id, species_name, released, marked, pieces) VALUES (1, 2, 'Lingcod', ?, '', NULL), (1, 3, 'Lingcod', ?, '', 1)", False, False)
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            form.ExportToolStripButton.PerformClick()
+            form.ExportControl.SelectAllHandheldCheckBox.Checked = True
+            Press(Sub() form.ExportBRAVETRAToolStripButton.PerformClick(), {folder.Path & "export.xml"})
+            Dim trip As XElement = XDocument.Load(folder.Path & "export.xml").Root.Elements("header_info").First()
+            Assert.Equal({"Halibut|1", "Lingcod|2"}, trip.Elements("catch_info").Select(Function(c) c.Element("species_name").Value & "|" & c.Element("kept_adipose_present").Value))
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UploadToBravetraSendsTheTripsPastTheActivationCheck()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
