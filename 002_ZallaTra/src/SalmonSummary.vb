@@ -43,7 +43,7 @@ Public Class SalmonSummary
             .AppendLine("TD.borderbottom{")
             .AppendLine("border-bottom: 1px solid white;")
             .AppendLine("}")
-            .AppendLine("TD.borderLeft{")
+            .AppendLine("TD.borderleft{")
             .AppendLine("border-left: 1px solid white;")
             .AppendLine("}")
             .AppendLine("TD.borderright{")
