@@ -175,6 +175,32 @@ Public Class SetupJobsTests
     End Sub
 
     <Fact>
+    Public Sub UnknownGuideKeepsItsNameAndStoresItsPhoneAndComments()
+        Using folder As New ProgramFolder
+            Dialogs.Clear()
+            Assert.True(New GuideBroker().InsertRecord("Unknown", "", ""))
+            Dim form As HomePageForm = Start()
+            Click(form.GuidesToolStripMenuItem)
+            InDialog(Of GuideOpenForm)(form.GuideControl.OpenToolStripButton,
+                                       Sub(d)
+                                           Choose(d.ListView, "Unknown")
+                                           d.OpenButton.PerformClick()
+                                       End Sub)
+            With form.GuideControl
+                .GuideNameTextBox.Text = "unknown"
+                .PhoneTextBox.Text = "2505550000"
+                .CommentsTextBox.Text = "spare boat"
+                .SaveToolStripButton.PerformClick()
+                Assert.True(.SuccessLabel.Visible, .FailureLabel.Text)
+            End With
+            Assert.Equal("Unknown (250) 555-0000 spare boat", New GuideBroker().GetRecords().Select(Function(g) g.GuideName & " " & g.Phone & " " & g.Comments).Single())
+            form.Close()
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LodgeIsSavedShownAndUpdated()
         Using folder As New ProgramFolder
             Dialogs.Clear()
