@@ -908,7 +908,7 @@ Partial Public Class HomePageForm
         ' The sync thread, client and listener are shut down after every outcome. A new tablet
         ' connection is needed before the next import.
         TabletSyncThread.Abort()
-        tcpClient.Close()
+        If tcpClient IsNot Nothing Then tcpClient.Close()
         tcpListener.Stop()
 
     End Sub
