@@ -449,7 +449,7 @@ Partial Class HalibutLogbookControl
                     'gets the species from the species cell selected in bio data (at index i)
                     Dim selectedSpecies As Species = Nothing
                     ' If several combo items have matching text, the last one wins. If none match,
-                    ' selectedSpecies stays Nothing and SpeciesName throws. Combo items must be
+                    ' selectedSpecies stays Nothing and the check below is skipped. Combo items must be
                     ' Species objects.
                     For i As Integer = 0 To CType(dataGridRow.Cells(0), DataGridViewComboBoxCell).Items.Count - 1
                         If CType(dataGridRow.Cells(0), DataGridViewComboBoxCell).Items(i).ToString() = dataGridRow.Cells(0).Value.ToString() Then
@@ -458,7 +458,7 @@ Partial Class HalibutLogbookControl
                     Next
 
                     'if the selected species exists in neither the catch nor the other catch table
-                    If Not SalmonSpecies.Contains(selectedSpecies.SpeciesName) And Not OtherSpecies.Contains(selectedSpecies.SpeciesName) Then
+                    If Not selectedSpecies Is Nothing AndAlso (Not SalmonSpecies.Contains(selectedSpecies.SpeciesName) And Not OtherSpecies.Contains(selectedSpecies.SpeciesName)) Then
                         'if a row with it's species name hasn't been already added to other catch
                         'or already exists in other catch
                         If Not OtherCatchContains(dataGridRow.Cells(0).Value.ToString()) Then
