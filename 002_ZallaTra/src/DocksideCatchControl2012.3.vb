@@ -201,7 +201,11 @@ Partial Public Class DocksideCatchControl2012
         ' The Focused check keeps a Tab from being sent when the current cell changes while the
         ' grid is not in use. Read-only cells are skipped this way.
         If Scrn.CurrentCell IsNot Nothing AndAlso Scrn.Focused AndAlso Scrn.CurrentCell.ReadOnly Then
-            SendKeys.Send("{TAB}")
+            If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
+                SendKeys.Send("+{TAB}")
+            Else
+                SendKeys.Send("{TAB}")
+            End If
         End If
     End Sub
 
