@@ -307,7 +307,7 @@ Public Class SetupTabletWeighBroker
 
             success = True
         Catch ex As Exception
-            speciesTran.Rollback()
+            If speciesTran IsNot Nothing Then speciesTran.Rollback()
             LogManager.LogException(ex.Message)
         Finally
             c.Close()
