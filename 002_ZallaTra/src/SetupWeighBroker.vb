@@ -95,7 +95,7 @@ Public Class SetupWeighBroker
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            speciesTran.Rollback()
+            If speciesTran IsNot Nothing Then speciesTran.Rollback()
         Finally
             c.Close()
         End Try
