@@ -122,7 +122,7 @@ Public Class SpeciesOtherBroker
 
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            speciesTran.Rollback()
+            If speciesTran IsNot Nothing Then speciesTran.Rollback()
         Finally
             connection.Close()
         End Try
