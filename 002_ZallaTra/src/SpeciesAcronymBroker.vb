@@ -115,7 +115,7 @@ Public Class SpeciesAcronymBroker
                 success = True
             Catch ex As Exception
                 LogManager.LogException(ex.Message)
-                speciesTran.Rollback()
+                If speciesTran IsNot Nothing Then speciesTran.Rollback()
             End Try
         Finally
             sqlConnection.Close()
