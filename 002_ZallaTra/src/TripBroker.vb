@@ -480,7 +480,7 @@ Public Class TripBroker
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            TripTran.Rollback()
+            If TripTran IsNot Nothing Then TripTran.Rollback()
         Finally
             Connection.Close()
         End Try
@@ -525,7 +525,7 @@ Public Class TripBroker
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
-            TripCeTran.Rollback()
+            If TripCeTran IsNot Nothing Then TripCeTran.Rollback()
         Finally
             Connection.Close()
         End Try
