@@ -182,7 +182,7 @@ Public Class VersionBroker
             LogManager.LogException(ex.Message)
 
 
-            UpdateTran.Rollback()
+            If UpdateTran IsNot Nothing Then UpdateTran.Rollback()
 
             Throw ex
         Finally
