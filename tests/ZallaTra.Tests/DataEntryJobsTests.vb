@@ -133,6 +133,28 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PaperLogbookHalibutSamplesGoWhenTheirCatchRowChangesSpecies()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim form As HomePageForm = OpenLogbook()
+            Dim log As LogbookControl = Find(Of LogbookControl)(form.HalibutLogbookPanel)
+            ' Two quota halibut bring two locked sample rows; another species in their place takes them away.
+            Dim halibut As DataGridViewRow = log.OtherCatchDataGridView.Rows(log.OtherCatchDataGridView.RowCount - 1)
+            Dim species = CType(halibut.Cells(0), DataGridViewComboBoxCell).Items.Cast(Of Species)()
+            halibut.Cells(0).Value = species.Single(Function(s) s.SpeciesName = "Halibut (Quota)")
+            halibut.Cells(1).Value = "2"
+            Dim samples = Function() log.BiologicalDataDataGridView.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells(0).Value IsNot Nothing AndAlso r.Cells(0).Value.ToString = "Halibut (Quota)")
+            Assert.Equal(2, samples())
+            halibut.Cells(0).Value = species.First(Function(s) Not String.IsNullOrEmpty(s.SpeciesName) AndAlso s.SpeciesName <> "Halibut (Quota)")
+            Assert.Equal(0, samples())
+            RunUntil(Function()
+                         form.Close()
+                         Return True
+                     End Function)
+        End Using
+    End Sub
     Private Shared Function OpenHalibut() As HomePageForm
         Dim form As HomePageForm = StartMainWindow("Quota Halibut")
         Click(form.RecHalibutToolStripButton)
