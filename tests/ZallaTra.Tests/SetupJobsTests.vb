@@ -375,6 +375,31 @@ Public Class SetupJobsTests
     End Sub
 
     <Fact>
+    Public Sub MobileConfigIsRestoredAndSavedAgainInOneVisit()
+        Using folder As New ProgramFolder
+            Dialogs.Clear()
+            Dim form As HomePageForm = Start()
+            Click(form.HandheldToolStripMenuItem2)
+            InDialog(Of MobileConfigForm)(form.MobileConfigToolStripMenuItem,
+                                          Sub(d)
+                                              d.IpAddressTextBox.Text = "127.0.0.1 "
+                                              d.PortTextBox.Text = "2222"
+                                              d.SaveToolStripButton.PerformClick()
+                                              d.DefaultsToolStripButton.PerformClick()
+                                              Assert.Null(New MobileConfigBroker().GetRecord())
+                                              d.IpAddressTextBox.Text = "127.0.0.1"
+                                              d.PortTextBox.Text = "3333"
+                                              Assert.True(d.SaveToolStripButton.Enabled)
+                                              d.SaveToolStripButton.PerformClick()
+                                          End Sub)
+            Assert.Equal("3333", New MobileConfigBroker().GetRecord().Port)
+            form.Close()
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MailUpdateSupportAndUploadSettingsAreSavedAndShownAgain()
         Using folder As New ProgramFolder
             Dialogs.Clear()
@@ -460,6 +485,27 @@ Public Class SetupJobsTests
                                                Assert.Equal("Lingcod", d.UnassignedListView.Items.Cast(Of ListViewItem).Single().Text)
                                                Assert.Equal("Inches", d.AssignedDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Halibut").Cells(1).Value)
                                            End Sub)
+            form.Close()
+            Assert.Empty(Dialogs)
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpeciesWeightSetupUnassignsARowWhoseCellsAreBothSelected()
+        Using folder As New ProgramFolder
+            Dialogs.Clear()
+            Dim form As HomePageForm = Start()
+            InDialog(Of ManageSpeciesForm)(form.SpeciesWeightPieceSetupToolStripMenuItem,
+                                           Sub(d)
+                                               Dim row As DataGridViewRow = d.AssignedDataGridView.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Coho")
+                                               d.AssignedDataGridView.ClearSelection()
+                                               row.Cells(0).Selected = True
+                                               row.Cells(1).Selected = True
+                                               d.UnassignButton.PerformClick()
+                                               Assert.Equal("Coho", d.UnassignedListView.Items.Cast(Of ListViewItem).Single().Text)
+                                           End Sub)
+            Assert.Equal("Coho", New SetupTabletWeighBroker().GetUnassignedRecords().Single().SpeciesName)
             form.Close()
             Assert.Empty(Dialogs)
             Assert.Equal("", folder.LoggedErrors())
