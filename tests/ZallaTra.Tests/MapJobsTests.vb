@@ -24,6 +24,18 @@ Public Class MapJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MapTooltipCarriesSecondsThatRoundToSixtyIntoTheMinuteAndDegree()
+        Using folder As New ProgramFolder
+            AddTrip("2024-05-03 08:00:00", {"fish_id=1&latitude=48.99999&longitude=-123.99999&species_name=Coho&weight=3&time=2024-05-03 09:00:00"}, Nothing)
+            Dim form As HomePageForm = OpenMap(False)
+            Dim layer As InMemoryFeatureLayer = form.WinformsMap1.FindFeatureLayer("PointLayer")
+            Assert.EndsWith(vbCrLf & "49° 0' 0"" N" & vbCrLf & "124° 0' 0"" W" & vbCrLf, layer.InternalFeatures.Single().Id)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(True, 0.8)>
     <InlineData(False, 1.2)>
