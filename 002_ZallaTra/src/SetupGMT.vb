@@ -198,12 +198,12 @@ Public Class SetupGMT : Implements MobileFormInterface
             ' With no stored setting, a new one is inserted with null as the first field. The
             ' hours are read again from the box as text, not as the number parsed during
             ' validation.
-            .AppendLine("       settingBroker.InsertSetting(null, document.getElementById('SG_HoursTextBox').value, date,SG_GoodInsert,SG_BadInsert);")
+            .AppendLine("       settingBroker.InsertSetting(null, document.getElementById('SG_HoursTextBox').value, date, null, null, SG_GoodInsert,SG_BadInsert);")
             .AppendLine("   }")
             .AppendLine("   else{")
             ' Updating carries forward the stored first field unchanged. Only the hours and the
             ' timestamp take new values.
-            .AppendLine("       settingBroker.UpdateSetting(Setting.UseGPSClok,document.getElementById('SG_HoursTextBox').value,date,SG_GoodUpdate,SG_BadUpdate);")
+            .AppendLine("       settingBroker.UpdateSetting(Setting.UseGPSClock,document.getElementById('SG_HoursTextBox').value,date,Setting.LocationName,Setting.GPSRequired,SG_GoodUpdate,SG_BadUpdate);")
             .AppendLine("   }")
             .AppendLine("}")
             .AppendLine("function SG_ClearButtonClick(){")
