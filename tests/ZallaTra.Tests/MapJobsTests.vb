@@ -106,6 +106,27 @@ Public Class MapJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MapFilterTakesAHideRowWithoutAConditionAndADateAfterAHideEntry()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = OpenMap()
+            InFilterDialog(form, Sub(f) AddRow(f, "Weight", ">", "10"))
+            Dim dateUsable As Boolean = False
+            ' Reopened with that row: a date field picked after a Hide entry, then Hide Mammal added with no condition chosen.
+            InFilterDialog(form, Sub(f)
+                                     Pick(f, "Hide Fish")
+                                     Pick(f, "Date")
+                                     dateUsable = f.ValueDateTimePicker.Visible AndAlso f.ValueDateTimePicker.Enabled
+                                     AddRow(f, "Hide Mammal", Nothing, Nothing, Nothing)
+                                     f.RefreshAllToolStripButton.PerformClick()
+                                 End Sub)
+            Assert.True(dateUsable)
+            Assert.Equal("49° 30' 0"" N", Latitudes(form))
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
     ''' <summary>
     ''' Two trips: one with two fish at one position and a mammal at another, one with a fish at a
     ''' third position. Then the main window is started and, when asked, Maps is clicked.
@@ -158,12 +179,16 @@ Public Class MapJobsTests
         driver.Dispose()
     End Sub
 
-    Private Sub AddRow(f As RecFilterForm, field As String, op As String, value As String)
-        f.FilterComboBox.SelectedItem = f.FilterComboBox.Items.Cast(Of VariableStructure).First(Function(v) v.GetText = field)
-        If f.ConditionComboBox.Enabled Then f.ConditionComboBox.SelectedItem = "AND"
+    Private Sub AddRow(f As RecFilterForm, field As String, op As String, value As String, Optional condition As String = "AND")
+        Pick(f, field)
+        If f.ConditionComboBox.Enabled AndAlso condition IsNot Nothing Then f.ConditionComboBox.SelectedItem = condition
         If op IsNot Nothing Then f.OperatorComboBox.SelectedItem = op
         If field = "Date" Then f.ValueDateTimePicker.Value = CDate(value) Else If value IsNot Nothing Then f.ValueTextBox.Text = value
         f.AddToolStripButton.PerformClick()
+    End Sub
+
+    Private Sub Pick(f As RecFilterForm, field As String)
+        f.FilterComboBox.SelectedItem = f.FilterComboBox.Items.Cast(Of VariableStructure).First(Function(v) v.GetText = field)
     End Sub
 
     Private Function Extent(form As HomePageForm) As Double()
