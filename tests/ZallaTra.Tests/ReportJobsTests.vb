@@ -340,6 +340,22 @@ Public Class ReportJobsTests
     End Sub
 
     <Fact>
+    Public Sub SportfishCatchReportGivesTheCatchOfADayWithNoSubAreaItsOwnRow()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            ' Of Gus's catch on 2 July only Ann's Coho was caught at a location of a sub-area.
+            Execute("INSERT INTO location (location_name, stat_area, sub_area) VALUES ('Bay', 12, '12-3')")
+            Execute("UPDATE tablet_fish SET location_name = 'Bay' WHERE species_name = 'Coho' AND weight = 6")
+            form.SportCatchToolStripButton.PerformClick()
+            ' Chinook and Lingcod, caught where no sub-area is known, keep their row ahead of the sub-area's.
+            Dim day2 As String = Day(7, 2).Replace("|", " ")
+            Assert.Contains($"{day2} Gus 2 3 {day2} Gus 2 12 12-3 1 ", Shown())
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SendReportMailsTheSportfishReportToTheTickedRecipients()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
@@ -482,8 +498,22 @@ Public Class ReportJobsTests
             Press(AddressOf form.ReportSaveToolStripButton.PerformClick, {folder.Path & "guest.xls"})
             rows = SheetRows(folder.Path & "guest.xls")
             Dim bob As Integer = Array.IndexOf(rows, "Name|Bob Boater")
-            Assert.Equal({"Day Two|1 pcs||||||3 pcs||Gus", "Day Three|||||||||", "Day Four|||||||||", "Total|1|0|0|0|0|0|3|0|0"}, rows.Skip(bob + 6).Take(4))
+            Assert.Equal({"Day Two|1 pcs||||||3 pcs||Gus", "Day Three|||||||||", "Day Four|||||||||", "Total|1|0|0|0|0|0|3|0|"}, rows.Skip(bob + 6).Take(4))
             Assert.Equal("The Guest Catch report was saved successfully", form.ExportSuccessLabel.Text)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GuestCatchReportStartsTheDaysOfAGuestWhoKeptNoFishAtDayOne()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            ' Dee, listed after Cid, who kept a fish on his second day, only released one.
+            Assert.True(New ClientBroker().InsertRecord(5, "Dee", "Diver", "T5", New Date(Y, 8, 1), New Date(Y, 8, 3), "", "L5", "Trip B"))
+            Assert.True(New TabletFishBroker().InsertRecord(2, 2, 1, 1, False, New Date(Y, 8, 2), 5, "Coho", 4D, False, "", "", -9999, -9999, "Pounds", "", "", -9999, -9999))
+            form.GuestCatchReportToolStripButton.PerformClick()
+            Assert.EndsWith("Dee Diver Licence # L5 ID Tag # T5 Chinook Coho (H) Chum Sockeye Pink Halibut Lingcod Rockfish Guide Name Day One Gus Day Two Day Three Day Four Total 0 0 0 0 0 0 0 0", Shown().TrimEnd())
             form.Close()
             Assert.Equal("", folder.LoggedErrors())
         End Using
