@@ -36,14 +36,16 @@ Partial Public Class ReportManager
             SW = New IO.StreamWriter(fs)
         End If
         DataReader = Nothing
+        TripFilter = ""
+        CatchFilter = ""
         Dim DAL As New ReportBroker
         Try
             If (Filter.Contains("<TRIPFILTER>") And Filter.Contains("</TRIPFILTER>")) Then
                 ' Substring runs from just past the opening tag up to the closing tag. For
                 ' "<TRIPFILTER>x = 1</TRIPFILTER>" that is start 12 and length 17 - 12 = 5, giving
                 ' "x = 1". If the closing tag comes first, the length is negative and the throw is
-                ' logged. TripFilter is not reset here, so without both tags it keeps the value
-                ' from an earlier call on this instance.
+                ' logged. TripFilter is cleared at the start of each call, so without both tags
+                ' no trip filter applies.
                 TripFilter = Filter.Substring(Filter.IndexOf("<TRIPFILTER>") + "<TRIPFILTER>".Length, _
                                               Filter.IndexOf("</TRIPFILTER>") - (Filter.IndexOf("<TRIPFILTER>") + "<TRIPFILTER>".Length))
             End If
@@ -53,8 +55,8 @@ Partial Public Class ReportManager
 
         Try
             If (Filter.Contains("<CATCHFILTER>") And Filter.Contains("</CATCHFILTER>")) Then
-                ' Same extraction as the trip filter. CatchFilter likewise keeps its earlier value
-                ' when the tags are absent.
+                ' Same extraction as the trip filter. CatchFilter is likewise empty when the tags
+                ' are absent.
                 CatchFilter = Filter.Substring(Filter.IndexOf("<CATCHFILTER>") + "<CATCHFILTER>".Length, _
                                                Filter.IndexOf("</CATCHFILTER>") - (Filter.IndexOf("<CATCHFILTER>") + "<CATCHFILTER>".Length))
             End If
@@ -123,6 +125,9 @@ Partial Public Class ReportManager
                     DataReader.Close()
                 End If
             End If
+            If DAL.Connection IsNot Nothing Then
+                DAL.Connection.Close()
+            End If
             SW.Close()
 
         Finally
@@ -151,6 +156,7 @@ Partial Public Class ReportManager
         Dim hasLocation As Boolean = False
         Dim hasGPS As Boolean = False
 
+        Try
         While DataReader.Read()
             ' Both 0 and a negative ordinal count as "no flag", so these columns must never sit at
             ' ordinal 0.
@@ -270,6 +276,15 @@ Partial Public Class ReportManager
             rowCount = rowCount + 1
 
         End While
+        Catch
+            If DataReader2 IsNot Nothing AndAlso Not DataReader2.IsClosed Then
+                DataReader2.Close()
+            End If
+            If DAL2.Connection IsNot Nothing Then
+                DAL2.Connection.Close()
+            End If
+            Throw
+        End Try
         ' The pause keeps the full bar visible briefly before it is hidden. Maximum is put back to
         ' 100 for other uses of the bar.
         System.Threading.Thread.Sleep(200)
