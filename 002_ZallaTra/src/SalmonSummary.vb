@@ -64,7 +64,7 @@ Public Class SalmonSummary
             ' The back button's default top of 243px must match the 243 used in GetJS, where the
             ' script pushes the button down when the table grows. Change both together.
             .AppendLine(GUIBuilder.GetButtonCSS("SS_BackButton", Drawing.Color.LightBlue, Drawing.Color.Black, New Drawing.Point(1, 243), New Size(83, 32), False, 11))
-            .AppendLine("#SS_Status {")
+            .AppendLine("#SS_StatusLabel {")
             .AppendLine("position:relative;")
             .AppendLine("left:0px;")
             .AppendLine("top:50px;")
