@@ -291,14 +291,15 @@ Public Class Sampling
          .AppendLine("   Samp_LoadFish(FishList[0], 0);")
          .AppendLine("}")
          .AppendLine("function Samp_LoadFish(Fish, num) {")
-         ' Zero and null both count as not recorded. Only when both fields are unrecorded are the
-         ' boxes reset to the blank placeholder.
+         ' Zero and null both count as not recorded. When both fields are unrecorded both boxes
+         ' are reset to the blank placeholder; otherwise only a null field shows it, and a 0 is
+         ' shown as the value it is.
          .AppendLine("   if(Fish == undefined || (Fish.ConditionOfFish == 0 || Fish.ConditionOfFish == null) && (Fish.DNASample == 0 || Fish.DNASample == null)) {")
          .AppendLine("       document.getElementById('Samp_ConditionTextbox').innerHTML = '&nbsp;';")
          .AppendLine("       document.getElementById('Samp_DNATextbox').innerHTML = '&nbsp;';")
          .AppendLine("   } else {")
-         .AppendLine("       document.getElementById('Samp_ConditionTextbox').innerHTML = Fish.ConditionOfFish;")
-         .AppendLine("       document.getElementById('Samp_DNATextbox').innerHTML = Fish.DNASample;")
+         .AppendLine("       document.getElementById('Samp_ConditionTextbox').innerHTML = Fish.ConditionOfFish == null ? '&nbsp;' : Fish.ConditionOfFish;")
+         .AppendLine("       document.getElementById('Samp_DNATextbox').innerHTML = Fish.DNASample == null ? '&nbsp;' : Fish.DNASample;")
          .AppendLine("   }")
          .AppendLine("   var KeptRel = 'Kept';")
          .AppendLine("   if(Fish != undefined && Fish.Released) {")
@@ -364,11 +365,11 @@ Public Class Sampling
          .AppendLine("function Samp_DoneButtonClick() {")
          .AppendLine("   var DNA = null;")
          ' A box emptied with Clr sends null rather than a number.
-         .AppendLine("   if(document.getElementById('Samp_DNATextbox').innerHTML != '') {")
+         .AppendLine("   if(document.getElementById('Samp_DNATextbox').innerHTML != '' && document.getElementById('Samp_DNATextbox').innerHTML != '&nbsp;') {")
          .AppendLine("       DNA = parseInt(document.getElementById('Samp_DNATextbox').innerHTML);")
          .AppendLine("   }")
          .AppendLine("   var Cond = null;")
-         .AppendLine("   if(document.getElementById('Samp_ConditionTextbox').innerHTML != '') {")
+         .AppendLine("   if(document.getElementById('Samp_ConditionTextbox').innerHTML != '' && document.getElementById('Samp_ConditionTextbox').innerHTML != '&nbsp;') {")
          .AppendLine("       Cond = parseInt(document.getElementById('Samp_ConditionTextbox').innerHTML);")
          .AppendLine("   }")
          .AppendLine("   var fishBroker = new FishBroker();")
