@@ -79,9 +79,9 @@ Public Class SelectSpecies
             ' The index i in the id is the only link back to SpeciesList[i].
             .AppendLine("       str +=          '<input type=""checkbox"" name=""SpSel_Species' + i + '"" id=""SpSel_Species' + i + '"" class=""custom"" data-mini=""true"" />';")
             .AppendLine("       str +=          '<label for=""SpSel_Species' + i + '"">' + SpeciesList[i].SpeciesName + '</label>';")
-            .AppendLine("       str += '</div>';")
+            .AppendLine("       str += '</fieldset>';")
             .AppendLine("   }")
-            .AppendLine("   str += '</fieldset>';")
+            .AppendLine("   str += '</div>';")
             .AppendLine("   document.getElementById('SpSel_SpeciesGroup').innerHTML = str;")
             ' This has to run after the innerHTML assignment, because the checkbox markup does not
             ' exist until then.
