@@ -695,7 +695,7 @@ Public Class AnglersForm
             .AppendLine("   position: absolute;")
             .AppendLine("   top: 90px;")
             .AppendLine("   left: 0px;")
-            .AppendLine("   width: 240;")
+            .AppendLine("   width: 240px;")
             .AppendLine("   text-align: center;")
             .AppendLine("   height: 25px;")
             .AppendLine("   color: white;")

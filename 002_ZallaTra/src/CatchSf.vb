@@ -208,7 +208,7 @@ Public Class CatchSf
             .AppendLine("left:12px;")
             .AppendLine("top:39px;")
             .AppendLine("width:222px;")
-            .AppendLine("height:20;")
+            .AppendLine("height:20px;")
             .AppendLine("background-color:black;")
             .AppendLine("color:white;}")
             .AppendLine(GUIBuilder.GetButtonCSS("CSFF_BackButton", Color.LightBlue, Color.Black, New Point(1, 291), New Size(83, 36), False, 11, True, False))

@@ -249,7 +249,7 @@ Implements MobileFormInterface
             .AppendLine("   color: white;")
             .AppendLine("   position: absolute;")
             .AppendLine("   top: 28px;")
-            .AppendLine("   width:153;")
+            .AppendLine("   width:153px;")
             .AppendLine("   left: 46px;")
             .AppendLine("   height: 22px;")
             .AppendLine("   font-size: 18px;")
