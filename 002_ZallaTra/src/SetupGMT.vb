@@ -82,25 +82,25 @@ Public Class SetupGMT : Implements MobileFormInterface
             ' is requested, here "SetupGMT.css".
             .AppendLine("       <DIV id=""content""><link rel=""stylesheet"" href=""" & GetName() & ".css"" type=""text/css"" media=""screen""/>")
             .AppendLine("           <div id=""SetupGMTForm"">")
-            .AppendLine("               <div id=""Title"">GMT Offset</div>")
-            .AppendLine("               <div id=""DescriptionLabel"">The GPS reports Greenwich Mean Time (GMT). How many hours from the GMT will you be")
+            .AppendLine("               <div id=""SG_Title"">GMT Offset</div>")
+            .AppendLine("               <div id=""SG_DescriptionLabel"">The GPS reports Greenwich Mean Time (GMT). How many hours from the GMT will you be")
             .AppendLine("                                            be fishing ? As an example, the west coast of Canada is 7 hours. The default is 7.</div>")
-            .AppendLine("               " & GetButtonHTML("NumberOneButton", "1", "OnClick=""SG_NumberButtonClick(1)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberTwoButton", "2", "OnClick=""SG_NumberButtonClick(2)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberThreeButton", "3", "OnClick=""SG_NumberButtonClick(3)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberFourButton", "4", "OnClick=""SG_NumberButtonClick(4)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberFiveButton", "5", "OnClick=""SG_NumberButtonClick(5)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberSixButton", "6", "OnClick=""SG_NumberButtonClick(6)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberSevenButton", "7", "OnClick=""SG_NumberButtonClick(7)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberEightButton", "8", "OnClick=""SG_NumberButtonClick(8)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberNineButton", "9", "OnClick=""SG_NumberButtonClick(9)""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("NumberZeroButton", "0", "OnClick=""SG_NumberButtonClick(0)""", True, False, False, ""))
-            .AppendLine("               <div id=""HoursLabel"">Hours from GMT:</div>")
-            .AppendLine("               <textarea id=""HoursTextBox""></textarea>")
-            .AppendLine("               " & GetButtonHTML("DoneButton", "Done", "OnClick=""SG_DoneButtonClick()""", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("ClearButton", "Clear", "OnClick=""SG_ClearButtonClick()""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberOneButton", "1", "OnClick=""SG_NumberButtonClick(1)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberTwoButton", "2", "OnClick=""SG_NumberButtonClick(2)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberThreeButton", "3", "OnClick=""SG_NumberButtonClick(3)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberFourButton", "4", "OnClick=""SG_NumberButtonClick(4)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberFiveButton", "5", "OnClick=""SG_NumberButtonClick(5)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberSixButton", "6", "OnClick=""SG_NumberButtonClick(6)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberSevenButton", "7", "OnClick=""SG_NumberButtonClick(7)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberEightButton", "8", "OnClick=""SG_NumberButtonClick(8)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberNineButton", "9", "OnClick=""SG_NumberButtonClick(9)""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_NumberZeroButton", "0", "OnClick=""SG_NumberButtonClick(0)""", True, False, False, ""))
+            .AppendLine("               <div id=""SG_HoursLabel"">Hours from GMT:</div>")
+            .AppendLine("               <textarea id=""SG_HoursTextBox""></textarea>")
+            .AppendLine("               " & GetButtonHTML("SG_DoneButton", "Done", "OnClick=""SG_DoneButtonClick()""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_ClearButton", "Clear", "OnClick=""SG_ClearButtonClick()""", True, False, False, ""))
             .AppendLine("               " & GetButtonHTML("SG_BackButton", "Back", "", True, False, False, ""))
-            .AppendLine("               " & GetButtonHTML("DecimalButton", "Decimal", "OnClick=""SG_DecimalButtonClick()""", True, False, False, ""))
+            .AppendLine("               " & GetButtonHTML("SG_DecimalButton", "Decimal", "OnClick=""SG_DecimalButtonClick()""", True, False, False, ""))
             .AppendLine("           </div>")
             .AppendLine("       </DIV>")
             .AppendLine("   </BODY>")
@@ -142,7 +142,7 @@ Public Class SetupGMT : Implements MobileFormInterface
         Dim sb As New System.Text.StringBuilder
 
         With sb
-            ' The script looks up the SG_-prefixed ids, which only GetJQueryMobilePage produces.
+            ' The script looks up the SG_-prefixed ids, which GetHTML and GetJQueryMobilePage produce.
             .AppendLine("function SetupGMT_Load(){")
             ' The box is filled from the stored setting only after the broker returns it through
             ' SG_LoadSetting, so the box may be briefly empty.
