@@ -71,6 +71,6 @@ Public Class SetupTabletWeigh
         ElseIf obj.GetType() Is GetType(String) Then
             Return CType(obj, String) = m_species_name
         End If
-        MyBase.Equals(obj)
+        Return MyBase.Equals(obj)
     End Function
 End Class
