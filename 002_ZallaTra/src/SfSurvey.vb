@@ -222,32 +222,32 @@ Public Class SfSurvey
             ' file the page loads.
             .AppendLine("       <DIV id=""content""><link rel=""stylesheet"" href=""" & GetName() & ".css"" type=""text/css"" media=""screen""/>")
             .AppendLine("           <div id =""SfSurveyForm"">")
-            .AppendLine("               <div id=""TitleLabel"">Trap Effort Count</div>")
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("PrawnButton", "Prawn", "OnClick=""SfS_PrawnButtonClick()""", True, False, False, ""))
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("CrabButton", "Crab", "OnClick=""SfS_CrabButtonClick()""", True, False, False, ""))
+            .AppendLine("               <div id=""SfSurvey_TitleLabel"">Trap Effort Count</div>")
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_PrawnButton", "Prawn", "OnClick=""SfSurvey_PrawnButtonClick()""", True, False, False, ""))
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_CrabButton", "Crab", "OnClick=""SfSurvey_CrabButtonClick()""", True, False, False, ""))
             ' Raw angle brackets here are taken as markup characters; GetJQueryMobilePage writes
             ' them as entities.
-            .AppendLine("               <div id=""PrawnArrowLabel""> < </div>")
-            .AppendLine("               <div id=""CrabArrowLabel""> > </div>")
-            .AppendLine("               <div id=""GPSLabel"">&nbsp;</div>")
-            .AppendLine("               <div id=""ClockLabel"">&nbsp;</div>;")
-            .AppendLine("               <div id=""TallyPanel"">")
-            .AppendLine("                   <div id=""PrawnCrabLabel"">[Prn/Crab]</div>")
-            .AppendLine("                   " & GUIBuilder.GetButtonHTML("PlusMinusButton", "+ / -", "OnClick=""SfS_PlusMinusButtonClick()""", True, False, False, ""))
-            .AppendLine("                   <div id=""UnknownLabel"">Unknown</div>")
-            .AppendLine("                   " & GUIBuilder.GetButtonHTML("AddUnknownButton", "Add 1", "OnClick=""SfS_AddUnknownButtonClick()""", True, False, False, ""))
-            .AppendLine("                   <div id=""UnknownTextBox""></div>")
-            .AppendLine("                   <div id=""RecreationLabel"">Recreation</div>")
-            .AppendLine("                   " & GUIBuilder.GetButtonHTML("AddRecreationButton", "Add 1", "OnClick=""SfS_AddRecreationButtonClick()""", True, False, False, ""))
-            .AppendLine("                   <div id=""RecreationTextBox""></div>")
-            .AppendLine("                   <div id=""FirstNationsLabel"">First Nations</div>")
-            .AppendLine("                   " & GUIBuilder.GetButtonHTML("AddFirstNationButton", "Add 1", "OnClick=""SfS_AddFirstNationButtonClick()""", True, False, False, ""))
-            .AppendLine("                   <div id=""FirstNationTextBox""></div>")
+            .AppendLine("               <div id=""SfSurvey_PrawnArrowLabel""> < </div>")
+            .AppendLine("               <div id=""SfSurvey_CrabArrowLabel""> > </div>")
+            .AppendLine("               <div id=""SfSurvey_GPSLabel"">&nbsp;</div>")
+            .AppendLine("               <div id=""SfSurvey_ClockLabel"">&nbsp;</div>")
+            .AppendLine("               <div id=""SfSurvey_TallyPanel"">")
+            .AppendLine("                   <div id=""SfSurvey_PrawnCrabLabel"">[Prn/Crab]</div>")
+            .AppendLine("                   " & GUIBuilder.GetButtonHTML("SfSurvey_PlusMinusButton", "+ / -", "OnClick=""SfSurvey_PlusMinusButtonClick()""", True, False, False, ""))
+            .AppendLine("                   <div id=""SfSurvey_UnknownLabel"">Unknown</div>")
+            .AppendLine("                   " & GUIBuilder.GetButtonHTML("SfSurvey_AddUnknownButton", "Add 1", "OnClick=""SfSurvey_AddUnknownButtonClick()""", True, False, False, ""))
+            .AppendLine("                   <div id=""SfSurvey_UnknownTextBox""></div>")
+            .AppendLine("                   <div id=""SfSurvey_RecreationLabel"">Recreation</div>")
+            .AppendLine("                   " & GUIBuilder.GetButtonHTML("SfSurvey_AddRecreationButton", "Add 1", "OnClick=""SfSurvey_AddRecreationButtonClick()""", True, False, False, ""))
+            .AppendLine("                   <div id=""SfSurvey_RecreationTextBox""></div>")
+            .AppendLine("                   <div id=""SfSurvey_FirstNationsLabel"">First Nations</div>")
+            .AppendLine("                   " & GUIBuilder.GetButtonHTML("SfSurvey_AddFirstNationButton", "Add 1", "OnClick=""SfSurvey_AddFirstNationButtonClick()""", True, False, False, ""))
+            .AppendLine("                   <div id=""SfSurvey_FirstNationTextBox""></div>")
             .AppendLine("               </div>")
-            .AppendLine("               <div id=""StatusLabel""></div>")
+            .AppendLine("               <div id=""SfSurvey_StatusLabel""></div>")
             .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_BackButton", "Back", "", True, False, False, ""))
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("EndSurveyButton", "End Survey", "OnClick=""SfS_EndSurveyButtonClick()""", True, False, False, ""))
-            .AppendLine("               <div id=""TotalTextBox"">[total]</div>")
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_EndSurveyButton", "End Survey", "OnClick=""SfSurvey_EndSurveyButtonClick()""", True, False, False, ""))
+            .AppendLine("               <div id=""SfSurvey_TotalTextBox"">[total]</div>")
             .AppendLine("           </div>")
             .AppendLine("       </DIV>")
             .AppendLine("   </BODY>")
@@ -276,7 +276,7 @@ Public Class SfSurvey
             .AppendLine("               <div id=""SfSurvey_PrawnArrowLabel""> &lt; </div>")
             .AppendLine("               <div id=""SfSurvey_CrabArrowLabel""> &gt; </div>")
             .AppendLine("               <div id=""SfSurvey_GPSLabel"">&nbsp;</div>")
-            .AppendLine("               <div id=""SfSurvey_ClockLabel"">&nbsp;</div>;")
+            .AppendLine("               <div id=""SfSurvey_ClockLabel"">&nbsp;</div>")
             .AppendLine("               <div id=""SfSurvey_TallyPanel"">")
             .AppendLine("                   <div id=""SfSurvey_PrawnCrabLabel"">[Prn/Crab]</div>")
             .AppendLine("                   " & GUIBuilder.GetButtonHTML("SfSurvey_PlusMinusButton", "+ / -", "OnClick=""SfSurvey_PlusMinusButtonClick()""", True, False, False, ""))
@@ -292,8 +292,8 @@ Public Class SfSurvey
             .AppendLine("               </div>")
             .AppendLine("               <div id=""SfSurvey_StatusLabel""></div>")
             ' Back has no survey handler and only steps back one page in history. The clock timer
-            ' is not cleared on this path.
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_BackButton", "Back", "onClick=""HistBack(1)""", True, False, False, ""))
+            ' is cleared on this path.
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_BackButton", "Back", "onClick=""clearTimeout(SurveyTimer); HistBack(1)""", True, False, False, ""))
             .AppendLine("               " & GUIBuilder.GetButtonHTML("SfSurvey_EndSurveyButton", "End Survey", "OnClick=""SfSurvey_EndSurveyButtonClick()""", True, False, False, ""))
             .AppendLine("               <div id=""SfSurvey_TotalTextBox"">[total]</div>")
 
@@ -321,6 +321,7 @@ Public Class SfSurvey
             ' Entry point. The clock starts at once, independent of the broker callbacks that
             ' follow.
             .AppendLine("function SfSurvey_Load(){")
+            .AppendLine("   clearTimeout(SurveyTimer);")
             .AppendLine("   SfSurvey_UpdateClock();")
             .AppendLine("   PlusOrMinus = 'Plus';")
             ' Counts are reset to 0 on every load. localStorage would otherwise carry them over
@@ -404,15 +405,15 @@ Public Class SfSurvey
             .AppendLine("function SfSurvey_PlusMinusButtonClick(){")
             .AppendLine("   if (PlusOrMinus == 'Plus'){")
             .AppendLine("       PlusOrMinus = 'Minus';")
-            .AppendLine("       SetButtonText(AddUnknownButton,'Delete 1');")
-            .AppendLine("       SetButtonText(AddRecreationButton,'Delete 1');")
-            .AppendLine("       SetButtonText(AddFirstNationButton,'Delete 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddUnknownButton'),'Delete 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddRecreationButton'),'Delete 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddFirstNationButton'),'Delete 1');")
             .AppendLine("   }")
             .AppendLine("   else{")
             .AppendLine("       PlusOrMinus = 'Plus';")
-            .AppendLine("       SetButtonText(AddUnknownButton,'Add 1');")
-            .AppendLine("       SetButtonText(AddRecreationButton,'Add 1');")
-            .AppendLine("       SetButtonText(AddFirstNationButton,'Add 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddUnknownButton'),'Add 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddRecreationButton'),'Add 1');")
+            .AppendLine("       SetButtonText(document.getElementById('SfSurvey_AddFirstNationButton'),'Add 1');")
             .AppendLine("   }")
             .AppendLine("}")
 
@@ -432,7 +433,7 @@ Public Class SfSurvey
             ' The category strings ('Unknown', 'Recreational', 'First Nation') are what the record
             ' stores, and they differ from the on-screen labels. The time recorded is the tap
             ' time, not the survey start.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodgeName, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Unknown', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Unknown', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             ' Deleting only happens when the count is above zero, after a confirm, so the count
             ' never goes below 0.
@@ -454,7 +455,7 @@ Public Class SfSurvey
             .AppendLine("       document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
             .AppendLine("       document.getElementById('SfSurvey_StatusLabel').innerHTML = 'Inserting record...';")
             ' Stores 'Recreational', not the on-screen label 'Recreation'.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodgeName, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Recreational', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Recreational', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             .AppendLine("   else if (parseInt(localStorage.NumRecreation) > 0) {")
             .AppendLine("       var r = confirm('Are you sure?');")
@@ -474,7 +475,7 @@ Public Class SfSurvey
             .AppendLine("       document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
             .AppendLine("       document.getElementById('SfSurvey_StatusLabel').innerHTML = 'Inserting record...';")
             ' Stores 'First Nation', singular, unlike the on-screen label.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodgeName, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'First Nation', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'First Nation', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             .AppendLine("   else if (parseInt(localStorage.NumFN) > 0){")
             .AppendLine("       var r = confirm('Are you sure?');")
