@@ -122,8 +122,8 @@ Public Class SfSurveyEnd
             ' SfSurveyEnd_Load4 reads SurveyEndPercentage back from localStorage, so the
             ' percentage must be stored before the trip callback runs. Web storage keeps values as
             ' text, so 25 reaches the insert as "25".
-            .AppendLine("   tripBroker.GetCurrentTrip(SfSurveyEnd_Load4);")
             .AppendLine("   localStorage.SurveyEndPercentage = Percentage;")
+            .AppendLine("   tripBroker.GetCurrentTrip(SfSurveyEnd_Load4);")
             .AppendLine("}")
             .AppendLine("function SfSurveyEnd_Load4(CurrentTrip){")
             .AppendLine("   var shellfishEffortBroker = new ShellfishEffortBroker();")
