@@ -111,6 +111,7 @@ Public Class SpeciesAcronymForm
                     If graphic.MeasureString(tempSpeciesLabel.Text, tempSpeciesLabel.Font).Width > maxLabelLength Then
                         maxLabelLength = CInt(graphic.MeasureString(tempSpeciesLabel.Text, tempSpeciesLabel.Font).Width)
                     End If
+                    graphic.Dispose()
 
                     tempSpeciesTextBox = New TextBox
                     tempSpeciesTextBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -142,6 +143,7 @@ Public Class SpeciesAcronymForm
                         tempSpeciesLabel = tempSpeciesButton.Controls.Item(0)
                         graphic = tempSpeciesLabel.CreateGraphics()
                         width = CInt(graphic.MeasureString(tempSpeciesLabel.Text, tempSpeciesLabel.Font).Width)
+                        graphic.Dispose()
                         ' Right-aligns the labels so they all end at the same x. With a widest
                         ' label of 71 and this one 40, X becomes 31.
                         tempSpeciesLabel.Location = New Point(maxLabelLength - width, tempSpeciesLabel.Location.Y)
