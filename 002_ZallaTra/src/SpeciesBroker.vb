@@ -527,7 +527,7 @@ Public Class SpeciesBroker
         If Globals.CatchBy = "By Guide" Then
             strWhere = " AND (client.first_name = 'Client' AND client.trip_name IS NULL AND client.group_name IS NULL)"
         Else
-            strWhere = " AND (client.first_name <> 'Client' OR client.trip_name IS NOT NULL OR (client.group_name IS NOT NULL AND client.group_name <> 'STAFF'))"
+            strWhere = " AND client.trip_name = @TripName AND (client.first_name <> 'Client' OR client.trip_name IS NOT NULL OR (client.group_name IS NOT NULL AND client.group_name <> 'STAFF'))"
         End If
         objCommand.Connection = objConnection
         objCommand.CommandText = "SELECT DISTINCT species.* FROM species LEFT JOIN tablet_fish ON species.species_name = tablet_fish.species_name " &
@@ -538,7 +538,7 @@ Public Class SpeciesBroker
                                      "species.species_name <> 'Pink' AND species.species_name <> 'Chinook' AND " &
                                      "species.species_name <> 'Chum' AND species.species_name <> 'Halibut' AND " &
                                      "species.species_name <> 'Lingcod' AND species.species_name <> 'Rockfish') " &
-                                     "AND client.trip_name = @TripName AND kept = @True " & strWhere
+                                     "AND kept = @True " & strWhere
         objCommand.Parameters.Clear()
         objCommand.Parameters.AddWithValue("Year", Year.ToString)
         objCommand.Parameters.AddWithValue("TripName", TripName)
