@@ -78,7 +78,7 @@ Public Class SpeciesSetupForm
     ''' <summary>
     ''' With CheckOnClick, one click both selects and toggles an item.
     ''' </summary>
-    Private Sub OtherSpeciesCheckedList1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OtherSpeciesCheckedList1.SelectedIndexChanged
+    Private Sub OtherSpeciesCheckedList1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles OtherSpeciesCheckedList1.SelectedIndexChanged, OtherSpeciesCheckedList1.ItemCheck
         SaveToolStripButton.Enabled = True
     End Sub
 End Class
