@@ -266,6 +266,7 @@ Public Class Splash
             ' other status shows the Reload button instead.
             .AppendLine("       window.applicationCache.addEventListener('error', function(e){ if(window.applicationCache.status == 1) {Spl_DLComplete(); } else {ShowButton(document.getElementById('ReloadButton'));}} , false);")
             .AppendLine("       window.applicationCache.addEventListener('cached', function() {Spl_DLComplete();}, false);")
+            .AppendLine("       window.applicationCache.addEventListener('noupdate', function() {Splash_Load1();}, false);")
             ' swapCache switches the page to the newly downloaded cache before Spl_DLComplete
             ' reloads.
             .AppendLine("       window.applicationCache.addEventListener('updateready', function() {window.applicationCache.swapCache(); Spl_DLComplete();}, false);")
@@ -376,8 +377,8 @@ Public Class Splash
             .AppendLine("   loadPage('Setup.html');")
             .AppendLine("}")
             .AppendLine("function Spl_ExitButtonClick() {")
-            .AppendLine("   document.getElementById('StatusLabel').innerHTML = 'Loading...';")
             .AppendLine("   Splash_CleanUp();")
+            .AppendLine("   document.getElementById('StatusLabel').innerHTML = 'Loading...';")
             .AppendLine("   loadPage('Exit.html');")
             .AppendLine("}")
             .AppendLine("function Spl_TripSummaryButtonClick() {")
