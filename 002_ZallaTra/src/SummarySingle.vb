@@ -262,7 +262,7 @@ Public Class SummarySingle
             ' Pulls the Back button up one row, but never above the 287px that
             ' SummarySingle_CleanUp restores.
             .AppendLine("   if (parseInt(document.getElementById('SumSin_BackButton_div').style.top.replace('px','')) > 287) {")
-            .AppendLine("       document.getElementById('SumSin_BackButton_div').style.top = (parseInt(document.getElementById('SumSin_BackButton_div').style.top.replace('px','')) - 50) + 'px';")
+            .AppendLine("       document.getElementById('SumSin_BackButton_div').style.top = Math.max(287, parseInt(document.getElementById('SumSin_BackButton_div').style.top.replace('px','')) - 50) + 'px';")
             .AppendLine("   }")
             .AppendLine("   localStorage.removeItem('DeleteButton');")
             .AppendLine("}")
@@ -286,7 +286,7 @@ Public Class SummarySingle
             ' indexes FishList. Consecutive entries with the same time share one button.
             .AppendLine("               TopPosition = j*50;")
             .AppendLine("               j++;")
-            .AppendLine("               document.getElementById('SumSin_ButtonPanel').innerHTML += '" & GUIBuilder.GetButtonHTML("ShellfishSpeciesButton'+i+'", "'+ PadLeft(FishList[i].Time.getHours(),2,0) + ':' + PadLeft(FishList[i].Time.getMinutes(),2,0)+'", "OnClick=""SS_ShellfishSpeciesButtonClick(\''+FishList[i].Time+'\')""", True, False, False, "") & "';")
+            .AppendLine("               document.getElementById('SumSin_ButtonPanel').innerHTML += '" & GUIBuilder.GetButtonHTML("SumSin_ShellfishSpeciesButton'+i+'", "'+ PadLeft(FishList[i].Time.getHours(),2,0) + ':' + PadLeft(FishList[i].Time.getMinutes(),2,0)+'", "OnClick=""SS_ShellfishSpeciesButtonClick(\''+FishList[i].Time+'\')""", True, False, False, "") & "';")
             .AppendLine("               SummaryFishTime = FishList[i].Time;")
             .AppendLine("               document.getElementById('SumSin_ShellfishSpeciesButton' + i).style.position = 'absolute';")
             .AppendLine("               document.getElementById('SumSin_ShellfishSpeciesButton' + i).style.top = TopPosition + 'px';")
@@ -299,7 +299,7 @@ Public Class SummarySingle
             .AppendLine("               document.getElementById('SumSin_ShellfishSpeciesButton' + i).style.webkitBorderRadius = '8px';")
             .AppendLine("           }")
             .AppendLine("       }")
-            .AppendLine("       document.getElementById('SumSin_BackButton').style.top = '' +  (TopPosition + 120) + 'px' ;")
+            .AppendLine("       document.getElementById('SumSin_BackButton_div').style.top = '' +  (TopPosition + 120) + 'px' ;")
             .AppendLine("   }")
             .AppendLine("   else {")
             .AppendLine("       document.getElementById('SumSin_NoneLabel').style.visibility = 'visible';")
