@@ -76,7 +76,7 @@ Public Class HelpForm
 
     Private Sub SendRequestToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendRequestToolStripButton.Click
 
-        Dim chk As New Regex("^([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$")
+        Dim chk As New Regex("^([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,}|[0-9]{1,3})(\]?)$")
         Dim PhoneNoDashRqrd As New Regex("^\(\d\d\d\) \d\d\d\-\d\d\d\d$")
         ' A match here counts as a blank phone: it passes validation and adds no contact number.
         Dim PhoneNoDash As New Regex("^\(\s\s\s\)\s\s\s\s-$")
