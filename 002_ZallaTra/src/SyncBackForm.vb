@@ -394,27 +394,32 @@ Public Class SyncBackForm
          .AppendLine("   }")
          .AppendLine("}")
 
+         .AppendLine("function SBF_EscapeXML(Value) {")
+         .AppendLine("   return String(Value).replace(/&/g, '&amp;').replace(/</g, '&lt;').replace(/>/g, '&gt;');")
+         .AppendLine("}")
+
          ' Entry point and loop step of the export chain. Each trip runs AddHeaderInfo, then
          ' AddCatchInfo, then AddBioInfo, then AddLocationInfo, which calls back here with the
          ' next index. With no Index, this is the first call: it stores Rows in SBFRows and starts
-         ' at 0. The end test is skipped on that call, so row 0 is always written.
+         ' at 0. The end test also runs on that call, so an empty result ends the export at once.
          .AppendLine("function AddHeaderInfo(Rows, Index) {")
          .AppendLine("   if(Index == null || Index == undefined) {")
          .AppendLine("       Index = 0;")
          .AppendLine("       SBFRows = Rows;")
-         ' Reached only from AddLocationInfo once every row is written. This closes the RED2 root
-         ' opened in GetSyncData and hands the whole document to SendDataByEmail.
-         .AppendLine("   } else if (Index >= Rows.length) {")
+         .AppendLine("   }")
+         ' Reached once every row is written, or on the first call when there are no rows. This
+         ' closes the RED2 root opened in GetSyncData and hands the whole document to SendDataByEmail.
+         .AppendLine("   if (Index >= Rows.length) {")
          .AppendLine("       localStorage.XMLString += '</RED2>\n';")
          .AppendLine("       SendDataByEmail(localStorage.XMLString);")
          .AppendLine("       return;")
          .AppendLine("   }")
          .AppendLine("   localStorage.XMLString += '<header_info>\n';")
          .AppendLine("   localStorage.XMLString +=   '<trip_id>' + Rows.item(Index).trip_id + '</trip_id>\n';")
-         .AppendLine("   localStorage.XMLString +=   '<lodge_name>' + Rows.item(Index).lodge_name + '</lodge_name>\n';")
+         .AppendLine("   localStorage.XMLString +=   '<lodge_name>' + SBF_EscapeXML(Rows.item(Index).lodge_name) + '</lodge_name>\n';")
          .AppendLine("   localStorage.XMLString +=   '<guid>' + Rows.item(Index).guid + '</guid>\n';")
          .AppendLine("   localStorage.XMLString +=   '<when_inserted_timestamp>' + Rows.item(Index).when_inserted_timestamp + '</when_inserted_timestamp>\n';")
-         .AppendLine("   localStorage.XMLString +=   '<operators_name>' + Rows.item(Index).operators_name + '</operators_name>\n';")
+         .AppendLine("   localStorage.XMLString +=   '<operators_name>' + SBF_EscapeXML(Rows.item(Index).operators_name) + '</operators_name>\n';")
          .AppendLine("   localStorage.XMLString +=   '<halibut_quota_license_category>' + Rows.item(Index).halibut_quota_license_category + '</halibut_quota_license_category>\n';")
          .AppendLine("   localStorage.XMLString +=   '<halibut_quota_license_number>' + Rows.item(Index).halibut_quota_license_number + '</halibut_quota_license_number>\n';")
          .AppendLine("   localStorage.XMLString +=   '<halibut_quota_license_year>' + Rows.item(Index).halibut_quota_license_year + '</halibut_quota_license_year>\n';")
@@ -430,8 +435,8 @@ Public Class SyncBackForm
          .AppendLine("       guideStr = 'N';")
          .AppendLine("   }")
          .AppendLine("   localStorage.XMLString +=   '<guided>' + guideStr + '</guided>\n';")
-         .AppendLine("   localStorage.XMLString +=   '<sub_area>' + Rows.item(Index).sub_area + '</sub_area>\n';")
-         .AppendLine("   localStorage.XMLString +=   '<fishing_location>' + Rows.item(Index).fishing_location + '</fishing_location>\n';")
+         .AppendLine("   localStorage.XMLString +=   '<sub_area>' + SBF_EscapeXML(Rows.item(Index).sub_area) + '</sub_area>\n';")
+         .AppendLine("   localStorage.XMLString +=   '<fishing_location>' + SBF_EscapeXML(Rows.item(Index).fishing_location) + '</fishing_location>\n';")
          .AppendLine("   localStorage.XMLString +=   '<record_type>' + Rows.item(Index).record_type + '</record_type>\n';")
          .AppendLine("   var fishBroker = new FishBroker();")
          .AppendLine("   fishBroker.GetCatchInfoXML(Rows.item(Index).trip_id_actual, AddCatchInfo);")
