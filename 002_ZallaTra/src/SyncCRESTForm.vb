@@ -16,6 +16,9 @@ Public Class SyncCRESTForm
     Private Sub SyncCRESTForm_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' CancelAsync only sets CancellationPending; it does not stop DoWork.
         SyncBackgroundWorker.CancelAsync()
+        If Not CM Is Nothing Then
+            CM.CancelCrest = True
+        End If
     End Sub
 
     Private Sub SyncCRESTForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -37,7 +40,7 @@ Public Class SyncCRESTForm
         StatusLabel.Location = New Point(SyncCRESTProgressBar.Location.X, SyncCRESTProgressBar.Location.Y)
 
         ' Checks to make sure that everything worked for the sync.
-        If e.Result Is Nothing OrElse CBool(e.Result) Then
+        If e.Error Is Nothing AndAlso (e.Result Is Nothing OrElse CBool(e.Result)) Then
             StatusLabel.Text = "Data has been successfully synced with KREST"
         Else
             StatusLabel.Text = "There was an error syncing with KREST"
