@@ -17,6 +17,7 @@ Public Class SyncMobileControl
     ''' the box checked.
     ''' </summary>
     Private m_OldMammalChecked As Boolean = False
+    Private m_MammalForced As Boolean = False
     Public Sub New(ByVal Mainform As HomePageForm)
         ' This call is required by the designer.
         InitializeComponent()
@@ -353,7 +354,7 @@ Public Class SyncMobileControl
             m_Mainform.ProgressBar.Maximum = m_NumberOfForms
             m_Mainform.ProgressBar.Step = 1
         ElseIf (e.ProgressPercentage < 100) Then
-            m_Mainform.ProgressBar.Increment(True)
+            m_Mainform.ProgressBar.Increment(1)
         End If
 
         ' Hides the bar once it reaches the total. A report of 100 or more changes nothing else.
@@ -371,12 +372,16 @@ Public Class SyncMobileControl
         ' Mammal mode or a mammal device always records mammals. The user's value is saved first,
         ' and the hidden box's spot is handed to the link label.
         If Globals.IsMammalMode() OrElse Globals.SelectedDevice = "Mammal" Then
-            m_OldMammalChecked = RecordMammalsCheckbox.Checked
+            If Not m_MammalForced Then
+                m_OldMammalChecked = RecordMammalsCheckbox.Checked
+                m_MammalForced = True
+            End If
             RecordMammalsCheckbox.Checked = True
             RecordMammalsCheckbox.Visible = False
             AppLinkLabel.Location = RecordMammalsCheckbox.Location
         Else
             RecordMammalsCheckbox.Checked = m_OldMammalChecked
+            m_MammalForced = False
             RecordMammalsCheckbox.Visible = True
             ' The label goes 25 px right of the checkbox. With the designer values that is 7 + 178
             ' + 25 = 210, the label's design-time X.
