@@ -262,7 +262,7 @@ Public Class OnWaterServer
             Throw New FileNotFoundException("Image not found", FileName)
         End If
 
-        f = New FileStream(ImagePath, FileMode.Open)
+        f = New FileStream(ImagePath, FileMode.Open, FileAccess.Read)
         ReDim RetVal(CInt(f.Length) - 1)
         f.Read(RetVal, 0, f.Length)
         f.Close()

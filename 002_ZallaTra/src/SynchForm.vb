@@ -419,7 +419,7 @@ Public Class SynchForm
             .AppendLine("   var green = parseInt(digits[3]);")
             .AppendLine("   var blue = parseInt(digits[4]);")
             .AppendLine("   var rgb = blue | (green << 8) | (red << 16);")
-            .AppendLine("   return (digits[1] + '#' + rgb.toString(16)).toUpperCase();")
+            .AppendLine("   return (digits[1] + '#' + PadLeft(rgb.toString(16), 6, '0')).toUpperCase();")
             .AppendLine("}")
             ' Replaces the built-in trim on every string. The argument is the character to
             ' strip and goes into a regular expression, so regex characters must be escaped.
@@ -908,7 +908,7 @@ Public Class SynchForm
             .AppendLine("}")
             .AppendLine("ul li:first-child a{")
             .AppendLine("   -webkit-border-top-left-radius: 8px;")
-            .AppendLine("   -webkit-border-bottom-right-radius: 8px;")
+            .AppendLine("   -webkit-border-top-right-radius: 8px;")
             .AppendLine("}")
             .AppendLine("ul li:last-child a {")
             .AppendLine("   -webkit-border-bottom-left-radius: 8px;")
@@ -997,7 +997,7 @@ Public Class SynchForm
     ''' Closing the reader also closes the stream.
     ''' </summary>
     Private Shared Function ReadFile(Path As String) As String
-        Dim fs As New FileStream(Path, FileMode.Open)
+        Dim fs As New FileStream(Path, FileMode.Open, FileAccess.Read)
         Dim contents As String
         Dim reader As New StreamReader(fs)
         contents = reader.ReadToEnd()
