@@ -271,6 +271,7 @@ Public Class TabletBioDataForm
                 bioDataSaved = tabletBioDataBroker.UpdateRecord(Me.TabletTrip.TripID, DirectCast(SpeciesNameComboBox.SelectedItem, Species).SpeciesName, forkLength, ForkLengthUnitComboBox.SelectedItem.ToString, weight, WeightUnitCombobox.SelectedItem.ToString, SexComboBox.SelectedItem.ToString, HeadTagNumber, .QuotaCatch, AdiposeFinCombobox.SelectedItem.ToString, DNANumber, ScaleBookNumber, ScaleNumber, FleshColorTextBox.Text.Trim, OtolithTextBox.Text.Trim, .BioDataID)
 
                 'update self
+                If bioDataSaved Then
                 With Me.TabletBioData
                     .TripID = Me.TabletTrip.TripID
                     .SpeciesName = CType(SpeciesNameComboBox.SelectedItem, Species).SpeciesName
@@ -287,6 +288,7 @@ Public Class TabletBioDataForm
                     .FleshColor = FleshColorTextBox.Text.Trim
                     .Otolith = OtolithTextBox.Text.Trim
                 End With
+                End If
 
             End With
 
