@@ -280,12 +280,12 @@ Public Class TabletCatchForm
                 If WeightTypeComboBox.SelectedItem IsNot Nothing AndAlso WeightTypeComboBox.SelectedItem = "Pieces" AndAlso KeptComboBox.SelectedItem = "False" Then
                     ' CInt rounds half to even, so a quantity of 2.5 pieces is stored as 2.
                     Result = TabletReleaseBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, _
-                                                              TabletTrip.TotalBoats, TabletTrip.NoCatch, .DateEntered, TabletFish.ClientID, _
+                                                              TabletTrip.TotalBoats, TabletTrip.NoCatch, .DateEntered, ClientID, _
                                                               CType(SpeciesNameComboBox.SelectedItem, Species).SpeciesName, _
                                                               CInt(WeightTextBox.Text.Trim), LocationComboBox.Text, GuideName, RoomNumStr, DockHandID, .FishID, .Marked)
                     ' Read by the Save click handler to close the form once the catch has become a
                     ' release record.
-                    MoveToTabletRelease = True
+                    MoveToTabletRelease = Result
                 Else
                     Result = TabletFishBroker.UpdateRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, _
                                                       TabletTrip.TotalBoats, TabletTrip.NoCatch, ClientID, _
