@@ -1270,7 +1270,7 @@ Public Class TabletFishBroker
         Dim connection As SQLiteConnection = GetConnection()
         Dim SelectCommand As New SQLiteCommand
         SelectCommand.Connection = connection
-        SelectCommand.CommandText = "SELECT COUNT(*) FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND guide_name = @GuideName AND uploaded = @False AND client_id = @ClientID"
+        SelectCommand.CommandText = "SELECT COUNT(*) FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND tablet_fish.guide_name = @GuideName AND uploaded = @False AND client_id = @ClientID"
         SelectCommand.Parameters.Clear()
         ' The time of day is dropped before binding, so only the calendar date of TripDate is
         ' compared.
@@ -1296,7 +1296,7 @@ Public Class TabletFishBroker
         Dim connection As SQLiteConnection = GetConnection()
         Dim SelectCommand As New SQLiteCommand
         SelectCommand.Connection = connection
-        SelectCommand.CommandText = "SELECT COUNT(*) FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND guide_name = @GuideName AND uploaded = @False"
+        SelectCommand.CommandText = "SELECT COUNT(*) FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND tablet_fish.guide_name = @GuideName AND uploaded = @False"
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripDate", TripDate.Date)
         SelectCommand.Parameters.AddWithValue("Period", Period)

@@ -687,7 +687,7 @@ Public Class TabletReleaseBroker
 
         Dim ActionCommand As SQLiteCommand = New SQLiteCommand
         ActionCommand.Connection = ActionConnection
-        ActionCommand.CommandText = "SELECT COUNT(*) FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND guide_name = @GuideName AND client_id = @ClientID AND uploaded = @False"
+        ActionCommand.CommandText = "SELECT COUNT(*) FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND tablet_release.guide_name = @GuideName AND client_id = @ClientID AND uploaded = @False"
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripDate", TripDate.Date)
         ActionCommand.Parameters.AddWithValue("Period", Period)
@@ -714,7 +714,7 @@ Public Class TabletReleaseBroker
 
         Dim ActionCommand As SQLiteCommand = New SQLiteCommand
         ActionCommand.Connection = ActionConnection
-        ActionCommand.CommandText = "SELECT COUNT(*) FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND guide_name = @GuideName AND uploaded = @False"
+        ActionCommand.CommandText = "SELECT COUNT(*) FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id WHERE trip_date = @TripDate AND period = @Period AND tablet_release.guide_name = @GuideName AND uploaded = @False"
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripDate", TripDate.Date)
         ActionCommand.Parameters.AddWithValue("Period", Period)
