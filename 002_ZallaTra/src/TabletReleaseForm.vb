@@ -265,10 +265,10 @@ Public Class TabletReleaseForm
             ' through the fish broker instead of the release broker. MoveToTabletFish then tells
             ' the Save click to close the dialog.
             If WeightTypeComBoBox.SelectedItem IsNot Nothing AndAlso WeightTypeComBoBox.SelectedItem <> "Pieces" Then
-                UpdateSuccess = TabletRelBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, .ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", .LocationName, -9999, -9999, WeightTypeComBoBox.SelectedItem, .GuideName, RoomNum, DockID, .ReleaseID)
-                MoveToTabletFish = True
+                UpdateSuccess = TabletRelBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", LocationComboBox.Text, -9999, -9999, WeightTypeComBoBox.SelectedItem, GuideName, RoomNum, DockID, .ReleaseID)
+                MoveToTabletFish = UpdateSuccess
             Else
-                UpdateSuccess = TabletReleaseBroker.UpdateRecord(TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, .ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text.Trim, LocationComboBox.Text, .TripID, GuideName, RoomNum, DockID, "", .ReleaseID)
+                UpdateSuccess = TabletReleaseBroker.UpdateRecord(TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text.Trim, LocationComboBox.Text, .TripID, GuideName, RoomNum, DockID, "", .ReleaseID)
             End If
         End With
 
