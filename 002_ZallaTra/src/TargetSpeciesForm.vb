@@ -29,7 +29,7 @@ Public Class TargetSpeciesForm
             .AppendLine("   text-align: center;")
             .AppendLine("   color: #FFFFFF;")
             .AppendLine("   " + GetCSSFont(12, True, False))
-            .AppendLine("};")
+            .AppendLine("}")
             .AppendLine("#TSF_SpeciesButtonsPanel {")
             .AppendLine("   position: absolute;")
             .AppendLine("   left: 0px;")
@@ -65,9 +65,9 @@ Public Class TargetSpeciesForm
             ' CSS file it links to.
             .AppendLine("<link rel=""stylesheet"" href=""" + GetName() + ".css"" type=""text/css"" media=""screen"" />")
             .AppendLine("   <DIV ID=""TargetSpeciesForm"">")
-            .AppendLine("       <DIV ID=""SelectTargetSpeciesLabel"">Select Target Species</DIV>")
-            .AppendLine("       <DIV ID=""SpeciesButtonsPanel"">&nbsp;</DIV>")
-            .AppendLine("       <DIV ID=""StatusLabel"">&nbsp;</DIV>")
+            .AppendLine("       <DIV ID=""TSF_SelectTargetSpeciesLabel"">Select Target Species</DIV>")
+            .AppendLine("       <DIV ID=""TSF_SpeciesButtonsPanel"">&nbsp;</DIV>")
+            .AppendLine("       <DIV ID=""TSF_StatusLabel"">&nbsp;</DIV>")
             .AppendLine("       " + GetButtonHTML("TSF_BackButton", "Back", "", True, False, False, ""))
             .AppendLine("   </DIV>")
             .AppendLine("</DIV>")
@@ -251,6 +251,7 @@ Public Class TargetSpeciesForm
             ' On failure the user stays on this screen with their choice still stored, so they can
             ' retry.
             .AppendLine("function TS_BadInsert(transaction, error){")
+            .AppendLine("   HideProgress();")
             .AppendLine("   alert('Error: ' + error.message);")
             .AppendLine("}")
         End With
