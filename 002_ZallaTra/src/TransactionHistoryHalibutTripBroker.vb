@@ -10,7 +10,7 @@ Public Class TransactionHistoryHalibutTripBroker : Inherits RelationalBroker
         With transHalTrip
 
             .HalibutTripID = CInt(reader("halibut_trip_id"))
-            .TransactionID = CInt(reader("transaction_id"))
+            .TransactionID = New Guid(CStr(reader("transaction_id")))
 
         End With
 

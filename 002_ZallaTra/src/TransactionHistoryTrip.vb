@@ -1,7 +1,7 @@
 ''' <summary>
 ''' One record per imported transaction. Its Guid TransactionID is the value that the
-''' TransactionHistoryTrip and TransactionHistoryTabletTrip link rows carry to tie records back to
-''' it.
+''' TransactionHistoryTrip, TransactionHistoryTabletTrip and TransactionHistoryHalibutTrip link rows
+''' carry to tie records back to it.
 ''' </summary>
 Public Class TransactionHistory
 
@@ -60,8 +60,7 @@ Public Class TransactionHistory
 End Class
 
 ''' <summary>
-''' Unlike the other link classes, TransactionID here is an Integer, so it cannot hold the Guid of a
-''' TransactionHistory record directly.
+''' Links one halibut trip, by its Integer id, to the Guid of the transaction that brought it in.
 ''' </summary>
 Public Class TransactionHistoryHalibutTrip
 
@@ -75,12 +74,12 @@ Public Class TransactionHistoryHalibutTrip
         End Set
     End Property
 
-    Private m_transaction_id As Integer
-    Public Property TransactionID() As Integer
+    Private m_transaction_id As Guid
+    Public Property TransactionID() As Guid
         Get
             Return m_transaction_id
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As Guid)
             m_transaction_id = value
         End Set
     End Property
