@@ -52,6 +52,7 @@ Public Class TransactionHistoryTripBroker : Inherits RelationalBroker
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
         ActionCommand.Parameters.AddWithValue("TransactionID", TransactionID.ToString)
         ActionCommand.ExecuteNonQuery()
+        Return True
     End Function
 
 End Class
