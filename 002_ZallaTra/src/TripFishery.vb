@@ -244,7 +244,7 @@ Public Class TripFishery
             .AppendLine("               'start_latitude DECIMAL(10, 8), ' + ")
             .AppendLine("               'start_longitude DECIMAL(11, 8) NULL, ' + ")
             .AppendLine("               'end_latitude DECIMAL(10, 8) NULL, ' + ")
-            .AppendLine("               'end_longitude DECIMAL(10, 8) NULL, ' + ")
+            .AppendLine("               'end_longitude DECIMAL(11, 8) NULL, ' + ")
             .AppendLine("               'CONSTRAINT pk_trip_fishery PRIMARY KEY(trip_id, fishery, start_time), ' + ")
             ' ON UPDATE CASCADE makes a change to trip.trip_id carry into these rows. No action is
             ' declared for deletes.
