@@ -24,8 +24,8 @@ Public Class UpdateSettingsForm
     Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
         Dim blnError As Boolean = False
 
-        ' Only an exactly empty box is rejected; a whitespace value passes and is saved trimmed.
-        If Me.UpdateURLTextBox.Text = String.Empty Then
+        ' A box that is empty or holds only whitespace is rejected; other values are saved trimmed.
+        If Me.UpdateURLTextBox.Text.Trim = String.Empty Then
             Me.UpdateURLTextBox.BackColor = Color.Pink
             blnError = True
         Else
