@@ -26,11 +26,12 @@ Public Class VesselSummaryInfoOpenForm
     Private Sub VesselSummaryInfoOpenForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Disabled while loading; the Finally re-enables it even when loading fails, and a
-            ' failure is only logged, leaving a partial list.
+            ' failure is logged and shown to the user, as the list may be partial.
             Me.Enabled = False
             PopulateHalibutTripInfo(Nothing)
         Catch ex As Exception
             LogManager.LogException(ex.Message)
+            MessageBox.Show(Me, "The list could not be fully loaded: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Me.Enabled = True
         End Try
