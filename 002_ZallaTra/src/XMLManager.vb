@@ -151,9 +151,9 @@ Public Class XMLManager
 
                 If HomePageForm.SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     If SelectedDevice = "Tablet" Then
-                        WriteTabletXML(HomePageForm.SaveFileDialog1.FileName)
+                        If Not WriteTabletXML(HomePageForm.SaveFileDialog1.FileName) Then Return False
                     Else
-                        WriteHandheldXML(HomePageForm.SaveFileDialog1.FileName)
+                        If Not WriteHandheldXML(HomePageForm.SaveFileDialog1.FileName) Then Return False
                     End If
                 Else
                     Return "Cancel"
@@ -164,9 +164,9 @@ Public Class XMLManager
                 If Not Directory.Exists(exportPath) Then Directory.CreateDirectory(exportPath)
 
                 If SelectedDevice = "Tablet" Then
-                    WriteTabletXML(exportPath & "\" & ("ZallaTra-" & lodges(0).LodgeName & " (" & MonthName(m_CurrentDate.Month, False) & " " & m_CurrentDate.Day & " " & m_CurrentDate.Year & " " & PadZeros(m_CurrentDate.TimeOfDay.Hours, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Minutes, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " "))
+                    If Not WriteTabletXML(exportPath & "\" & ("ZallaTra-" & lodges(0).LodgeName & " (" & MonthName(m_CurrentDate.Month, False) & " " & m_CurrentDate.Day & " " & m_CurrentDate.Year & " " & PadZeros(m_CurrentDate.TimeOfDay.Hours, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Minutes, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " ")) Then Return False
                 Else
-                    WriteHandheldXML(exportPath & "\" & ("ZallaTra-" & lodges(0).LodgeName & " (" & MonthName(m_CurrentDate.Month, False) & " " & m_CurrentDate.Day & " " & m_CurrentDate.Year & " " & PadZeros(m_CurrentDate.TimeOfDay.Hours, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Minutes, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " "))
+                    If Not WriteHandheldXML(exportPath & "\" & ("ZallaTra-" & lodges(0).LodgeName & " (" & MonthName(m_CurrentDate.Month, False) & " " & m_CurrentDate.Day & " " & m_CurrentDate.Year & " " & PadZeros(m_CurrentDate.TimeOfDay.Hours, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Minutes, 2) & "." & PadZeros(m_CurrentDate.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " ")) Then Return False
                 End If
             End If
 
@@ -216,6 +216,7 @@ Public Class XMLManager
 
                 xml.AppendLine("</header_info>")
             End While
+            trips.Close()
 
             xml.AppendLine("</RED2>")
 
@@ -268,6 +269,7 @@ Public Class XMLManager
 
                 xml.AppendLine("</header_info>")
             End While
+            trips.Close()
 
             xml.AppendLine("</RED2>")
 
@@ -512,15 +514,15 @@ Public Class XMLManager
                 lodgebroker.UpdateHandheldRecord(lodgebroker.GetRecords(0).LodgeName, lodgebroker.GetHandheldRecords(0).LodgeName)
             End If
 
-            ' These three handheld tables are emptied before the file is read, so the file's rows
+            Dim ds As New DataSet("RED2")
+            ds.ReadXml(FilePath)
+
+            ' These three handheld tables are emptied after the file is read, so the file's rows
             ' replace them. Lodge and guide are not cleared, so their existing rows reach the
             ' duplicate path in SqlCeRowUpdatedEventHandler.
             speciesOtherBroker.DeleteHandheldRecord()
             weighBroker.DeleteHandheldRecord()
             HandheldSettingsBroker.DeleteHandheldRecord()
-
-            Dim ds As New DataSet("RED2")
-            ds.ReadXml(FilePath)
 
             connection = RelationalBroker.GetHandheldConnection
 
@@ -868,6 +870,11 @@ Public Class XMLManager
             Next
 
             guideInserts = guideInserts And lodgebroker.InsertRecords(newLodges)
+
+            If Not guideInserts Then
+                ImportExceptionMessage = "Could not import data because new lodges from handheld failed to import"
+                Return False
+            End If
 
 
             Dim ds As New DataSet("RED2")
