@@ -425,6 +425,9 @@ Public Class SetupJobsTests
                                             Sub(d)
                                                 d.EmailAddressTextBox.Text = "help@example"
                                                 d.SaveToolStripButton.PerformClick()
+                                                d.EmailAddressTextBox.Text = "help@example.travel"
+                                                d.SaveToolStripButton.PerformClick()
+                                                Assert.Equal("help@example.travel", New SupportAddressBroker().GetRecord().EmailAddress)
                                                 d.EmailAddressTextBox.Text = "help@example.org"
                                                 d.PhoneNumberRichTextBox.Text = "250-555-0101" & vbLf & "250-555-0102"
                                                 d.SaveToolStripButton.PerformClick()
