@@ -135,6 +135,7 @@ Public Class SoftwareUpdateAndHelpTests
     <Theory>
     <InlineData("2505550100", "ann@example.org", "Contact number: (250) 555-0100")>
     <InlineData("", "ann@example.org", "")>
+    <InlineData("", "ann@example.travel", "")>
     <InlineData("", "ann@example", Nothing)>
     <InlineData("250555", "ann@example.org", Nothing)>
     Public Sub HelpSendsTheSupportRequest(phone As String, email As String, contact As String)
