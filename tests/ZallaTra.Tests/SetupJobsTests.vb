@@ -420,6 +420,8 @@ Public Class SetupJobsTests
                                                 d.SaveToolStripButton.PerformClick()
                                                 d.UpdateURLTextBox.Text = "http://127.0.0.1/update"
                                                 d.SaveToolStripButton.PerformClick()
+                                                d.UpdateURLTextBox.Text = " "
+                                                d.SaveToolStripButton.PerformClick()
                                             End Sub)
             InDialog(Of SupportAddressForm)(form.SupportSettingsToolStripMenuItem,
                                             Sub(d)
@@ -441,7 +443,7 @@ Public Class SetupJobsTests
                                            d.PasswordTextBox.Text = "secret"
                                            d.SaveToolStripButton.PerformClick()
                                        End Sub)
-            Assert.Equal({"There was an error with the required fields", "There was an error with the required fields", "There was an error with some of the required fields", "There was an error with the required fields"}, Dialogs)
+            Assert.Equal({"There was an error with the required fields", "There was an error with the required fields", "There was an error with the required fields", "There was an error with some of the required fields", "There was an error with the required fields"}, Dialogs)
             Dim config As Config = New ConfigBroker().GetRecord()
             Assert.Equal("127.0.0.1 2525 office@example.org ftp://127.0.0.1/up loader secret Tablet", String.Join(" ", config.SMTP, config.OutboundPort, config.HeadOfficeEmail, config.UploadURL, config.UploadUsername, config.UploadPassword, config.SelectedDevice))
             Assert.Equal("http://127.0.0.1/update", New SoftwareUpdateBroker().GetRecord().UpdateURL)
