@@ -567,6 +567,45 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+    ''' <summary>In client mode the catch and release forms save the client picked in them.</summary>
+    <Fact>
+    Public Sub TabletCatchAndReleaseFormsSaveTheClientPicked()
+        Using folder As New ProgramFolder
+            SeedTabletTrips()
+            Exec("INSERT INTO client (client_id, first_name, last_name, tag_number, start_date, end_date) VALUES (2, 'Bo', 'Ray', '14', @p0, @p1)", Today.AddDays(-1), Today.AddDays(1))
+            Dim form As HomePageForm = StartMainWindow("Tablet", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ByClientToolStripMenuItem)
+            Click(form.ModifyDataToolStripMenuItem)
+            Dim edit As EditDataControl = Find(Of EditDataControl)(form.TabletDataPanel)
+            edit.TabletListView.Items(0).Selected = True
+            Dim trip As TabletTrip = CType(edit.TabletListView.Items(0).Tag, TabletTrip)
+            ' Ann's kept Chinook becomes one released piece of Bo's.
+            edit.Tablet_Main_TabControl.SelectedTab = edit.TabletCatch_TabPage
+            edit.TabletCatchListView.Items(0).Selected = True
+            WithDialog(Of TabletCatchForm)(edit.UpdateTabletCatch_ToolStripButton,
+                Sub(dialog)
+                    dialog.ClientNameComboBox.SelectedIndex = dialog.ClientNameComboBox.FindStringExact("Bo Ray")
+                    dialog.WeightTextBox.Text = "1"
+                    dialog.WeightTypeComboBox.SelectedItem = "Pieces"
+                    dialog.KeptComboBox.SelectedItem = "False"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(2, New TabletReleaseBroker().GetRecords(trip.TripID).Single(Function(r) r.SpeciesName = "Chinook").ClientID)
+
+            ' The release is given back to Ann.
+            edit.Tablet_Main_TabControl.SelectedTab = edit.TabletRelease_TabPage
+            edit.TabletListView.Items.Cast(Of ListViewItem)().Single(Function(i) CType(i.Tag, TabletTrip).TripID = trip.TripID).Selected = True
+            edit.TabletReleaseListView.Items(0).Selected = True
+            WithDialog(Of TabletReleaseForm)(edit.UpdateTabletRelease_ToolStripButton,
+                Sub(dialog)
+                    dialog.ClientNameComboBox.SelectedIndex = dialog.ClientNameComboBox.FindStringExact("Ann Lee")
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            Assert.Equal(1, New TabletReleaseBroker().GetRecords(trip.TripID).Single(Function(r) r.SpeciesName = "Chinook").ClientID)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
     ''' <summary>The unit conversions the SQL calls, run by the database engine on the program's connection.</summary>
     <Theory>
     <InlineData("ConvertLength", 10, "cm", "in", 3.9)>
