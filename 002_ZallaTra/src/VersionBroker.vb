@@ -159,6 +159,7 @@ Public Class VersionBroker
         Dim SQLiteConnection As SQLiteConnection = GetConnection()
 
         Try
+            UpdateTran = Nothing
             'open connection
             SQLiteConnection.Open()
 
