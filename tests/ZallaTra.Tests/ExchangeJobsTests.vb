@@ -191,6 +191,31 @@ Public Class ExchangeJobsTests
     End Sub
 
     <Fact>
+    Public Sub ExportForBravetraToAFileInUseSaysItFailedAndLeavesTheTripsWaiting()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = OpenMainWindow()
+            form.HandheldToolStripMenuItem2.PerformClick()
+            AddLodgeAndTwoTrips()
+            Assert.True(New VersionBroker().UpdateActivated(True))
+            form.ExportToolStripButton.PerformClick()
+            form.ExportControl.SelectAllHandheldCheckBox.Checked = True
+            Dim file As String = folder.Path & "export.xml"
+            ' Another program holds the chosen file open; the user agrees to replace it.
+            Using other As New IO.FileStream(file, IO.FileMode.Create, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                Press(Sub() form.ExportBRAVETRAToolStripButton.PerformClick(), {file},
+                      Function(dialog As Form)
+                          If Not Said(dialog).Contains("exists") Then Return False
+                          dialog.DialogResult = DialogResult.Yes
+                          Return True
+                      End Function)
+            End Using
+            Assert.Equal("The data could not be exported", form.ExportFailureLabel.Text)
+            Assert.Equal(2, New TripBroker().GetNotUploadedRecordCount())
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UploadToBravetraSendsTheTripsPastTheActivationCheck()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = OpenMainWindow()
