@@ -285,6 +285,7 @@ Public Class SetupTabletWeighBroker
         Dim success As Boolean = False
         Dim c As SQLiteConnection = GetConnection()
 
+        speciesTran = Nothing
         Try
             StartTransaction(c, speciesCommand, speciesTran)
 
@@ -349,6 +350,7 @@ Public Class SetupTabletWeighBroker
         Dim success As Boolean = False
         Dim c As SQLiteConnection = GetConnection()
 
+        speciesTran = Nothing
         Try
             StartTransaction(c, speciesCommand, speciesTran)
 
@@ -383,6 +385,7 @@ Public Class SetupTabletWeighBroker
         Dim success As Boolean = False
         Dim c As SQLiteConnection = GetConnection()
 
+        speciesTran = Nothing
         Try
             StartTransaction(c, speciesCommand, speciesTran)
 
