@@ -102,6 +102,7 @@ Public Class SpeciesAcronymBroker
             Dim SpeciesAcronym As SpeciesAcronym
             Dim i As Integer
             Try
+                speciesTran = Nothing
                 StartTransaction(sqlConnection, speciesCommand, speciesTran)
                 DeleteSpeciesAcronyms()
 
