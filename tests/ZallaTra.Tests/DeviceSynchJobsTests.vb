@@ -277,6 +277,11 @@ Public Class DeviceSynchJobsTests
                 sync.SyncToolStripButton.PerformClick()
                 Assert.Contains("Splash", Browse("index.html"))
                 Assert.Contains("function SyncBackData(", Browse("sync.js"))
+                ' The location page holds every element its script fills and reads.
+                Dim locationPage As String = Browse("SetupLocation.html")
+                For Each id As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(Browse("SetupLocation.js"), "getElementById\('(\w+)'\)")
+                    Assert.Contains("ID=""" & id.Groups(1).Value & """", locationPage, StringComparison.OrdinalIgnoreCase)
+                Next
                 ' Images and jquery.js come from MobileHandheld in the program folder; the browser fetches every file the manifest lists.
                 Directory.CreateDirectory(folder.Path & "MobileHandheld/images")
                 For Each shipped As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MobileHandheld"), "*", SearchOption.AllDirectories)
