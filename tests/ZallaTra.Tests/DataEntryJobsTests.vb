@@ -1,7 +1,7 @@
 Imports System.Data.SQLite
 
 ''' <summary>
-''' Issue #8: the catch and trip data-entry jobs, each run from the main window on a fresh program
+''' The catch and trip data-entry jobs, each run from the main window on a fresh program
 ''' folder with the shipped areas and species and a few locations.
 ''' </summary>
 Public Class DataEntryJobsTests

@@ -1,7 +1,7 @@
 Imports System.Data.SqlServerCe
 
 ''' <summary>
-''' Issue #11: trips exchanged with the handheld (RAPI stand-in folder), the tablet (TabletPeer over
+''' Trips exchanged with the handheld (RAPI stand-in folder), the tablet (TabletPeer over
 ''' TCP) and the tablet web application (OnWaterServer), each run from the main window.
 ''' </summary>
 Public Class DeviceSynchJobsTests

@@ -2,7 +2,7 @@ Imports System.Data.SQLite
 Imports System.Xml.Linq
 
 ''' <summary>
-''' Helpers for the jobs of issue #10 (exports, imports, database copy and the CREST exchange),
+''' Helpers for the exchange jobs (exports, imports, database copy and the CREST exchange),
 ''' which the tests start from the main window as a user does.
 ''' </summary>
 Friend Module Jobs

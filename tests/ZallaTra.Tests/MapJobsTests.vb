@@ -1,7 +1,7 @@
 Imports ThinkGeo.MapSuite.Core
 
 ''' <summary>
-''' Issue 12, the map jobs: Maps, Zoom In/Out, Save Zoom Extents and the map filter, run from the
+''' The map jobs: Maps, Zoom In/Out, Save Zoom Extents and the map filter, run from the
 ''' main window (the program's default HomePageForm, which MapManager drives) on trips whose fish
 ''' and mammals were inserted through TripBroker, FishBroker and MammalBroker.
 ''' </summary>

@@ -3,7 +3,7 @@ Imports BC = Org.BouncyCastle
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Issue #9: the report, filter, print and label jobs of the main window, run on trips and catch
+''' The report, filter, print and label jobs of the main window, run on trips and catch
 ''' put in through the program's own brokers.
 ''' </summary>
 Public Class ReportJobsTests

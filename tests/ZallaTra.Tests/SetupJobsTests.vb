@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue #7: the setup and management jobs of the main window, each run from its menu on a fresh
+''' The setup and management jobs of the main window, each run from its menu on a fresh
 ''' program folder, checked in the database and on screen after the window is started again.
 ''' </summary>
 Public Class SetupJobsTests

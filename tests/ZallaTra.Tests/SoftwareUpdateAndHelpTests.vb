@@ -1,7 +1,7 @@
 Imports System.Net
 
 ''' <summary>
-''' Issue 13: Check For Software Update against an update source on 127.0.0.1, Help, About, Exit,
+''' Check For Software Update against an update source on 127.0.0.1, Help, About, Exit,
 ''' the splash title, the log, and the installer action.
 ''' </summary>
 Public Class SoftwareUpdateAndHelpTests
