@@ -173,7 +173,7 @@ Public Class AnglersForm
             .AppendLine("   " & GUIBuilder.GetCSSFont(12, True, False))
             .AppendLine("}")
             ' 58 + 181 = 239, which keeps the guide combobox inside the 240px form width.
-            .AppendLine(GUIBuilder.GetComboboxCSS("Ang_GuideCombobox", New Point(58, 36), New Size(181, 27), 18, True, False, -9999))
+            .AppendLine(GUIBuilder.GetComboboxCSS("Ang_GuideCombobox", New Point(58, 36), New Size(181, 27), 18, True, False, NullInt))
             .AppendLine("#Ang_AnglersPanel {")
             .AppendLine("   position: absolute;")
             .AppendLine("   top: 66px;")
