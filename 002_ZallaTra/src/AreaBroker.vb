@@ -147,7 +147,7 @@ Public Class AreaBroker
 
         ' -9999 selects every stat area. The StatArea parameter is still bound but not
         ' referenced in that case.
-        If StatArea <> -9999 Then
+        If StatArea <> NullInt Then
             ' Keeps only true sub-areas, meaning those with a dash or a letter, and drops the
             ' 'All' row. Contains and ContainsLetter are not core SQLite functions and must be
             ' available on this connection.
