@@ -67,7 +67,7 @@ Public Class CRESTManager
     ''' party code.
     ''' </summary>
     Public Sub CreatePartyCode(ByVal CrestRC As CrestRemoteClient, ByVal Lodge As ZallaTra.Lodge)
-        Dim iPartyId As Integer = -9999
+        Dim iPartyId As Integer = NullInt
         Dim PartyBroker As PartyBroker = New PartyBroker()
         Try
             iPartyId = CrestRC.CreateParty(Lodge.LodgeName, CrestPartyType.Organization, CrestPartyRole.Lodge)
