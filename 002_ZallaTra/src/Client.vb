@@ -6,7 +6,7 @@ Public Class Client
 
 #Region " Private Fields "
 
-    Private m_client_id As Integer = -9999
+    Private m_client_id As Integer = NullInt
     Private m_first_name As String = ""
     Private m_last_name As String = ""
     Private m_tag_number As String = ""
