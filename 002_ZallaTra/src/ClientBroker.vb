@@ -107,7 +107,7 @@ Public Class ClientBroker
         Dim WhereClause As String = "WHERE trip_name = @TripName "
         ' -9999 means any client, so the client_id test is left out. Without ORDER BY, which
         ' client's date comes back is not fixed when several rows share the trip.
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             WhereClause = WhereClause & " AND client_id = @ClientID"
             cmd.Parameters.AddWithValue("ClientID", ClientID)
         End If
@@ -167,7 +167,7 @@ Public Class ClientBroker
         Dim cmd As New SQLiteCommand
         Dim WhereClause As String = "WHERE trip_name = @TripName "
         ' Same -9999 rule and the same Nothing fallback as GetTripStartDate.
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             WhereClause = WhereClause & " AND client_id = @ClientID"
             cmd.Parameters.AddWithValue("ClientID", ClientID)
         End If
