@@ -60,7 +60,7 @@ Public Class Communicate
                 Server.Password = Password
                 ' Only -9999 selects the default SSL port 465; any other value, including 0, is
                 ' used as the port as given.
-                If OutboundPort = -9999 And OutboundPort <> 0 Then
+                If OutboundPort = NullInt And OutboundPort <> 0 Then
                     Server.Port = 465
                 Else
                     Server.Port = OutboundPort
