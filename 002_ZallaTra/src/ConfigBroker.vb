@@ -62,7 +62,7 @@ Public Class ConfigBroker
                 If reader("outbound_port") Is DBNull.Value Then
                     ' -9999 marks "no port set"; InsertRecord and UpdateRecord write it back as
                     ' NULL, so the sentinel round-trips.
-                    .OutboundPort = -9999
+                    .OutboundPort = NullInt
                 Else
                     .OutboundPort = reader("outbound_port")
                 End If
@@ -165,7 +165,7 @@ Public Class ConfigBroker
             config.OutboundSSL = False
             config.Username = ""
             config.Password = ""
-            config.OutboundPort = -9999
+            config.OutboundPort = NullInt
             config.FisheryManagerEmail = ""
             config.UseOutlook = False
             config.TrackByGuide = False
@@ -270,7 +270,7 @@ Public Class ConfigBroker
 
         ' -9999 is the "no port" sentinel used by GetConfig; it is stored as NULL rather than as a
         ' number.
-        If OutboundPort = -9999 Then
+        If OutboundPort = NullInt Then
             Command.Parameters.AddWithValue("OutboundPort", DBNull.Value)
         Else
             Command.Parameters.AddWithValue("OutboundPort", OutboundPort)
@@ -366,7 +366,7 @@ Public Class ConfigBroker
         Command.Parameters.AddWithValue("Password", Password)
 
         ' Same sentinel rule as InsertRecord: -9999 becomes NULL.
-        If OutboundPort = -9999 Then
+        If OutboundPort = NullInt Then
             Command.Parameters.AddWithValue("OutboundPort", DBNull.Value)
         Else
             Command.Parameters.AddWithValue("OutboundPort", OutboundPort)
