@@ -106,9 +106,7 @@ Public Class AdiposeBroker
     End Function
 
     Public Function GetTableNames() As String() Implements CRESTManager.SyncableObject.GetTableNames
-        Dim TableNames As String() = {"adipose"}
-
-        Return TableNames
+        Return {"adipose"}
     End Function
 
     Public Sub UpdateLookupCodes(ActionCommand As SQLiteCommand, LastUpdated As DateTime, DateNow As DateTime) Implements CRESTManager.SyncableObject.UpdateLookupCodes
