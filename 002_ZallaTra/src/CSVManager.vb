@@ -169,8 +169,7 @@ Public Class CSVManager
         ' FileMode.Create overwrites an existing file. FileShare.Read lets other readers open it
         ' while the export is writing.
         thisstream = New FileStream(ReportFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
-        Dim mstream As New System.IO.StreamWriter(thisstream)
-        Return mstream
+        Return New System.IO.StreamWriter(thisstream)
     End Function
 
 #End Region
