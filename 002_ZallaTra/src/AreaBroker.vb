@@ -402,7 +402,6 @@ Public Class AreaBroker
     ''' </summary>
     Public Function GetExportRecordsForXML() As SQLiteCommand
 
-        Dim retval As New List(Of Area)
         Dim DBCmd As New SQLiteCommand
 
         DBCmd.CommandText = "SELECT * FROM area " & _

@@ -1118,7 +1118,6 @@ Public Class ClientBroker
     End Function
 
     Public Function GetExportRecordsForXML(ByVal Filter As String) As SQLiteCommand
-        Dim clientList As New List(Of Client)
         Dim cmd As New SQLiteCommand
         ' Filter is inserted as-is, directly before ORDER BY with no separator. It must be empty
         ' or a complete WHERE clause ending in a space. The command has no connection, so the
