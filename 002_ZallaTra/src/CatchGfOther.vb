@@ -298,10 +298,7 @@ Public Class CatchGfOther
     ''' then CGO_SaveForm2, then CGO_GoodFishInsert, which navigates.
     ''' </summary>
     Public Function GetJS() As String Implements MobileFormInterface.GetJS
-        Dim offset As Integer
         Dim JS As New System.Text.StringBuilder
-        offset = 0
-        offset = 3
         With JS
             ' Every species row and the Predator, Measure, Delete and Add buttons start hidden.
             ' CatchGfOther_Load2 shows only the rows that have a species.
