@@ -204,25 +204,25 @@ Public Class AnglersForm
                 If i Mod 3 = 1 Then
                     ' IIf(False, a, b) always evaluates to b, so only the second value of each
                     ' pair is ever used.
-                    top = IIf(False, 20, 12)
+                    left = IIf(False, 20, 12)
                 ElseIf i Mod 3 = 2 Then
-                    top = IIf(False, 98, 90)
+                    left = IIf(False, 98, 90)
                 Else
-                    top = IIf(False, 178, 170)
+                    left = IIf(False, 178, 170)
                 End If
                 If i <= Math.Sqrt(MAX_ANGLERS) Then
-                    left = IIf(False, 36, 27)
+                    top = IIf(False, 36, 27)
                 ElseIf i <= Math.Sqrt(MAX_ANGLERS) * 2 Then
-                    left = IIf(False, 86, 75)
+                    top = IIf(False, 86, 75)
                 Else
-                    left = IIf(False, 135, 122)
+                    top = IIf(False, 135, 122)
                 End If
 
                 .AppendLine(GUIBuilder.GetButtonCSS( _
                 "Ang_Button" & i, _
                 Color.White, _
                 Color.Black, _
-                New Point(top, left), _
+                New Point(left, top), _
                 New Size(35, 35), _
                 False, _
                 22, True, False))
