@@ -786,7 +786,7 @@ Public Class CRESTManager
                 Dim Invoke As ProgressLabelInvoker = New ProgressLabelInvoker(AddressOf Me.ProgressLabelInvoke)
                 m_ProgressBar.Invoke(Invoke, New Object() {"Syncing the database."})
             End If
-            Dim sTableName As String = ""
+            Dim sCodeString As String = ""
             For iIndex As Integer = 0 To SyncableTables.Length - 1
                 Try
                     If (Not SyncableTables(iIndex) Is Nothing) Then
@@ -800,7 +800,7 @@ Public Class CRESTManager
                         ' the others.
                         UpdateCommand.CommandText = "SAVEPOINT SP" & SyncableTables(iIndex).GetCrestLookupCode().ToString() & ";"
                         UpdateCommand.ExecuteNonQuery()
-                        sTableName = SyncableTables(iIndex).GetCodeString()
+                        sCodeString = SyncableTables(iIndex).GetCodeString()
                         SyncableTables(iIndex).UpdateLookupCodes(UpdateCommand, SyncableTables(iIndex).GetLastUpdate(UpdateCommand), setTime)
                         UpdateCommand.CommandText = "RELEASE SAVEPOINT SP" & SyncableTables(iIndex).GetCrestLookupCode().ToString() & ";"
                         UpdateCommand.ExecuteNonQuery()
