@@ -689,16 +689,16 @@ Public Class ClientBroker
         ' Covers fish linked to the client directly through client_id. The LEFT JOIN plus fish_id
         ' IS NOT NULL keeps only clients with at least one fish. GROUP BY gives one row per
         ' client.
-        Dim Client1 As String = "SELECT client.* FROM client LEFT JOIN tablet_fish ON client.client_id = tablet_fish.client_id WHERE trip_name = @TripName AND tablet_fish.fish_id IS NOT NULL GROUP BY client.client_id"
+        Dim ClientsByIDQuery As String = "SELECT client.* FROM client LEFT JOIN tablet_fish ON client.client_id = tablet_fish.client_id WHERE trip_name = @TripName AND tablet_fish.fish_id IS NOT NULL GROUP BY client.client_id"
         ' This covers fish with no client_id link, crediting them by room instead. The fish's
         ' room_number must equal the client's tag_number, and the trip date must lie within the
         ' stay, both ends inclusive. client_id IS NOT NULL drops fish that matched no client,
         ' which GetClient could not map.
-        Dim Client2 As String = "SELECT client.* FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON DATE(client.start_date) <= DATE(tablet_trip.trip_date) AND DATE(client.end_date) >= DATE(tablet_trip.trip_date) AND tablet_fish.room_number = client.tag_number WHERE trip_name = @TripName AND client.client_id IS NOT NULL GROUP BY client.client_id "
-        Dim ClientAll As String = Client1 & " UNION " & Client2
+        Dim ClientsByRoomQuery As String = "SELECT client.* FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON DATE(client.start_date) <= DATE(tablet_trip.trip_date) AND DATE(client.end_date) >= DATE(tablet_trip.trip_date) AND tablet_fish.room_number = client.tag_number WHERE trip_name = @TripName AND client.client_id IS NOT NULL GROUP BY client.client_id "
+        Dim ClientsUnionQuery As String = ClientsByIDQuery & " UNION " & ClientsByRoomQuery
         ' UNION already removes rows found by both routes. DISTINCT and ORDER BY then apply to the
         ' merged set.
-        cmd.CommandText = "SELECT DISTINCT * FROM (" & ClientAll & ") ORDER BY first_name, last_name, tag_number"
+        cmd.CommandText = "SELECT DISTINCT * FROM (" & ClientsUnionQuery & ") ORDER BY first_name, last_name, tag_number"
         cmd.Parameters.Clear()
         cmd.Parameters.AddWithValue("TripName", TripName)
         Try
@@ -1091,7 +1091,7 @@ Public Class ClientBroker
     End Function
 
     Public Function GetAvailableTagNumbers() As List(Of String)
-        Dim AmListTemp As New List(Of String)
+        Dim TagNumbers As New List(Of String)
         Dim conn As SQLiteConnection = GetConnection()
         Dim cmd As New SQLiteCommand
         cmd.Connection = conn
@@ -1105,7 +1105,7 @@ Public Class ClientBroker
             Dim rec As String = ""
             While reader.Read()
                 rec = reader("tag_number").ToString()
-                AmListTemp.Add(rec)
+                TagNumbers.Add(rec)
             End While
             reader.Close()
         Catch ex As Exception
@@ -1114,7 +1114,7 @@ Public Class ClientBroker
         Finally
             conn.Close()
         End Try
-        Return AmListTemp
+        Return TagNumbers
     End Function
 
     Public Function GetExportRecordsForXML(ByVal Filter As String) As SQLiteCommand
@@ -1236,7 +1236,7 @@ Public Class ClientBroker
     End Function
 
     Public Function GetAvailableDockHands() As List(Of Client)
-        Dim AmList As New List(Of Client)
+        Dim DockHands As New List(Of Client)
         Dim conn As SQLiteConnection = GetConnection()
         Dim cmd As New SQLiteCommand
         cmd.Connection = conn
@@ -1251,7 +1251,7 @@ Public Class ClientBroker
             Dim rec As Client = Nothing
             While reader.Read()
                 rec = GetClient(reader)
-                AmList.Add(rec)
+                DockHands.Add(rec)
             End While
             reader.Close()
         Catch ex As Exception
@@ -1260,6 +1260,6 @@ Public Class ClientBroker
         Finally
             conn.Close()
         End Try
-        Return AmList
+        Return DockHands
     End Function
 End Class
