@@ -217,10 +217,10 @@ Public Class ClientControl
             ClientOpenForm = New ClientOpenForm("OPEN", "")
         End If
 
-        Dim OpenForm = ClientOpenForm.ShowDialog(Me)
+        Dim OpenResult = ClientOpenForm.ShowDialog(Me)
 
         ' Any dialog result other than Cancel is treated as a chosen record.
-        If Not (OpenForm = Windows.Forms.DialogResult.Cancel) Then
+        If Not (OpenResult = Windows.Forms.DialogResult.Cancel) Then
 
             ' NewClient clears ClientOld. It must therefore run before the fields are filled and
             ' ClientOld is set below, or the opened record would be lost and a save would insert a
@@ -264,11 +264,11 @@ Public Class ClientControl
         End If
 
 
-        Dim OpenForm = ClientOpenForm.ShowDialog(Me)
+        Dim OpenResult = ClientOpenForm.ShowDialog(Me)
         ClientOpenForm.Dispose()
 
         ' Any close other than Cancel resets the form to a blank record.
-        If Not (OpenForm = Windows.Forms.DialogResult.Cancel) Then
+        If Not (OpenResult = Windows.Forms.DialogResult.Cancel) Then
 
             If (ClientType = "STAFF") Then
                 Me.NewClient(False, "STAFF")
