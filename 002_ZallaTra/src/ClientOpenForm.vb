@@ -285,11 +285,11 @@ Public Class ClientOpenForm
 
         ClientListView.Items.Clear()
         Dim itm As ListViewItem = Nothing
-        Dim SubString() As String
+        Dim ColumnTexts() As String
 
         For x As Integer = 0 To ClientList.Count - 1
-            SubString = {ClientList(x).FirstName, ClientList(x).LastName, ClientList(x).TagNumber, ClientList(x).StartDate.ToLongDateString}
-            itm = New ListViewItem(SubString)
+            ColumnTexts = {ClientList(x).FirstName, ClientList(x).LastName, ClientList(x).TagNumber, ClientList(x).StartDate.ToLongDateString}
+            itm = New ListViewItem(ColumnTexts)
             ' Keeping the Client on the item lets open and delete reach the right record whatever
             ' order the columns are sorted in.
             itm.Tag = ClientList(x)
