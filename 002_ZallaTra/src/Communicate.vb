@@ -15,7 +15,7 @@ Public Class Communicate
         Dim Msg As New Quiksoft.EasyMail.SMTP.EmailMessage
         Dim Server As New SMTPServer([SMTP])
         Dim SMTPComponent As New SMTP
-        Dim SSLCopmonent As New SSL
+        Dim SSLComponent As New SSL
 
         Dim MessageBody As New Quiksoft.EasyMail.SMTP.BodyPart
 
@@ -65,9 +65,9 @@ Public Class Communicate
                 Else
                     Server.Port = OutboundPort
                 End If
-                SSLCopmonent.SecureProtocol = SecureProtocol.SMTPOverSSL
+                SSLComponent.SecureProtocol = SecureProtocol.SMTPOverSSL
 
-                SMTPComponent.Connect(SSLCopmonent.GetInterface)
+                SMTPComponent.Connect(SSLComponent.GetInterface)
                 Connected = True
 
             End If
@@ -210,13 +210,13 @@ Public Class Communicate
             ftp.Method = WebRequestMethods.Ftp.UploadFile
 
             ' Read the file and upload the file.
-            Dim fs As Byte() = System.IO.File.ReadAllBytes(FilePath)
+            Dim FileBytes As Byte() = System.IO.File.ReadAllBytes(FilePath)
 
 
             ' Get the request stream, and write the bytes into it.
             Dim rs As Stream = ftp.GetRequestStream()
             Try
-                rs.Write(fs, 0, fs.Length)
+                rs.Write(FileBytes, 0, FileBytes.Length)
             Finally
                 rs.Close()
                 rs.Dispose()
