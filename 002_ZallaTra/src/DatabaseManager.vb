@@ -135,15 +135,15 @@ Public Class DatabaseManager
             ' Cancelling skips the version check and copy, so the method returns False.
             If dlgOpen.ShowDialog(m_HomeForm) = DialogResult.OK And dlgOpen.FileName.Length > 0 Then
                 'Check the version of the database by first getting the current version of the application
-                Dim VersionNumber As Version
+                Dim ImportVersion As Version
                 Dim oVersionBroker As New VersionBroker
                 ' Version of the database currently in use, which the import file must match.
                 Dim oVersion As Version = oVersionBroker.GetRecord 'gets the current version
                 ' Nothing means the file could not be read as SQLite or has no readable version
                 ' table.
-                VersionNumber = GetVersion(dlgOpen.FileName) 'gets the version of the import file
+                ImportVersion = GetVersion(dlgOpen.FileName) 'gets the version of the import file
 
-                If VersionNumber Is Nothing Then
+                If ImportVersion Is Nothing Then
                     'The file is not a valid database.
                     Globals.MessageForm.Message = "The file is not a valid BRAVETRA Recreational ELog database."
                     Globals.MessageForm.Details = ""
@@ -151,10 +151,10 @@ Public Class DatabaseManager
                     Globals.MessageForm.ShowDialog(m_HomeForm)
                 Else
                     ' Only VersionNumber is compared; Label is used just for the message text.
-                    If oVersion.VersionNumber <> VersionNumber.VersionNumber Then
+                    If oVersion.VersionNumber <> ImportVersion.VersionNumber Then
                         'The imported database version does not match. Please try again with a backup database created by version X.X
                         Globals.MessageForm.Message = RecMessages.Msg_VersionsNotEqual(oVersion.Label, _
-                            VersionNumber.Label)
+                            ImportVersion.Label)
                         Globals.MessageForm.Details = ""
                         Globals.MessageForm.Icon = SystemIcons.Error
                         Globals.MessageForm.ShowDialog(m_HomeForm)
