@@ -462,10 +462,10 @@ Public Class TabletSynchManager
         Try
             Dim networkStream As Net.Sockets.NetworkStream = tcpClient.GetStream()
             Dim bytesRead As Integer
-            Dim m_sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("Import " & l_lodges.Item(0).LodgeName)
+            Dim sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("Import " & l_lodges.Item(0).LodgeName)
             Dim dataBuffer As Byte() = New [Byte](256) {}
 
-            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+            networkStream.Write(sendBytes, 0, sendBytes.Length)
             bytesRead = networkStream.Read(dataBuffer, 0, 256)
             Dim response As String = System.Text.Encoding.[ASCII].GetString(dataBuffer).Remove(bytesRead)
 
@@ -475,8 +475,8 @@ Public Class TabletSynchManager
                 If fs IsNot Nothing Then
                     Using sr As New System.IO.StreamReader(fs)
                         While Not sr.EndOfStream
-                            m_sendBytes = System.Text.Encoding.ASCII.GetBytes(sr.ReadLine.ToString() & vbCrLf)
-                            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+                            sendBytes = System.Text.Encoding.ASCII.GetBytes(sr.ReadLine.ToString() & vbCrLf)
+                            networkStream.Write(sendBytes, 0, sendBytes.Length)
                         End While
                     End Using
                 End If
@@ -504,11 +504,11 @@ Public Class TabletSynchManager
         Try
 
             Dim networkStream As Net.Sockets.NetworkStream = tcpClient.GetStream()
-            Dim m_sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("Export " & l_lodges.Item(0).LodgeName)
+            Dim sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("Export " & l_lodges.Item(0).LodgeName)
             Dim dataBuffer As Byte() = New [Byte](256) {}
             Dim app_path As String
 
-            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+            networkStream.Write(sendBytes, 0, sendBytes.Length)
 
             app_path = Globals.GetApplicationPath & "Synch"
             If IO.File.Exists(app_path & "\desktop_import.xml") Then
@@ -555,8 +555,8 @@ Public Class TabletSynchManager
         Dim networkStream As Net.Sockets.NetworkStream = Nothing
         Try
             networkStream = tcpClient.GetStream()
-            Dim m_sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("SUCCESSFUL")
-            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+            Dim sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("SUCCESSFUL")
+            networkStream.Write(sendBytes, 0, sendBytes.Length)
 
         Catch ex As Exception
             LogManager.LogException(ex.Message)
@@ -572,8 +572,8 @@ Public Class TabletSynchManager
         Dim networkStream As Net.Sockets.NetworkStream = Nothing
         Try
             networkStream = tcpClient.GetStream()
-            Dim m_sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("FAIL")
-            networkStream.Write(m_sendBytes, 0, m_sendBytes.Length)
+            Dim sendBytes As Byte() = System.Text.Encoding.ASCII.GetBytes("FAIL")
+            networkStream.Write(sendBytes, 0, sendBytes.Length)
 
         Catch ex As Exception
             LogManager.LogException(ex.Message)
