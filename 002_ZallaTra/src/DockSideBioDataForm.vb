@@ -141,21 +141,21 @@ Public Class DockSideBioDataForm
                     ' -9999.9999, and -9999 for the integer fields, is the stored marker for "no
                     ' value". GetBioData writes the same markers, so a blank cell comes back blank
                     ' instead of showing the marker.
-                    If TabeltBioData.ForkLength <> -9999.9999D Then biologicalrow.Cells(FORK_LENGTH_INDEX).Value = TabeltBioData.ForkLength
+                    If TabeltBioData.ForkLength <> NullDec Then biologicalrow.Cells(FORK_LENGTH_INDEX).Value = TabeltBioData.ForkLength
                     biologicalrow.Cells(FORK_UNIT_INDEX).Value = TabeltBioData.ForkLengthUnit
 
-                    If TabeltBioData.Weight <> -9999.9999D Then biologicalrow.Cells(WEIGHT_INDEX).Value = TabeltBioData.Weight
+                    If TabeltBioData.Weight <> NullDec Then biologicalrow.Cells(WEIGHT_INDEX).Value = TabeltBioData.Weight
                     biologicalrow.Cells(WEIGHT_UNIT_INDEX).Value = TabeltBioData.WeightUnit
 
                     biologicalrow.Cells(SEX_INDEX).Value = TabeltBioData.Sex
 
-                    If TabeltBioData.HeadTagNumber <> -9999 Then biologicalrow.Cells(HEAD_TAG_INDEX).Value = TabeltBioData.HeadTagNumber
+                    If TabeltBioData.HeadTagNumber <> NullInt Then biologicalrow.Cells(HEAD_TAG_INDEX).Value = TabeltBioData.HeadTagNumber
 
                     biologicalrow.Cells(ADIPOSE_FIN_INDEX).Value = TabeltBioData.AdiposeFin
 
-                    If TabeltBioData.DNANumber <> -9999 Then biologicalrow.Cells(DNA_NUMBER_INDEX).Value = TabeltBioData.DNANumber
-                    If TabeltBioData.ScaleBookNumber <> -9999 Then biologicalrow.Cells(SCALE_BOOK_NUMBER_INDEX).Value = TabeltBioData.ScaleBookNumber
-                    If TabeltBioData.ScaleNumber <> -9999 Then biologicalrow.Cells(SCALE_NUMBER_INDEX).Value = TabeltBioData.ScaleNumber
+                    If TabeltBioData.DNANumber <> NullInt Then biologicalrow.Cells(DNA_NUMBER_INDEX).Value = TabeltBioData.DNANumber
+                    If TabeltBioData.ScaleBookNumber <> NullInt Then biologicalrow.Cells(SCALE_BOOK_NUMBER_INDEX).Value = TabeltBioData.ScaleBookNumber
+                    If TabeltBioData.ScaleNumber <> NullInt Then biologicalrow.Cells(SCALE_NUMBER_INDEX).Value = TabeltBioData.ScaleNumber
                     biologicalrow.Cells(FLESH_COLOR_INDEX).Value = TabeltBioData.FleshColor
                     biologicalrow.Cells(OTOLITH_INDEX).Value = TabeltBioData.Otolith
                 End If
@@ -171,15 +171,15 @@ Public Class DockSideBioDataForm
                     NumOfMarkedKept = 0
                     tabletfish = If(m_TabletTrip Is Nothing, Nothing, FishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(j)))
                     If Not tabletfish Is Nothing Then
-                        If tabletfish.KeptMarked <> -9999 Then
+                        If tabletfish.KeptMarked <> NullInt Then
                             NumOfMarkedKept += tabletfish.KeptMarked
                         End If
 
-                        If tabletfish.KeptUnmarked <> -9999 Then
+                        If tabletfish.KeptUnmarked <> NullInt Then
                             NumOfMarkedKept += tabletfish.KeptUnmarked
                         End If
 
-                        If tabletfish.KeptUnknown <> -9999 Then
+                        If tabletfish.KeptUnknown <> NullInt Then
                             NumOfMarkedKept += tabletfish.KeptUnknown
                         End If
 
@@ -415,7 +415,7 @@ Public Class DockSideBioDataForm
                         .ForkLength = BiologicalDataDataGridView.Rows(LoopCounter).Cells(FORK_LENGTH_INDEX).Value
                         .ForkLengthUnit = BiologicalDataDataGridView.Rows(LoopCounter).Cells(FORK_UNIT_INDEX).Value
                     Else
-                        .ForkLength = -9999.9999
+                        .ForkLength = NullDbl
                         .ForkLengthUnit = ""
                     End If
 
@@ -423,7 +423,7 @@ Public Class DockSideBioDataForm
                         .Weight = BiologicalDataDataGridView.Rows(LoopCounter).Cells(WEIGHT_INDEX).Value
                         .WeightUnit = BiologicalDataDataGridView.Rows(LoopCounter).Cells(WEIGHT_UNIT_INDEX).Value
                     Else
-                        .Weight = -9999.9999
+                        .Weight = NullDbl
                         .WeightUnit = ""
                     End If
 
@@ -436,7 +436,7 @@ Public Class DockSideBioDataForm
                     If Not BiologicalDataDataGridView.Rows(LoopCounter).Cells(HEAD_TAG_INDEX).Value Is Nothing AndAlso Globals.IntRegex.IsMatch(BiologicalDataDataGridView.Rows(LoopCounter).Cells(HEAD_TAG_INDEX).Value) Then
                         .HeadTagNumber = BiologicalDataDataGridView.Rows(LoopCounter).Cells(HEAD_TAG_INDEX).Value
                     Else
-                        .HeadTagNumber = -9999
+                        .HeadTagNumber = NullInt
                     End If
 
                     ' Rows saved from this form always have QuotaCatch set to False.
@@ -450,19 +450,19 @@ Public Class DockSideBioDataForm
                     If Not BiologicalDataDataGridView.Rows(LoopCounter).Cells(DNA_NUMBER_INDEX).Value Is Nothing AndAlso Globals.IntRegex.IsMatch(BiologicalDataDataGridView.Rows(LoopCounter).Cells(DNA_NUMBER_INDEX).Value) Then
                         .DNANumber = BiologicalDataDataGridView.Rows(LoopCounter).Cells(DNA_NUMBER_INDEX).Value
                     Else
-                        .DNANumber = -9999
+                        .DNANumber = NullInt
                     End If
 
                     If Not BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_BOOK_NUMBER_INDEX).Value Is Nothing AndAlso Globals.IntRegex.IsMatch(BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_BOOK_NUMBER_INDEX).Value) Then
                         .ScaleBookNumber = BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_BOOK_NUMBER_INDEX).Value
                     Else
-                        .ScaleBookNumber = -9999
+                        .ScaleBookNumber = NullInt
                     End If
 
                     If Not BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_NUMBER_INDEX).Value Is Nothing AndAlso Globals.IntRegex.IsMatch(BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_NUMBER_INDEX).Value) Then
                         .ScaleNumber = BiologicalDataDataGridView.Rows(LoopCounter).Cells(SCALE_NUMBER_INDEX).Value.ToString
                     Else
-                        .ScaleNumber = -9999
+                        .ScaleNumber = NullInt
                     End If
 
                     If Not BiologicalDataDataGridView.Rows(LoopCounter).Cells(FLESH_COLOR_INDEX).Value Is Nothing AndAlso BiologicalDataDataGridView.Rows(LoopCounter).Cells(FLESH_COLOR_INDEX).Value.ToString.Trim <> "" Then
@@ -541,15 +541,15 @@ Public Class DockSideBioDataForm
             NumOfMarkedKept = 0
             tabletfish = If(m_TabletTrip Is Nothing, Nothing, TabletFishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(i)))
             If tabletfish Is Nothing Then Continue For
-            If tabletfish.KeptMarked <> -9999 Then
+            If tabletfish.KeptMarked <> NullInt Then
                 NumOfMarkedKept += tabletfish.KeptMarked
             End If
 
-            If tabletfish.KeptUnmarked <> -9999 Then
+            If tabletfish.KeptUnmarked <> NullInt Then
                 NumOfMarkedKept += tabletfish.KeptUnmarked
             End If
 
-            If tabletfish.KeptUnknown <> -9999 Then
+            If tabletfish.KeptUnknown <> NullInt Then
                 NumOfMarkedKept += tabletfish.KeptUnknown
             End If
 
