@@ -381,15 +381,15 @@ Partial Public Class DocksideCatchControl2012
             End If
             Dim RecordBy As String = "lodge"
             ' -9999 stands for a count that was not entered.
-            Dim NumGuides As Integer = -9999
+            Dim NumGuides As Integer = NullInt
             If NumberOfGuidesTextbox.Text <> "" Then
                 NumGuides = CInt(NumberOfGuidesTextbox.Text)
             End If
-            Dim NumFishers As Integer = -9999
+            Dim NumFishers As Integer = NullInt
             If NumberOfAnglersTextbox.Text <> "" Then
                 NumFishers = CInt(NumberOfAnglersTextbox.Text)
             End If
-            Dim NumBoats As Integer = -9999
+            Dim NumBoats As Integer = NullInt
             If NumberOfBoatsTextbox.Text <> "" Then
                 NumBoats = CInt(NumberOfBoatsTextbox.Text)
             End If
@@ -418,7 +418,7 @@ Partial Public Class DocksideCatchControl2012
                 NoCatch = True
             End If
 
-            Dim TripID As Integer = -9999
+            Dim TripID As Integer = NullInt
             Dim TripNum As String = ""
             'Get Trip ID If Reentering Catch
             If m_TabletTrip Is Nothing Then
@@ -510,7 +510,7 @@ Partial Public Class DocksideCatchControl2012
                                             .Weight = HalibutCatchPanel.Controls("HalibutNumTB" & a).Text
                                             .WeightUnit = "lbs"
                                             If DbHalibutBioData Is Nothing Then
-                                                .ForkLength = -9999.9999D
+                                                .ForkLength = NullDec
                                                 .ForkLengthUnit = ""
                                             Else
                                                 .ForkLength = DbHalibutBioData.ForkLength
@@ -523,10 +523,10 @@ Partial Public Class DocksideCatchControl2012
                                             If CDec(HalibutCatchPanel.Controls("HalibutNumTB" & a).Text) > 0 Then
                                                 .ForkLength = HalibutCatchPanel.Controls("HalibutNumTB" & a).Text
                                             Else
-                                                .ForkLength = -9999.9999D
+                                                .ForkLength = NullDec
                                             End If
                                             If DbHalibutBioData Is Nothing Then
-                                                .Weight = -9999.9999D
+                                                .Weight = NullDec
                                                 .WeightUnit = ""
                                             Else
                                                 .Weight = DbHalibutBioData.Weight
@@ -537,10 +537,10 @@ Partial Public Class DocksideCatchControl2012
                                             If CDec(HalibutCatchPanel.Controls("HalibutNumTB" & a).Text) > 0 Then
                                                 .ForkLength = HalibutCatchPanel.Controls("HalibutNumTB" & a).Text
                                             Else
-                                                .ForkLength = -9999.9999D
+                                                .ForkLength = NullDec
                                             End If
                                             If DbHalibutBioData Is Nothing Then
-                                                .Weight = -9999.9999D
+                                                .Weight = NullDec
                                                 .WeightUnit = ""
                                             Else
                                                 .Weight = DbHalibutBioData.Weight
@@ -554,10 +554,10 @@ Partial Public Class DocksideCatchControl2012
                                             .BioDataID = 0
                                             .Sex = ""
                                             .AdiposeFin = ""
-                                            .DNANumber = -9999
-                                            .HeadTagNumber = -9999
-                                            .ScaleNumber = -9999
-                                            .ScaleBookNumber = -9999
+                                            .DNANumber = NullInt
+                                            .HeadTagNumber = NullInt
+                                            .ScaleNumber = NullInt
+                                            .ScaleBookNumber = NullInt
                                         Else
                                             .BioDataID = DbHalibutBioData.BioDataID
                                             .Sex = DbHalibutBioData.Sex

@@ -144,7 +144,7 @@ Partial Public Class DocksideCatchControl2012
                 Dim num As Integer
                 num = fishBroker.GetKeptRelNumByRoom(m_TabletTrip.TripID, room)
                 If num > 0 Then
-                    LoadForm(m_TabletTrip, -9999, room)
+                    LoadForm(m_TabletTrip, NullInt, room)
                 Else
                     ClearForm(True, True)
                 End If
@@ -160,7 +160,7 @@ Partial Public Class DocksideCatchControl2012
 
         ' The dialog starts from the current list, and whatever it returns replaces that list. The
         ' halibut rows are then rebuilt from the broker's records for the trip.
-        bioDataForm = New DockSideBioDataForm(m_TabletTrip, GetCatchKept(-9999, ""), m_TabletBioDataList)
+        bioDataForm = New DockSideBioDataForm(m_TabletTrip, GetCatchKept(NullInt, ""), m_TabletBioDataList)
         bioDataForm.ShowDialog(Me)
 
         m_TabletBioDataList = bioDataForm.GetBioDataList

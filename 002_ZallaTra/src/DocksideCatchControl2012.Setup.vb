@@ -4,7 +4,7 @@ Partial Public Class DocksideCatchControl2012
     Dim SetupTabletWeighBroker As New SetupTabletWeighBroker
     Dim LocationBroker As New LocationBroker
 
-    Dim m_ClientID As Integer = -9999
+    Dim m_ClientID As Integer = NullInt
     Dim m_RoomNumber As String = ""
     Dim HalibutNumTBWidth As Integer = 50
 

@@ -46,7 +46,7 @@ Partial Public Class DocksideCatchControl2012
                     .GuideName = GuideName
                     ' -9999 marks a value that was not recorded. The same value is checked
                     ' throughout the load code.
-                    .DockHand = -9999
+                    .DockHand = NullInt
                     .WeighType = "Pieces"
                     .RoomNumber = RoomNumber
                 End With
@@ -63,7 +63,7 @@ Partial Public Class DocksideCatchControl2012
                     .Marked = "Marked"
                     .LocationName = locationName
                     .GuideName = GuideName
-                    .DockHand = -9999
+                    .DockHand = NullInt
                     .WeighType = "Pieces"
                     .RoomNumber = RoomNumber
                 End With
@@ -87,7 +87,7 @@ Partial Public Class DocksideCatchControl2012
                         .Marked = ""
                         .LocationName = locationName
                         .GuideName = GuideName
-                        .DockHand = -9999
+                        .DockHand = NullInt
                         .WeighType = "Pieces"
                         .RoomNumber = RoomNumber
                     End With
@@ -105,7 +105,7 @@ Partial Public Class DocksideCatchControl2012
     Private Function GetCatchRel() As List(Of TabletRelease)
         Dim ReleaseList As New List(Of TabletRelease)
         Dim TabletRelease As TabletRelease
-        Dim ClientID As Integer = -9999
+        Dim ClientID As Integer = NullInt
         Dim RoomNumber As String = ""
         Dim GuideName As String = ""
         If GuideClientRoomLabel.Text = "Client" Then
@@ -127,7 +127,7 @@ Partial Public Class DocksideCatchControl2012
                     .LocationName = DirectCast(FishingLocationCombobox.SelectedItem, ZallaTra.Location).LocationName
                     .GuideName = GuideName
                     .Marked = "Unmarked"
-                    .DockHand = -9999
+                    .DockHand = NullInt
                     .RoomNumber = RoomNumber
                 End With
                 ReleaseList.Add(TabletRelease)
@@ -142,7 +142,7 @@ Partial Public Class DocksideCatchControl2012
                     .LocationName = DirectCast(FishingLocationCombobox.SelectedItem, ZallaTra.Location).LocationName
                     .GuideName = GuideName
                     .Marked = "Marked"
-                    .DockHand = -9999
+                    .DockHand = NullInt
                     .RoomNumber = RoomNumber
                 End With
                 ReleaseList.Add(TabletRelease)
@@ -157,7 +157,7 @@ Partial Public Class DocksideCatchControl2012
                     .LocationName = DirectCast(FishingLocationCombobox.SelectedItem, ZallaTra.Location).LocationName
                     .GuideName = GuideName
                     .Marked = "Unknown"
-                    .DockHand = -9999
+                    .DockHand = NullInt
                     .RoomNumber = RoomNumber
                 End With
                 ReleaseList.Add(TabletRelease)
@@ -176,7 +176,7 @@ Partial Public Class DocksideCatchControl2012
                         .LocationName = DirectCast(FishingLocationCombobox.SelectedItem, ZallaTra.Location).LocationName
                         .GuideName = GuideName
                         .Marked = ""
-                        .DockHand = -9999
+                        .DockHand = NullInt
                         .RoomNumber = RoomNumber
                     End With
                     ReleaseList.Add(TabletRelease)
@@ -225,7 +225,7 @@ Partial Public Class DocksideCatchControl2012
             ' ClearForm(False, False) sets m_TabletTrip to Nothing, so the opened trip is stored
             ' only after the clear.
             m_TabletTrip = TabletTrip
-            Dim clientID As Integer = -9999
+            Dim clientID As Integer = NullInt
             Dim roomNumber As String = ""
 
             Dim fishBroker As New TabletFishBroker
@@ -280,16 +280,16 @@ Partial Public Class DocksideCatchControl2012
             End If
 
             ' -9999 means the total was not recorded, so the textbox stays blank.
-            If TabletTrip.TotalBoats <> -9999 Then
+            If TabletTrip.TotalBoats <> NullInt Then
                 NumberOfBoatsTextbox.Text = TabletTrip.TotalBoats
             End If
 
 
-            If TabletTrip.TotalGuides <> -9999 Then
+            If TabletTrip.TotalGuides <> NullInt Then
                 NumberOfGuidesTextbox.Text = TabletTrip.TotalGuides
             End If
 
-            If TabletTrip.TotalFishers <> -9999 Then
+            If TabletTrip.TotalFishers <> NullInt Then
                 NumberOfAnglersTextbox.Text = TabletTrip.TotalFishers
             End If
 
@@ -307,10 +307,10 @@ Partial Public Class DocksideCatchControl2012
             ' By Guide and By Lodge load every catch record of the trip. The other modes load only
             ' the records of one client or room, and load nothing when neither is known.
             If CatchBy = "By Guide" Or CatchBy = "By Lodge" Then
-                salmonFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, True, -9999, "")
-                otherFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, False, -9999, "")
+                salmonFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, True, NullInt, "")
+                otherFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, False, NullInt, "")
             Else
-                If ClientID <> -9999 Or RoomNumber <> "" Then
+                If ClientID <> NullInt Or RoomNumber <> "" Then
                     salmonFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, True, ClientID, RoomNumber)
                     otherFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, False, ClientID, RoomNumber)
                 End If
@@ -320,7 +320,7 @@ Partial Public Class DocksideCatchControl2012
             PopulateSalmonDataGridView()
 
             If salmonFishList IsNot Nothing AndAlso salmonFishList.Count > 0 Then
-                If salmonFishList(0).ClientID <> -9999 Then
+                If salmonFishList(0).ClientID <> NullInt Then
                     GuideClientRoomCombobox.SelectedItem = salmonFishList(0).ClientID
                 ElseIf salmonFishList(0).RoomNumber <> "" Then
                     GuideClientRoomCombobox.SelectedItem = salmonFishList(0).RoomNumber
@@ -332,19 +332,19 @@ Partial Public Class DocksideCatchControl2012
                     For Each fish As TabletFish In salmonFishList
                         Select Case SalmonDataGridView.Rows(i).Cells(0).Value
                             Case fish.SpeciesName
-                                If fish.KeptUnmarked <> -9999 Then
+                                If fish.KeptUnmarked <> NullInt Then
                                     SalmonDataGridView.Rows(i).Cells(1).Value = fish.KeptUnmarked
                                 End If
-                                If fish.KeptMarked <> -9999 Then
+                                If fish.KeptMarked <> NullInt Then
                                     SalmonDataGridView.Rows(i).Cells(2).Value = fish.KeptMarked
                                 End If
-                                If fish.RelUnmarked <> -9999 Then
+                                If fish.RelUnmarked <> NullInt Then
                                     SalmonDataGridView.Rows(i).Cells(3).Value = fish.RelUnmarked
                                 End If
-                                If fish.RelMarked <> -9999 Then
+                                If fish.RelMarked <> NullInt Then
                                     SalmonDataGridView.Rows(i).Cells(4).Value = fish.RelMarked
                                 End If
-                                If fish.RelUnknown <> -9999 Then
+                                If fish.RelUnknown <> NullInt Then
                                     SalmonDataGridView.Rows(i).Cells(5).Value = fish.RelUnknown
                                 End If
 
@@ -366,7 +366,7 @@ Partial Public Class DocksideCatchControl2012
 
                     DirectCast(OtherCatchDataGridView.Rows(j).Cells(0), DataGridViewComboBoxCell).Items.AddRange(otherSpeciesList.ToArray)
                     OtherCatchDataGridView.Rows(j).Cells(0).Value = otherFishList(j).SpeciesName
-                    If otherFishList(j).KeptUnknown <> -9999 Or otherFishList(j).HalibutKept <> -9999 Then
+                    If otherFishList(j).KeptUnknown <> NullInt Or otherFishList(j).HalibutKept <> NullInt Then
                         If otherFishList(j).SpeciesName = "Halibut" Then
                             OtherCatchDataGridView.Rows(j).Cells(1).Value = otherFishList(j).HalibutKept
                             Dim bioBroker As New TabletBioDataBroker
@@ -394,12 +394,12 @@ Partial Public Class DocksideCatchControl2012
                                 End If
                             Next
 
-                            If otherFishList(j).RelUnknown <> -9999 Then
+                            If otherFishList(j).RelUnknown <> NullInt Then
                                 OtherCatchDataGridView.Rows(j).Cells(2).Value = otherFishList(j).RelUnknown
                             End If
 
                         Else
-                            If otherFishList(j).KeptUnknown <> -9999 Then
+                            If otherFishList(j).KeptUnknown <> NullInt Then
                                 OtherCatchDataGridView.Rows(j).Cells(1).Value = otherFishList(j).KeptUnknown
                             End If
                         End If
@@ -407,7 +407,7 @@ Partial Public Class DocksideCatchControl2012
 
                     End If
 
-                    If otherFishList(j).RelUnknown <> -9999 Then
+                    If otherFishList(j).RelUnknown <> NullInt Then
                         OtherCatchDataGridView.Rows(j).Cells(2).Value = otherFishList(j).RelUnknown
                     End If
                 Next
