@@ -138,7 +138,7 @@ Public Class DocksideReviewControl
             ' therefore filled explicitly on the next line.
             Me.ShowCurrentTripCheckBox.Checked = False
             ' -9999 is passed wherever no trip or client is selected.
-            PopulateCatchListView(-9999, -9999, Date.MinValue, "", "", "", "", "")
+            PopulateCatchListView(NullInt, NullInt, Date.MinValue, "", "", "", "", "")
         End If
 
 
@@ -417,9 +417,9 @@ Public Class DocksideReviewControl
             If Me.TagNumberCombobox.SelectedItem IsNot Nothing Then
                 ' The date button is hidden while the current-trip box is checked. That is why the
                 ' trip ID here is always -9999.
-                PopulateCatchListView(-9999, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             Else
-                PopulateCatchListView(-9999, 0, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, 0, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             End If
 
 
@@ -432,7 +432,7 @@ Public Class DocksideReviewControl
             theGuideName = DirectCast(Me.GuideNameCombobox.SelectedItem, Guide).GuideName
         End If
 
-        Dim theClientID As Integer = -9999
+        Dim theClientID As Integer = NullInt
         If Me.TagNumberCombobox.SelectedItem IsNot Nothing Then
             theClientID = DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID
         End If
@@ -441,7 +441,7 @@ Public Class DocksideReviewControl
             If Me.m_Mainform.m_TabletTrip IsNot Nothing And Me.ShowCurrentTripCheckBox.Checked Then
                 PopulateCatchListView(Me.m_Mainform.m_TabletTrip.TripID, theClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             Else
-                PopulateCatchListView(-9999, theClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, theClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             End If
         End If
 
@@ -504,7 +504,7 @@ Public Class DocksideReviewControl
             If Me.m_Mainform.m_TabletTrip IsNot Nothing And Me.ShowCurrentTripCheckBox.Checked Then
                 PopulateCatchListView(Me.m_Mainform.m_TabletTrip.TripID, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             Else
-                PopulateCatchListView(-9999, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             End If
         End If
     End Sub
@@ -518,9 +518,9 @@ Public Class DocksideReviewControl
 
             ' Room changes clear the client filter with -9999.
             If Me.m_Mainform.m_TabletTrip IsNot Nothing And Me.ShowCurrentTripCheckBox.Checked Then
-                PopulateCatchListView(Me.m_Mainform.m_TabletTrip.TripID, -9999, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(Me.m_Mainform.m_TabletTrip.TripID, NullInt, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             Else
-                PopulateCatchListView(-9999, -9999, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, NullInt, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             End If
         End If
     End Sub
@@ -630,7 +630,7 @@ Public Class DocksideReviewControl
             theGuideName = DirectCast(Me.GuideNameCombobox.SelectedItem, Guide).GuideName
         End If
 
-        Dim theTripID As Integer = -9999
+        Dim theTripID As Integer = NullInt
         ' The current trip applies only while the box is checked.
         If Me.m_Mainform.m_TabletTrip IsNot Nothing And Me.ShowCurrentTripCheckBox.Checked Then
             theTripID = Me.m_Mainform.m_TabletTrip.TripID
@@ -639,7 +639,7 @@ Public Class DocksideReviewControl
         If Me.TagNumberCombobox.SelectedItem IsNot Nothing Then
             PopulateCatchListView(theTripID, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
         Else
-            PopulateCatchListView(theTripID, -9999, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+            PopulateCatchListView(theTripID, NullInt, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, theGuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
         End If
     End Sub
 
@@ -648,7 +648,7 @@ Public Class DocksideReviewControl
             If Me.m_Mainform.m_TabletTrip IsNot Nothing And Me.ShowCurrentTripCheckBox.Checked Then
                 PopulateCatchListView(Me.m_Mainform.m_TabletTrip.TripID, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, DirectCast(Me.GuideNameCombobox.SelectedItem, Guide).GuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             Else
-                PopulateCatchListView(-9999, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, DirectCast(Me.GuideNameCombobox.SelectedItem, Guide).GuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
+                PopulateCatchListView(NullInt, DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID, CDate(TripDateButton.Tag), "", Me.TripNameCombobox.Text, DirectCast(Me.GuideNameCombobox.SelectedItem, Guide).GuideName, Me.RoomNumberCombobox.Text, DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName)
             End If
         End If
     End Sub
@@ -671,7 +671,7 @@ Public Class DocksideReviewControl
             LocationName = DirectCast(Me.LocationCombobox.SelectedItem, Location).LocationName
         End If
 
-        Dim theClientID As Integer = -9999
+        Dim theClientID As Integer = NullInt
         If Me.TagNumberCombobox.SelectedItem IsNot Nothing Then
             theClientID = DirectCast(Me.TagNumberCombobox.SelectedItem, Client).ClientID
         End If
@@ -735,7 +735,7 @@ Public Class DocksideReviewControl
             End If
 
             ' Unchecking drops the trip filter but keeps every other filter as currently selected.
-            PopulateCatchListView(-9999, theClientID, TripDate, "", TripName, GuideName, theRoom, LocationName)
+            PopulateCatchListView(NullInt, theClientID, TripDate, "", TripName, GuideName, theRoom, LocationName)
         End If
     End Sub
 
@@ -745,7 +745,7 @@ Public Class DocksideReviewControl
         Dim totalfishers As Integer = tripBroker.GetTotalFishers(TripID)
         ' The broker returns -9999 when it has no fisher count, and that case is shown as an empty
         ' box.
-        If totalfishers = -9999 Then
+        If totalfishers = NullInt Then
             Me.TotalNumFishersTextbox.Text = ""
         Else
             Me.TotalNumFishersTextbox.Text = CStr(totalfishers)
