@@ -25,7 +25,7 @@ Public Class EMailSetupForm
             UsernameTextBox.Text = .Username
             PasswordTextBox.Text = .Password
             ' -9999 is the broker's "no port set" value; it is shown as an empty box.
-            OutboundPortTextBox.Text = If(.OutboundPort = -9999, "", .OutboundPort.ToString)
+            OutboundPortTextBox.Text = If(.OutboundPort = NullInt, "", .OutboundPort.ToString)
             OutboundSSLCheckBox.Checked = .OutboundSSL
             UseOutlookCheckBox.Checked = .UseOutlook
             UseThunderbirdCheckBox.Checked = .UseThunderbird
@@ -73,7 +73,7 @@ Public Class EMailSetupForm
             .ExportEmail = ExportEmailTextBox.Text.Trim
             .Username = UsernameTextBox.Text.Trim
             .Password = PasswordTextBox.Text
-            .OutboundPort = If(OutboundPortTextBox.Text.Trim = "", -9999, CInt(OutboundPortTextBox.Text.Trim))
+            .OutboundPort = If(OutboundPortTextBox.Text.Trim = "", NullInt, CInt(OutboundPortTextBox.Text.Trim))
             .OutboundSSL = OutboundSSLCheckBox.Checked
             .UseOutlook = UseOutlookCheckBox.Checked
             .UseThunderbird = UseThunderbirdCheckBox.Checked
