@@ -228,13 +228,13 @@ Public Class EditDataControl
 
                 ' -9999.9999 marks a measurement that was not taken; it is shown blank instead of
                 ' with its unit.
-                If newBioData.ForkLength <> -9999.9999D Then
+                If newBioData.ForkLength <> NullDec Then
                     newItem.SubItems.Add(newBioData.ForkLength & " " & newBioData.ForkLengthUnit)
                 Else
                     newItem.SubItems.Add("")
                 End If
 
-                If newBioData.Weight <> -9999.9999D Then
+                If newBioData.Weight <> NullDec Then
                     newItem.SubItems.Add(newBioData.Weight & " " & newBioData.WeightUnit)
                 Else
                     newItem.SubItems.Add("")
@@ -244,25 +244,25 @@ Public Class EditDataControl
                 newItem.SubItems.Add(newBioData.Sex)
 
                 ' -9999 marks an unrecorded tag, DNA or scale number and is shown blank.
-                If newBioData.HeadTagNumber = -9999 Then
+                If newBioData.HeadTagNumber = NullInt Then
                     newItem.SubItems.Add("")
                 Else
                     newItem.SubItems.Add(newBioData.HeadTagNumber)
                 End If
                 newItem.SubItems.Add(newBioData.AdiposeFin)
 
-                If newBioData.DNANumber = -9999 Then
+                If newBioData.DNANumber = NullInt Then
                     newItem.SubItems.Add("")
                 Else
                     newItem.SubItems.Add(newBioData.DNANumber)
                 End If
 
-                If newBioData.ScaleBookNumber = -9999 Then
+                If newBioData.ScaleBookNumber = NullInt Then
                     newItem.SubItems.Add("")
                 Else
                     newItem.SubItems.Add(newBioData.ScaleBookNumber)
                 End If
-                If newBioData.ScaleNumber = -9999 Then
+                If newBioData.ScaleNumber = NullInt Then
                     newItem.SubItems.Add("")
                 Else
                     newItem.SubItems.Add(newBioData.ScaleNumber)
