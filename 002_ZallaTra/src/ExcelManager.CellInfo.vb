@@ -133,7 +133,7 @@ Partial Public Class ExcelManager
             If Not Globals.IntRegex.IsMatch(str) Then Return CIntNull
             ' -9999 is compared as a double, so any text that parses to that value counts as
             ' missing.
-            If CDbl(str) = -9999 Then Return CIntNull
+            If CDbl(str) = NullInt Then Return CIntNull
             CIntNull = CInt(str)
         End If
     End Function

@@ -109,17 +109,17 @@ Partial Public Class ExcelManager
                     file.Write(",")
                     file.Write(fish.SpeciesName & ",")
                     file.Write(fish.HartCode & ",")
-                    If Convert.ToDouble(fish.Length) = -9999.9999 Then
+                    If Convert.ToDouble(fish.Length) = NullDbl Then
                         file.Write(",")
                     Else
                         file.Write(fish.Length & ",")
                     End If
-                    If Convert.ToDouble(fish.Girth) = -9999.9999 Then
+                    If Convert.ToDouble(fish.Girth) = NullDbl Then
                         file.Write(",")
                     Else
                         file.Write(fish.Girth & ",")
                     End If
-                    If Convert.ToDouble(fish.Weight) = -9999.9999 Then
+                    If Convert.ToDouble(fish.Weight) = NullDbl Then
                         file.Write(",")
                     Else
                         file.Write(fish.Weight & ",")
@@ -132,12 +132,12 @@ Partial Public Class ExcelManager
                     file.Write(fish.Time)
 
                     If HandheldSettings.TrackDNA = "True" Or HandheldSettings.TrackCondition = "True" Then
-                        If fish.DNASample = -9999 Then
+                        If fish.DNASample = NullInt Then
                             file.Write(",,")
                         Else
                             file.Write("," & fish.DNASample & ",")
                         End If
-                        If fish.ConditionOfFish = -9999 Then
+                        If fish.ConditionOfFish = NullInt Then
                             file.Write("")
                         Else
                             file.Write(fish.ConditionOfFish)
@@ -221,7 +221,7 @@ Partial Public Class ExcelManager
                     Else
                         file.Write(speciesObj.SpeciesCode & ",")
                     End If
-                    If Convert.ToDouble(tabletCatch.Weight) = -9999.9999 Then
+                    If Convert.ToDouble(tabletCatch.Weight) = NullDbl Then
                         file.Write(",")
                     Else
                         file.Write(tabletCatch.Weight & ",")

@@ -67,7 +67,7 @@ Partial Public Class ExcelManager
         End If
 
         ' A PercentComplete of -9999 or lower is written as an empty cell instead of a number.
-        If ShellFishEffortRecord.PercentComplete > -9999 Then
+        If ShellFishEffortRecord.PercentComplete > NullInt Then
           Me.AddInfo(ShellFishSheet, Index + 3, 5, ShellFishEffortRecord.PercentComplete.ToString, "SHELLFISHEFFORT", 1, 1)
         Else
           AddInfo(ShellFishSheet, Index + 3, 5, "", "SHELLFISHEFFORT", 1, 1)

@@ -117,17 +117,17 @@ Partial Public Class ExcelManager
                     ' -9999.9999 marks an unset measurement. It is written as an empty String
                     ' cell, not a Number, so the cell shows blank. The comparison is exact, so
                     ' only that exact value is treated as unset.
-                    If Convert.ToDouble(fishobj.Length) = -9999.9999 Then
+                    If Convert.ToDouble(fishobj.Length) = NullDbl Then
                         SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                     Else
                         SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & fishobj.Length & "</ss:Data></ss:Cell>")
                     End If
-                    If Convert.ToDouble(fishobj.Girth) = -9999.9999 Then
+                    If Convert.ToDouble(fishobj.Girth) = NullDbl Then
                         SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                     Else
                         SW.WriteLine("<ss:Cell ss:Index=""5"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & fishobj.Girth & "</ss:Data></ss:Cell>")
                     End If
-                    If Convert.ToDouble(fishobj.Weight) = -9999.9999 Then
+                    If Convert.ToDouble(fishobj.Weight) = NullDbl Then
                         SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                     Else
                         SW.WriteLine("<ss:Cell ss:Index=""6"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & fishobj.Weight & "</ss:Data></ss:Cell>")
@@ -145,12 +145,12 @@ Partial Public Class ExcelManager
                     If Me.HandheldSettings.TrackDNA = "True" Or Me.HandheldSettings.TrackCondition = "True" Then
                         ' Integer fields use -9999, not -9999.9999, to mean unset. Both DNA and
                         ' Condition are written when either setting is on.
-                        If fishobj.DNASample = -9999 Then
+                        If fishobj.DNASample = NullInt Then
                             SW.WriteLine("<ss:Cell ss:Index=""13"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                         Else
                             SW.WriteLine("<ss:Cell ss:Index=""13"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & fishobj.DNASample & "</ss:Data></ss:Cell>")
                         End If
-                        If fishobj.ConditionOfFish = -9999 Then
+                        If fishobj.ConditionOfFish = NullInt Then
                             SW.WriteLine("<ss:Cell ss:Index=""14"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                         Else
                             SW.WriteLine("<ss:Cell ss:Index=""14"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & fishobj.ConditionOfFish & "</ss:Data></ss:Cell>")
@@ -284,7 +284,7 @@ Partial Public Class ExcelManager
                         End If
                         ' This column holds weight, length or pieces in one value. It uses the
                         ' same -9999.9999 unset marker as the on-water sheet.
-                        If Convert.ToDouble(TabletFishobj.Weight) = -9999.9999 Then
+                        If Convert.ToDouble(TabletFishobj.Weight) = NullDbl Then
                             SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                         Else
                             SW.WriteLine("<ss:Cell ss:Index=""4"" ss:StyleID=""catchInfo""><ss:Data ss:Type=""Number"">" & TabletFishobj.Weight & "</ss:Data></ss:Cell>")
