@@ -555,7 +555,7 @@ Public Class ExcelXMLManager
                 End If
 
                 ' Values of -9999 or below are written as an empty cell.
-                If _effortRecord.PercentComplete > -9999 Then
+                If _effortRecord.PercentComplete > NullInt Then
                     _file.WriteLine("<ss:Cell ss:Index=""5"" " & _style & "><ss:Data ss:Type=""String"">" & _effortRecord.PercentComplete & "</ss:Data></ss:Cell>")
                 Else
                     _file.WriteLine("<ss:Cell ss:Index=""5"" " & _style & "><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
