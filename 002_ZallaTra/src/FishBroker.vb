@@ -21,49 +21,49 @@ Public Class FishBroker
             .Marked = reader("marked").ToString
             .FishType = reader("fish_type").ToString
             If reader("weight") Is DBNull.Value Then
-                .Weight = -9999.9999
+                .Weight = NullDbl
             Else
                 .Weight = CDec(reader("weight"))
             End If
             If reader("length") Is DBNull.Value Then
-                .Length = -9999.9999
+                .Length = NullDbl
             Else
                 .Length = CDec(reader("length"))
             End If
             If reader("girth") Is DBNull.Value Then
-                .Girth = -9999.9999
+                .Girth = NullDbl
             Else
                 .Girth = CDec(reader("girth"))
             End If
             If reader("pieces") Is DBNull.Value Then
-                .Pieces = -9999
+                .Pieces = NullInt
             Else
                 .Pieces = reader("pieces")
             End If
             If reader("pounds") Is DBNull.Value Then
-                .Pounds = -9999.9999
+                .Pounds = NullDbl
             Else
                 .Pounds = CDec(reader("pounds"))
             End If
             .Preditor = reader("preditor").ToString
             .SpeciesName = (reader("species_name").ToString)
             If reader("dna_sample") Is DBNull.Value Then
-                .DNASample = -9999
+                .DNASample = NullInt
             Else
                 .DNASample = CInt(reader("dna_sample"))
             End If
             If reader("condition_of_fish") Is DBNull.Value Then
-                .ConditionOfFish = -9999
+                .ConditionOfFish = NullInt
             Else
                 .ConditionOfFish = CInt(reader("condition_of_fish"))
             End If
             If reader("traps") Is DBNull.Value Then
-                .Traps = -9999
+                .Traps = NullInt
             Else
                 .Traps = CInt(reader("traps"))
             End If
             If reader("soak") Is DBNull.Value Then
-                .Soak = -9999
+                .Soak = NullInt
             Else
                 .Soak = CInt(reader("soak"))
             End If
@@ -74,17 +74,17 @@ Public Class FishBroker
                 .GPSReadTime = reader("gps_read_time")
             End If
             If reader("horizontal_accuracy") Is DBNull.Value Then
-                .HorizontalAccuracy = -9999
+                .HorizontalAccuracy = NullInt
             Else
                 .HorizontalAccuracy = CInt(reader("horizontal_accuracy"))
             End If
             If reader("vertical_accuracy") Is DBNull.Value Then
-                .VerticalAccuracy = -9999
+                .VerticalAccuracy = NullInt
             Else
                 .VerticalAccuracy = CInt(reader("vertical_accuracy"))
             End If
             If reader("stat_area") Is DBNull.Value Then
-                .StatArea = -9999
+                .StatArea = NullInt
             Else
                 .StatArea = CInt(reader("stat_area"))
             End If
@@ -92,17 +92,17 @@ Public Class FishBroker
             .Sex = reader("sex").ToString
             .HeadTagNumber = reader("head_tag_number").ToString
             If reader("dna_number") Is DBNull.Value Then
-                .DNANumber = -9999
+                .DNANumber = NullInt
             Else
                 .DNANumber = CInt(reader("dna_number"))
             End If
             If reader("scale_book_number") Is DBNull.Value Then
-                .ScaleBookNumber = -9999
+                .ScaleBookNumber = NullInt
             Else
                 .ScaleBookNumber = CInt(reader("scale_book_number"))
             End If
             If reader("scale_number") Is DBNull.Value Then
-                .ScaleNumber = -9999
+                .ScaleNumber = NullInt
             Else
                 .ScaleNumber = CInt(reader("scale_number"))
             End If
@@ -749,34 +749,34 @@ Public Class FishBroker
 
         command.Parameters.Clear()
         command.Parameters.AddWithValue("SpeciesName", SpeciesName)
-        If Weight = -9999.9999 Then
+        If Weight = NullDbl Then
             command.Parameters.AddWithValue("Weight", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Weight", Weight)
         End If
         command.Parameters.AddWithValue("Released", Released)
         command.Parameters.AddWithValue("Marked", Marked)
-        If Length = -9999.9999 Then
+        If Length = NullDbl Then
             command.Parameters.AddWithValue("Length", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Length", Length)
         End If
-        If Girth = -9999.9999 Then
+        If Girth = NullDbl Then
             command.Parameters.AddWithValue("Girth", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Girth", Girth)
         End If
-        If Pieces = -9999 Then
+        If Pieces = NullInt Then
             command.Parameters.AddWithValue("Pieces", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Pieces", Pieces)
         End If
-        If Soak = -9999 Then
+        If Soak = NullInt Then
             command.Parameters.AddWithValue("Soak", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Soak", Soak)
         End If
-        If Traps = -9999 Then
+        If Traps = NullInt Then
             command.Parameters.AddWithValue("Traps", DBNull.Value)
         Else
             command.Parameters.AddWithValue("Traps", Traps)
@@ -788,17 +788,17 @@ Public Class FishBroker
         Else
             command.Parameters.AddWithValue("GPSReadTime", GPSReadTime)
         End If
-        If HorizontalAccuracy = -9999 Then
+        If HorizontalAccuracy = NullInt Then
             command.Parameters.AddWithValue("HorizontalAccuracy", DBNull.Value)
         Else
             command.Parameters.AddWithValue("HorizontalAccuracy", HorizontalAccuracy)
         End If
-        If VerticalAccuracy = -9999 Then
+        If VerticalAccuracy = NullInt Then
             command.Parameters.AddWithValue("VerticalAccuracy", DBNull.Value)
         Else
             command.Parameters.AddWithValue("VerticalAccuracy", VerticalAccuracy)
         End If
-        If StatArea = -9999 Then
+        If StatArea = NullInt Then
             command.Parameters.AddWithValue("StatArea", DBNull.Value)
         Else
             command.Parameters.AddWithValue("StatArea", StatArea)
@@ -810,17 +810,17 @@ Public Class FishBroker
         End If
         command.Parameters.AddWithValue("Sex", Sex)
         command.Parameters.AddWithValue("HeadTagNumber", HeadTagNumber)
-        If DNANumber = -9999 Then
+        If DNANumber = NullInt Then
             command.Parameters.AddWithValue("DNANumber", DBNull.Value)
         Else
             command.Parameters.AddWithValue("DNANumber", DNANumber)
         End If
-        If ScaleBookNumber = -9999 Then
+        If ScaleBookNumber = NullInt Then
             command.Parameters.AddWithValue("ScaleBookNumber", DBNull.Value)
         Else
             command.Parameters.AddWithValue("ScaleBookNumber", ScaleBookNumber)
         End If
-        If ScaleNumber = -9999 Then
+        If ScaleNumber = NullInt Then
             command.Parameters.AddWithValue("ScaleNumber", DBNull.Value)
         Else
             command.Parameters.AddWithValue("ScaleNumber", ScaleNumber)
