@@ -9,9 +9,7 @@ Public Class DockSideBioDataForm
     Private HalibutMeasureUnit As String
 
     ''' <summary>
-    ''' These indices must match the order in which the designer adds the grid's columns. CellClick
-    ''' and ClearBioDataLine use the same positions as bare numbers, so moving a column means
-    ''' updating all three places.
+    ''' These indices must match the order in which the designer adds the grid's columns.
     ''' </summary>
     Private Const SPECIES_COLUMN_INDEX As Integer = 0
     Private Const FORK_LENGTH_INDEX As Integer = 1
@@ -576,7 +574,7 @@ Public Class DockSideBioDataForm
 
         ' The empty item lets the user blank the species, which CellValueChanged treats as
         ' clearing or removing the row.
-        CType(biologicalrow.Cells(0), DataGridViewComboBoxCell).Items.Add("")
+        CType(biologicalrow.Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.Add("")
 
         CType(biologicalrow.Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.AddRange(m_SpeciesUsedList.ToArray())
 
@@ -589,32 +587,32 @@ Public Class DockSideBioDataForm
     Private Sub ClearBioDataLine(ByVal RowIndex As Integer)
         If BiologicalDataDataGridView.RowCount > RowIndex Then
             With BiologicalDataDataGridView.Rows(RowIndex)
-                .Cells(0).Value = ""
-                .Cells(0).Style.BackColor = Color.White
-                .Cells(1).Value = ""
-                .Cells(1).Style.BackColor = Color.White
-                .Cells(2).Value = ""
-                .Cells(2).Style.BackColor = Color.White
-                .Cells(3).Value = ""
-                .Cells(3).Style.BackColor = Color.White
-                .Cells(4).Value = ""
-                .Cells(4).Style.BackColor = Color.White
-                .Cells(5).Value = ""
-                .Cells(5).Style.BackColor = Color.White
-                .Cells(6).Value = ""
-                .Cells(6).Style.BackColor = Color.White
-                .Cells(7).Value = ""
-                .Cells(7).Style.BackColor = Color.White
-                .Cells(8).Value = ""
-                .Cells(8).Style.BackColor = Color.White
-                .Cells(9).Value = ""
-                .Cells(9).Style.BackColor = Color.White
-                .Cells(10).Value = ""
-                .Cells(10).Style.BackColor = Color.White
-                .Cells(11).Value = ""
-                .Cells(11).Style.BackColor = Color.White
-                .Cells(12).Value = ""
-                .Cells(12).Style.BackColor = Color.White
+                .Cells(SPECIES_COLUMN_INDEX).Value = ""
+                .Cells(SPECIES_COLUMN_INDEX).Style.BackColor = Color.White
+                .Cells(FORK_LENGTH_INDEX).Value = ""
+                .Cells(FORK_LENGTH_INDEX).Style.BackColor = Color.White
+                .Cells(FORK_UNIT_INDEX).Value = ""
+                .Cells(FORK_UNIT_INDEX).Style.BackColor = Color.White
+                .Cells(WEIGHT_INDEX).Value = ""
+                .Cells(WEIGHT_INDEX).Style.BackColor = Color.White
+                .Cells(WEIGHT_UNIT_INDEX).Value = ""
+                .Cells(WEIGHT_UNIT_INDEX).Style.BackColor = Color.White
+                .Cells(SEX_INDEX).Value = ""
+                .Cells(SEX_INDEX).Style.BackColor = Color.White
+                .Cells(HEAD_TAG_INDEX).Value = ""
+                .Cells(HEAD_TAG_INDEX).Style.BackColor = Color.White
+                .Cells(ADIPOSE_FIN_INDEX).Value = ""
+                .Cells(ADIPOSE_FIN_INDEX).Style.BackColor = Color.White
+                .Cells(DNA_NUMBER_INDEX).Value = ""
+                .Cells(DNA_NUMBER_INDEX).Style.BackColor = Color.White
+                .Cells(SCALE_BOOK_NUMBER_INDEX).Value = ""
+                .Cells(SCALE_BOOK_NUMBER_INDEX).Style.BackColor = Color.White
+                .Cells(SCALE_NUMBER_INDEX).Value = ""
+                .Cells(SCALE_NUMBER_INDEX).Style.BackColor = Color.White
+                .Cells(FLESH_COLOR_INDEX).Value = ""
+                .Cells(FLESH_COLOR_INDEX).Style.BackColor = Color.White
+                .Cells(OTOLITH_INDEX).Value = ""
+                .Cells(OTOLITH_INDEX).Style.BackColor = Color.White
             End With
         End If
     End Sub
@@ -625,9 +623,8 @@ Public Class DockSideBioDataForm
 
         ' Clicking a button cell steps through its values and then wraps back to blank: fork unit
         ' cm, in; weight unit kg, lbs; sex M, F; adipose fin P, A. Each click also clears any pink
-        ' mark left by IsValid and enables Save. Columns 2, 4, 5 and 7 are FORK_UNIT_INDEX,
-        ' WEIGHT_UNIT_INDEX, SEX_INDEX and ADIPOSE_FIN_INDEX.
-        If e.ColumnIndex = 2 And e.RowIndex >= 0 Then
+        ' mark left by IsValid and enables Save.
+        If e.ColumnIndex = FORK_UNIT_INDEX And e.RowIndex >= 0 Then
             With BiologicalDataDataGridView.Rows.Item(e.RowIndex).Cells(e.ColumnIndex)
                 If .Value Is Nothing OrElse .Value.ToString = "" Then
                     .Value = "cm"
@@ -640,7 +637,7 @@ Public Class DockSideBioDataForm
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Standard
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).Style.BackColor = DefaultColor
             SaveButton.Enabled = True
-        ElseIf e.ColumnIndex = 4 And e.RowIndex >= 0 Then
+        ElseIf e.ColumnIndex = WEIGHT_UNIT_INDEX And e.RowIndex >= 0 Then
             With BiologicalDataDataGridView.Rows.Item(e.RowIndex).Cells(e.ColumnIndex)
                 If .Value Is Nothing OrElse .Value.ToString = "" Then
                     .Value = "kg"
@@ -653,7 +650,7 @@ Public Class DockSideBioDataForm
             SaveButton.Enabled = True
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Standard
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).Style.BackColor = DefaultColor
-        ElseIf e.ColumnIndex = 5 And e.RowIndex >= 0 Then
+        ElseIf e.ColumnIndex = SEX_INDEX And e.RowIndex >= 0 Then
             With BiologicalDataDataGridView.Rows.Item(e.RowIndex).Cells(e.ColumnIndex)
                 If .Value Is Nothing OrElse .Value.ToString = "" Then
                     .Value = "M"
@@ -666,7 +663,7 @@ Public Class DockSideBioDataForm
             SaveButton.Enabled = True
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).FlatStyle = FlatStyle.Standard
             CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewButtonCell).Style.BackColor = DefaultColor
-        ElseIf e.ColumnIndex = 7 And e.RowIndex >= 0 Then
+        ElseIf e.ColumnIndex = ADIPOSE_FIN_INDEX And e.RowIndex >= 0 Then
             With BiologicalDataDataGridView.Rows.Item(e.RowIndex).Cells(e.ColumnIndex)
                 If .Value Is Nothing OrElse .Value.ToString = "" Then
                     .Value = "P"
