@@ -366,7 +366,7 @@ Public Class ExcelXMLManager
                         _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 1 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""String"">" & CDate(DR("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "</ss:Data></ss:Cell>")
                         _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 2 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""Number"">" & LineCounter & "</ss:Data></ss:Cell>")
                         ' A missing weight becomes an empty text cell rather than 0.
-                        If CType(DR("weight"), System.Object) Is DBNull.Value Then
+                        If DR("weight") Is DBNull.Value Then
                             _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 3 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""String""></ss:Data></ss:Cell>")
                         Else
                             ' When the row's unit differs from the column header unit, the value
