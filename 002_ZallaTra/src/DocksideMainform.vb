@@ -8,8 +8,7 @@ Public Class DocksideMainform
 
     Private Sub DocksideMainform_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim LogControl = New DocksideSplashControl(Me)
-        CurrentControl = LogControl
+        CurrentControl = New DocksideSplashControl(Me)
         CurrentControl.Dock = DockStyle.Fill
         ControlPanel.Controls.Add(CurrentControl)
     End Sub
