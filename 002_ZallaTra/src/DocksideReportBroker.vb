@@ -15,7 +15,6 @@ Public Class DocksideReportBroker : Inherits ReportBroker
   ''' </summary>
   Private Function GetTabletCatchBoardCommandText(ByVal GroupBy As String) As String
     Dim Stb As StringBuilder
-    Dim sql As String
 
     Stb = New StringBuilder
     'default counts fish
@@ -61,8 +60,7 @@ Public Class DocksideReportBroker : Inherits ReportBroker
 
     ' Rows that miss a LEFT JOIN have a null species_name, and this outer filter drops them from
     ' every branch.
-    sql = "SELECT * FROM (" & Stb.ToString & ") WHERE species_name IS NOT NULL "
-    Return sql
+    Return "SELECT * FROM (" & Stb.ToString & ") WHERE species_name IS NOT NULL "
   End Function
 
   ''' <summary>
