@@ -7,8 +7,7 @@ Imports System.Net.NetworkInformation
 Partial Public Class ExcelManager
 
     Private Sub GenerateSpreadSheet(ByVal ExportPath As String)
-        Dim file1 As New System.IO.StreamWriter(ExportPath)
-        GenerateXMLSpreadsheet(file1)
+        GenerateXMLSpreadsheet(New System.IO.StreamWriter(ExportPath))
     End Sub
 
     Private Sub GenerateCSV(ExportPath As String, ByVal LodgeName As String)

@@ -303,8 +303,7 @@ Partial Public Class ExcelManager
         ' Create truncates any existing file. FileShare.Read lets others read while it is being
         ' written. The caller owns the writer and must dispose it.
         Dim Filestr As New FileStream(ReportFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
-        Dim sw As New StreamWriter(Filestr)
-        Return sw
+        Return New StreamWriter(Filestr)
     End Function
 
     Public Function GetSelectedTripsFilter() As String
