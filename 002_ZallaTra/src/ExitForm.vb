@@ -9,7 +9,6 @@ Public Class ExitForm
     Public Function GetHTML() As String Implements MobileFormInterface.GetHTML
 
         Dim sHTML As New System.Text.StringBuilder("") 'Stores Final HTML page
-        Dim sResult As String 'RETURN VAL
         With sHTML
 
             .AppendLine("<HTML>")
@@ -32,7 +31,6 @@ Public Class ExitForm
 
         End With
 
-        sResult = sHTML.ToString
         Return sHTML.ToString
     End Function
 
