@@ -416,7 +416,6 @@ Public Class FishBroker
         Dim unmarkedKeptQuery, markedKeptQuery As String
         Dim unmarkedReleasedQuery, markedReleasedQuery, unknownReleasedQuery, keptPiecesQuery, releasedPiecesQuery As String
 
-        ' Refs #5754
         unmarkedKeptQuery = "SELECT " &
                             "fish.trip_id, " &
                             "fish.species_name, " &
