@@ -109,7 +109,7 @@ Public Class DockSideBioDataForm
         If TabletBioDataList.Count > 0 Then
             m_LoadForm = True
 
-            Dim TabeltBioData As TabletBioData
+            Dim TabletBioData As TabletBioData
             Dim biologicalrow As DataGridViewRow
 
             'Variables for num kept
@@ -128,34 +128,34 @@ Public Class DockSideBioDataForm
                 CType(BiologicalDataDataGridView.Rows(i).Cells(SPECIES_COLUMN_INDEX), DataGridViewComboBoxCell).Items.AddRange(localSpeciesList.ToArray())
 
                 'assign row, tablet biodata
-                TabeltBioData = TabletBioDataList(i)
+                TabletBioData = TabletBioDataList(i)
                 biologicalrow = BiologicalDataDataGridView.Rows(i)
 
                 'load row with data
-                If Not TabeltBioData Is Nothing Then
-                    biologicalrow.Cells(SPECIES_COLUMN_INDEX).Value = TabeltBioData.SpeciesName
+                If Not TabletBioData Is Nothing Then
+                    biologicalrow.Cells(SPECIES_COLUMN_INDEX).Value = TabletBioData.SpeciesName
                     biologicalrow.Cells(SPECIES_COLUMN_INDEX).ReadOnly = False
 
                     ' -9999.9999, and -9999 for the integer fields, is the stored marker for "no
                     ' value". GetBioData writes the same markers, so a blank cell comes back blank
                     ' instead of showing the marker.
-                    If TabeltBioData.ForkLength <> NullDec Then biologicalrow.Cells(FORK_LENGTH_INDEX).Value = TabeltBioData.ForkLength
-                    biologicalrow.Cells(FORK_UNIT_INDEX).Value = TabeltBioData.ForkLengthUnit
+                    If TabletBioData.ForkLength <> NullDec Then biologicalrow.Cells(FORK_LENGTH_INDEX).Value = TabletBioData.ForkLength
+                    biologicalrow.Cells(FORK_UNIT_INDEX).Value = TabletBioData.ForkLengthUnit
 
-                    If TabeltBioData.Weight <> NullDec Then biologicalrow.Cells(WEIGHT_INDEX).Value = TabeltBioData.Weight
-                    biologicalrow.Cells(WEIGHT_UNIT_INDEX).Value = TabeltBioData.WeightUnit
+                    If TabletBioData.Weight <> NullDec Then biologicalrow.Cells(WEIGHT_INDEX).Value = TabletBioData.Weight
+                    biologicalrow.Cells(WEIGHT_UNIT_INDEX).Value = TabletBioData.WeightUnit
 
-                    biologicalrow.Cells(SEX_INDEX).Value = TabeltBioData.Sex
+                    biologicalrow.Cells(SEX_INDEX).Value = TabletBioData.Sex
 
-                    If TabeltBioData.HeadTagNumber <> NullInt Then biologicalrow.Cells(HEAD_TAG_INDEX).Value = TabeltBioData.HeadTagNumber
+                    If TabletBioData.HeadTagNumber <> NullInt Then biologicalrow.Cells(HEAD_TAG_INDEX).Value = TabletBioData.HeadTagNumber
 
-                    biologicalrow.Cells(ADIPOSE_FIN_INDEX).Value = TabeltBioData.AdiposeFin
+                    biologicalrow.Cells(ADIPOSE_FIN_INDEX).Value = TabletBioData.AdiposeFin
 
-                    If TabeltBioData.DNANumber <> NullInt Then biologicalrow.Cells(DNA_NUMBER_INDEX).Value = TabeltBioData.DNANumber
-                    If TabeltBioData.ScaleBookNumber <> NullInt Then biologicalrow.Cells(SCALE_BOOK_NUMBER_INDEX).Value = TabeltBioData.ScaleBookNumber
-                    If TabeltBioData.ScaleNumber <> NullInt Then biologicalrow.Cells(SCALE_NUMBER_INDEX).Value = TabeltBioData.ScaleNumber
-                    biologicalrow.Cells(FLESH_COLOR_INDEX).Value = TabeltBioData.FleshColor
-                    biologicalrow.Cells(OTOLITH_INDEX).Value = TabeltBioData.Otolith
+                    If TabletBioData.DNANumber <> NullInt Then biologicalrow.Cells(DNA_NUMBER_INDEX).Value = TabletBioData.DNANumber
+                    If TabletBioData.ScaleBookNumber <> NullInt Then biologicalrow.Cells(SCALE_BOOK_NUMBER_INDEX).Value = TabletBioData.ScaleBookNumber
+                    If TabletBioData.ScaleNumber <> NullInt Then biologicalrow.Cells(SCALE_NUMBER_INDEX).Value = TabletBioData.ScaleNumber
+                    biologicalrow.Cells(FLESH_COLOR_INDEX).Value = TabletBioData.FleshColor
+                    biologicalrow.Cells(OTOLITH_INDEX).Value = TabletBioData.Otolith
                 End If
 
                 'kept num marked
