@@ -528,9 +528,9 @@ Public Class DockSideBioDataForm
         Dim tabletfish As TabletFish
         Dim biologicalrow As DataGridViewRow
 
-        Dim localspecielist As New List(Of String)
+        Dim localSpeciesList As New List(Of String)
 
-        localspecielist.AddRange(m_SpeciesUsedList.ToArray)
+        localSpeciesList.AddRange(m_SpeciesUsedList.ToArray)
 
         ' This is the same remaining-quota count as in LoadForm, run against the current grid
         ' rows. m_SpeciesUsedList is only ever replaced by a narrowed copy, so a species that
@@ -557,7 +557,7 @@ Public Class DockSideBioDataForm
                 For j As Integer = 0 To BiologicalDataDataGridView.Rows.Count - 1
                     If m_SpeciesUsedList(i) = BiologicalDataDataGridView.Rows.Item(j).Cells(SPECIES_COLUMN_INDEX).Value Then NumOfMarkedKept -= 1
                     If NumOfMarkedKept = 0 Then
-                        localspecielist.Remove(m_SpeciesUsedList(i))
+                        localSpeciesList.Remove(m_SpeciesUsedList(i))
                         Exit For
                     End If
                 Next
@@ -565,7 +565,7 @@ Public Class DockSideBioDataForm
 
         Next
 
-        m_SpeciesUsedList = localspecielist
+        m_SpeciesUsedList = localSpeciesList
 
         BiologicalDataDataGridView.Rows.Add()
 
