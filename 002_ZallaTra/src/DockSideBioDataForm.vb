@@ -159,34 +159,34 @@ Public Class DockSideBioDataForm
                 End If
 
                 'kept num marked
-                Dim NumOfMarkedKept As Integer = 0
+                Dim NumOfKept As Integer = 0
                 ' For each species, the kept total is KeptMarked + KeptUnmarked + KeptUnknown,
                 ' skipping any part that is -9999. Each grid row with that species counts one off
                 ' the total. When the total reaches zero, the species is dropped from the choices
                 ' offered to the rows added after it. Example: 2 kept and 2 grid rows of that
                 ' species gives 2 - 1 - 1 = 0, so the species is removed.
                 For j As Integer = 0 To m_SpeciesUsedList.Count - 1
-                    NumOfMarkedKept = 0
+                    NumOfKept = 0
                     tabletfish = If(m_TabletTrip Is Nothing, Nothing, FishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(j)))
                     If Not tabletfish Is Nothing Then
                         If tabletfish.KeptMarked <> NullInt Then
-                            NumOfMarkedKept += tabletfish.KeptMarked
+                            NumOfKept += tabletfish.KeptMarked
                         End If
 
                         If tabletfish.KeptUnmarked <> NullInt Then
-                            NumOfMarkedKept += tabletfish.KeptUnmarked
+                            NumOfKept += tabletfish.KeptUnmarked
                         End If
 
                         If tabletfish.KeptUnknown <> NullInt Then
-                            NumOfMarkedKept += tabletfish.KeptUnknown
+                            NumOfKept += tabletfish.KeptUnknown
                         End If
 
-                        If NumOfMarkedKept > 0 Then
+                        If NumOfKept > 0 Then
 
                             'subtract the amount of each species in the datagrid
                             For k As Integer = 0 To BiologicalDataDataGridView.Rows.Count - 1
-                                If m_SpeciesUsedList(j) = BiologicalDataDataGridView.Rows.Item(k).Cells(SPECIES_COLUMN_INDEX).Value Then NumOfMarkedKept -= 1
-                                If NumOfMarkedKept = 0 Then
+                                If m_SpeciesUsedList(j) = BiologicalDataDataGridView.Rows.Item(k).Cells(SPECIES_COLUMN_INDEX).Value Then NumOfKept -= 1
+                                If NumOfKept = 0 Then
                                     localSpeciesList.Remove(m_SpeciesUsedList(j))
                                     Exit For
                                 End If
@@ -524,7 +524,7 @@ Public Class DockSideBioDataForm
         blnAdd = False
 
         'variables to compare num fish to num biodata
-        Dim NumOfMarkedKept As Integer = 0
+        Dim NumOfKept As Integer = 0
         Dim tabletfish As TabletFish
         Dim biologicalrow As DataGridViewRow
 
@@ -536,27 +536,27 @@ Public Class DockSideBioDataForm
         ' rows. m_SpeciesUsedList is only ever replaced by a narrowed copy, so a species that
         ' reaches its kept total stays off the list for the life of this form.
         For i As Integer = 0 To m_SpeciesUsedList.Count - 1
-            NumOfMarkedKept = 0
+            NumOfKept = 0
             tabletfish = If(m_TabletTrip Is Nothing, Nothing, TabletFishBroker.GetNumKeptByTripSpecies(m_TabletTrip.TripID, m_SpeciesUsedList(i)))
             If tabletfish Is Nothing Then Continue For
             If tabletfish.KeptMarked <> NullInt Then
-                NumOfMarkedKept += tabletfish.KeptMarked
+                NumOfKept += tabletfish.KeptMarked
             End If
 
             If tabletfish.KeptUnmarked <> NullInt Then
-                NumOfMarkedKept += tabletfish.KeptUnmarked
+                NumOfKept += tabletfish.KeptUnmarked
             End If
 
             If tabletfish.KeptUnknown <> NullInt Then
-                NumOfMarkedKept += tabletfish.KeptUnknown
+                NumOfKept += tabletfish.KeptUnknown
             End If
 
-            If NumOfMarkedKept > 0 Then
+            If NumOfKept > 0 Then
 
                 'subtract the amount of each species in the datagrid
                 For j As Integer = 0 To BiologicalDataDataGridView.Rows.Count - 1
-                    If m_SpeciesUsedList(i) = BiologicalDataDataGridView.Rows.Item(j).Cells(SPECIES_COLUMN_INDEX).Value Then NumOfMarkedKept -= 1
-                    If NumOfMarkedKept = 0 Then
+                    If m_SpeciesUsedList(i) = BiologicalDataDataGridView.Rows.Item(j).Cells(SPECIES_COLUMN_INDEX).Value Then NumOfKept -= 1
+                    If NumOfKept = 0 Then
                         localSpeciesList.Remove(m_SpeciesUsedList(i))
                         Exit For
                     End If
