@@ -8,31 +8,31 @@ Partial Public Class DocksideCatchControl2012
     Private Sub OnlyOneDecimalPlace(sender As Object, e As System.Windows.Forms.KeyPressEventArgs)
         Dim mytextbox As TextBox
         mytextbox = CType(sender, TextBox)
-        Dim hCalifle As String ' hundreds . cenntieme
+        Dim decimalSeparator As String ' hundreds . cenntieme
         ' Three characters are kept for the separator and the decimal digits, so MaxLength 8
         ' leaves 5.
-        Dim maxDigitesBeforeDecimal As Integer = mytextbox.MaxLength - 3
-        Dim maxDigitesAfterDecimal As Integer = 2
+        Dim maxDigitsBeforeDecimal As Integer = mytextbox.MaxLength - 3
+        Dim maxDigitsAfterDecimal As Integer = 2
         Dim currentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
-        hCalifle = currentCulture.NumberFormat.NumberDecimalSeparator
+        decimalSeparator = currentCulture.NumberFormat.NumberDecimalSeparator
 
 
         ' The separator comes from the current culture. Under a comma culture the comma is
         ' accepted and the period refused.
-        If Char.IsDigit(e.KeyChar) Or Char.IsControl(e.KeyChar) Or e.KeyChar = hCalifle Then
+        If Char.IsDigit(e.KeyChar) Or Char.IsControl(e.KeyChar) Or e.KeyChar = decimalSeparator Then
 
         Else
             e.Handled = True
             Exit Sub
         End If
 
-        If e.KeyChar = hCalifle And mytextbox.Text.Length = 0 Then
+        If e.KeyChar = decimalSeparator And mytextbox.Text.Length = 0 Then
             ' can not type decimal point as first character
             e.Handled = True
             Exit Sub
         End If
 
-        If e.KeyChar = hCalifle And mytextbox.Text.Contains(hCalifle) Then
+        If e.KeyChar = decimalSeparator And mytextbox.Text.Contains(decimalSeparator) Then
             ' can only type one decimal point
             e.Handled = True
             Exit Sub
@@ -40,11 +40,11 @@ Partial Public Class DocksideCatchControl2012
 
         ' The tail taken in the ElseIf starts just after the separator. For "12.3" the tail "3"
         ' has length 1, so a second decimal digit is accepted and two decimal places get in.
-        If Char.IsDigit(e.KeyChar) And Not mytextbox.Text.Contains(hCalifle) And mytextbox.Text.Length >= maxDigitesBeforeDecimal Then
+        If Char.IsDigit(e.KeyChar) And Not mytextbox.Text.Contains(decimalSeparator) And mytextbox.Text.Length >= maxDigitsBeforeDecimal Then
             ' cannot type more than max digits before decimal character
             e.Handled = True
             Exit Sub
-        ElseIf Char.IsDigit(e.KeyChar) AndAlso mytextbox.Text.Contains(hCalifle) AndAlso mytextbox.Text.Remove(0, mytextbox.Text.IndexOf(hCalifle) + hCalifle.Length).Length >= maxDigitesAfterDecimal Then
+        ElseIf Char.IsDigit(e.KeyChar) AndAlso mytextbox.Text.Contains(decimalSeparator) AndAlso mytextbox.Text.Remove(0, mytextbox.Text.IndexOf(decimalSeparator) + decimalSeparator.Length).Length >= maxDigitsAfterDecimal Then
             ' cannot type more than the max digits after decimal character
             e.Handled = True
             Exit Sub
