@@ -166,9 +166,9 @@ Partial Public Class DocksideCatchControl2012
         m_TabletBioDataList = bioDataForm.GetBioDataList
         bioDataForm.Dispose()
 
-        Dim tableBioDataBrocker As New TabletBioDataBroker
+        Dim tabletBioDataBroker As New TabletBioDataBroker
         Dim TabletHalibutBioDataList As List(Of TabletBioData)
-        TabletHalibutBioDataList = tableBioDataBrocker.GetHalibutRecords(m_TabletTrip.TripID)
+        TabletHalibutBioDataList = tabletBioDataBroker.GetHalibutRecords(m_TabletTrip.TripID)
         ' The Halibut row count becomes the number of halibut records. Record j goes into
         ' HalibutNumTB j, and MeasureUnitLabel j must exist beside it. The label text picks
         ' pounds, inches or centimetres, and the record is kept in Tag.
