@@ -230,7 +230,7 @@ Partial Public Class DocksideCatchControl2012
             StopTimeTextbox.Text = ""
         End If
     End Sub
-    Private Sub NumberOfAnglersTextBox_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _
+    Private Sub NumberOfAnglersTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _
         NumberOfAnglersTextbox.TextChanged
 
         Dim newVal As Integer = 0
