@@ -163,7 +163,7 @@ Partial Public Class DocksideCatchControl2012
     ''' Count errors are let through here, and IsValid flags non-integer counts at save time. An
     ''' error on the species column is cancelled.
     ''' </summary>
-    Private Sub CatchesDataGridView_DataError(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles OtherCatchDataGridView.DataError
+    Private Sub OtherCatchDataGridView_DataError(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles OtherCatchDataGridView.DataError
         If e.ColumnIndex = 1 Or e.ColumnIndex = 2 Then
             Dim Cell As DataGridViewCell = DirectCast(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex)
             Cell.Value = Cell.FormattedValue
