@@ -103,7 +103,7 @@ Public Class DocksideReportControl
         End If
     End Sub
 
-    Private Sub PerviousDayButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviousDayButton.Click
+    Private Sub PreviousDayButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviousDayButton.Click
 
         'We will assume that the date is not wrong for the day they are moving backwards too.  
         'Attempted entries for wrong dates will be handled elsewhere in the program.
