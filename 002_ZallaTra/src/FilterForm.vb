@@ -193,7 +193,7 @@ Public Class FilterForm
         FilterResize()
     End Sub
 
-    Private Sub RefreshAllToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyToolStripButton.Click
+    Private Sub ApplyToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyToolStripButton.Click
         ' Only Apply sets Yes and marks the filter as used. Closing any other way still saves the
         ' rows through FormClosed.
         Me.DialogResult = Windows.Forms.DialogResult.Yes
