@@ -119,16 +119,14 @@ Partial Public Class DocksideCatchControl2012
             AddHandler HalibutNumTB.GotFocus, AddressOf Control_GotFocus
             AddHandler HalibutNumTB.TextChanged, AddressOf Form_Changed
 
-            Dim HalibutMeasureUnit As New Label
-            HalibutMeasureUnit.Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
-            ' The local label has the same name as the field, so Me. is needed to read the unit
-            ' text.
-            HalibutMeasureUnit.Text = Me.HalibutMeasureUnit
-            HalibutMeasureUnit.Name = "MeasureUnitLabel" & x
-            HalibutMeasureUnit.AutoSize = True
-            HalibutMeasureUnit.Location = New Point(HalibutNumTB.Location.X + HalibutNumTB.Width + 3, HalibutNumTB.Location.Y)
+            Dim MeasureUnitLabel As New Label
+            MeasureUnitLabel.Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+            MeasureUnitLabel.Text = Me.HalibutMeasureUnit
+            MeasureUnitLabel.Name = "MeasureUnitLabel" & x
+            MeasureUnitLabel.AutoSize = True
+            MeasureUnitLabel.Location = New Point(HalibutNumTB.Location.X + HalibutNumTB.Width + 3, HalibutNumTB.Location.Y)
 
-            HalibutCatchPanel.Controls.AddRange({HalibutNumLabel, HalibutNumTB, HalibutMeasureUnit})
+            HalibutCatchPanel.Controls.AddRange({HalibutNumLabel, HalibutNumTB, MeasureUnitLabel})
         Next
     End Sub
 
