@@ -99,7 +99,7 @@ Partial Public Class DocksideCatchControl2012
     ''' naming must stay in step.
     ''' </summary>
     Private Sub AddHalibutControls(ByVal Num As Integer)
-        Dim j As Integer = 6
+        Dim FishPerRow As Integer = 6
         For x As Integer = 0 To Num - 1
             Dim HalibutNumLabel As New Label
             HalibutNumLabel.Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
@@ -107,7 +107,7 @@ Partial Public Class DocksideCatchControl2012
             HalibutNumLabel.Name = "HalibutNumLabel" & x
             HalibutNumLabel.AutoSize = True
             ' For example, fish x = 7 goes in column 7 Mod 6 = 1 and row Floor(7 / 6) = 1.
-            HalibutNumLabel.Location = New Point((HalibutNumTBWidth + 35) * (x Mod j), CInt((HalibutNumLabel.PreferredHeight + 22 + 2 + 12) * Math.Floor(x / j)))
+            HalibutNumLabel.Location = New Point((HalibutNumTBWidth + 35) * (x Mod FishPerRow), CInt((HalibutNumLabel.PreferredHeight + 22 + 2 + 12) * Math.Floor(x / FishPerRow)))
 
             Dim HalibutNumTB As New TextBox
             HalibutNumTB.Font = New Font("Microsoft Sans Serif", 9.75, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
@@ -195,10 +195,10 @@ Partial Public Class DocksideCatchControl2012
     End Sub
 
     Private Sub SalmonDataGridView_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalmonDataGridView.CurrentCellChanged
-        Dim Scrn As DataGridView = DirectCast(sender, DataGridView)
+        Dim Grid As DataGridView = DirectCast(sender, DataGridView)
         ' The Focused check keeps a Tab from being sent when the current cell changes while the
         ' grid is not in use. Read-only cells are skipped this way.
-        If Scrn.CurrentCell IsNot Nothing AndAlso Scrn.Focused AndAlso Scrn.CurrentCell.ReadOnly Then
+        If Grid.CurrentCell IsNot Nothing AndAlso Grid.Focused AndAlso Grid.CurrentCell.ReadOnly Then
             If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
                 SendKeys.Send("+{TAB}")
             Else
