@@ -204,9 +204,9 @@ Partial Public Class DocksideCatchControl2012
         Dim m_TabletTripBroker As New TabletTripBroker
         Dim m_TabletFishBroker As New TabletFishBroker
 
-        Dim SalmonRowCount As Integer
-        Dim OtherSpeciesRowCount As Integer
-        Dim NumberWasLoop As Integer
+        Dim SalmonRowIndex As Integer
+        Dim OtherSpeciesRowIndex As Integer
+        Dim HalibutIndex As Integer
 
         ' Every match below leaves the sub early. Disabling BioDataButton and clearing FormChanged
         ' at the end therefore only happens for a new entry or when no grid row matches the
@@ -215,23 +215,23 @@ Partial Public Class DocksideCatchControl2012
             m_TabletTrip = m_TabletTripBroker.GetRecord(m_TabletFish.TripID)
             LoadForm(m_TabletTrip, m_TabletFish.ClientID, m_TabletFish.RoomNumber)
 
-            For SalmonRowCount = 0 To SalmonDataGridView.Rows.Count - 1
-                If SalmonDataGridView.Rows(SalmonRowCount).Cells(0).Value = m_TabletFish.SpeciesName Then
+            For SalmonRowIndex = 0 To SalmonDataGridView.Rows.Count - 1
+                If SalmonDataGridView.Rows(SalmonRowIndex).Cells(0).Value = m_TabletFish.SpeciesName Then
                     ' In the kept columns, cell 2 is marked (adipose absent) and cell 1 is
                     ' unmarked. Any other Marked value still ends the search on this salmon row
                     ' with nothing selected.
                     If m_TabletFish.Marked = "Marked" Then
-                        SalmonDataGridView.Rows(SalmonRowCount).Cells(2).Selected = True
+                        SalmonDataGridView.Rows(SalmonRowIndex).Cells(2).Selected = True
                         Exit Sub
                     ElseIf m_TabletFish.Marked = "Unmarked" Then
-                        SalmonDataGridView.Rows(SalmonRowCount).Cells(1).Selected = True
+                        SalmonDataGridView.Rows(SalmonRowIndex).Cells(1).Selected = True
                         Exit Sub
                     End If
                     Exit Sub
                 End If
             Next
-            For OtherSpeciesRowCount = 0 To OtherCatchDataGridView.Rows.Count - 1
-                If OtherCatchDataGridView.Rows(OtherSpeciesRowCount).Cells(0).Value = m_TabletFish.SpeciesName Then
+            For OtherSpeciesRowIndex = 0 To OtherCatchDataGridView.Rows.Count - 1
+                If OtherCatchDataGridView.Rows(OtherSpeciesRowIndex).Cells(0).Value = m_TabletFish.SpeciesName Then
                     If m_TabletFish.SpeciesName = "Halibut" Then
                         If m_TabletFish.WeighType <> "Pieces" Then
                             ' Halibut textboxes are named HalibutNumTB0 up to one less than the
@@ -239,9 +239,9 @@ Partial Public Class DocksideCatchControl2012
                             ' name must exist in HalibutCatchPanel, or Controls returns Nothing
                             ' and reading Tag fails. "Pieces" records have no per-fish textbox to
                             ' focus.
-                            For NumberWasLoop = 0 To CInt(OtherCatchDataGridView.Rows(OtherSpeciesRowCount).Cells(1).Value) - 1
-                                If HalibutCatchPanel.Controls("HalibutNumTB" & NumberWasLoop).Tag = m_TabletFish.FishID Then
-                                    HalibutCatchPanel.Controls("HalibutNumTB" & NumberWasLoop).Focus()
+                            For HalibutIndex = 0 To CInt(OtherCatchDataGridView.Rows(OtherSpeciesRowIndex).Cells(1).Value) - 1
+                                If HalibutCatchPanel.Controls("HalibutNumTB" & HalibutIndex).Tag = m_TabletFish.FishID Then
+                                    HalibutCatchPanel.Controls("HalibutNumTB" & HalibutIndex).Focus()
                                 End If
                             Next
 
@@ -249,7 +249,7 @@ Partial Public Class DocksideCatchControl2012
                     End If
 
                     ' The kept cell is selected even after a halibut textbox took focus.
-                    OtherCatchDataGridView.Rows(OtherSpeciesRowCount).Cells(1).Selected = True
+                    OtherCatchDataGridView.Rows(OtherSpeciesRowIndex).Cells(1).Selected = True
                     Exit Sub
                 End If
             Next
@@ -257,25 +257,25 @@ Partial Public Class DocksideCatchControl2012
             m_TabletTrip = m_TabletTripBroker.GetRecord(m_TabletRelease.TripID)
             LoadForm(m_TabletTrip, m_TabletRelease.ClientID, m_TabletRelease.RoomNumber)
 
-            For SalmonRowCount = 0 To SalmonDataGridView.Rows.Count - 1
-                If SalmonDataGridView.Rows(SalmonRowCount).Cells(0).Value = m_TabletRelease.SpeciesName Then
+            For SalmonRowIndex = 0 To SalmonDataGridView.Rows.Count - 1
+                If SalmonDataGridView.Rows(SalmonRowIndex).Cells(0).Value = m_TabletRelease.SpeciesName Then
                     ' In the release columns, cell 4 is marked, cell 3 is unmarked, and cell 5
                     ' takes any other Marked value.
                     If m_TabletRelease.Marked = "Marked" Then
-                        SalmonDataGridView.Rows(SalmonRowCount).Cells(4).Selected = True
+                        SalmonDataGridView.Rows(SalmonRowIndex).Cells(4).Selected = True
                         Exit Sub
                     ElseIf m_TabletRelease.Marked = "Unmarked" Then
-                        SalmonDataGridView.Rows(SalmonRowCount).Cells(3).Selected = True
+                        SalmonDataGridView.Rows(SalmonRowIndex).Cells(3).Selected = True
                         Exit Sub
                     Else
-                        SalmonDataGridView.Rows(SalmonRowCount).Cells(5).Selected = True
+                        SalmonDataGridView.Rows(SalmonRowIndex).Cells(5).Selected = True
                         Exit Sub
                     End If
                 End If
             Next
-            For OtherSpeciesRowCount = 0 To OtherCatchDataGridView.Rows.Count - 1
-                If OtherCatchDataGridView.Rows(OtherSpeciesRowCount).Cells(0).Value = m_TabletRelease.SpeciesName Then
-                    OtherCatchDataGridView.Rows(OtherSpeciesRowCount).Cells(2).Selected = True
+            For OtherSpeciesRowIndex = 0 To OtherCatchDataGridView.Rows.Count - 1
+                If OtherCatchDataGridView.Rows(OtherSpeciesRowIndex).Cells(0).Value = m_TabletRelease.SpeciesName Then
+                    OtherCatchDataGridView.Rows(OtherSpeciesRowIndex).Cells(2).Selected = True
                     Exit Sub
                 End If
             Next
@@ -335,17 +335,17 @@ Partial Public Class DocksideCatchControl2012
 
     Private Sub PopulateSalmonDataGridView()
         Dim SalmonList As List(Of SetupTabletWeigh) = SetupTabletWeighBroker.GetSalmonSpecies
-        Dim RowCount As Integer
+        Dim RowIndex As Integer
 
         SalmonDataGridView.Rows.Clear()
 
         ' Rows are added in list order after a clear, so row N holds species N. Load finds rows by
         ' this read-only name in cell 0.
-        For RowCount = 0 To SalmonList.Count - 1
+        For RowIndex = 0 To SalmonList.Count - 1
             SalmonDataGridView.Rows.Add()
-            SalmonDataGridView.Rows(RowCount).Cells(0).Value = SalmonList(RowCount).SpeciesName
-            SalmonDataGridView.Rows(RowCount).Cells(0).ReadOnly = True
-            SalmonDataGridView.Rows(RowCount).Cells(0).Selected = False
+            SalmonDataGridView.Rows(RowIndex).Cells(0).Value = SalmonList(RowIndex).SpeciesName
+            SalmonDataGridView.Rows(RowIndex).Cells(0).ReadOnly = True
+            SalmonDataGridView.Rows(RowIndex).Cells(0).Selected = False
         Next
     End Sub
 
