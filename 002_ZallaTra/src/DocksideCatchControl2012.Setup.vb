@@ -201,8 +201,8 @@ Partial Public Class DocksideCatchControl2012
             PopulateGuideCB()
         End If
 
-        Dim m_TabletTripBroker As New TabletTripBroker
-        Dim m_TabletFishBroker As New TabletFishBroker
+        Dim tripBroker As New TabletTripBroker
+        Dim fishBroker As New TabletFishBroker
 
         Dim SalmonRowIndex As Integer
         Dim OtherSpeciesRowIndex As Integer
@@ -212,7 +212,7 @@ Partial Public Class DocksideCatchControl2012
         ' at the end therefore only happens for a new entry or when no grid row matches the
         ' species.
         If m_TabletFish IsNot Nothing Then
-            m_TabletTrip = m_TabletTripBroker.GetRecord(m_TabletFish.TripID)
+            m_TabletTrip = tripBroker.GetRecord(m_TabletFish.TripID)
             LoadForm(m_TabletTrip, m_TabletFish.ClientID, m_TabletFish.RoomNumber)
 
             For SalmonRowIndex = 0 To SalmonDataGridView.Rows.Count - 1
@@ -254,7 +254,7 @@ Partial Public Class DocksideCatchControl2012
                 End If
             Next
         ElseIf m_TabletRelease IsNot Nothing Then
-            m_TabletTrip = m_TabletTripBroker.GetRecord(m_TabletRelease.TripID)
+            m_TabletTrip = tripBroker.GetRecord(m_TabletRelease.TripID)
             LoadForm(m_TabletTrip, m_TabletRelease.ClientID, m_TabletRelease.RoomNumber)
 
             For SalmonRowIndex = 0 To SalmonDataGridView.Rows.Count - 1
