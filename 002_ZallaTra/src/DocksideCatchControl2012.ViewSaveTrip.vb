@@ -301,18 +301,18 @@ Partial Public Class DocksideCatchControl2012
 
             Dim salmonFishList As New List(Of TabletFish)
             Dim otherFishList As New List(Of TabletFish)
-            Dim otherBroker As New TabletFishBroker
+            Dim fishBroker As New TabletFishBroker
             Dim otherSpeciesList As List(Of SetupTabletWeigh) = SetupTabletWeighBroker.GetOtherSpecies
 
             ' By Guide and By Lodge load every catch record of the trip. The other modes load only
             ' the records of one client or room, and load nothing when neither is known.
             If CatchBy = "By Guide" Or CatchBy = "By Lodge" Then
-                salmonFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, True, NullInt, "")
-                otherFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, False, NullInt, "")
+                salmonFishList = fishBroker.GetCatchAllRecords(TabletTrip.TripID, True, NullInt, "")
+                otherFishList = fishBroker.GetCatchAllRecords(TabletTrip.TripID, False, NullInt, "")
             Else
                 If ClientID <> NullInt Or RoomNumber <> "" Then
-                    salmonFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, True, ClientID, RoomNumber)
-                    otherFishList = otherBroker.GetCatchAllRecords(TabletTrip.TripID, False, ClientID, RoomNumber)
+                    salmonFishList = fishBroker.GetCatchAllRecords(TabletTrip.TripID, True, ClientID, RoomNumber)
+                    otherFishList = fishBroker.GetCatchAllRecords(TabletTrip.TripID, False, ClientID, RoomNumber)
                 End If
             End If
 
