@@ -258,8 +258,8 @@ Public Class DocksideReviewControl
         Else
             CatchReleaseReviewRecords = TabletReleaseBrokerObject.GetCatchReviewRecords(TripID, ClientID, TripDate, Period, Me.TripNameCombobox.Text, Location)
         End If
-        Dim CatchListViewItems2(CatchReleaseReviewRecords.Count - 1) As ListViewItem
-        Dim itemnum2 As Integer = 0
+        Dim ReleaseListViewItems(CatchReleaseReviewRecords.Count - 1) As ListViewItem
+        Dim releaseItemNum As Integer = 0
 
         'Add each release to the listview
         For Each TabletReleaseObject As TabletRelease In CatchReleaseReviewRecords
@@ -306,12 +306,12 @@ Public Class DocksideReviewControl
 
             TabletCatchListViewItem.Tag = TabletReleaseObject
 
-            CatchListViewItems2(itemnum2) = TabletCatchListViewItem
-            itemnum2 = itemnum2 + 1
+            ReleaseListViewItems(releaseItemNum) = TabletCatchListViewItem
+            releaseItemNum = releaseItemNum + 1
         Next
 
         ' The release rows are added in one call.
-        Me.CatchListview.Items.AddRange(CatchListViewItems2)
+        Me.CatchListview.Items.AddRange(ReleaseListViewItems)
     End Sub
 
 
