@@ -360,15 +360,15 @@ Public Class DocksideReviewControl
     Private Sub PopulateGuideCB()
 
         'Get all the guides from db
-        Dim GuideOBroker As New GuideBroker
-        Dim FisherCards As List(Of Guide) = GuideOBroker.GetRecords
+        Dim GuideBrokerObject As New GuideBroker
+        Dim Guides As List(Of Guide) = GuideBrokerObject.GetRecords
 
         'Populate the guide name combobox with those guides
         Me.GuideNameCombobox.Items.Clear()
 
         ' The blank guide at index 0 is selected by default.
         Me.GuideNameCombobox.Items.Add(New Guide())
-        Me.GuideNameCombobox.Items.AddRange(FisherCards.ToArray())
+        Me.GuideNameCombobox.Items.AddRange(Guides.ToArray())
         Me.GuideNameCombobox.SelectedIndex = 0
     End Sub
 
