@@ -389,9 +389,9 @@ Public Class DocksideReviewControl
     End Sub
 
     Private Sub PopulateTripNameCB()
-        Dim ClientBrokerOBject As New ClientBroker()
+        Dim ClientBrokerObject As New ClientBroker()
         ' Trip names are limited to the current calendar year.
-        Dim TripNames As List(Of String) = ClientBrokerOBject.GetTripNames(Now.Year)
+        Dim TripNames As List(Of String) = ClientBrokerObject.GetTripNames(Now.Year)
 
         Me.TripNameCombobox.Items.Clear()
         Me.TripNameCombobox.Items.Add("")
@@ -685,7 +685,7 @@ Public Class DocksideReviewControl
         ' before any date is picked.
         Dim TripDate As Date = CDate(Me.TripDateButton.Tag)
 
-        Dim ct As TabletTrip = Me.m_Mainform.m_TabletTrip
+        Dim currentTrip As TabletTrip = Me.m_Mainform.m_TabletTrip
 
         If Me.ShowCurrentTripCheckBox.Checked = True Then
             ' The date filter is hidden while the current trip is shown, and the fisher count
@@ -706,7 +706,7 @@ Public Class DocksideReviewControl
 
             ' This relies on m_TabletTrip being set. The box is only made visible and checked at
             ' load when a current trip exists.
-            PopulateCatchListView(ct.TripID, theClientID, TripDate, "", TripName, GuideName, theRoom, LocationName)
+            PopulateCatchListView(currentTrip.TripID, theClientID, TripDate, "", TripName, GuideName, theRoom, LocationName)
 
             PreviousChecked = True
 
