@@ -7,8 +7,8 @@ Public Class EmailManager
     Public Function OutlookInstalled() As Boolean
         Try
             ' A running Outlook process counts as installed without creating a COM object.
-            Dim localByNameLikeExcel As Process() = Process.GetProcessesByName("OUTLOOK")
-            If localByNameLikeExcel.Length > 0 Then
+            Dim outlookProcesses As Process() = Process.GetProcessesByName("OUTLOOK")
+            If outlookProcesses.Length > 0 Then
                 Return True
             Else
                 ' Throws when Outlook is not registered, which leads to the False return; Quit
