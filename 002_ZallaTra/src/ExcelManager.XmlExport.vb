@@ -174,7 +174,7 @@ Partial Public Class ExcelManager
             Dim TabletFishobj As TabletFish
             Dim TabletFishlist As List(Of TabletFish)
             ' tabletcatchcount is reused by the release loop further down.
-            Dim tabletfishcount, tabletcatchcount, tabletreleasecount As Integer
+            Dim tablettripcount, tabletcatchcount, tabletreleasecount As Integer
             Dim Tabletreleaseobj As TabletRelease
             Dim Tabletreleaselist As List(Of TabletRelease)
 
@@ -194,9 +194,8 @@ Partial Public Class ExcelManager
             TabletTripslist = tablettripbrokerobj.GetRecords(GetSelectedTabletTripsFilter)
             'insert the tripinfo into the excel spreadsheet
             TabletTripobj = New TabletTrip
-            ' The loop variable counts trips despite its name.
-            For tabletfishcount = 0 To TabletTripslist.Count - 1
-                TabletTripobj = TabletTripslist(tabletfishcount)
+            For tablettripcount = 0 To TabletTripslist.Count - 1
+                TabletTripobj = TabletTripslist(tablettripcount)
                 'Set the rowindex to the next line after the fish
                 TabletRowindex = TabletRowindex + 3
                 SW.WriteLine("<ss:Row ss:Index=""" & TabletRowindex & """>")
