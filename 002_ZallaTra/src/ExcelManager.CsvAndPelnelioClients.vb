@@ -12,7 +12,7 @@ Partial Public Class ExcelManager
 
     Private Sub GenerateCSV(ExportPath As String, ByVal LodgeName As String)
 
-        Dim HanheldCSVPath As String = ExportPath & "\" & ("Handheld-" & LodgeName & _
+        Dim HandheldCSVPath As String = ExportPath & "\" & ("Handheld-" & LodgeName & _
                                                          " (" & MonthName(m_CurrentDate.Month) & " " & m_CurrentDate.Day & ", " & m_CurrentDate.Year & ")" & ".csv").Replace("/", " ").Replace("\", " ")
 
         Dim TabletCatchCSVPath As String = ExportPath & "\" & ("Tablet Catch-" & LodgeName & _
@@ -55,7 +55,7 @@ Partial Public Class ExcelManager
             tripBroker = New TripBroker
             fishBroker = New FishBroker
             trips = tripBroker.GetRecords(GetSelectedTripsFilter)
-            file = openFile(HanheldCSVPath)
+            file = openFile(HandheldCSVPath)
             trip = New Trip
             For i = 0 To trips.Count - 1
                 trip = trips(i)
