@@ -327,7 +327,7 @@ Partial Public Class ExcelManager
                     clientID = clientBroker.GetMaxClientID + 1
                 End If
                 Dim ImportList As New List(Of String)
-                Dim stoIDList As New List(Of String)
+                Dim UpdateList As New List(Of String)
                 Dim startDate As String = Globals.ClientImportStartDate.Year & "-" & Globals.PadZeros(Globals.ClientImportStartDate.Month, 2) & "-" & Globals.PadZeros(Globals.ClientImportStartDate.Day, 2)
                 endDate = Globals.ClientImportEndDate.Year & "-" & Globals.PadZeros(Globals.ClientImportEndDate.Month, 2) & "-" & Globals.PadZeros(Globals.ClientImportEndDate.Day, 2)
                 Dim sSQL As String = ""
@@ -372,7 +372,7 @@ Partial Public Class ExcelManager
                                 End If
                             Else
                                 sqlUpdate = "UPDATE client SET license_number = '" & licenceNumber.Replace("'", "''") & "' WHERE start_date = '" & startDate & "' AND end_date =  '" & endDate & "' AND trip_name =  '" & groupName.Replace("'", "''") & "' AND first_name =  '" & firstName.Replace("'", "''") & "' AND last_name =  '" & lastName.Replace("'", "''") & "' AND tag_number =  '" & xlWorkSheet.Cells(i, 1).Value.ToString.Replace("'", "''") & "'"
-                                stoIDList.Add(sqlUpdate)
+                                UpdateList.Add(sqlUpdate)
                             End If
                         Else
                             i = xlWorkSheet.Rows.Count - 1
@@ -394,7 +394,7 @@ Partial Public Class ExcelManager
 
                 addScript = importBroker.ManageUpgrade(ImportList)
                 If addScript = True Then
-                    addScript = importBroker.ManageUpgrade(stoIDList)
+                    addScript = importBroker.ManageUpgrade(UpdateList)
                     Return addScript
                 Else
                     Return False
