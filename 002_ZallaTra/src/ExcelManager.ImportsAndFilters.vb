@@ -309,8 +309,8 @@ Partial Public Class ExcelManager
     Public Function GetSelectedTripsFilter() As String
 
         Dim deviceid As String = ""
-        Dim lodgedate As Date = Nothing
-        Dim sqilitedatetime As String = ""
+        Dim tripStartTime As Date = Nothing
+        Dim sqliteDateTime As String = ""
         Dim resultrows As String = ""
         Dim I As Integer
         Dim lodge As String = ""
@@ -320,17 +320,17 @@ Partial Public Class ExcelManager
         For I = 0 To Me.m_HandheldRows.Count - 1
             lodge = CType(Me.m_HandheldRows(I).Cells(0).Value, String)
             deviceid = CType(Me.m_HandheldRows(I).Cells(1).Value, String)
-            lodgedate = CType(Me.m_HandheldRows(I).Cells(2).Value, Date)
+            tripStartTime = CType(Me.m_HandheldRows(I).Cells(2).Value, Date)
             ' This matches the STRFTIME pattern below. A start of 7 March, 9:05:03 in year Y
             ' becomes "Y0307 09:05:03".
-            sqilitedatetime = lodgedate.Year & PadZeros(lodgedate.Month, 2) & PadZeros(lodgedate.Day, 2) & " " & PadZeros(lodgedate.Hour, 2) & ":" & PadZeros(lodgedate.Minute, 2) & ":" & PadZeros(lodgedate.Second, 2)
+            sqliteDateTime = tripStartTime.Year & PadZeros(tripStartTime.Month, 2) & PadZeros(tripStartTime.Day, 2) & " " & PadZeros(tripStartTime.Hour, 2) & ":" & PadZeros(tripStartTime.Minute, 2) & ":" & PadZeros(tripStartTime.Second, 2)
 
             ' The first row opens the WHERE clause and each later row adds an OR. An empty
             ' selection returns "", which means no filter.
             If I = 0 Then
-                resultrows = resultrows & " WHERE (lodge_name = '" & lodge.Replace("'", "''") & "' " & "  AND device = '" & deviceid.Replace("'", "''") & "' " & "  AND STRFTIME('%Y%m%d %H:%M:%S', trip_start_time) = '" & sqilitedatetime & "')" & vbNewLine
+                resultrows = resultrows & " WHERE (lodge_name = '" & lodge.Replace("'", "''") & "' " & "  AND device = '" & deviceid.Replace("'", "''") & "' " & "  AND STRFTIME('%Y%m%d %H:%M:%S', trip_start_time) = '" & sqliteDateTime & "')" & vbNewLine
             Else
-                resultrows = resultrows & " OR (lodge_name = '" & lodge.Replace("'", "''") & "' " & "  AND device = '" & deviceid.Replace("'", "''") & "' " & "  AND STRFTIME('%Y%m%d %H:%M:%S', trip_start_time) = '" & sqilitedatetime & "')" & vbNewLine
+                resultrows = resultrows & " OR (lodge_name = '" & lodge.Replace("'", "''") & "' " & "  AND device = '" & deviceid.Replace("'", "''") & "' " & "  AND STRFTIME('%Y%m%d %H:%M:%S', trip_start_time) = '" & sqliteDateTime & "')" & vbNewLine
             End If
 
         Next
