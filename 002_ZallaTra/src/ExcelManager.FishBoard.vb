@@ -90,7 +90,7 @@ Partial Public Class ExcelManager
                     Dim LastWeightType As String = ""
                     Dim NumOfSpecies As Decimal = 0
                     Dim LastRoe As String = ""
-                    Dim TableLenght As Integer = 0
+                    Dim TableLength As Integer = 0
                     ExcelRow = 1
                     Dim ColumnLocation As Integer = 0
                     For idx As Integer = 0 To BoardClientList.Count - 1
@@ -124,7 +124,7 @@ Partial Public Class ExcelManager
                             ' licence cells span all of it.
                             Dim RowJumpCount As Integer = TbltReportBroker.GetFishBoardRows(Client.ClientID, Filter)
                             'Add extra row for pagination
-                            TableLenght += (RowJumpCount + 1)
+                            TableLength += (RowJumpCount + 1)
                             AddInfo(ExcelWorksheet, ExcelRow, 1, " " & Client.TagNumber & " ", "CATCHBOARDINFO", RowJumpCount, 1)
                             AddInfo(ExcelWorksheet, ExcelRow, 2, " " & Client.FirstName & " " & Client.LastName, "CATCHBOARDINFO", RowJumpCount, 1)
                             AddInfo(ExcelWorksheet, ExcelRow, 3, " " & Client.LicenseNumber & " ", "CATCHBOARDINFO", RowJumpCount, 1)
@@ -347,8 +347,8 @@ Partial Public Class ExcelManager
                             ExcelRow = BoatSampleAllRows + RowJumpCount
                         End If
                         'Ready with pagination 
-                        If (idx + 1 < BoardClientList.Count) AndAlso (TableLenght + TbltReportBroker.GetFishBoardRows(BoardClientList(idx + 1).ClientID, Filter) + 1 > 55) Then
-                            TableLenght = 0
+                        If (idx + 1 < BoardClientList.Count) AndAlso (TableLength + TbltReportBroker.GetFishBoardRows(BoardClientList(idx + 1).ClientID, Filter) + 1 > 55) Then
+                            TableLength = 0
                             ExcelWorksheet = ExcelWorkBook.Sheets.Add(After:=ExcelWorksheet)
                             ExcelWorksheet.PageSetup.Zoom = False
                             ExcelWorksheet.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
