@@ -81,7 +81,7 @@ Partial Public Class ExcelManager
                     Else
                         NumberOfDays = BoardDays.Count
                     End If
-                    Dim SpeciesAcronyBroker As New SpeciesAcronymBroker
+                    Dim AcronymBroker As New SpeciesAcronymBroker
                     Dim Species As SpeciesAcronym = Nothing
 
                     'Move by clients catch
@@ -183,7 +183,7 @@ Partial Public Class ExcelManager
                                             NeedHead = False
                                         ElseIf ((LastSpecies <> BoatSamplesDataReader(1).ToString) Or (Not BoatSamplesDataReader("weigh_type") Is DBNull.Value AndAlso BoatSamplesDataReader("weigh_type") <> LastWeightType)) And Not NeedHead Then
 
-                                            Species = SpeciesAcronyBroker.GetRecord(LastSpecies)
+                                            Species = AcronymBroker.GetRecord(LastSpecies)
 
 
                                             If ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
@@ -228,7 +228,7 @@ Partial Public Class ExcelManager
                                             BoatDaysCurRowCount = (BoatDaysCurRowCount + 1) Mod 2
                                             BoatColumnCount += 1
                                         ElseIf ((ReportManager.IsInLBS(LastWeightType, LastSpecies) Or LastWeightType = "Inches") Or (Not BoatSamplesDataReader("weigh_type") Is DBNull.Value AndAlso BoatSamplesDataReader("weigh_type") <> LastWeightType)) And Not NeedHead Then
-                                            Species = SpeciesAcronyBroker.GetRecord(LastSpecies)
+                                            Species = AcronymBroker.GetRecord(LastSpecies)
 
 
                                             If Species Is Nothing And ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
@@ -281,7 +281,7 @@ Partial Public Class ExcelManager
                                     ' it is written here. LastSpecies is reset per day, so it is
                                     ' empty only when no row was read.
                                     If LastSpecies <> "" Then
-                                        Species = SpeciesAcronyBroker.GetRecord(LastSpecies)
+                                        Species = AcronymBroker.GetRecord(LastSpecies)
                                         If ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
                                             If Species Is Nothing Then
                                                 PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
