@@ -156,11 +156,11 @@ Partial Public Class ExcelManager
                                 If Colidx < BoardDays.Count Then
                                     BoatSamplesDataReader = TbltReportBroker.GetFishBoardData(Client.ClientID, BoardDays(Colidx))
 
-                                    Dim PrevRowInvalid As String = ""
+                                    Dim EntryText As String = ""
                                     Dim PrevRowValid As Boolean = False
                                     While BoatSamplesDataReader.Read
 
-                                        PrevRowInvalid = ""
+                                        EntryText = ""
                                         PrevRowValid = True
                                         If NeedHead Then
                                             LastSpecies = BoatSamplesDataReader(1).ToString
@@ -192,24 +192,24 @@ Partial Public Class ExcelManager
                                                     ' halves away from zero, so 12.25 shows as "12.3
                                                     ' lbs". Without an acronym record the raw species
                                                     ' code is shown instead.
-                                                    PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
+                                                    EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
                                                 Else
-                                                    PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
+                                                    EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
                                                 End If
                                             ElseIf LastWeightType = "Inches" Then
                                                 If Species Is Nothing Then
-                                                    PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
+                                                    EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
 
                                                 Else
-                                                    PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
+                                                    EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
                                                 End If
                                             Else
                                                 If Species Is Nothing Then
                                                     ' Piece counts go through Convert.ToInt32, which
                                                     ' rounds halves to even: 2.5 prints as 2.
-                                                    PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
+                                                    EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
                                                 Else
-                                                    PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
+                                                    EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
                                                 End If
 
 
@@ -220,7 +220,7 @@ Partial Public Class ExcelManager
                                             ' next). Entries fill left then right and move down a
                                             ' row after the right cell, so BoatDaysCurRowCount
                                             ' only alternates between 0 and 1.
-                                            AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & PrevRowInvalid & " ", "CATCHBOARDINFO", 1, 1)
+                                            AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & EntryText & " ", "CATCHBOARDINFO", 1, 1)
                                             ColorSwitch = (ColorSwitch + 1) Mod 2
                                             If BoatDaysCurRowCount = 1 Then
                                                 ExcelRow += 1
@@ -232,23 +232,23 @@ Partial Public Class ExcelManager
 
 
                                             If Species Is Nothing And ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
                                             ElseIf ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
                                             ElseIf Species Is Nothing And LastWeightType = "Inches" Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
                                             ElseIf LastWeightType = "Inches" Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
                                             ElseIf Species Is Nothing And Not ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
-                                                PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
+                                                EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
                                             Else
-                                                PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
+                                                EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
                                             End If
 
 
                                             NumOfSpecies = CDec(BoatSamplesDataReader(2).ToString)
                                             NumOfSpecies = CDec(BoatSamplesDataReader(2))
-                                            AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & PrevRowInvalid & " ", "CATCHBOARDINFO", 1, 1)
+                                            AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & EntryText & " ", "CATCHBOARDINFO", 1, 1)
                                             If BoatDaysCurRowCount = 1 Then
                                                 ExcelRow += 1
                                             End If
@@ -284,24 +284,24 @@ Partial Public Class ExcelManager
                                         Species = AcronymBroker.GetRecord(LastSpecies)
                                         If ReportManager.IsInLBS(LastWeightType, LastSpecies) Then
                                             If Species Is Nothing Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & LastSpecies
                                             Else
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " lbs " & Species.Acronym
                                             End If
                                         ElseIf LastWeightType = "Inches" Then
                                             If Species Is Nothing Then
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & LastSpecies
                                             Else
-                                                PrevRowInvalid = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
+                                                EntryText = " " & CStr(Math.Round(NumOfSpecies, 1, MidpointRounding.AwayFromZero)) & " in  " & Species.Acronym
                                             End If
                                         Else
                                             If Species Is Nothing Then
-                                                PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
+                                                EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & LastSpecies
                                             Else
-                                                PrevRowInvalid = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
+                                                EntryText = " " & Convert.ToInt32(NumOfSpecies) & "x" & Species.Acronym
                                             End If
                                         End If
-                                        AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & PrevRowInvalid & " ", "CATCHBOARDINFO", 1, 1)
+                                        AddInfo(ExcelWorksheet, ExcelRow, 4 + Colidx * 2 + BoatDaysCurRowCount, " " & EntryText & " ", "CATCHBOARDINFO", 1, 1)
 
                                         If BoatDaysCurRowCount = 1 Then
                                             ExcelRow += 1
