@@ -14,12 +14,12 @@ Partial Public Class ExcelManager
     ''' means a single cell. An unmatched type, including "GENERARL", gets only the value and width.
     ''' </summary>
     Private Sub AddInfo(ByRef sheet As Excel.Worksheet, ByVal row As Integer, ByVal col As Integer, ByVal obj As Object, ByVal type As String, ByVal RowRange As Integer, ByVal ColRange As Integer)
-        Dim strUnit As String = ""
+        Dim valueText As String = ""
         ' Nothing and DBNull both write a single space, so the cell is never left truly empty.
         If obj Is Nothing Then
-            strUnit = " "
+            valueText = " "
         ElseIf obj Is DBNull.Value Then
-            strUnit = " "
+            valueText = " "
         Else
             If obj.GetType Is GetType(Date) Then
                 Dim dateValue As DateTime = CType(obj, Date)
@@ -28,40 +28,40 @@ Partial Public Class ExcelManager
                 ' fall through to the long date form, which follows the current culture.
                 If dateValue.TimeOfDay <> TimeSpan.Zero Then
                     Dim dt As DateTime = CType(obj, Date)
-                    strUnit = dt.Year & "-" & dt.Month.ToString.PadLeft(2, "0") & "-" &
+                    valueText = dt.Year & "-" & dt.Month.ToString.PadLeft(2, "0") & "-" &
                     dt.Day.ToString.PadLeft(2, "0") & " " & dt.Hour.ToString.PadLeft(2, "0") & ":" &
                     dt.Minute.ToString.PadLeft(2, "0")
                 Else
                     If obj.GetType Is GetType(Date) Then
                         Dim dt As DateTime = CType(obj, Date)
-                        strUnit = dt.ToLongDateString.Replace(" ", " ")
+                        valueText = dt.ToLongDateString.Replace(" ", " ")
                     End If
                 End If
             ElseIf obj.GetType Is GetType(Boolean) Then
                 If CType(obj, Boolean) = True Then
-                    strUnit = "True"
+                    valueText = "True"
                 Else
-                    strUnit = "False"
+                    valueText = "False"
                 End If
             ElseIf obj.GetType Is GetType(Integer) Then
-                strUnit = CStr(obj)
+                valueText = CStr(obj)
             ElseIf obj.GetType Is GetType(Decimal) Then
-                strUnit = CStr(obj)
+                valueText = CStr(obj)
             ElseIf obj.ToString = "" Then
-                strUnit = " "
+                valueText = " "
             Else
-                strUnit = obj.ToString
+                valueText = obj.ToString
                 ' The text format must be set before the value is written on the next line, so
                 ' Excel keeps numeric-looking strings as text. Only this branch sets it.
                 sheet.Cells(row, col).NumberFormat = "@"
             End If
         End If
-        sheet.Cells(row, col) = strUnit
+        sheet.Cells(row, col) = valueText
 
         ' The column only ever widens, to the text length plus 5. A 10-character value needs width
         ' 15.
-        If sheet.Cells(row, col).ColumnWidth < (strUnit.ToString.Length + 5) Then
-            sheet.Cells(row, col).ColumnWidth = strUnit.ToString.Length + 5
+        If sheet.Cells(row, col).ColumnWidth < (valueText.ToString.Length + 5) Then
+            sheet.Cells(row, col).ColumnWidth = valueText.ToString.Length + 5
         End If
 
         If type = "BIOSAMPLE" Then
