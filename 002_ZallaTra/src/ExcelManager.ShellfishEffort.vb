@@ -19,8 +19,8 @@ Partial Public Class ExcelManager
       'Populate ShellFish Effort Sheet
       '******************************************************************************
       'Get the ShellFishEffort Records
-      Dim ShellFish As ShellfishEffortLocationBroker = New ShellfishEffortLocationBroker
-      Dim ShellFishs As List(Of ShellfishEffortLocation) = ShellFish.GetRecords
+      Dim EffortLocationBroker As ShellfishEffortLocationBroker = New ShellfishEffortLocationBroker
+      Dim ShellFishs As List(Of ShellfishEffortLocation) = EffortLocationBroker.GetRecords
       Dim ShellfishInstance As ShellfishEffortLocation = Nothing
 
       'Creates a Shellfish Effort Record for populate lie latitude and Longitude
