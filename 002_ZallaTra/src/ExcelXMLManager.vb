@@ -285,7 +285,7 @@ Public Class ExcelXMLManager
             Dim LineCounter As Integer = 1
             Dim TotalDataPoints As Integer = 0
             Dim LastTripDate As DateTime
-            Dim ColumnCount As Integer = 0
+            Dim SheetRowCount As Integer = 0
             Dim FirstLine As Boolean = True
             Dim WorksheetCount As Integer = 1
 
@@ -337,7 +337,7 @@ Public Class ExcelXMLManager
                 ' gives columns 5 to 7.
                 For i As Integer = 0 To DR_Count - 1
 
-                    ColumnCount = 0
+                    SheetRowCount = 0
 
                     ' The title is row 1, the two header rows are 3 and 4, and data starts at row
                     ' 5.
@@ -351,7 +351,7 @@ Public Class ExcelXMLManager
                     _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 2 & """ ss:StyleID=""BioSampleHeader""><ss:Data ss:Type=""String""> </ss:Data></ss:Cell>")
                     _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 3 & """ ss:StyleID=""BioSampleHeader""><ss:Data ss:Type=""String""> " & _weighType & " </ss:Data></ss:Cell>")
                     _file.WriteLine("</ss:Row>")
-                    While ColumnCount < DR_TotalCount AndAlso DR.Read
+                    While SheetRowCount < DR_TotalCount AndAlso DR.Read
                         ParentForm.ProgressBar.Value += 1
 
                         ' Fish numbers restart at 1 whenever trip_date differs from the previous
@@ -360,9 +360,9 @@ Public Class ExcelXMLManager
                         If Not (CDate(DR("trip_date")) = LastTripDate) Then
                             LineCounter = 1
                         End If
-                        ' Example: ColumnCount 0 gives row 5, and ColumnCount 28 gives row 33, the
-                        ' last row of a 29-row sheet.
-                        _file.WriteLine("<ss:Row ss:Index=""" & ColumnCount + 5 & """>")
+                        ' Example: SheetRowCount 0 gives row 5, and SheetRowCount 28 gives row 33,
+                        ' the last row of a 29-row sheet.
+                        _file.WriteLine("<ss:Row ss:Index=""" & SheetRowCount + 5 & """>")
                         _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 1 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""String"">" & CDate(DR("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "</ss:Data></ss:Cell>")
                         _file.WriteLine("<ss:Cell ss:Index=""" & i * 4 + 2 & """ ss:StyleID=""BioSampleInfo""><ss:Data ss:Type=""Number"">" & LineCounter & "</ss:Data></ss:Cell>")
                         ' A missing weight becomes an empty text cell rather than 0.
@@ -386,7 +386,7 @@ Public Class ExcelXMLManager
                         LineCounter += 1
                         LastTripDate = CDate(DR("trip_date"))
                         TotalDataPoints += 1
-                        ColumnCount += 1
+                        SheetRowCount += 1
                         _file.WriteLine("</ss:Row>")
                     End While
                 Next
