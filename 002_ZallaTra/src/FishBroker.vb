@@ -285,7 +285,7 @@ Public Class FishBroker
 
     End Function
 
-    Public Function GetMapRecordsByLocation(Latitude As String, Longtitude As String) As List(Of Fish)
+    Public Function GetMapRecordsByLocation(Latitude As String, Longitude As String) As List(Of Fish)
 
         Dim result As New List(Of Fish)
         Dim fish As Fish
@@ -297,7 +297,7 @@ Public Class FishBroker
         command.CommandText = "SELECT * FROM fish WHERE latitude = @Latitude AND longitude = @Longtitude ORDER BY species_name"
         command.Parameters.Clear()
         command.Parameters.AddWithValue("Latitude", Latitude)
-        command.Parameters.AddWithValue("Longtitude", Longtitude)
+        command.Parameters.AddWithValue("Longtitude", Longitude)
 
         Try
             conn.Open()
