@@ -344,7 +344,7 @@ Public Class FilterForm
         Dim a_Broker As New ReportBroker
         Dim ColumnInfo As VariableStructure = CType(FilterComboBox.SelectedItem, VariableStructure)
         LookupValue = a_Broker.GetFKTable(m_ReportSettings.SelectCommand, ColumnInfo.GetValue)
-        Dim a_locationLookupForm As LookupForm = Nothing
+        Dim a_LookupForm As LookupForm = Nothing
 
         'If the column is not a FK then just grab the column info.
         'This is so you can "lookup" free form text for text fields.
@@ -353,10 +353,10 @@ Public Class FilterForm
         End If
 
         ' ValueTextBox is handed to the lookup so it can work with the value field directly.
-        a_locationLookupForm = New LookupForm(ColumnInfo.GetText, ColumnInfo.GetText, a_Broker.GetLookupList(LookupValue.GetText, LookupValue.GetValue), ValueTextBox)
+        a_LookupForm = New LookupForm(ColumnInfo.GetText, ColumnInfo.GetText, a_Broker.GetLookupList(LookupValue.GetText, LookupValue.GetValue), ValueTextBox)
 
-        a_locationLookupForm.ShowDialog()
-        a_locationLookupForm.Dispose()
+        a_LookupForm.ShowDialog()
+        a_LookupForm.Dispose()
     End Sub
     Public Function GetFilter() As String
         Return m_ReportSettings.GetFilter
