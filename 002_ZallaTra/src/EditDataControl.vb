@@ -361,7 +361,7 @@ Public Class EditDataControl
         Dim oTabletTrip As List(Of TabletTrip) = oTabletTripBroker.GetRecordsByDate()
         Dim TabletTrip As TabletTrip
         Dim newItem As ListViewItem
-        Dim mySubItem, mySubItem_Period, mySubItem_Area1Location, mySubItem_GuideName As ListViewItem.ListViewSubItem
+        Dim mySubItem_TripDate, mySubItem_Period, mySubItem_Area1Location, mySubItem_GuideName As ListViewItem.ListViewSubItem
         Dim myIndex As Integer
         Dim x As Integer
 
@@ -369,7 +369,7 @@ Public Class EditDataControl
         Me.Tablet_Main_TabControl.Enabled = False
         TabletListView.Items.Clear()
         TabletCatchListView.Items.Clear()
-        mySubItem = Nothing
+        mySubItem_TripDate = Nothing
         mySubItem_Period = Nothing
         mySubItem_Area1Location = Nothing
         mySubItem_GuideName = Nothing
@@ -382,14 +382,14 @@ Public Class EditDataControl
                 newItem.Selected = True
                 myIndex = x
             End If
-            mySubItem = New ListViewItem.ListViewSubItem
-            mySubItem.Text = TabletTrip.TripDate
+            mySubItem_TripDate = New ListViewItem.ListViewSubItem
+            mySubItem_TripDate.Text = TabletTrip.TripDate
 
             mySubItem_Area1Location = New ListViewItem.ListViewSubItem
             mySubItem_Area1Location.Text = TabletTrip.Area1
             mySubItem_Period = New ListViewItem.ListViewSubItem
             mySubItem_Period.Text = TabletTrip.Period
-            newItem.SubItems.Add(mySubItem)
+            newItem.SubItems.Add(mySubItem_TripDate)
             newItem.SubItems.Add(mySubItem_Period)
             ' The guide sub-item is added only while its column is present, so sub-items keep
             ' lining up with the columns in both CatchBy modes.
