@@ -117,7 +117,7 @@ Public Class FishBroker
         Dim command As New SQLiteCommand
         Dim field As String = ""
         Dim fieldValues As String = ""
-        Dim Str As String = ""
+        Dim fieldName As String = ""
         Dim value As String = ""
         Dim containsSpeciesName = False
         Dim latitude As String = ""
@@ -125,50 +125,50 @@ Public Class FishBroker
         Dim subarea As String = ""
 
         For Index = 1 To Content.Length - 1
-            Str = Content(Index).Remove(Content(Index).IndexOf("="))
-            If Not IsColumnName(Str) Then
-                Throw New SQLiteException("Invalid fish field name: " & Str)
+            fieldName = Content(Index).Remove(Content(Index).IndexOf("="))
+            If Not IsColumnName(fieldName) Then
+                Throw New SQLiteException("Invalid fish field name: " & fieldName)
             End If
-            If Str = "species_name" AndAlso containsSpeciesName Then
-                field &= IIf(field = "", "", ", ") & Str
+            If fieldName = "species_name" AndAlso containsSpeciesName Then
+                field &= IIf(field = "", "", ", ") & fieldName
                 fieldValues &= IIf(field = "", "", ", ") & "COALESCE(" & "(SELECT species_name FROM species WHERE species_name = Replace(@species_name, 'amp;', '&'))" & "," & "(SELECT species_name FROM species WHERE species_code = @hart_code)" & ")"
             Else
-                If Str <> "trip_start_time" And Str <> "device" And Str <> "lodge_name" Then
+                If fieldName <> "trip_start_time" And fieldName <> "device" And fieldName <> "lodge_name" Then
                     If field = "" Then
-                        field = Str
-                        fieldValues = "@" & Str
+                        field = fieldName
+                        fieldValues = "@" & fieldName
                     Else
-                        field += ", " & Str
-                        fieldValues += ", @" & Str
+                        field += ", " & fieldName
+                        fieldValues += ", @" & fieldName
                     End If
                 End If
             End If
             value = FormatForInsertion(Content(Index).Remove(0, Content(Index).IndexOf("=") + 1).Trim)
-            If Str = "hart_code" AndAlso value <> "null" AndAlso value <> "undefined" AndAlso value <> "" Then
+            If fieldName = "hart_code" AndAlso value <> "null" AndAlso value <> "undefined" AndAlso value <> "" Then
                 containsSpeciesName = True
             Else
-                If Str = "pieces" OrElse Str = "weight" OrElse Str = "length" OrElse Str = "girth" OrElse Str = "pounds" OrElse Str = "dna_sample" OrElse Str = "condition_of_fish" OrElse Str = "traps" OrElse Str = "soak" OrElse Str = "dna_number" OrElse Str = "scale_book_number" OrElse Str = "scale_number" Then
+                If fieldName = "pieces" OrElse fieldName = "weight" OrElse fieldName = "length" OrElse fieldName = "girth" OrElse fieldName = "pounds" OrElse fieldName = "dna_sample" OrElse fieldName = "condition_of_fish" OrElse fieldName = "traps" OrElse fieldName = "soak" OrElse fieldName = "dna_number" OrElse fieldName = "scale_book_number" OrElse fieldName = "scale_number" Then
                     If value = "" Then
                         value = "null"
                     End If
                 End If
             End If
             If value = "null" Or value = "undefined" Then
-                command.Parameters.AddWithValue(Str, DBNull.Value)
+                command.Parameters.AddWithValue(fieldName, DBNull.Value)
             ElseIf value.ToUpper = "TRUE" Then
-                command.Parameters.AddWithValue(Str, True)
+                command.Parameters.AddWithValue(fieldName, True)
             ElseIf value.ToUpper = "FALSE" Then
-                command.Parameters.AddWithValue(Str, False)
+                command.Parameters.AddWithValue(fieldName, False)
             Else
-                command.Parameters.AddWithValue(Str, value)
+                command.Parameters.AddWithValue(fieldName, value)
             End If
-            If Str.ToLower() = "latitude" Then
+            If fieldName.ToLower() = "latitude" Then
                 latitude = IIf(value <> "null" AndAlso value <> "undefined", value, "")
             End If
-            If Str.ToLower() = "longitude" Then
+            If fieldName.ToLower() = "longitude" Then
                 longitude = IIf(value <> "null" AndAlso value <> "undefined", value, "")
             End If
-            If Str.ToLower() = "sub_area" Then
+            If fieldName.ToLower() = "sub_area" Then
                 subarea = IIf(value <> "null" AndAlso value <> "undefined", value, "")
             End If
         Next
