@@ -416,18 +416,18 @@ Partial Public Class DocksideCatchControl2012
                 NoCatch = True
             End If
 
-            Dim TripID As Integer = NullInt
-            Dim TripNum As String = ""
+            Dim ClientID As Integer = NullInt
+            Dim RoomNumber As String = ""
             'Get Trip ID If Reentering Catch
             If m_TabletTrip Is Nothing Then
                 m_TabletBioDataList = GetHalibutBioData()
-                RetVal = TabletTripBroker.InsertRecordAndCatch(Date.Now, GuideName, False, DateFishedPicker.Value, "", Area1, "", "", "", Lodge.LodgeName, RecordBy, NumFishers, NumGuides, NumBoats, NoCatch, StartDateTime, StopDateTime, TargetSpecies.SpeciesName, GetCatchKept(TripID, TripNum), GetCatchRel(), m_TabletBioDataList, GetAnglerLicences())
+                RetVal = TabletTripBroker.InsertRecordAndCatch(Date.Now, GuideName, False, DateFishedPicker.Value, "", Area1, "", "", "", Lodge.LodgeName, RecordBy, NumFishers, NumGuides, NumBoats, NoCatch, StartDateTime, StopDateTime, TargetSpecies.SpeciesName, GetCatchKept(ClientID, RoomNumber), GetCatchRel(), m_TabletBioDataList, GetAnglerLicences())
                 ' The newly saved trip is kept, so the next save updates it instead of inserting a
                 ' second trip.
                 If RetVal Then m_TabletTrip = TabletTripBroker.GetLastRecord
             Else
                 'Update The Previous Trip
-                Dim TabletFishList = GetCatchKept(TripID, TripNum)
+                Dim TabletFishList = GetCatchKept(ClientID, RoomNumber)
 
                 Dim HalibutBioDataBroker As New TabletBioDataBroker
                 ' Stored halibut records are attached to the size boxes by position: record i goes
@@ -440,7 +440,7 @@ Partial Public Class DocksideCatchControl2012
                     End If
                 Next
                 m_TabletBioDataList = GetHalibutBioData()
-                RetVal = TabletTripBroker.UpdateRecordAndCatch(m_TabletTrip.DateEntered, GuideName, False, DateFishedPicker.Value, "", Area1, "", "", "", Lodge.LodgeName, RecordBy, NumFishers, NumGuides, NumBoats, NoCatch, StartDateTime, StopDateTime, TargetSpecies.SpeciesName, m_TabletTrip.TripID, TripID, TripNum, TabletFishList, GetCatchRel(), m_TabletBioDataList, GetAnglerLicences())
+                RetVal = TabletTripBroker.UpdateRecordAndCatch(m_TabletTrip.DateEntered, GuideName, False, DateFishedPicker.Value, "", Area1, "", "", "", Lodge.LodgeName, RecordBy, NumFishers, NumGuides, NumBoats, NoCatch, StartDateTime, StopDateTime, TargetSpecies.SpeciesName, m_TabletTrip.TripID, ClientID, RoomNumber, TabletFishList, GetCatchRel(), m_TabletBioDataList, GetAnglerLicences())
 
                 ' Keeps the in-memory trip in step with what was saved. DateEntered keeps its
                 ' first value.
