@@ -113,13 +113,13 @@ Public Class FishPiecesControl
                     If SideA.Text.Trim = "" Then
                         ' -9999 marks a blank side everywhere in this control. Loading shows it as
                         ' an empty box and printing skips that side.
-                        TabletFish.SideA = -9999
+                        TabletFish.SideA = NullInt
                     Else
                         TabletFish.SideA = SideA.Text.Trim
                     End If
 
                     If SideB.Text.Trim = "" Then
-                        TabletFish.SideB = -9999
+                        TabletFish.SideB = NullInt
                     Else
                         TabletFish.SideB = SideB.Text.Trim
                     End If
@@ -127,7 +127,7 @@ Public Class FishPiecesControl
                     ' Only rows tied to a client (ClientID other than -9999) or to a room number
                     ' are sent to the broker. Other rows keep their new counts in memory but are
                     ' not saved.
-                    If TabletFish.ClientID <> -9999 Or TabletFish.RoomNumber <> "" Then
+                    If TabletFish.ClientID <> NullInt Or TabletFish.RoomNumber <> "" Then
                         TabletFishRecord.Add(TabletFish)
                     End If
                 End If
@@ -439,7 +439,7 @@ Public Class FishPiecesControl
                 TextBox.Name = "SideA" & Index1
                 TextBox.Font = RegularFont
                 ' -9999 shows as an empty box; saving turns an empty box back into -9999.
-                If TabletFish.SideA = -9999 Then
+                If TabletFish.SideA = NullInt Then
                     TextBox.Text = ""
                 Else
                     TextBox.Text = TabletFish.SideA
@@ -461,7 +461,7 @@ Public Class FishPiecesControl
                 TextBox = New TextBox()
                 TextBox.Name = "SideB" & Index1
                 TextBox.Font = RegularFont
-                If TabletFish.SideB = -9999 Then
+                If TabletFish.SideB = NullInt Then
                     TextBox.Text = ""
                 Else
                     TextBox.Text = TabletFish.SideB
@@ -773,7 +773,7 @@ Public Class FishPiecesControl
                 TextBox = New TextBox()
                 TextBox.Name = "SideA" & Index1
                 TextBox.Font = RegularFont
-                If TabletFish.SideA = -9999 Then
+                If TabletFish.SideA = NullInt Then
                     TextBox.Text = ""
                 Else
                     TextBox.Text = TabletFish.SideA
@@ -791,7 +791,7 @@ Public Class FishPiecesControl
                 TextBox = New TextBox()
                 TextBox.Name = "SideB" & Index1
                 TextBox.Font = RegularFont
-                If TabletFish.SideB = -9999 Then
+                If TabletFish.SideB = NullInt Then
                     TextBox.Text = ""
                 Else
                     TextBox.Text = TabletFish.SideB
@@ -1022,20 +1022,20 @@ Public Class FishPiecesControl
                     ' Client and Location are looked up only for pieces with at least one side
                     ' filled in. When both sides are -9999, none of the branches below print
                     ' anything for that piece.
-                    If (TabletFish.SideA <> -9999 Or TabletFish.SideB <> -9999) And CatchBy = "By Room" Then
+                    If (TabletFish.SideA <> NullInt Or TabletFish.SideB <> NullInt) And CatchBy = "By Room" Then
                         ' In room mode the client is found by room and FishID, and the label
                         ' carries the tag number and first name instead of full name and license
                         ' number.
                         Client = ClientBroker.GetRecordByRoomFishID(TabletFish.RoomNumber, TabletFish.FishID)
                         Location = LocationBroker.GetRecord(TabletFish.LocationName)
 
-                    ElseIf TabletFish.SideA <> -9999 Or TabletFish.SideB <> -9999 Then
+                    ElseIf TabletFish.SideA <> NullInt Or TabletFish.SideB <> NullInt Then
                         Client = ClientBroker.GetRecord(TabletFish.ClientID)
                         Location = LocationBroker.GetRecord(TabletFish.LocationName)
 
                     End If
 
-                    If Not Client Is Nothing AndAlso TabletFish.SideA <> -9999 AndAlso CatchBy = "By Room" Then
+                    If Not Client Is Nothing AndAlso TabletFish.SideA <> NullInt AndAlso CatchBy = "By Room" Then
                         ' One label per piece: a Side A of 3 prints "1 of 3", "2 of 3" and "3 of
                         ' 3", each marked "A". A count of 0 prints none.
                         For LabelNo As Integer = 1 To TabletFish.SideA
@@ -1050,7 +1050,7 @@ Public Class FishPiecesControl
                                 Exit Sub
                             End If
                         Next
-                    ElseIf Not Client Is Nothing AndAlso TabletFish.SideA <> -9999 Then
+                    ElseIf Not Client Is Nothing AndAlso TabletFish.SideA <> NullInt Then
                         For LabelNo As Integer = 1 To TabletFish.SideA
                             If Not HomePageForm.PrintLabels(LodgeName, Client.FirstName & " " & Client.LastName, Client.LicenseNumber, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideA, "A", Location.StatArea, 1) Then
 
@@ -1064,7 +1064,7 @@ Public Class FishPiecesControl
                         Next
                     End If
 
-                    If Not Client Is Nothing AndAlso TabletFish.SideB <> -9999 AndAlso CatchBy = "By Room" Then
+                    If Not Client Is Nothing AndAlso TabletFish.SideB <> NullInt AndAlso CatchBy = "By Room" Then
                         For LabelNo As Integer = 1 To TabletFish.SideB
                             If Not HomePageForm.PrintRoomLabels(LodgeName, Client.TagNumber, Client.FirstName, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideB, "B", Location.StatArea, 1) Then
                                 FailureLabel.Text = "There was an error printing the Fish Pieces' Labels."
@@ -1075,7 +1075,7 @@ Public Class FishPiecesControl
                                 Exit Sub
                             End If
                         Next
-                    ElseIf Not Client Is Nothing AndAlso TabletFish.SideB <> -9999 Then
+                    ElseIf Not Client Is Nothing AndAlso TabletFish.SideB <> NullInt Then
                         For LabelNo As Integer = 1 To TabletFish.SideB
                             If Not HomePageForm.PrintLabels(LodgeName, Client.FirstName & " " & Client.LastName, Client.LicenseNumber, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideB, "B", Location.StatArea, 1) Then
                                 FailureLabel.Text = "There was an error printing the Fish Pieces' Labels."
@@ -1115,17 +1115,17 @@ Public Class FishPiecesControl
             For Index As Integer = 0 To TabletFishList.Count - 1
                 TabletFish = TabletFishList(Index)
 
-                If (TabletFish.SideA <> -9999 Or TabletFish.SideB <> -9999) And CatchBy = "By Room" Then
+                If (TabletFish.SideA <> NullInt Or TabletFish.SideB <> NullInt) And CatchBy = "By Room" Then
                     Client = ClientBroker.GetRecordByRoomFishID(TabletFish.RoomNumber, TabletFish.FishID)
                     Location = LocationBroker.GetRecord(TabletFish.LocationName)
 
-                ElseIf TabletFish.SideA <> -9999 Or TabletFish.SideB <> -9999 Then
+                ElseIf TabletFish.SideA <> NullInt Or TabletFish.SideB <> NullInt Then
                     Client = ClientBroker.GetRecord(TabletFish.ClientID)
                     Location = LocationBroker.GetRecord(TabletFish.LocationName)
 
                 End If
 
-                If Not Client Is Nothing AndAlso TabletFish.SideA <> -9999 AndAlso CatchBy = "By Room" Then
+                If Not Client Is Nothing AndAlso TabletFish.SideA <> NullInt AndAlso CatchBy = "By Room" Then
                     ' One label per piece: a Side A of 3 prints "1 of 3", "2 of 3" and "3 of 3",
                     ' each marked "A". A count of 0 prints none.
                     For LabelNo As Integer = 1 To TabletFish.SideA
@@ -1140,7 +1140,7 @@ Public Class FishPiecesControl
                             Exit Sub
                         End If
                     Next
-                ElseIf Not Client Is Nothing AndAlso TabletFish.SideA <> -9999 Then
+                ElseIf Not Client Is Nothing AndAlso TabletFish.SideA <> NullInt Then
                     For LabelNo As Integer = 1 To TabletFish.SideA
                         If Not HomePageForm.PrintLabels(LodgeName, Client.FirstName & " " & Client.LastName, Client.LicenseNumber, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideA, "A", Location.StatArea, 1) Then
 
@@ -1154,7 +1154,7 @@ Public Class FishPiecesControl
                     Next
                 End If
 
-                If Not Client Is Nothing AndAlso TabletFish.SideB <> -9999 AndAlso CatchBy = "By Room" Then
+                If Not Client Is Nothing AndAlso TabletFish.SideB <> NullInt AndAlso CatchBy = "By Room" Then
                     For LabelNo As Integer = 1 To TabletFish.SideB
                         If Not HomePageForm.PrintRoomLabels(LodgeName, Client.TagNumber, Client.FirstName, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideB, "B", Location.StatArea, 1) Then
                             FailureLabel.Text = "There was an error printing the Fish Pieces' Labels."
@@ -1165,7 +1165,7 @@ Public Class FishPiecesControl
                             Exit Sub
                         End If
                     Next
-                ElseIf Not Client Is Nothing AndAlso TabletFish.SideB <> -9999 Then
+                ElseIf Not Client Is Nothing AndAlso TabletFish.SideB <> NullInt Then
                     For LabelNo As Integer = 1 To TabletFish.SideB
                         If Not HomePageForm.PrintLabels(LodgeName, Client.FirstName & " " & Client.LastName, Client.LicenseNumber, TabletFish.DateEntered.ToLongDateString(), TabletFish.SpeciesName, LabelNo.ToString & " of " & TabletFish.SideB, "B", Location.StatArea, 1) Then
                             FailureLabel.Text = "There was an error printing the Fish Pieces' Labels."
