@@ -505,31 +505,31 @@ Public Class FishPiecesControl
             HomePage.ProgressBar.Value = 0
             HomePage.ProgressBar.Maximum = Me.FishPieces_Table.ColumnCount
 
-            Dim NameIndex As Integer
+            Dim LastNameWidth As Integer
+            Dim FirstNameWidth As Integer
+            Dim LicenseNumberWidth As Integer
+            Dim SideAWidth As Integer
             Dim SpeciesWidth As Integer
-            Dim SideAIDWidth As Integer
-            Dim SideBIDWidth As Integer
-            Dim CopyIDWidth As Integer
-            Dim PrintLabelWidth As Integer
+            Dim SideBWidth As Integer
 
             ' Controls were added row by row, so Index1 Mod ColumnCount is the column. Odd columns
             ' are empty spacer labels, and each even column keeps the widest control found in it
             ' across the header and data rows. Here column 0 holds last names, 2 first names, 4
             ' license numbers, 6 species, 8 Side A and 10 Side B.
             For Index1 As Integer = 0 To Me.FishPieces_Table.Controls.Count - 1
-                If Index1 Mod Me.FishPieces_Table.ColumnCount = 0 And Me.FishPieces_Table.Controls.Item(Index1).Width + 8 > NameIndex Then
+                If Index1 Mod Me.FishPieces_Table.ColumnCount = 0 And Me.FishPieces_Table.Controls.Item(Index1).Width + 8 > LastNameWidth Then
                     ' 8 is added for the left margin of 8 given to the first column's labels.
-                    NameIndex = Me.FishPieces_Table.Controls.Item(Index1).Width + 8
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 2 And Me.FishPieces_Table.Controls.Item(Index1).Width > SpeciesWidth Then
+                    LastNameWidth = Me.FishPieces_Table.Controls.Item(Index1).Width + 8
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 2 And Me.FishPieces_Table.Controls.Item(Index1).Width > FirstNameWidth Then
+                    FirstNameWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 4 And Me.FishPieces_Table.Controls.Item(Index1).Width > LicenseNumberWidth Then
+                    LicenseNumberWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > SpeciesWidth Then
                     SpeciesWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 4 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAIDWidth Then
-                    SideAIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > CopyIDWidth Then
-                    CopyIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBIDWidth Then
-                    SideBIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 10 And Me.FishPieces_Table.Controls.Item(Index1).Width > PrintLabelWidth Then
-                    PrintLabelWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAWidth Then
+                    SideAWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 10 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBWidth Then
+                    SideBWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
                 End If
             Next
 
@@ -540,17 +540,17 @@ Public Class FishPiecesControl
                     Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, 24))
                 Else
                     If Index1 = 0 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, NameIndex))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, LastNameWidth))
                     ElseIf Index1 = 2 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SpeciesWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, FirstNameWidth))
                     ElseIf Index1 = 4 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideAIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, LicenseNumberWidth))
                     ElseIf Index1 = 6 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, CopyIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SpeciesWidth))
                     ElseIf Index1 = 8 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideBIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideAWidth))
                     ElseIf Index1 = 10 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, PrintLabelWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideBWidth))
                     End If
                 End If
             Next
@@ -833,27 +833,27 @@ Public Class FishPiecesControl
             HomePage.ProgressBar.Value = 0
             HomePage.ProgressBar.Maximum = Me.FishPieces_Table.ColumnCount
 
-            Dim NameIndex As Integer
+            Dim RoomNumberWidth As Integer
+            Dim OccupantsWidth As Integer
+            Dim SideAWidth As Integer
+            Dim SideBWidth As Integer
             Dim SpeciesWidth As Integer
-            Dim SideAIDWidth As Integer
-            Dim SideBIDWidth As Integer
-            Dim CopyIDWidth As Integer
 
             ' Controls were added row by row, so Index1 Mod ColumnCount is the column. Here column
             ' 0 holds room numbers, 2 occupants, 4 species, 6 Side A, 8 Side B and 10 the print
             ' check box.
             For Index1 As Integer = 0 To Me.FishPieces_Table.Controls.Count - 1
-                If Index1 Mod Me.FishPieces_Table.ColumnCount = 0 And Me.FishPieces_Table.Controls.Item(Index1).Width + 8 > NameIndex Then
+                If Index1 Mod Me.FishPieces_Table.ColumnCount = 0 And Me.FishPieces_Table.Controls.Item(Index1).Width + 8 > RoomNumberWidth Then
                     ' 8 is added for the left margin of 8 given to the first column's labels.
-                    NameIndex = Me.FishPieces_Table.Controls.Item(Index1).Width + 8
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 2 And Me.FishPieces_Table.Controls.Item(Index1).Width > SpeciesWidth Then
+                    RoomNumberWidth = Me.FishPieces_Table.Controls.Item(Index1).Width + 8
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 2 And Me.FishPieces_Table.Controls.Item(Index1).Width > OccupantsWidth Then
+                    OccupantsWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 4 And Me.FishPieces_Table.Controls.Item(Index1).Width > SpeciesWidth Then
                     SpeciesWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 4 And Me.FishPieces_Table.Controls.Item(Index1).Width > CopyIDWidth Then
-                    CopyIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAIDWidth Then
-                    SideAIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
-                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBIDWidth Then
-                    SideBIDWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 6 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideAWidth Then
+                    SideAWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
+                ElseIf Index1 Mod Me.FishPieces_Table.ColumnCount = 8 And Me.FishPieces_Table.Controls.Item(Index1).Width > SideBWidth Then
+                    SideBWidth = Me.FishPieces_Table.Controls.Item(Index1).Width
                 End If
             Next
 
@@ -864,15 +864,15 @@ Public Class FishPiecesControl
                     Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, 25))
                 Else
                     If Index1 = 0 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, NameIndex))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, RoomNumberWidth))
                     ElseIf Index1 = 2 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SpeciesWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, OccupantsWidth))
                     ElseIf Index1 = 4 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, CopyIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SpeciesWidth))
                     ElseIf Index1 = 6 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideAIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideAWidth))
                     ElseIf Index1 = 8 Then
-                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideBIDWidth))
+                        Me.FishPieces_Table.ColumnStyles.Insert(Index1, New ColumnStyle(SizeType.Absolute, SideBWidth))
                     End If
                 End If
             Next
