@@ -171,30 +171,30 @@ Public Class FishPiecesControl
         ' digits or any non-digit fails.
         Dim NumericPattern As New System.Text.RegularExpressions.Regex("^\d{0,9}$")
 
-        Dim TextBox As Control = Nothing
-        Dim SpeciesID As Control = Nothing
+        Dim SideATextBox As Control = Nothing
+        Dim SideBTextBox As Control = Nothing
         ' Name lookups return nothing for indices without a row and those are skipped, so the loop
         ' may run past the last row.
         For Index As Integer = 0 To FishPieces_Table.Controls.Count / 11 - 1
-            TextBox = FishPieces_Table.Controls("SideA" & Index)
-            If Not TextBox Is Nothing Then
-                If Not NumericPattern.IsMatch(TextBox.Text.Trim) Then
+            SideATextBox = FishPieces_Table.Controls("SideA" & Index)
+            If Not SideATextBox Is Nothing Then
+                If Not NumericPattern.IsMatch(SideATextBox.Text.Trim) Then
                     ' Every box is checked even after a failure, so all bad entries turn pink.
                     ' Passing boxes are reset to white so earlier marks clear.
-                    TextBox.BackColor = Color.Pink
+                    SideATextBox.BackColor = Color.Pink
                     Valid = False
                 Else
-                    TextBox.BackColor = Color.White
+                    SideATextBox.BackColor = Color.White
                 End If
             End If
 
-            SpeciesID = FishPieces_Table.Controls("SideB" & Index)
-            If Not SpeciesID Is Nothing Then
-                If Not NumericPattern.IsMatch(SpeciesID.Text.Trim) Then
-                    SpeciesID.BackColor = Color.Pink
+            SideBTextBox = FishPieces_Table.Controls("SideB" & Index)
+            If Not SideBTextBox Is Nothing Then
+                If Not NumericPattern.IsMatch(SideBTextBox.Text.Trim) Then
+                    SideBTextBox.BackColor = Color.Pink
                     Valid = False
                 Else
-                    SpeciesID.BackColor = Color.White
+                    SideBTextBox.BackColor = Color.White
                 End If
             End If
         Next
