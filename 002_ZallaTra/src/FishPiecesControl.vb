@@ -1182,7 +1182,7 @@ Public Class FishPiecesControl
 
     End Sub
 
-    Private Sub LabelFishPiecesPreviosButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviousButton.Click
+    Private Sub LabelFishPiecesPreviousButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviousButton.Click
         ' The page number lives in the label's Tag, and LoadFishPieces reads it to fetch that
         ' page.
         LabelFishPiecesPageNoLabel.Tag = CInt(LabelFishPiecesPageNoLabel.Tag) - 1
