@@ -81,7 +81,7 @@ Public Class GUIBuilder
     ''' <summary>
     ''' -9999 marks "no max-height" for MaxHeight.
     ''' </summary>
-    Public Shared Function GetComboboxCSS(ComboboxName As String, Location As Point, Size As Size, FontSize As Integer, Optional ByVal Bold As Boolean = False, Optional ByVal Italize As Boolean = False, Optional ByVal MaxHeight As Integer = -9999) As String
+    Public Shared Function GetComboboxCSS(ComboboxName As String, Location As Point, Size As Size, FontSize As Integer, Optional ByVal Bold As Boolean = False, Optional ByVal Italize As Boolean = False, Optional ByVal MaxHeight As Integer = NullInt) As String
         Dim sb As New Text.StringBuilder("")
 
         With sb
@@ -94,7 +94,7 @@ Public Class GUIBuilder
             .AppendLine("   height: " & Size.Height & "px;")
             .AppendLine("   width: " & Size.Width & "px;")
             .AppendLine("   " & GetCSSFont(FontSize, Bold, Italize))
-            If MaxHeight <> -9999 Then .AppendLine("   max-height: " & MaxHeight & "px;")
+            If MaxHeight <> NullInt Then .AppendLine("   max-height: " & MaxHeight & "px;")
             .AppendLine("}")
         End With
 
@@ -123,7 +123,7 @@ Public Class GUIBuilder
         Return sb.ToString()
     End Function
 
-    Public Shared Function GetTextAreaCSS(TextAreaName As String, Location As Point, Size As Size, FontSize As Integer, Bold As Boolean, Italize As Boolean, Optional ByVal MaxHeight As Integer = -9999) As String
+    Public Shared Function GetTextAreaCSS(TextAreaName As String, Location As Point, Size As Size, FontSize As Integer, Bold As Boolean, Italize As Boolean, Optional ByVal MaxHeight As Integer = NullInt) As String
         Dim sb As New Text.StringBuilder("")
 
         With sb
@@ -134,13 +134,13 @@ Public Class GUIBuilder
             .AppendLine("   height: " & Size.Height & "px;")
             .AppendLine("   width: " & Size.Width & "px;")
             .AppendLine("   " & GetCSSFont(FontSize, Bold, Italize))
-            If MaxHeight <> -9999 Then .AppendLine("   max-height: " & MaxHeight & "px;")
+            If MaxHeight <> NullInt Then .AppendLine("   max-height: " & MaxHeight & "px;")
             .AppendLine("}")
             .AppendLine("#" & TextAreaName & " {")
             .AppendLine("   width: 100%;")
             ' Without MaxHeight the text area fills the div. With it, the text area is fixed to
             ' MaxHeight rather than the div height.
-            If MaxHeight = -9999 Then
+            If MaxHeight = NullInt Then
                 .AppendLine("   height: 100%;")
             Else
                 .AppendLine("   height: " & MaxHeight & "px;")
