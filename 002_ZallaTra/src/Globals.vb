@@ -310,11 +310,11 @@ Module Globals
         Dim comboFont As Font = senderComboBox.Font
 
         ' Checks to see if all items can be displayed without a scrollbar.  If not, the scollbar width is determined for use in calculating the total drop down width.
-        Dim vertPubSubScrollBarWidth = (If(senderComboBox.Items.Count > senderComboBox.MaxDropDownItems, SystemInformation.VerticalScrollBarWidth, 0))
+        Dim vertScrollBarWidth = (If(senderComboBox.Items.Count > senderComboBox.MaxDropDownItems, SystemInformation.VerticalScrollBarWidth, 0))
 
         Dim itemWidth As Integer = 0
         For Each s In senderComboBox.Items
-            itemWidth = CInt(g.MeasureString(s.ToString(), comboFont).Width + vertPubSubScrollBarWidth) 'Add the scroll bar width
+            itemWidth = CInt(g.MeasureString(s.ToString(), comboFont).Width + vertScrollBarWidth) 'Add the scroll bar width
             If width < itemWidth And itemWidth < 400 Then
                 width = itemWidth
             ElseIf width < itemWidth Then
