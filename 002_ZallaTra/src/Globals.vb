@@ -264,16 +264,14 @@ Module Globals
     ''' Expects "HH:MM"; "07:45" gives 7. Input shorter than two characters throws.
     ''' </summary>
     Public Function GetHour(ByVal Time As String) As Integer
-        Dim Temp As String = Time.Remove(2)
-        Return CInt(Temp)
+        Return CInt(Time.Remove(2))
     End Function
 
     ''' <summary>
     ''' Drops the first three characters: "07:45" gives 45.
     ''' </summary>
     Public Function GetMinute(ByVal Time As String) As Integer
-        Dim Temp As String = Time.Remove(0, 3)
-        Return CInt(Temp)
+        Return CInt(Time.Remove(0, 3))
     End Function
 
     ''' <summary>
