@@ -56,7 +56,7 @@ Public Class GuideBroker
 
     Public Function GetRecords() As List(Of Guide)
 
-        Dim mypgds As New List(Of Guide)
+        Dim myGuides As New List(Of Guide)
 
         Dim Connection As SQLite.SQLiteConnection = GetConnection()
 
@@ -71,7 +71,7 @@ Public Class GuideBroker
 
             While reader.Read
                 myGuide = GetGuide(reader)
-                mypgds.Add(myGuide)
+                myGuides.Add(myGuide)
             End While
 
             reader.Close()
@@ -82,7 +82,7 @@ Public Class GuideBroker
             Connection.Close()
         End Try
 
-        Return mypgds
+        Return myGuides
     End Function
     ''' <summary>
     ''' Gets records from the Guides table to lookup list
@@ -92,7 +92,7 @@ Public Class GuideBroker
     Public Function GetLookupRecords() As List(Of String)
 
         ' Names only, sorted by guide_name.
-        Dim mypgds As New List(Of String)
+        Dim myGuideNames As New List(Of String)
 
         Dim Connection As SQLite.SQLiteConnection = GetConnection()
 
@@ -107,7 +107,7 @@ Public Class GuideBroker
 
             While reader.Read
                 myGuideName = CStr(reader.Item("guide_name"))
-                mypgds.Add(myGuideName)
+                myGuideNames.Add(myGuideName)
             End While
 
             reader.Close()
@@ -118,7 +118,7 @@ Public Class GuideBroker
             Connection.Close()
         End Try
 
-        Return mypgds
+        Return myGuideNames
     End Function
 
     ''' <summary>
