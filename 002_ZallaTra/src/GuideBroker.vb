@@ -303,10 +303,10 @@ Public Class GuideBroker
     Public Function GetInsertCommand(ByVal Content() As String) As SQLite.SQLiteCommand
 
         Dim Command As New SQLite.SQLiteCommand
-        Dim parameterString As String = ""
-        Dim listString As String = ""
+        Dim columnList As String = ""
+        Dim valueList As String = ""
 
-        Dim paramOpr As String = ""
+        Dim paramName As String = ""
         Dim value As String = ""
 
         For i As Integer = 1 To Content.Length - 1
@@ -314,17 +314,17 @@ Public Class GuideBroker
             ' Column names cannot be passed as parameters, so they are quoted into the SQL text.
             ' Values are always passed as parameters.
             Dim columnName As String = QuoteIdentifier(Content(i).Remove(Content(i).IndexOf("=")))
-            paramOpr = "p" & i.ToString()
+            paramName = "p" & i.ToString()
 
-            If parameterString = "" Then
-                parameterString = columnName
+            If columnList = "" Then
+                columnList = columnName
                 ' NULLIF stores an empty value as NULL rather than as an empty string.
-                listString = "NULLIF(@" + _
-                        paramOpr + ", '')"
+                valueList = "NULLIF(@" + _
+                        paramName + ", '')"
             Else
-                parameterString += ", " + columnName
-                listString += ", NULLIF(@" & _
-                        paramOpr _
+                columnList += ", " + columnName
+                valueList += ", NULLIF(@" & _
+                        paramName _
                         & ", '')"
             End If
 
@@ -333,9 +333,9 @@ Public Class GuideBroker
 
             ' The literal text null, as left by FormatForInsertion, becomes a database NULL.
             If value = "null" Then
-                Command.Parameters.AddWithValue(paramOpr, DBNull.Value)
+                Command.Parameters.AddWithValue(paramName, DBNull.Value)
             Else
-                Command.Parameters.AddWithValue(paramOpr, value)
+                Command.Parameters.AddWithValue(paramName, value)
             End If
 
         Next
@@ -344,8 +344,8 @@ Public Class GuideBroker
         ' than two entries in Content, the column list is empty and the statement fails when
         ' executed.
         Command.CommandText = "INSERT OR IGNORE INTO guide(" + _
-                              parameterString + ") Values (" + _
-                              listString + ")"
+                              columnList + ") Values (" + _
+                              valueList + ")"
 
         Return Command
     End Function
