@@ -125,7 +125,6 @@ Public Class GuideBroker
     ''' The returned command has no connection; the caller must attach one before executing it.
     ''' </summary>
     Public Function GetExportRecordsForXML() As SQLite.SQLiteCommand
-        Dim myGuidees As New List(Of Guide)
         Dim GuideCommand As New SQLite.SQLiteCommand
         GuideCommand.CommandText = "SELECT * FROM guide ORDER BY guide_name"
 
