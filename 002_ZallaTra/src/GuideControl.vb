@@ -32,7 +32,7 @@ Public Class GuideControl
         If IsValid() Then
             'All fields have valid data
             Dim blnSuccess As Boolean = False
-            Dim GuideObj As New GuideBroker()
+            Dim GuideBrokerObj As New GuideBroker()
             Dim strPhone As String = ""
 
             ' A blank mask is stored as an empty string, not as its leftover brackets and dash.
@@ -45,7 +45,7 @@ Public Class GuideControl
                 If GuideOld Is Nothing Then
                     'Data is not yet in database
                     'Insert record into database
-                    blnSuccess = GuideObj.InsertRecord(GuideNameTextBox.Text.Trim, strPhone, CommentsTextBox.Text.Trim)
+                    blnSuccess = GuideBrokerObj.InsertRecord(GuideNameTextBox.Text.Trim, strPhone, CommentsTextBox.Text.Trim)
                 Else
                     'Data is already stored in the database
 
@@ -53,10 +53,10 @@ Public Class GuideControl
                     If GuideOld.GuideName = "Unknown" And GuideNameTextBox.Text.Trim.ToUpper() = "UNKNOWN" Then
                         ' Saving "Unknown" under its own name, in any case, keeps the stored name
                         ' and updates only its phone and comments.
-                        blnSuccess = GuideObj.UpdateRecord(GuideOld.GuideName, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
+                        blnSuccess = GuideBrokerObj.UpdateRecord(GuideOld.GuideName, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
                     ElseIf GuideOld.GuideName <> "Unknown" Then
                         'Update record in database
-                        blnSuccess = GuideObj.UpdateRecord(GuideNameTextBox.Text.Trim, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
+                        blnSuccess = GuideBrokerObj.UpdateRecord(GuideNameTextBox.Text.Trim, strPhone, CommentsTextBox.Text.Trim, GuideOld.GuideName)
                     Else
                         ' Returns here so the generic save error below does not replace this
                         ' message.
