@@ -22,7 +22,7 @@ Public Class HalibutBioDataBroker
             If reader.Item("fork_length") Is DBNull.Value Then
                 ' InsertBioData tests for exactly -9999.9999D. If this value changes here only,
                 ' the sentinel would be stored as a real length.
-                .ForkLength = -9999.9999D
+                .ForkLength = NullDec
             Else
                 .ForkLength = CDec(reader.Item("fork_length"))
             End If
@@ -31,7 +31,7 @@ Public Class HalibutBioDataBroker
 
             'Check for null weights
             If reader.Item("weight") Is DBNull.Value Then
-                .Weight = -9999.9999D
+                .Weight = NullDec
             Else
                 .Weight = CDec(reader.Item("weight"))
             End If
@@ -46,21 +46,21 @@ Public Class HalibutBioDataBroker
 
             'Check for null numbers
             If reader.Item("dna_number") Is DBNull.Value Then
-                .DNANumber = -9999
+                .DNANumber = NullInt
             Else
                 .DNANumber = CInt(reader.Item("dna_number"))
             End If
 
             'Check for null numbers
             If reader.Item("sample_book_number") Is DBNull.Value Then
-                .SampleBookNumber = -9999
+                .SampleBookNumber = NullInt
             Else
                 .SampleBookNumber = CInt(reader.Item("sample_book_number"))
             End If
 
             'Check for null numbers
             If reader.Item("scale_number") Is DBNull.Value Then
-                .ScaleNumber = -9999
+                .ScaleNumber = NullInt
             Else
                 .ScaleNumber = CInt(reader.Item("scale_number"))
             End If
@@ -75,7 +75,7 @@ Public Class HalibutBioDataBroker
 
             'Check for null numbers
             If reader.Item("flesh_color") Is DBNull.Value Then
-                .FleshColor = -9999
+                .FleshColor = NullInt
             Else
                 .FleshColor = CInt(reader.Item("flesh_color"))
             End If
@@ -87,7 +87,7 @@ Public Class HalibutBioDataBroker
 
             'Check for null numbers
             If reader.Item("fishing_location_index") Is DBNull.Value Then
-                .FishingLocationIndex = -9999
+                .FishingLocationIndex = NullInt
             Else
                 .FishingLocationIndex = CInt(reader.Item("fishing_location_index"))
             End If
@@ -165,7 +165,7 @@ Public Class HalibutBioDataBroker
         ActionCommand.Parameters.AddWithValue("SpeciesName", SpeciesName)
 
         'Check for null fork lengths
-        If ForkLength = -9999.9999D Then
+        If ForkLength = NullDec Then
             ActionCommand.Parameters.AddWithValue("ForkLength", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ForkLength", ForkLength)
@@ -174,7 +174,7 @@ Public Class HalibutBioDataBroker
         ActionCommand.Parameters.AddWithValue("ForkLengthUnit", ForkLengthUnit)
 
         'Check for null weights
-        If Weight = -9999.9999D Then
+        If Weight = NullDec Then
             ActionCommand.Parameters.AddWithValue("Weight", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("Weight", Weight)
@@ -187,21 +187,21 @@ Public Class HalibutBioDataBroker
         ActionCommand.Parameters.AddWithValue("AdiposeFIN", AdiposeFIN)
 
         'Check for null numbers
-        If DNANumber = -9999 Then
+        If DNANumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("DNANumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DNANumber", DNANumber)
         End If
 
         'Check for null numbers
-        If SampleBookNumber = -9999 Then
+        If SampleBookNumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("SampleBookNumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SampleBookNumber", SampleBookNumber)
         End If
 
         'Check for null numbers
-        If ScaleNumber = -9999 Then
+        If ScaleNumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("ScaleNumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ScaleNumber", ScaleNumber)
@@ -210,7 +210,7 @@ Public Class HalibutBioDataBroker
         ActionCommand.Parameters.AddWithValue("Released", Released)
 
         'Check for null numbers
-        If FleshColor = -9999 Then
+        If FleshColor = NullInt Then
             ActionCommand.Parameters.AddWithValue("FleshColor", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("FleshColor", FleshColor)
@@ -219,7 +219,7 @@ Public Class HalibutBioDataBroker
         ActionCommand.Parameters.AddWithValue("Otolith", Otolith)
 
         'Check for null numbers
-        If FishingLocationIndex = -9999 Then
+        If FishingLocationIndex = NullInt Then
             ActionCommand.Parameters.AddWithValue("FishingLocationIndex", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("FishingLocationIndex", FishingLocationIndex)
