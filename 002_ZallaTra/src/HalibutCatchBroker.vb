@@ -16,14 +16,14 @@ Public Class HalibutCatchBroker
             'Check for null numbers
             If reader.Item("kept") Is DBNull.Value Then
                 ' InsertCatch compares against this same -9999, so the value must match there.
-                .Kept = -9999
+                .Kept = NullInt
             Else
                 .Kept = CInt(reader.Item("kept"))
             End If
 
             'Check for null numbers
             If reader.Item("released") Is DBNull.Value Then
-                .Released = -9999
+                .Released = NullInt
             Else
                 .Released = CInt(reader.Item("released"))
             End If
@@ -81,13 +81,13 @@ Public Class HalibutCatchBroker
         ActionCommand.Parameters.AddWithValue("SpeciesName", SpeciesName)
 
         'Check for null numbers
-        If Kept = -9999 Then
+        If Kept = NullInt Then
             ActionCommand.Parameters.AddWithValue("Kept", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("Kept", Kept)
         End If
         'Check for null numbers
-        If Released = -9999 Then
+        If Released = NullInt Then
             ActionCommand.Parameters.AddWithValue("Released", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("Released", Released)
