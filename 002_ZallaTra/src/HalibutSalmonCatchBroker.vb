@@ -12,27 +12,27 @@ Public Class HalibutSalmonCatchBroker
             ' missing counts stay missing on a round trip. The four checks below follow the same
             ' rule.
             If reader("present_kept") Is DBNull.Value Then
-                .PresentKept = -9999
+                .PresentKept = NullInt
             Else
                 .PresentKept = reader.Item("present_kept")
             End If
             If reader("absent_kept") Is DBNull.Value Then
-                .AbsentKept = -9999
+                .AbsentKept = NullInt
             Else
                 .AbsentKept = reader.Item("absent_kept")
             End If
             If reader("present_released") Is DBNull.Value Then
-                .PresentReleased = -9999
+                .PresentReleased = NullInt
             Else
                 .PresentReleased = reader.Item("present_released")
             End If
             If reader("absent_released") Is DBNull.Value Then
-                .AbsentReleased = -9999
+                .AbsentReleased = NullInt
             Else
                 .AbsentReleased = reader.Item("absent_released")
             End If
             If reader("unknown_released") Is DBNull.Value Then
-                .UnknownReleased = -9999
+                .UnknownReleased = NullInt
             Else
                 .UnknownReleased = reader.Item("unknown_released")
             End If
@@ -90,27 +90,27 @@ Public Class HalibutSalmonCatchBroker
         ActionCommand.Parameters.AddWithValue("SpeciesName", SpeciesName)
         ' -9999 means the count is missing and is stored as NULL. Any other value, zero included,
         ' is stored as given, so a real count of -9999 cannot be saved.
-        If PresentKept = -9999 Then
+        If PresentKept = NullInt Then
             ActionCommand.Parameters.AddWithValue("PresentKept", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("PresentKept", PresentKept)
         End If
-        If AbsentKept = -9999 Then
+        If AbsentKept = NullInt Then
             ActionCommand.Parameters.AddWithValue("AbsentKept", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("AbsentKept", AbsentKept)
         End If
-        If PresentReleased = -9999 Then
+        If PresentReleased = NullInt Then
             ActionCommand.Parameters.AddWithValue("PresentReleased", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("PresentReleased", PresentReleased)
         End If
-        If AbsentReleased = -9999 Then
+        If AbsentReleased = NullInt Then
             ActionCommand.Parameters.AddWithValue("AbsentReleased", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("AbsentReleased", AbsentReleased)
         End If
-        If UnknownReleased = -9999 Then
+        If UnknownReleased = NullInt Then
             ActionCommand.Parameters.AddWithValue("UnknownReleased", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("UnknownReleased", UnknownReleased)
