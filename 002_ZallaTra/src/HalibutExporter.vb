@@ -46,7 +46,7 @@ Public Class HalibutExporter
             Dim SelectCommand3 As New SQLiteCommand()
             ' Length goes to cm and weight to Kgs at 2 decimals. A head tag of -9999 and an empty
             ' otolith become NULL; 'OT-' || NULL stays NULL, so no bare prefix is written.
-            SelectCommand3.CommandText = "SELECT bd.species_name, ConvertLength(bd.fork_length, bd.fork_length_unit, 'cm', 2) AS fork_length, ConvertWeight(bd.weight, bd.weight_unit, 'Kgs', 2) AS weight, bd.sex, NULLIF(bd.head_tag_number, '" & CInt(-9999) & "') AS head_tag_number, " & _
+            SelectCommand3.CommandText = "SELECT bd.species_name, ConvertLength(bd.fork_length, bd.fork_length_unit, 'cm', 2) AS fork_length, ConvertWeight(bd.weight, bd.weight_unit, 'Kgs', 2) AS weight, bd.sex, NULLIF(bd.head_tag_number, '" & NullInt & "') AS head_tag_number, " & _
                                          "bd.adipose_fin, Replace(Replace(bd.quota_catch, 1, 'Y'), 0, 'N') AS halibut_quota_catch, bd.dna_number AS DNA, bd.sample_book_number AS scale_book, bd.scale_number AS scale_number, 'OT-' || NULLIF(bd.otolith, '') AS fish_tag, flesh_color.value AS flesh_colour " & _
                                          "FROM halibut_bio_data bd LEFT JOIN flesh_color ON bd.flesh_color = flesh_color.flesh_color_id WHERE trip_id = @TripID"
             Dim ReaderHalibut As SQLiteDataReader = Nothing
