@@ -30,26 +30,26 @@ Public Class HalibutExporter
                   "FROM halibut_trip_info hti LEFT JOIN vessel_info vi ON hti.vessel_id = vi.vessel_id LEFT JOIN halibut_trip_info_time_stamp stamp ON hti.trip_id = stamp.trip_id AND stamp.stamp_type = 'Insert' JOIN lodge WHERE hti.trip_id IN (" & TripIDs & ")"
 
             'Get catch data for halibut
-            Dim SelectCommand2 As New SQLiteCommand()
+            Dim HalibutCatchCommand As New SQLiteCommand()
             ' Halibut has no adipose breakdown, so its counts go in the adipose-present columns
             ' and the rest are NULL, giving the same column names as the salmon query.
-            SelectCommand2.CommandText = "SELECT hc.species_name, hc.kept as kept_adipose_present, NULL AS kept_adipose_absent, hc.released AS released_adipose_present, NULL AS released_adipose_absent, NULL AS released_adipose_unknown " & _
+            HalibutCatchCommand.CommandText = "SELECT hc.species_name, hc.kept as kept_adipose_present, NULL AS kept_adipose_absent, hc.released AS released_adipose_present, NULL AS released_adipose_absent, NULL AS released_adipose_unknown " & _
                 "FROM halibut_catch hc WHERE trip_id = @TripID"
 
             'Get catch data for salmon
-            Dim SelectCommand4 As New SQLiteCommand()
-            SelectCommand4.CommandText = "SELECT hsc.species_name species_name, hsc.present_kept AS 'kept_adipose_present', hsc.absent_kept AS 'kept_adipose_absent', hsc.present_released AS 'released_adipose_present', hsc.absent_released AS 'released_adipose_absent', hsc.unknown_released AS 'released_adipose_unknown' " & _
+            Dim SalmonCatchCommand As New SQLiteCommand()
+            SalmonCatchCommand.CommandText = "SELECT hsc.species_name species_name, hsc.present_kept AS 'kept_adipose_present', hsc.absent_kept AS 'kept_adipose_absent', hsc.present_released AS 'released_adipose_present', hsc.absent_released AS 'released_adipose_absent', hsc.unknown_released AS 'released_adipose_unknown' " & _
                 "FROM halibut_salmon_catch hsc WHERE trip_id = @TripID"
 
 
             'Get bio data
-            Dim SelectCommand3 As New SQLiteCommand()
+            Dim BioDataCommand As New SQLiteCommand()
             ' Length goes to cm and weight to Kgs at 2 decimals. A head tag of -9999 and an empty
             ' otolith become NULL; 'OT-' || NULL stays NULL, so no bare prefix is written.
-            SelectCommand3.CommandText = "SELECT bd.species_name, ConvertLength(bd.fork_length, bd.fork_length_unit, 'cm', 2) AS fork_length, ConvertWeight(bd.weight, bd.weight_unit, 'Kgs', 2) AS weight, bd.sex, NULLIF(bd.head_tag_number, '" & NullInt & "') AS head_tag_number, " & _
+            BioDataCommand.CommandText = "SELECT bd.species_name, ConvertLength(bd.fork_length, bd.fork_length_unit, 'cm', 2) AS fork_length, ConvertWeight(bd.weight, bd.weight_unit, 'Kgs', 2) AS weight, bd.sex, NULLIF(bd.head_tag_number, '" & NullInt & "') AS head_tag_number, " & _
                                          "bd.adipose_fin, Replace(Replace(bd.quota_catch, 1, 'Y'), 0, 'N') AS halibut_quota_catch, bd.dna_number AS DNA, bd.sample_book_number AS scale_book, bd.scale_number AS scale_number, 'OT-' || NULLIF(bd.otolith, '') AS fish_tag, flesh_color.value AS flesh_colour " & _
                                          "FROM halibut_bio_data bd LEFT JOIN flesh_color ON bd.flesh_color = flesh_color.flesh_color_id WHERE trip_id = @TripID"
-            Dim ReaderHalibut As SQLiteDataReader = Nothing
+            Dim ChildReader As SQLiteDataReader = Nothing
 
             Dim ReportBroker As New ReportBroker
             Dim Reader As SQLiteDataReader = Nothing
@@ -65,29 +65,29 @@ Public Class HalibutExporter
                 XML.AppendLine(XMLManager.GetTableRow(Reader))
 
                 'Get associated catch
-                SelectCommand2.Parameters.Clear()
+                HalibutCatchCommand.Parameters.Clear()
                 ' Child queries must use trip_id_actual, since trip_id may hold a page number or
                 ' export id.
-                SelectCommand2.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
-                ReaderHalibut = ReportBroker.GetReport(SelectCommand2)
-                XML.AppendLine(XMLManager.GetAllRows(ReaderHalibut, "catch_info"))
+                HalibutCatchCommand.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
+                ChildReader = ReportBroker.GetReport(HalibutCatchCommand)
+                XML.AppendLine(XMLManager.GetAllRows(ChildReader, "catch_info"))
                 ' Each child reader is closed before the variable is reused for the next query.
-                ReaderHalibut.Close()
+                ChildReader.Close()
 
                 'Get associated salmon catch
-                SelectCommand4.Parameters.Clear()
-                SelectCommand4.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
-                ReaderHalibut = ReportBroker.GetReport(SelectCommand4)
+                SalmonCatchCommand.Parameters.Clear()
+                SalmonCatchCommand.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
+                ChildReader = ReportBroker.GetReport(SalmonCatchCommand)
                 ' Salmon rows use the same catch_info element name as halibut rows.
-                XML.AppendLine(XMLManager.GetAllRows(ReaderHalibut, "catch_info"))
-                ReaderHalibut.Close()
+                XML.AppendLine(XMLManager.GetAllRows(ChildReader, "catch_info"))
+                ChildReader.Close()
 
                 'Get associated bio data
-                SelectCommand3.Parameters.Clear()
-                SelectCommand3.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
-                ReaderHalibut = ReportBroker.GetReport(SelectCommand3)
-                XML.AppendLine(XMLManager.GetAllRows(ReaderHalibut, "bio_data"))
-                ReaderHalibut.Close()
+                BioDataCommand.Parameters.Clear()
+                BioDataCommand.Parameters.AddWithValue("TripID", CInt(Reader("trip_id_actual")))
+                ChildReader = ReportBroker.GetReport(BioDataCommand)
+                XML.AppendLine(XMLManager.GetAllRows(ChildReader, "bio_data"))
+                ChildReader.Close()
 
                 XML.AppendLine("</header_info>")
             End While
