@@ -148,7 +148,7 @@ Public Class HalibutExportDataControl
                         Dim Path As String
                         Dim Now1 As Date
                         Dim File As String
-                        Dim XML As String
+                        Dim XMLSaved As String
                         Dim File1 As String
 
                         ' Centres the bar using offsets of 205 by 23. At the designer size of 1094
@@ -175,7 +175,7 @@ Public Class HalibutExportDataControl
                         ' <year> HH.MM.SS).xml".
                         File1 = Path & "\" & ("ZallaTra-" & Lodge(0).LodgeName & " (" & MonthName(Now1.Month(), False) & " " & Now1.Day() & ", " & Now1.Year() & " " & Globals.PadZeros(Now1.TimeOfDay.Hours, 2) & "." & Globals.PadZeros(Now1.TimeOfDay.Minutes, 2) & "." & Globals.PadZeros(Now1.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " ").Replace(",", " ")
                         m_HomePage.ProgressBar.Value = 20
-                        XML = Exporter.GetHalibutXML(ExportData, File1)
+                        XMLSaved = Exporter.GetHalibutXML(ExportData, File1)
                         m_HomePage.ProgressBar.Value = 30
 
                         m_HomePage.ProgressBar.Value = 40
@@ -183,7 +183,7 @@ Public Class HalibutExportDataControl
                         m_HomePage.ProgressBar.Value = 50
 
                         ' A False result is treated as failure, and nothing is sent or marked.
-                        If Not CBool(XML) Then
+                        If Not CBool(XMLSaved) Then
                             m_HomePage.ProgressBar.EndProgressBar()
                             Globals.MessageForm.Message = "The export file could not be created"
                             Globals.MessageForm.Details = ""
