@@ -146,10 +146,10 @@ Public Class HalibutExportDataControl
                     If Globals.DecisionForm.ShowDialog(Me) = Windows.Forms.DialogResult.Yes Then
                         Dim Exporter As HalibutExporter
                         Dim Path As String
-                        Dim Now1 As Date
+                        Dim ExportTime As Date
                         Dim File As String
                         Dim XMLSaved As String
-                        Dim File1 As String
+                        Dim ExportFileName As String
 
                         ' Centres the bar using offsets of 205 by 23. At the designer size of 1094
                         ' x 340, this gives (444, 158) after the Double is rounded to Integer.
@@ -168,14 +168,14 @@ Public Class HalibutExportDataControl
                         For Each File In IO.Directory.GetFiles(Path)
                             IO.File.Delete(File)
                         Next
-                        Now1 = Date.Now()
+                        ExportTime = Date.Now()
                         ' Replace is applied only to the name inside the parentheses, so the
                         ' folder path keeps its backslashes. Slashes and commas in the lodge name
                         ' or date become spaces. The shape is "ZallaTra-<lodge> (<Month> <day>
                         ' <year> HH.MM.SS).xml".
-                        File1 = Path & "\" & ("ZallaTra-" & Lodge(0).LodgeName & " (" & MonthName(Now1.Month(), False) & " " & Now1.Day() & ", " & Now1.Year() & " " & Globals.PadZeros(Now1.TimeOfDay.Hours, 2) & "." & Globals.PadZeros(Now1.TimeOfDay.Minutes, 2) & "." & Globals.PadZeros(Now1.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " ").Replace(",", " ")
+                        ExportFileName = Path & "\" & ("ZallaTra-" & Lodge(0).LodgeName & " (" & MonthName(ExportTime.Month(), False) & " " & ExportTime.Day() & ", " & ExportTime.Year() & " " & Globals.PadZeros(ExportTime.TimeOfDay.Hours, 2) & "." & Globals.PadZeros(ExportTime.TimeOfDay.Minutes, 2) & "." & Globals.PadZeros(ExportTime.TimeOfDay.Seconds, 2) & ").xml").Replace("/", " ").Replace("\", " ").Replace(",", " ")
                         m_HomePage.ProgressBar.Value = 20
-                        XMLSaved = Exporter.GetHalibutXML(ExportData, File1)
+                        XMLSaved = Exporter.GetHalibutXML(ExportData, ExportFileName)
                         m_HomePage.ProgressBar.Value = 30
 
                         m_HomePage.ProgressBar.Value = 40
@@ -211,7 +211,7 @@ Public Class HalibutExportDataControl
 
                         Dim LodgeName As String = ""
 
-                        ExportMessage.Attachments.Add(File1)
+                        ExportMessage.Attachments.Add(ExportFileName)
                         LodgeName = Lodge(0).LodgeName
 
                         ExportMessage.Message = "The attached document contains halibut data from " & LodgeName & "."
