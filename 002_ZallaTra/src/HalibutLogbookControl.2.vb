@@ -12,7 +12,7 @@ Partial Public Class HalibutLogbookControl
     Private TimeRegex As Regex = New Regex("^([0-1]\d|2[0-3]):[0-5]\d$")
     Dim m_LogIndex As Integer = 0
     Dim m_ErrorMessage As String = ""
-    Dim m_RoundWtValue As Decimal = -9999.9999D
+    Dim m_RoundWtValue As Decimal = NullDec
 
     ReadOnly SalmonSpecies() As String = {"Coho undersized (less than 30cm)",
                              "Coho (greater than 30cm)",
@@ -318,7 +318,7 @@ Partial Public Class HalibutLogbookControl
         Dim MyLocation As List(Of Location) = Nothing
 
         If Area Is Nothing Then
-            MyLocation = MyLocationBroker.GetRecordsExcludeSubAreaWithAll(-9999)
+            MyLocation = MyLocationBroker.GetRecordsExcludeSubAreaWithAll(NullInt)
         Else
             MyLocation = MyLocationBroker.GetRecords(Area.StatArea, Area.SubArea)
         End If

@@ -39,14 +39,14 @@ Partial Public Class HalibutLogbookControl
 
             ' -9999 stands for no vessel. LoadForm tests for it to decide whether to select a
             ' vessel.
-            Dim VesselID As Integer = -9999
+            Dim VesselID As Integer = NullInt
             If NameCombobox.SelectedItem IsNot Nothing Then
                 VesselID = DirectCast(NameCombobox.SelectedItem, VesselInfo).VesselID
             End If
             Dim HalibutTrip As Boolean = True
 
 
-            SecondStatArea = -9999
+            SecondStatArea = NullInt
             SecondSubArea = ""
             ' The "All" entry counts as no second area and leaves the -9999 and "" sentinels in
             ' place.
@@ -67,7 +67,7 @@ Partial Public Class HalibutLogbookControl
             ' With no second area, location 2 no longer exists, so any biological row pointing at
             ' "2" is blanked. This runs before GetBioData is called below, so the saved rows
             ' already carry the changed location.
-            If SecondStatArea = -9999 AndAlso SecondSubArea = "" Then
+            If SecondStatArea = NullInt AndAlso SecondSubArea = "" Then
                 FishingLocation2 = ""
                 For i = 0 To BiologicalDataDataGridView.Rows.Count - 1
                     If BiologicalDataDataGridView.Rows(i).Cells(1).Value = "2" Then
@@ -82,7 +82,7 @@ Partial Public Class HalibutLogbookControl
             If SecondStatArea = CurrentCreelSubLocationIndex AndAlso _
                 SecondSubArea = CurrentCreelSub2LocationIndex AndAlso _
                 FishingLocation2 = FishingLocation Then
-                SecondStatArea = -9999
+                SecondStatArea = NullInt
                 SecondSubArea = ""
                 FishingLocation2 = ""
                 For i = 0 To BiologicalDataDataGridView.Rows.Count - 1
@@ -205,14 +205,14 @@ Partial Public Class HalibutLogbookControl
                 If dgvRow.Cells(1).Value IsNot Nothing AndAlso dgvRow.Cells(1).Value.ToString <> "" Then
                     CType(singleCatch, HalibutCatch).Kept = CType(dgvRow.Cells(1).Value.ToString, Integer)
                 Else
-                    CType(singleCatch, HalibutCatch).Kept = -9999
+                    CType(singleCatch, HalibutCatch).Kept = NullInt
                 End If
 
                 'Released.
                 If dgvRow.Cells(2).Value IsNot Nothing AndAlso dgvRow.Cells(2).Value.ToString <> "" Then
                     CType(singleCatch, HalibutCatch).Released = CType(dgvRow.Cells(2).Value.ToString, Integer)
                 Else
-                    CType(singleCatch, HalibutCatch).Released = -9999
+                    CType(singleCatch, HalibutCatch).Released = NullInt
                 End If
 
                 AllCatchSaved.Add(singleCatch)
@@ -257,35 +257,35 @@ Partial Public Class HalibutLogbookControl
             If dgvRow.Cells(1).Value IsNot Nothing AndAlso dgvRow.Cells(1).Value.ToString <> "" Then
                 CType(singleCatch, HalibutSalmonCatch).PresentKept = CType(dgvRow.Cells(1).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).PresentKept = -9999
+                CType(singleCatch, HalibutSalmonCatch).PresentKept = NullInt
             End If
 
             'Absent kept.
             If dgvRow.Cells(2).Value IsNot Nothing AndAlso dgvRow.Cells(2).Value.ToString <> "" Then
                 CType(singleCatch, HalibutSalmonCatch).AbsentKept = CType(dgvRow.Cells(2).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).AbsentKept = -9999
+                CType(singleCatch, HalibutSalmonCatch).AbsentKept = NullInt
             End If
 
             'Present released.
             If dgvRow.Cells(3).Value IsNot Nothing AndAlso dgvRow.Cells(3).Value.ToString <> "" Then
                 CType(singleCatch, HalibutSalmonCatch).PresentReleased = CType(dgvRow.Cells(3).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).PresentReleased = -9999
+                CType(singleCatch, HalibutSalmonCatch).PresentReleased = NullInt
             End If
 
             'Absent released.
             If dgvRow.Cells(4).Value IsNot Nothing AndAlso dgvRow.Cells(4).Value.ToString <> "" Then
                 CType(singleCatch, HalibutSalmonCatch).AbsentReleased = CType(dgvRow.Cells(4).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).AbsentReleased = -9999
+                CType(singleCatch, HalibutSalmonCatch).AbsentReleased = NullInt
             End If
 
             'unknown released.
             If dgvRow.Cells(5).Value IsNot Nothing AndAlso dgvRow.Cells(5).Value.ToString <> "" Then
                 CType(singleCatch, HalibutSalmonCatch).UnknownReleased = CType(dgvRow.Cells(5).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).UnknownReleased = -9999
+                CType(singleCatch, HalibutSalmonCatch).UnknownReleased = NullInt
             End If
 
 
@@ -328,9 +328,9 @@ Partial Public Class HalibutLogbookControl
 
                 'Fishing location index.
                 If bioDataGridRow.Cells(1).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).FishingLocationIndex = -9999
+                    CType(singleBioData, HalibutBioData).FishingLocationIndex = NullInt
                 ElseIf bioDataGridRow.Cells(1).Value.ToString() = "" Then
-                    CType(singleBioData, HalibutBioData).FishingLocationIndex = -9999
+                    CType(singleBioData, HalibutBioData).FishingLocationIndex = NullInt
                 Else
                     CType(singleBioData, HalibutBioData).FishingLocationIndex = CInt(bioDataGridRow.Cells(1).Value)
                 End If
@@ -349,7 +349,7 @@ Partial Public Class HalibutLogbookControl
                     CType(singleBioData, HalibutBioData).ForkLength = CType(bioDataGridRow.Cells(3).Value.ToString, Decimal)
                     CType(singleBioData, HalibutBioData).ForkLengthUnit = bioDataGridRow.Cells(4).Value.ToString
                 Else
-                    CType(singleBioData, HalibutBioData).ForkLength = -9999.9999D
+                    CType(singleBioData, HalibutBioData).ForkLength = NullDec
                     CType(singleBioData, HalibutBioData).ForkLengthUnit = ""
                 End If
 
@@ -358,7 +358,7 @@ Partial Public Class HalibutLogbookControl
                     CType(singleBioData, HalibutBioData).Weight = CType(bioDataGridRow.Cells(5).Value.ToString, Decimal)
                     CType(singleBioData, HalibutBioData).WeightUnit = bioDataGridRow.Cells(6).Value.ToString
                 Else
-                    CType(singleBioData, HalibutBioData).Weight = -9999.9999D
+                    CType(singleBioData, HalibutBioData).Weight = NullDec
                     CType(singleBioData, HalibutBioData).WeightUnit = ""
                 End If
 
@@ -385,7 +385,7 @@ Partial Public Class HalibutLogbookControl
 
                 'Flesh color.
                 If bioDataGridRow.Cells(10).Value Is Nothing OrElse bioDataGridRow.Cells(10).Value.ToString() = "" Then
-                    CType(singleBioData, HalibutBioData).FleshColor = -9999
+                    CType(singleBioData, HalibutBioData).FleshColor = NullInt
                 Else
                     ' A non-empty flesh colour value must be a FleshColor object; its ID is what
                     ' gets saved.
@@ -400,9 +400,9 @@ Partial Public Class HalibutLogbookControl
                 End If
 
                 'Don't need to ever save these.
-                CType(singleBioData, HalibutBioData).DNANumber = -9999
-                CType(singleBioData, HalibutBioData).SampleBookNumber = -9999
-                CType(singleBioData, HalibutBioData).ScaleNumber = -9999
+                CType(singleBioData, HalibutBioData).DNANumber = NullInt
+                CType(singleBioData, HalibutBioData).SampleBookNumber = NullInt
+                CType(singleBioData, HalibutBioData).ScaleNumber = NullInt
 
                 AllBioDataSaved.Add(singleBioData)
             End If
@@ -600,7 +600,7 @@ Partial Public Class HalibutLogbookControl
 
         HalibutTripInfoIn = HalibutTripInfo
 
-        If HalibutTripInfo.VesselID <> -9999 Then
+        If HalibutTripInfo.VesselID <> NullInt Then
             ' If no item matches the vessel ID, the vessel is fetched and added to the list so it
             ' can still be shown.
             NameCombobox.SelectedItem = HalibutTripInfo.VesselID
@@ -635,7 +635,7 @@ Partial Public Class HalibutLogbookControl
         SecondArea.StatArea = HalibutTripInfoIn.StatArea2
         SecondArea.SubArea = HalibutTripInfoIn.SubArea2
         ' The sentinels -9999 and "" mean no second area, and the first entry is selected instead.
-        If SecondArea.StatArea <> -9999 AndAlso SecondArea.SubArea.ToString <> "" Then
+        If SecondArea.StatArea <> NullInt AndAlso SecondArea.SubArea.ToString <> "" Then
             CreelSubArea2ComboBox.SelectedItem = SecondArea
         Else
             CreelSubArea2ComboBox.SelectedIndex = 0

@@ -22,31 +22,31 @@ Partial Public Class HalibutLogbookControl
 
                         ' -9999 marks a count with no value and is shown as an empty cell. The
                         ' same rule applies to every count below.
-                        If .PresentKept <> -9999 Then
+                        If .PresentKept <> NullInt Then
                             Row.Cells(1).Value = .PresentKept
                         Else
                             Row.Cells(1).Value = ""
                         End If
 
-                        If .AbsentKept <> -9999 Then
+                        If .AbsentKept <> NullInt Then
                             Row.Cells(2).Value = .AbsentKept
                         Else
                             Row.Cells(2).Value = ""
                         End If
 
-                        If .PresentReleased <> -9999 Then
+                        If .PresentReleased <> NullInt Then
                             Row.Cells(3).Value = .PresentReleased
                         Else
                             Row.Cells(3).Value = ""
                         End If
 
-                        If .AbsentReleased <> -9999 Then
+                        If .AbsentReleased <> NullInt Then
                             Row.Cells(4).Value = .AbsentReleased
                         Else
                             Row.Cells(4).Value = ""
                         End If
 
-                        If .UnknownReleased <> -9999 Then
+                        If .UnknownReleased <> NullInt Then
                             Row.Cells(5).Value = .UnknownReleased
                         Else
                             Row.Cells(5).Value = ""
@@ -81,13 +81,13 @@ Partial Public Class HalibutLogbookControl
 
                     If Row.Cells(0).Tag.Equals(New Species(.SpeciesName, "")) Then
 
-                        If .Kept <> -9999 Then
+                        If .Kept <> NullInt Then
                             Row.Cells(1).Value = .Kept
                         Else
                             Row.Cells(1).Value = ""
                         End If
 
-                        If .Released <> -9999 Then
+                        If .Released <> NullInt Then
                             Row.Cells(2).Value = .Released
                         Else
                             Row.Cells(2).Value = ""
@@ -101,13 +101,13 @@ Partial Public Class HalibutLogbookControl
                 ' A species with no matching row is written into the last grid row, at RowCount -
                 ' 1. The counts go in before the species value is set.
                 If bFound = False Then
-                    If .Kept <> -9999 Then
+                    If .Kept <> NullInt Then
                         OtherCatchDataGridView.Rows(OtherCatchDataGridView.RowCount - 1).Cells(1).Value = .Kept
                     Else
                         OtherCatchDataGridView.Rows(OtherCatchDataGridView.RowCount - 1).Cells(1).Value = ""
                     End If
 
-                    If .Released <> -9999 Then
+                    If .Released <> NullInt Then
                         OtherCatchDataGridView.Rows(OtherCatchDataGridView.RowCount - 1).Cells(2).Value = .Released
                     Else
                         OtherCatchDataGridView.Rows(OtherCatchDataGridView.RowCount - 1).Cells(2).Value = ""
@@ -149,7 +149,7 @@ Partial Public Class HalibutLogbookControl
                     BiologicalDataDataGridView.Rows(Count).Cells(0).Value = myBiologicalData.ToString
                 End If
 
-                If .FishingLocationIndex <> -9999 Then
+                If .FishingLocationIndex <> NullInt Then
                     BiologicalDataDataGridView.Rows(Count).Cells(1).Value = .FishingLocationIndex
                 Else
                     BiologicalDataDataGridView.Rows(Count).Cells(1).Value = ""
@@ -176,7 +176,7 @@ Partial Public Class HalibutLogbookControl
 
                 ' Decimal fields use -9999.9999 for no value. Length and its unit are cleared
                 ' together.
-                If .ForkLength <> -9999.9999D Then
+                If .ForkLength <> NullDec Then
                     BiologicalDataDataGridView.Rows(Count).Cells(3).Value = .ForkLength
                     BiologicalDataDataGridView.Rows(Count).Cells(4).Value = .ForkLengthUnit
                 Else
@@ -184,7 +184,7 @@ Partial Public Class HalibutLogbookControl
                     BiologicalDataDataGridView.Rows(Count).Cells(4).Value = ""
                 End If
 
-                If .Weight <> -9999.9999D Then
+                If .Weight <> NullDec Then
                     BiologicalDataDataGridView.Rows(Count).Cells(6).Value = .WeightUnit
                     BiologicalDataDataGridView.Rows(Count).Cells(5).Value = .Weight
                     ' Only halibut rows get the weight cell tagged, UserEnterd when a weight was
@@ -205,13 +205,13 @@ Partial Public Class HalibutLogbookControl
                 BiologicalDataDataGridView.Rows(Count).Cells(8).Value = .AdiposeFIN
 
                 ' A head tag is shown as empty when it is blank or the text "-9999".
-                If .HeadTagNumber = "" OrElse .HeadTagNumber = (-9999).ToString Then
+                If .HeadTagNumber = "" OrElse .HeadTagNumber = NullInt.ToString Then
                     BiologicalDataDataGridView.Rows(Count).Cells(9).Value = Nothing
                 Else
                     BiologicalDataDataGridView.Rows(Count).Cells(9).Value = .HeadTagNumber
                 End If
 
-                If .FleshColor = -9999 Then
+                If .FleshColor = NullInt Then
                     BiologicalDataDataGridView.Rows(Count).Cells(FleshColorColumn.Index).Value = Nothing
                 Else
                     ' FleshColor is stored 1-based, so 1 shows m_FleshColorList(0) and 3 shows
@@ -279,13 +279,13 @@ Partial Public Class HalibutLogbookControl
         If NameCombobox.SelectedItem IsNot Nothing Then
             LicenceCategoryTextbox.Text = CType(NameCombobox.SelectedItem, VesselInfo).LicenceCategory
 
-            If CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber = -9999 Then
+            If CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber = NullInt Then
                 LicenceNumberTextbox.Text = ""
             Else
                 LicenceNumberTextbox.Text = CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber
             End If
 
-            If CType(NameCombobox.SelectedItem, VesselInfo).LicenceYear = -9999 Then
+            If CType(NameCombobox.SelectedItem, VesselInfo).LicenceYear = NullInt Then
                 LicenceYearTextbox.Text = ""
             Else
                 LicenceYearTextbox.Text = CType(NameCombobox.SelectedItem, VesselInfo).LicenceYear
@@ -309,7 +309,7 @@ Partial Public Class HalibutLogbookControl
             If NameCombobox.SelectedItem IsNot Nothing Then
                 LicenceCategoryTextbox.Text = CType(NameCombobox.SelectedItem, VesselInfo).LicenceCategory
 
-                If CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber = -9999 Then
+                If CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber = NullInt Then
                     LicenceNumberTextbox.Text = ""
                 Else
                     LicenceNumberTextbox.Text = CType(NameCombobox.SelectedItem, VesselInfo).LicenceNumber

@@ -54,9 +54,9 @@ Partial Public Class HalibutLogbookControl
 
                     ' -9999.9999 is the marker for "not entered". Every branch below tests for
                     ' this exact value, so it must not change in only one place.
-                    Dim decLen As Double = -9999.9999
+                    Dim decLen As Double = NullDbl
                     Dim unitLen As String = ""
-                    Dim decWt As Double = -9999.9999
+                    Dim decWt As Double = NullDbl
                     Dim unitWt As String = ""
 
                     If roundRow.Cells(3).Value IsNot Nothing AndAlso roundRow.Cells(3).Value.ToString <> "" Then
@@ -72,7 +72,7 @@ Partial Public Class HalibutLogbookControl
                         unitWt = roundRow.Cells(6).Value.ToString
                     End If
 
-                    If decLen <> -9999.9999 AndAlso unitLen <> "" AndAlso unitWt = "" Then
+                    If decLen <> NullDbl AndAlso unitLen <> "" AndAlso unitWt = "" Then
 
                         If e.ColumnIndex <> 5 AndAlso unitLen = "in" Then
                             unitWt = "lbs"
@@ -86,7 +86,7 @@ Partial Public Class HalibutLogbookControl
                         End If
                         Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(5).Tag = RoundWtValueType.AutoPopulated
 
-                    ElseIf decLen <> -9999.9999 AndAlso unitLen <> "" AndAlso unitWt = "kg" Then
+                    ElseIf decLen <> NullDbl AndAlso unitLen <> "" AndAlso unitWt = "kg" Then
                         If unitLen = "in" Then
                             decWt = (Math.Round(0.0009166 * (decLen * 2.54) ^ 3.24)) / 100 * 0.453592
                         ElseIf unitLen = "cm" Then
@@ -98,7 +98,7 @@ Partial Public Class HalibutLogbookControl
 
                         Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(5).Tag = RoundWtValueType.AutoPopulated
 
-                    ElseIf decLen <> -9999.9999 AndAlso unitLen <> "" AndAlso unitWt = "lbs" Then
+                    ElseIf decLen <> NullDbl AndAlso unitLen <> "" AndAlso unitWt = "lbs" Then
                         If unitLen = "in" Then
                             decWt = (Math.Round(0.0009166 * (decLen * 2.54) ^ 3.24)) / 100
                         ElseIf unitLen = "cm" Then
@@ -115,7 +115,7 @@ Partial Public Class HalibutLogbookControl
                     ' The weight is rounded to two decimals because the kg conversion leaves a
                     ' long fraction. If the weight is still the marker, the cell is left blank
                     ' instead of showing the marker.
-                    roundRow.Cells(5).Value = IIf(decWt = -9999.9999, "", Math.Round(decWt * 100) / 100)
+                    roundRow.Cells(5).Value = IIf(decWt = NullDbl, "", Math.Round(decWt * 100) / 100)
                     ' Writing the unit here can raise this handler again for column 6. On that
                     ' pass the unit is filled, so the kg or lbs branch runs.
                     roundRow.Cells(6).Value = unitWt

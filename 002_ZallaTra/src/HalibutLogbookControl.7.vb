@@ -500,7 +500,7 @@ Partial Public Class HalibutLogbookControl
             Else
                 ' This value stands for a blank cell before editing, so any weight typed into it
                 ' compares as different and is tagged as user-entered.
-                m_RoundWtValue = -9999.9999D
+                m_RoundWtValue = NullDec
             End If
         End If
     End Sub
