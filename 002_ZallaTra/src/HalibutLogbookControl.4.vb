@@ -180,9 +180,9 @@ Partial Public Class HalibutLogbookControl
 
                 'The tag is only created when data is loaded from the database.
                 If dgvRow.Cells(0).Tag IsNot Nothing Then
-                    CType(singleCatch, HalibutCatch).SpeciesName = CType(dgvRow.Cells(0).Tag, Species).SpeciesName
+                    singleCatch.SpeciesName = CType(dgvRow.Cells(0).Tag, Species).SpeciesName
                 Else
-                    CType(singleCatch, HalibutCatch).SpeciesName = dgvRow.Cells(0).Value.ToString
+                    singleCatch.SpeciesName = dgvRow.Cells(0).Value.ToString
                 End If
 
 
@@ -191,28 +191,28 @@ Partial Public Class HalibutLogbookControl
                 If dgvRow.Cells(0).Tag IsNot Nothing Then
                     ' WeighType is "pcs" on every branch.
                     If CType(dgvRow.Cells(0).Tag, Species).SpeciesType = "Shellfish" Then
-                        CType(singleCatch, HalibutCatch).WeighType = "pcs"
+                        singleCatch.WeighType = "pcs"
                     Else
                         'This is a fish.
-                        CType(singleCatch, HalibutCatch).WeighType = "pcs"
+                        singleCatch.WeighType = "pcs"
                     End If
                 Else
-                    CType(singleCatch, HalibutCatch).WeighType = "pcs"
+                    singleCatch.WeighType = "pcs"
                 End If
 
 
                 'Kept.
                 If dgvRow.Cells(1).Value IsNot Nothing AndAlso dgvRow.Cells(1).Value.ToString <> "" Then
-                    CType(singleCatch, HalibutCatch).Kept = CType(dgvRow.Cells(1).Value.ToString, Integer)
+                    singleCatch.Kept = CType(dgvRow.Cells(1).Value.ToString, Integer)
                 Else
-                    CType(singleCatch, HalibutCatch).Kept = NullInt
+                    singleCatch.Kept = NullInt
                 End If
 
                 'Released.
                 If dgvRow.Cells(2).Value IsNot Nothing AndAlso dgvRow.Cells(2).Value.ToString <> "" Then
-                    CType(singleCatch, HalibutCatch).Released = CType(dgvRow.Cells(2).Value.ToString, Integer)
+                    singleCatch.Released = CType(dgvRow.Cells(2).Value.ToString, Integer)
                 Else
-                    CType(singleCatch, HalibutCatch).Released = NullInt
+                    singleCatch.Released = NullInt
                 End If
 
                 AllCatchSaved.Add(singleCatch)
@@ -249,43 +249,43 @@ Partial Public Class HalibutLogbookControl
 
             ' Every salmon row that has counts must carry a Species in its species cell's Tag, or
             ' this line throws.
-            CType(singleCatch, HalibutSalmonCatch).SpeciesName = CType(dgvRow.Cells(0).Tag, Species).SpeciesName
+            singleCatch.SpeciesName = CType(dgvRow.Cells(0).Tag, Species).SpeciesName
             'Note if there is no tag then the value needed to be written to the database can't be found and 
             'a hardcoded value must be used (see how it currently handles it in the next if then).
 
             'Present kept.
             If dgvRow.Cells(1).Value IsNot Nothing AndAlso dgvRow.Cells(1).Value.ToString <> "" Then
-                CType(singleCatch, HalibutSalmonCatch).PresentKept = CType(dgvRow.Cells(1).Value.ToString, Integer)
+                singleCatch.PresentKept = CType(dgvRow.Cells(1).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).PresentKept = NullInt
+                singleCatch.PresentKept = NullInt
             End If
 
             'Absent kept.
             If dgvRow.Cells(2).Value IsNot Nothing AndAlso dgvRow.Cells(2).Value.ToString <> "" Then
-                CType(singleCatch, HalibutSalmonCatch).AbsentKept = CType(dgvRow.Cells(2).Value.ToString, Integer)
+                singleCatch.AbsentKept = CType(dgvRow.Cells(2).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).AbsentKept = NullInt
+                singleCatch.AbsentKept = NullInt
             End If
 
             'Present released.
             If dgvRow.Cells(3).Value IsNot Nothing AndAlso dgvRow.Cells(3).Value.ToString <> "" Then
-                CType(singleCatch, HalibutSalmonCatch).PresentReleased = CType(dgvRow.Cells(3).Value.ToString, Integer)
+                singleCatch.PresentReleased = CType(dgvRow.Cells(3).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).PresentReleased = NullInt
+                singleCatch.PresentReleased = NullInt
             End If
 
             'Absent released.
             If dgvRow.Cells(4).Value IsNot Nothing AndAlso dgvRow.Cells(4).Value.ToString <> "" Then
-                CType(singleCatch, HalibutSalmonCatch).AbsentReleased = CType(dgvRow.Cells(4).Value.ToString, Integer)
+                singleCatch.AbsentReleased = CType(dgvRow.Cells(4).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).AbsentReleased = NullInt
+                singleCatch.AbsentReleased = NullInt
             End If
 
             'unknown released.
             If dgvRow.Cells(5).Value IsNot Nothing AndAlso dgvRow.Cells(5).Value.ToString <> "" Then
-                CType(singleCatch, HalibutSalmonCatch).UnknownReleased = CType(dgvRow.Cells(5).Value.ToString, Integer)
+                singleCatch.UnknownReleased = CType(dgvRow.Cells(5).Value.ToString, Integer)
             Else
-                CType(singleCatch, HalibutSalmonCatch).UnknownReleased = NullInt
+                singleCatch.UnknownReleased = NullInt
             End If
 
 
@@ -312,33 +312,33 @@ Partial Public Class HalibutLogbookControl
                     BioDataSpecies = BioDataSpeciesCell.Items(BioDataSpeciesCellIndex)
                 End If
                 If BioDataSpecies IsNot Nothing Then
-                    CType(singleBioData, HalibutBioData).SpeciesName = BioDataSpecies.SpeciesName
+                    singleBioData.SpeciesName = BioDataSpecies.SpeciesName
                 Else
-                    CType(singleBioData, HalibutBioData).SpeciesName = bioDataGridRow.Cells(0).Value.ToString()
+                    singleBioData.SpeciesName = bioDataGridRow.Cells(0).Value.ToString()
                 End If
 
 
                 ' Quota catch is set only by an exact match with HALIBUT_QUOTA_STRING.
-                If CType(singleBioData, HalibutBioData).SpeciesName = HALIBUT_QUOTA_STRING Then
-                    CType(singleBioData, HalibutBioData).QuotaCatch = True
+                If singleBioData.SpeciesName = HALIBUT_QUOTA_STRING Then
+                    singleBioData.QuotaCatch = True
                 Else
-                    CType(singleBioData, HalibutBioData).QuotaCatch = False
+                    singleBioData.QuotaCatch = False
                 End If
 
 
                 'Fishing location index.
                 If bioDataGridRow.Cells(1).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).FishingLocationIndex = NullInt
+                    singleBioData.FishingLocationIndex = NullInt
                 ElseIf bioDataGridRow.Cells(1).Value.ToString() = "" Then
-                    CType(singleBioData, HalibutBioData).FishingLocationIndex = NullInt
+                    singleBioData.FishingLocationIndex = NullInt
                 Else
-                    CType(singleBioData, HalibutBioData).FishingLocationIndex = CInt(bioDataGridRow.Cells(1).Value)
+                    singleBioData.FishingLocationIndex = CInt(bioDataGridRow.Cells(1).Value)
                 End If
 
                 'Retained/released.
                 If bioDataGridRow.Cells(2).Value IsNot Nothing Then
                     ' Only "R" means released. A Nothing cell leaves Released unset.
-                    CType(singleBioData, HalibutBioData).Released = CBool(IIf(bioDataGridRow.Cells(2).Value.ToString() = "R", True, False))
+                    singleBioData.Released = CBool(IIf(bioDataGridRow.Cells(2).Value.ToString() = "R", True, False))
                 End If
 
                 'Fork length.
@@ -346,63 +346,63 @@ Partial Public Class HalibutLogbookControl
                     ' When a length is given, its unit cell must hold a value, or ToString throws.
                     ' Missing decimals use the -9999.9999 sentinel. The weight below follows the
                     ' same rule.
-                    CType(singleBioData, HalibutBioData).ForkLength = CType(bioDataGridRow.Cells(3).Value.ToString, Decimal)
-                    CType(singleBioData, HalibutBioData).ForkLengthUnit = bioDataGridRow.Cells(4).Value.ToString
+                    singleBioData.ForkLength = CType(bioDataGridRow.Cells(3).Value.ToString, Decimal)
+                    singleBioData.ForkLengthUnit = bioDataGridRow.Cells(4).Value.ToString
                 Else
-                    CType(singleBioData, HalibutBioData).ForkLength = NullDec
-                    CType(singleBioData, HalibutBioData).ForkLengthUnit = ""
+                    singleBioData.ForkLength = NullDec
+                    singleBioData.ForkLengthUnit = ""
                 End If
 
                 'Weight.
                 If bioDataGridRow.Cells(5).Value IsNot Nothing AndAlso bioDataGridRow.Cells(5).Value.ToString <> "" Then
-                    CType(singleBioData, HalibutBioData).Weight = CType(bioDataGridRow.Cells(5).Value.ToString, Decimal)
-                    CType(singleBioData, HalibutBioData).WeightUnit = bioDataGridRow.Cells(6).Value.ToString
+                    singleBioData.Weight = CType(bioDataGridRow.Cells(5).Value.ToString, Decimal)
+                    singleBioData.WeightUnit = bioDataGridRow.Cells(6).Value.ToString
                 Else
-                    CType(singleBioData, HalibutBioData).Weight = NullDec
-                    CType(singleBioData, HalibutBioData).WeightUnit = ""
+                    singleBioData.Weight = NullDec
+                    singleBioData.WeightUnit = ""
                 End If
 
                 'Sex.
                 If bioDataGridRow.Cells(7).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).Sex = ""
+                    singleBioData.Sex = ""
                 Else
-                    CType(singleBioData, HalibutBioData).Sex = bioDataGridRow.Cells(7).Value.ToString()
+                    singleBioData.Sex = bioDataGridRow.Cells(7).Value.ToString()
                 End If
 
                 'Adipose FIN.
                 If bioDataGridRow.Cells(8).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).AdiposeFIN = ""
+                    singleBioData.AdiposeFIN = ""
                 Else
-                    CType(singleBioData, HalibutBioData).AdiposeFIN = bioDataGridRow.Cells(8).Value.ToString()
+                    singleBioData.AdiposeFIN = bioDataGridRow.Cells(8).Value.ToString()
                 End If
 
                 'Head tag number.
                 If bioDataGridRow.Cells(9).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).HeadTagNumber = ""
+                    singleBioData.HeadTagNumber = ""
                 Else
-                    CType(singleBioData, HalibutBioData).HeadTagNumber = bioDataGridRow.Cells(9).Value.ToString()
+                    singleBioData.HeadTagNumber = bioDataGridRow.Cells(9).Value.ToString()
                 End If
 
                 'Flesh color.
                 If bioDataGridRow.Cells(10).Value Is Nothing OrElse bioDataGridRow.Cells(10).Value.ToString() = "" Then
-                    CType(singleBioData, HalibutBioData).FleshColor = NullInt
+                    singleBioData.FleshColor = NullInt
                 Else
                     ' A non-empty flesh colour value must be a FleshColor object; its ID is what
                     ' gets saved.
-                    CType(singleBioData, HalibutBioData).FleshColor = CType(bioDataGridRow.Cells(Me.FleshColorColumn.Index).Value, FleshColor).FleshColorID
+                    singleBioData.FleshColor = CType(bioDataGridRow.Cells(Me.FleshColorColumn.Index).Value, FleshColor).FleshColorID
                 End If
 
                 'Otolith.
                 If bioDataGridRow.Cells(11).Value Is Nothing Then
-                    CType(singleBioData, HalibutBioData).Otolith = ""
+                    singleBioData.Otolith = ""
                 Else
-                    CType(singleBioData, HalibutBioData).Otolith = bioDataGridRow.Cells(11).Value.ToString()
+                    singleBioData.Otolith = bioDataGridRow.Cells(11).Value.ToString()
                 End If
 
                 'Don't need to ever save these.
-                CType(singleBioData, HalibutBioData).DNANumber = NullInt
-                CType(singleBioData, HalibutBioData).SampleBookNumber = NullInt
-                CType(singleBioData, HalibutBioData).ScaleNumber = NullInt
+                singleBioData.DNANumber = NullInt
+                singleBioData.SampleBookNumber = NullInt
+                singleBioData.ScaleNumber = NullInt
 
                 AllBioDataSaved.Add(singleBioData)
             End If
