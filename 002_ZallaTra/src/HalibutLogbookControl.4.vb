@@ -12,8 +12,8 @@ Partial Public Class HalibutLogbookControl
         If IsValid() = True Then
             Dim SecondStatArea As Integer
             Dim SecondSubArea As String
-            Dim CurrentCreelSubLocationIndex As Integer
-            Dim CurrentCreelSub2LocationIndex As String
+            Dim FirstStatArea As Integer
+            Dim FirstSubArea As String
             Dim HalibutTripInfoBroker As New HalibutTripInfoBroker
             Dim GearStart As DateTime
             Dim GearEnd As DateTime
@@ -34,8 +34,8 @@ Partial Public Class HalibutLogbookControl
 
             ' A selected Area is required here. A Nothing selection makes these member reads
             ' throw.
-            CurrentCreelSubLocationIndex = DirectCast(CreelSubAreaComboBox.SelectedItem, Area).StatArea
-            CurrentCreelSub2LocationIndex = DirectCast(CreelSubAreaComboBox.SelectedItem, Area).SubArea
+            FirstStatArea = DirectCast(CreelSubAreaComboBox.SelectedItem, Area).StatArea
+            FirstSubArea = DirectCast(CreelSubAreaComboBox.SelectedItem, Area).SubArea
 
             ' -9999 stands for no vessel. LoadForm tests for it to decide whether to select a
             ' vessel.
@@ -79,8 +79,8 @@ Partial Public Class HalibutLogbookControl
             ' A second area identical to the first in stat area, subarea and location is folded
             ' into the first. The second area is cleared and rows marked "2" are moved to "1", so
             ' a trip never stores the same place twice.
-            If SecondStatArea = CurrentCreelSubLocationIndex AndAlso _
-                SecondSubArea = CurrentCreelSub2LocationIndex AndAlso _
+            If SecondStatArea = FirstStatArea AndAlso _
+                SecondSubArea = FirstSubArea AndAlso _
                 FishingLocation2 = FishingLocation Then
                 SecondStatArea = NullInt
                 SecondSubArea = ""
@@ -95,7 +95,7 @@ Partial Public Class HalibutLogbookControl
             ' Nothing means the screen holds no saved trip, so the save is an insert.
             If m_HalibutTripInfo Is Nothing Then
                 'Insert.
-                Success = HalibutTripInfoBroker.InsertTripVesselCatchInfo(VesselID, OperatorsNameTextbox.Text.Trim(), DateFishedPicker.Value.Date, InterviewedYesRadioButton.Checked, GearStart, GearEnd, CDec(HoursFishedTextbox.Text.Trim()), CInt(NumberAnglersTextbox.Text.Trim()), GuidedYesRadioButton.Checked, CurrentCreelSubLocationIndex, CurrentCreelSub2LocationIndex, FishingLocation, SecondStatArea, SecondSubArea, FishingLocation2, False, "", "", False, "", "", "", HalibutTrip, MammalEncountersTextBox.Text.Trim(), EnvironmentalConditionsTextBox.Text.Trim(), EcologicalConditionsTextBox.Text.Trim(), GetSalmonCatch(), GetCatch(), GetBioData())
+                Success = HalibutTripInfoBroker.InsertTripVesselCatchInfo(VesselID, OperatorsNameTextbox.Text.Trim(), DateFishedPicker.Value.Date, InterviewedYesRadioButton.Checked, GearStart, GearEnd, CDec(HoursFishedTextbox.Text.Trim()), CInt(NumberAnglersTextbox.Text.Trim()), GuidedYesRadioButton.Checked, FirstStatArea, FirstSubArea, FishingLocation, SecondStatArea, SecondSubArea, FishingLocation2, False, "", "", False, "", "", "", HalibutTrip, MammalEncountersTextBox.Text.Trim(), EnvironmentalConditionsTextBox.Text.Trim(), EcologicalConditionsTextBox.Text.Trim(), GetSalmonCatch(), GetCatch(), GetBioData())
 
                 If Success = True Then
                     ' After an insert the record is read back so it carries the TripID that later
@@ -106,7 +106,7 @@ Partial Public Class HalibutLogbookControl
                     m_LogIndex = m_TripVesselLogs.Count() - 1
                 End If
             Else
-                Success = HalibutTripInfoBroker.UpdateTripVesselInfo(VesselID, OperatorsNameTextbox.Text.Trim(), DateFishedPicker.Value.Date, InterviewedYesRadioButton.Checked, GearStart, GearEnd, CDec(HoursFishedTextbox.Text.Trim()), CInt(NumberAnglersTextbox.Text.Trim()), GuidedYesRadioButton.Checked, CurrentCreelSubLocationIndex, CurrentCreelSub2LocationIndex, FishingLocation, SecondStatArea, SecondSubArea, FishingLocation2, False, "", "", False, "", "", "", HalibutTrip, MammalEncountersTextBox.Text.Trim(), EnvironmentalConditionsTextBox.Text.Trim(), EcologicalConditionsTextBox.Text.Trim(), GetSalmonCatch(), GetCatch(), GetBioData(), m_HalibutTripInfo.TripID)
+                Success = HalibutTripInfoBroker.UpdateTripVesselInfo(VesselID, OperatorsNameTextbox.Text.Trim(), DateFishedPicker.Value.Date, InterviewedYesRadioButton.Checked, GearStart, GearEnd, CDec(HoursFishedTextbox.Text.Trim()), CInt(NumberAnglersTextbox.Text.Trim()), GuidedYesRadioButton.Checked, FirstStatArea, FirstSubArea, FishingLocation, SecondStatArea, SecondSubArea, FishingLocation2, False, "", "", False, "", "", "", HalibutTrip, MammalEncountersTextBox.Text.Trim(), EnvironmentalConditionsTextBox.Text.Trim(), EcologicalConditionsTextBox.Text.Trim(), GetSalmonCatch(), GetCatch(), GetBioData(), m_HalibutTripInfo.TripID)
                 If Success = True Then
                     ' The in-memory trip is updated only after a successful save, so the loaded
                     ' trip list matches what was stored without a reload. The fixed values mirror
@@ -121,8 +121,8 @@ Partial Public Class HalibutLogbookControl
                         .HoursFished = CDec(HoursFishedTextbox.Text.Trim())
                         .NumberOfAnglers = CInt(NumberAnglersTextbox.Text.Trim())
                         .Guided = GuidedYesRadioButton.Checked
-                        .StatArea = CurrentCreelSubLocationIndex
-                        .SubArea = CurrentCreelSub2LocationIndex
+                        .StatArea = FirstStatArea
+                        .SubArea = FirstSubArea
                         .FishingLocation = FishingLocation
                         .StatArea2 = SecondStatArea
                         .SubArea2 = SecondSubArea
