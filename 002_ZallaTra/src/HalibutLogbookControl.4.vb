@@ -424,8 +424,8 @@ Partial Public Class HalibutLogbookControl
 
         Dim SalmonDataGridRow As DataGridViewRow
         Dim OtherCatchDataGridRow As DataGridViewRow
-        Dim CurrentCreelSubLocation As ComboBox
-        Dim CurrentCreelSub2Location As ComboBox
+        Dim CreelSubAreaCB As ComboBox
+        Dim FishingLocationCB As ComboBox
         Dim FirstArea As Area
         Dim LastTrip As HalibutTripInfo
         Dim MyBroker As HalibutTripInfoBroker
@@ -462,23 +462,23 @@ Partial Public Class HalibutLogbookControl
         GuidedNoRadioButton.TabStop = True
         NumberAnglersTextbox.Text = ""
         NumberAnglersTextbox.BackColor = Nothing
-        CurrentCreelSubLocation = Nothing
-        CurrentCreelSub2Location = Nothing
+        CreelSubAreaCB = Nothing
+        FishingLocationCB = Nothing
         FirstArea = New Area()
         FirstArea.SubArea = "All"
 
         '2 mapzone combo boxes cleared
         For i = 1 To 2
             'Clear location combo boxes.
-            CurrentCreelSubLocation = DirectCast(Panel1.Controls.Item("CreelSubArea" & IIf(i = 1, "", i) & "ComboBox"), ComboBox)
-            CurrentCreelSub2Location = DirectCast(Panel1.Controls.Item("FishingLocation" & IIf(i = 1, "", i) & "ComboBox"), ComboBox)
+            CreelSubAreaCB = DirectCast(Panel1.Controls.Item("CreelSubArea" & IIf(i = 1, "", i) & "ComboBox"), ComboBox)
+            FishingLocationCB = DirectCast(Panel1.Controls.Item("FishingLocation" & IIf(i = 1, "", i) & "ComboBox"), ComboBox)
             ' A new Area is assigned here, so the selection only takes effect if an item in the
             ' list compares equal to it.
-            CurrentCreelSubLocation.SelectedItem = FirstArea
-            CurrentCreelSubLocation.BackColor = Color.White
-            CurrentCreelSub2Location.SelectedItem = Nothing
-            CurrentCreelSub2Location.BackColor = Nothing
-            CurrentCreelSub2Location.Text = ""
+            CreelSubAreaCB.SelectedItem = FirstArea
+            CreelSubAreaCB.BackColor = Color.White
+            FishingLocationCB.SelectedItem = Nothing
+            FishingLocationCB.BackColor = Nothing
+            FishingLocationCB.Text = ""
 
         Next i
 
