@@ -299,15 +299,15 @@ Partial Public Class HalibutLogbookControl
         Dim MyAreaBroker As AreaBroker = New AreaBroker()
         Dim MyArea = MyAreaBroker.GetRecordsExcludeAll()
 
-        Dim Row1 As New Area
+        Dim AllArea As New Area
         ' "All" is a placeholder holding only SubArea. Choosing it leaves the location list
         ' unfiltered, and IsValid rejects it as the first area.
-        Row1.SubArea = "All"
+        AllArea.SubArea = "All"
 
         CreelSubAreaCB.Items.Clear()
-        CreelSubAreaCB.Items.Add(Row1)
+        CreelSubAreaCB.Items.Add(AllArea)
         CreelSubAreaCB.Items.AddRange(MyArea.ToArray())
-        CreelSubAreaCB.SelectedItem = Row1
+        CreelSubAreaCB.SelectedItem = AllArea
 
     End Sub
 

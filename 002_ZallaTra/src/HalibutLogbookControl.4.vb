@@ -426,7 +426,7 @@ Partial Public Class HalibutLogbookControl
         Dim OtherCatchDataGridRow As DataGridViewRow
         Dim CreelSubAreaCB As ComboBox
         Dim FishingLocationCB As ComboBox
-        Dim FirstArea As Area
+        Dim AllArea As Area
         Dim LastTrip As HalibutTripInfo
         Dim MyBroker As HalibutTripInfoBroker
         Dim j As Integer
@@ -464,8 +464,8 @@ Partial Public Class HalibutLogbookControl
         NumberAnglersTextbox.BackColor = Nothing
         CreelSubAreaCB = Nothing
         FishingLocationCB = Nothing
-        FirstArea = New Area()
-        FirstArea.SubArea = "All"
+        AllArea = New Area()
+        AllArea.SubArea = "All"
 
         '2 mapzone combo boxes cleared
         For i = 1 To 2
@@ -474,7 +474,7 @@ Partial Public Class HalibutLogbookControl
             FishingLocationCB = DirectCast(Panel1.Controls.Item("FishingLocation" & IIf(i = 1, "", i) & "ComboBox"), ComboBox)
             ' A new Area is assigned here, so the selection only takes effect if an item in the
             ' list compares equal to it.
-            CreelSubAreaCB.SelectedItem = FirstArea
+            CreelSubAreaCB.SelectedItem = AllArea
             CreelSubAreaCB.BackColor = Color.White
             FishingLocationCB.SelectedItem = Nothing
             FishingLocationCB.BackColor = Nothing
