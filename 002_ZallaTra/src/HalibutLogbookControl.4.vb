@@ -608,10 +608,10 @@ Partial Public Class HalibutLogbookControl
 
             If NameCombobox.SelectedItem Is Nothing Then
                 Dim VesselInfoBroker As New VesselInfoBroker()
-                Dim getRecord As VesselInfo = VesselInfoBroker.GetRecord(HalibutTripInfo.VesselID)
+                Dim Vessel As VesselInfo = VesselInfoBroker.GetRecord(HalibutTripInfo.VesselID)
 
-                NameCombobox.Items.Add(getRecord)
-                NameCombobox.SelectedItem = getRecord
+                NameCombobox.Items.Add(Vessel)
+                NameCombobox.SelectedItem = Vessel
             End If
         Else
             ' Setting Checked to the value it already has raises no CheckedChanged, so the handler
