@@ -7,8 +7,8 @@ Partial Public Class HalibutLogbookControl
     ''' changed.
     ''' </summary>
     Private Sub LoadSalmonCatch(ByVal TripID As Integer)
-        Dim SalmonArray As New HalibutSalmonCatchBroker
-        Dim SalmonList As List(Of HalibutSalmonCatch) = SalmonArray.GetRecords(TripID)
+        Dim SalmonBroker As New HalibutSalmonCatchBroker
+        Dim SalmonList As List(Of HalibutSalmonCatch) = SalmonBroker.GetRecords(TripID)
 
         For Count As Integer = 0 To SalmonList.Count - 1
             With SalmonList(Count)
@@ -64,9 +64,9 @@ Partial Public Class HalibutLogbookControl
     ''' </summary>
     Private Sub LoadOtherCatch(ByVal TripID As Integer)
         Dim CatchList As List(Of HalibutCatch)
-        Dim OtherCatchArray As New HalibutCatchBroker
+        Dim OtherCatchBroker As New HalibutCatchBroker
 
-        CatchList = OtherCatchArray.GetRecords(TripID)
+        CatchList = OtherCatchBroker.GetRecords(TripID)
 
         Dim bFound As Boolean = False
 
@@ -125,10 +125,10 @@ Partial Public Class HalibutLogbookControl
     Private Sub LoadBiologicalData(ByVal TripID As Integer)
 
         Dim BioDataList As List(Of HalibutBioData)
-        Dim BioDataArray As New HalibutBioDataBroker
+        Dim BioDataBroker As New HalibutBioDataBroker
 
-        BioDataList = BioDataArray.GetRecords(TripID)
-        Dim myBiologicalData As Species = Nothing
+        BioDataList = BioDataBroker.GetRecords(TripID)
+        Dim mySpecies As Species = Nothing
         Dim mySpeciesBroker As New SpeciesBroker
 
         ' Clearing the current cell takes the grid out of edit mode before cell values are
@@ -136,17 +136,17 @@ Partial Public Class HalibutLogbookControl
         BiologicalDataDataGridView.CurrentCell = Nothing
         For Count As Integer = 0 To BioDataList.Count - 1
             With BioDataList(Count)
-                myBiologicalData = mySpeciesBroker.GetRecord(.SpeciesName)
+                mySpecies = mySpeciesBroker.GetRecord(.SpeciesName)
 
                 'This is just to ensure that a cell will be available.
                 If (BiologicalDataDataGridView.RowCount <= Count) Then
                     AddBiologicalDataRow(Nothing)
                 End If
 
-                If (myBiologicalData Is Nothing) Then
+                If (mySpecies Is Nothing) Then
                     BiologicalDataDataGridView.Rows(Count).Cells(0).Value = .SpeciesName
                 Else
-                    BiologicalDataDataGridView.Rows(Count).Cells(0).Value = myBiologicalData.ToString
+                    BiologicalDataDataGridView.Rows(Count).Cells(0).Value = mySpecies.ToString
                 End If
 
                 If .FishingLocationIndex <> NullInt Then
