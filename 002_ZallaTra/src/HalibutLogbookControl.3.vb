@@ -18,11 +18,11 @@ Partial Class HalibutLogbookControl
         Dim eresult As Boolean = True
         Dim catchRow As DataGridViewRow
 
-        Dim KTag As Integer
-        Dim ATag As Integer
-        Dim PTag As Integer
-        Dim ROtherTag As Integer
-        Dim RTag As Integer
+        Dim PresentKeptCount As Integer
+        Dim AbsentKeptCount As Integer
+        Dim PresentReleasedCount As Integer
+        Dim AbsentReleasedCount As Integer
+        Dim UnknownReleasedCount As Integer
 
         Dim currentCell As DataGridViewCell
 
@@ -99,20 +99,20 @@ Partial Class HalibutLogbookControl
                 ' First set of rules comparing retained, kept and released values of a tuple (species, year) in the biological data 
                 ' with the total retained, kept and released values of the same tuple (species, year) in the 
                 ' salmon and other species table.
-                KTag = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "P", "K")
+                PresentKeptCount = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "P", "K")
                 ' These lookups run only when every cell so far parsed. They cast Cells(0).Tag to
                 ' Species, so every salmon row needs a Species tag there, or the cast or
                 ' SpeciesName throws.
-                ATag = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "A", "K")
-                PTag = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "P", "R")
-                ROtherTag = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "A", "R")
-                RTag = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "", "R")
+                AbsentKeptCount = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "A", "K")
+                PresentReleasedCount = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "P", "R")
+                AbsentReleasedCount = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "A", "R")
+                UnknownReleasedCount = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "", "R")
 
                 ' Each catch cell must be at least the bio data count for its filter pair. Cell 1
                 ' goes with ("P","K"), cell 2 with ("A","K"), cell 3 with ("P","R"), cell 4 with
                 ' ("A","R") and cell 5 with ("","R"). A blank cell counts as 0, so a blank cell 1
-                ' with KTag = 2 turns pink.
-                If (Me.IntCoalesce(catchRow.Cells(1).Value) < KTag) Then
+                ' with PresentKeptCount = 2 turns pink.
+                If (Me.IntCoalesce(catchRow.Cells(1).Value) < PresentKeptCount) Then
                     catchRow.Cells(1).Style.BackColor = Color.Pink
                     catchRow.Cells(1).Style.SelectionBackColor = Color.Pink
                     eresult = False
@@ -127,7 +127,7 @@ Partial Class HalibutLogbookControl
                     catchRow.Cells(1).Style.SelectionBackColor = originalColor
                 End If
 
-                If Me.IntCoalesce(catchRow.Cells(2).Value) < ATag Then
+                If Me.IntCoalesce(catchRow.Cells(2).Value) < AbsentKeptCount Then
                     catchRow.Cells(2).Style.BackColor = Color.Pink
                     catchRow.Cells(2).Style.SelectionBackColor = Color.Pink
                     eresult = False
@@ -139,7 +139,7 @@ Partial Class HalibutLogbookControl
                     catchRow.Cells(2).Style.SelectionBackColor = originalColor
                 End If
 
-                If Me.IntCoalesce(catchRow.Cells(3).Value) < PTag Then
+                If Me.IntCoalesce(catchRow.Cells(3).Value) < PresentReleasedCount Then
                     catchRow.Cells(3).Style.BackColor = Color.Pink
                     catchRow.Cells(3).Style.SelectionBackColor = Color.Pink
                     eresult = False
@@ -151,7 +151,7 @@ Partial Class HalibutLogbookControl
                     catchRow.Cells(3).Style.SelectionBackColor = originalColor
                 End If
 
-                If Me.IntCoalesce(catchRow.Cells(4).Value) < ROtherTag Then
+                If Me.IntCoalesce(catchRow.Cells(4).Value) < AbsentReleasedCount Then
                     catchRow.Cells(4).Style.BackColor = Color.Pink
                     catchRow.Cells(4).Style.SelectionBackColor = Color.Pink
                     eresult = False
@@ -163,7 +163,7 @@ Partial Class HalibutLogbookControl
                     catchRow.Cells(4).Style.SelectionBackColor = originalColor
                 End If
 
-                If Me.IntCoalesce(catchRow.Cells(5).Value) < RTag Then
+                If Me.IntCoalesce(catchRow.Cells(5).Value) < UnknownReleasedCount Then
                     catchRow.Cells(5).Style.BackColor = Color.Pink
                     catchRow.Cells(5).Style.SelectionBackColor = Color.Pink
                     eresult = False
@@ -183,13 +183,13 @@ Partial Class HalibutLogbookControl
                 ' total sum of kept and retained fish cannot be greater than the sum of
                 ' retained and released fish for the tuple (species, year) in the Salmon and Other table 
 
-                Dim KRTag As Integer = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "", "K")
+                Dim UnknownKeptCount As Integer = Me.GetBioDataSpeciesCount(CType(catchRow.Cells(0).Tag, Species).SpeciesName, "", "K")
                 'The sum of the biological data retained fish for the same tuple should not be greater than the
                 ' total number of retained fish of the same type
-                If (Me.IntCoalesce(catchRow.Cells(1).Value) + Me.IntCoalesce(catchRow.Cells(2).Value)) < KRTag Then
+                If (Me.IntCoalesce(catchRow.Cells(1).Value) + Me.IntCoalesce(catchRow.Cells(2).Value)) < UnknownKeptCount Then
                     ' This check runs only when each cell passed its own check above. Example:
-                    ' cell 1 = 2 and cell 2 = 1 give a sum of 3. If KRTag is 4, both cells turn
-                    ' pink.
+                    ' cell 1 = 2 and cell 2 = 1 give a sum of 3. If UnknownKeptCount is 4, both
+                    ' cells turn pink.
                     catchRow.Cells(1).Style.BackColor = Color.Pink
                     catchRow.Cells(1).Style.SelectionBackColor = Color.Pink
                     catchRow.Cells(2).Style.BackColor = Color.Pink
