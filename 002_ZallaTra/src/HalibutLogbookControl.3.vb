@@ -8,8 +8,7 @@ Partial Class HalibutLogbookControl
 
     ' Species must be kept or released. Kept and released values must be less than or equal to
     ' kept and released values in Salmon and Other species tables.
-    ' Last modified: 2011-07-09 - Only check second half of rules if the first half has passed
-    ' Refactored: 2011 - 08 - 29
+    ' The second half of the rules is checked only if the first half has passed.
     Private Function SalmonIsValid() As Boolean
         ' Neither flag is reset per row. After the first row with a bad number, result stays
         ' False, and the comparison checks below are skipped for that row and every later row.
@@ -41,7 +40,6 @@ Partial Class HalibutLogbookControl
             '******************************************************************
             ' check fields are numeric
             '******************************************************************
-            'Fix for Bug #23573
             If Not (catchRow.Cells(1).Value Is Nothing) AndAlso Not IntRegex.IsMatch(catchRow.Cells(1).Value.ToString()) Then
                 ' A cell whose Value is Nothing is never checked here. Any other value is checked
                 ' by IntRegex on its ToString text. Cells 1 to 5 are all handled the same way.
@@ -55,7 +53,6 @@ Partial Class HalibutLogbookControl
                 catchRow.Cells(1).Style.BackColor = originalColor
                 catchRow.Cells(1).Style.SelectionBackColor = originalColor
             End If
-            'Fix for Bug #23573
             If Not (catchRow.Cells(2).Value Is Nothing) AndAlso Not IntRegex.IsMatch(catchRow.Cells(2).Value.ToString()) Then
                 catchRow.Cells(2).Style.BackColor = Color.Pink
                 catchRow.Cells(2).Style.SelectionBackColor = Color.Pink
@@ -64,7 +61,6 @@ Partial Class HalibutLogbookControl
                 catchRow.Cells(2).Style.BackColor = originalColor
                 catchRow.Cells(2).Style.SelectionBackColor = originalColor
             End If
-            'Fix for Bug #23573
             If Not (catchRow.Cells(3).Value Is Nothing) AndAlso Not IntRegex.IsMatch(catchRow.Cells(3).Value.ToString()) Then
                 catchRow.Cells(3).Style.BackColor = Color.Pink
                 catchRow.Cells(3).Style.SelectionBackColor = Color.Pink
@@ -73,7 +69,6 @@ Partial Class HalibutLogbookControl
                 catchRow.Cells(3).Style.BackColor = originalColor
                 catchRow.Cells(3).Style.SelectionBackColor = originalColor
             End If
-            'Fix for Bug #23573
             If Not (catchRow.Cells(4).Value Is Nothing) AndAlso Not IntRegex.IsMatch(catchRow.Cells(4).Value.ToString()) Then
                 catchRow.Cells(4).Style.BackColor = Color.Pink
                 catchRow.Cells(4).Style.SelectionBackColor = Color.Pink
@@ -82,7 +77,6 @@ Partial Class HalibutLogbookControl
                 catchRow.Cells(4).Style.BackColor = originalColor
                 catchRow.Cells(4).Style.SelectionBackColor = originalColor
             End If
-            'Fix for Bug #23573
             If Not (catchRow.Cells(5).Value Is Nothing) AndAlso Not IntRegex.IsMatch(catchRow.Cells(5).Value.ToString()) Then
                 catchRow.Cells(5).Style.BackColor = Color.Pink
                 catchRow.Cells(5).Style.SelectionBackColor = Color.Pink
@@ -208,7 +202,7 @@ Partial Class HalibutLogbookControl
 
         Next
 
-        ' Fix bug 26125 & reset current cell
+        ' Restore the current cell
         SalmonDataGridView.CurrentCell = currentCell
 
         'if there is an error & no error message is already set
@@ -223,7 +217,6 @@ Partial Class HalibutLogbookControl
     End Function
 
     ' turns an object (generally from a datagridviewcolumn into a string) into an integer.
-    ' Last modified: 2011-12-02
     Private Function IntCoalesce(ByVal obj As Object) As Integer
         ' A Nothing value or empty text becomes 0, so blank catch cells take part in the
         ' comparisons as zero.
@@ -343,7 +336,7 @@ Partial Class HalibutLogbookControl
 
         Next
 
-        ' Fix bug 26125 & reset current cell
+        ' Restore the current cell
         OtherCatchDataGridView.CurrentCell = currentCell
 
         'If error occured & no error message is alrady set
@@ -360,7 +353,6 @@ Partial Class HalibutLogbookControl
 
 #Region "Bio Data IsValids"
 
-    ' Last modified: 2011-08-29
     ' Checks that the data in the bio data page is valid, 
     ' validates data according to database constraints and business rules.
     Private Function BioDataIsValid() As Boolean
@@ -573,7 +565,7 @@ Partial Class HalibutLogbookControl
             End If
         Next
 
-        ' Fix bug 26125 & reset current cell
+        ' Restore the current cell
         BiologicalDataDataGridView.CurrentCell = currentCell
 
         'If error occured & no error message is alrady set
