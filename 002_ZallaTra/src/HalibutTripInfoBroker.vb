@@ -20,7 +20,7 @@ Public Class HalibutTripInfoBroker
                 ' so a trip read here and saved again keeps a NULL vessel_id. The same holds
                 ' for stat_area_2 below. export_id also reads NULL as -9999, but it is never
                 ' written by this broker.
-                .VesselID = -9999
+                .VesselID = NullInt
             Else
                 .VesselID = reader.Item("vessel_id")
             End If
@@ -37,7 +37,7 @@ Public Class HalibutTripInfoBroker
             .FishingLocation = reader.Item("fishing_location").ToString
             .Uploaded = reader.Item("uploaded")
             If reader.Item("export_id") Is DBNull.Value Then
-                .ExportID = -9999
+                .ExportID = NullInt
             Else
                 .ExportID = reader.Item("export_id")
             End If
@@ -57,7 +57,7 @@ Public Class HalibutTripInfoBroker
             .EnvironmentalConditions = reader.Item("environmental_conditions").ToString
             .EcologicalConditions = reader.Item("ecological_conditions").ToString
             If reader.Item("stat_area_2") Is DBNull.Value Then
-                .StatArea2 = -9999
+                .StatArea2 = NullInt
             Else
                 .StatArea2 = reader.Item("stat_area_2")
             End If
@@ -353,7 +353,7 @@ Public Class HalibutTripInfoBroker
 
             ' The second location is recorded only when both its stat area and sub area are
             ' filled in. -9999 marks a missing stat area.
-            If StatArea2 <> -9999 AndAlso SubArea2 <> "" Then
+            If StatArea2 <> NullInt AndAlso SubArea2 <> "" Then
                 If Not locationBroker.RecordExists(FishingLocation2, ActionCommand) Then
                     locationBroker.InsertLocation(FishingLocation2, StatArea2, SubArea2, ActionCommand)
                 End If
@@ -498,7 +498,7 @@ Public Class HalibutTripInfoBroker
             .Parameters.Clear()
 
             ' The reverse of the read mapping: -9999 is stored as NULL.
-            If VesselID = -9999 Then
+            If VesselID = NullInt Then
                 .Parameters.AddWithValue("VesselID", DBNull.Value)
             Else
                 .Parameters.AddWithValue("VesselID", VesselID)
@@ -525,7 +525,7 @@ Public Class HalibutTripInfoBroker
                 .Parameters.AddWithValue("FishingLocation", FishingLocation)
             End If
 
-            If StatArea2 = -9999 Then
+            If StatArea2 = NullInt Then
                 .Parameters.AddWithValue("StatArea2", DBNull.Value)
             Else
                 .Parameters.AddWithValue("StatArea2", StatArea2)
@@ -629,7 +629,7 @@ Public Class HalibutTripInfoBroker
                 locationBroker.InsertLocation(FishingLocation, StatArea, SubArea, ActionCommand)
             End If
 
-            If StatArea2 <> -9999 AndAlso SubArea2 <> "" Then
+            If StatArea2 <> NullInt AndAlso SubArea2 <> "" Then
                 If Not locationBroker.RecordExists(FishingLocation2, ActionCommand) Then
                     locationBroker.InsertLocation(FishingLocation2, StatArea2, SubArea2, ActionCommand)
                 End If
@@ -751,7 +751,7 @@ Public Class HalibutTripInfoBroker
                            "WHERE trip_id = @TripIDOld"
 
             .Parameters.Clear()
-            If VesselID = -9999 Then
+            If VesselID = NullInt Then
                 .Parameters.AddWithValue("VesselID", DBNull.Value)
             Else
                 .Parameters.AddWithValue("VesselID", VesselID)
@@ -771,7 +771,7 @@ Public Class HalibutTripInfoBroker
             Else
                 .Parameters.AddWithValue("FishingLocation", FishingLocation)
             End If
-            If StatArea2 = -9999 Then
+            If StatArea2 = NullInt Then
                 .Parameters.AddWithValue("StatArea2", DBNull.Value)
             Else
                 .Parameters.AddWithValue("StatArea2", StatArea2)
