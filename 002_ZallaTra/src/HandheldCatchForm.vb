@@ -31,20 +31,20 @@ Public Class HandheldCatchForm
         End If
 
         'WeightTextbox
-        If CType(Me.Fish.Weight, Double) = -9999.9999 Then
+        If CType(Me.Fish.Weight, Double) = NullDbl Then
             WeightTextbox.Text = ""
         Else
             WeightTextbox.Text = Me.Fish.Weight
         End If
 
         'LengthTextbox
-        If CType(Me.Fish.Length, Double) = -9999.9999 Or Me.Fish.Length = 0 Then
+        If CType(Me.Fish.Length, Double) = NullDbl Or Me.Fish.Length = 0 Then
             LengthTextbox.Text = ""
         Else
             LengthTextbox.Text = Me.Fish.Length
         End If
         'GirthTextbox
-        If CType(Me.Fish.Girth, Double) = -9999.9999 Or Me.Fish.Girth = 0 Then
+        If CType(Me.Fish.Girth, Double) = NullDbl Or Me.Fish.Girth = 0 Then
             GirthTextbox.Text = ""
         Else
             GirthTextbox.Text = Me.Fish.Girth
@@ -63,7 +63,7 @@ Public Class HandheldCatchForm
         'PiecesTextbox
         If Me.Fish.Pieces = 0 Then
             PiecesTextbox.Text = ""
-        ElseIf Me.Fish.Pieces = -9999 Then
+        ElseIf Me.Fish.Pieces = NullInt Then
             PiecesTextbox.Text = ""
         Else
             PiecesTextbox.Text = Me.Fish.Pieces
@@ -71,7 +71,7 @@ Public Class HandheldCatchForm
         'TrapsTextbox
         If Me.Fish.Traps = 0 Then
             TrapsTextbox.Text = ""
-        ElseIf Me.Fish.Traps = -9999 Then
+        ElseIf Me.Fish.Traps = NullInt Then
             TrapsTextbox.Text = ""
         Else
             TrapsTextbox.Text = Me.Fish.Traps
@@ -80,7 +80,7 @@ Public Class HandheldCatchForm
         'SoakTextbox
         If Me.Fish.Soak = 0 Then
             SoakTextbox.Text = ""
-        ElseIf Me.Fish.Soak = -9999 Then
+        ElseIf Me.Fish.Soak = NullInt Then
             SoakTextbox.Text = ""
         Else
             SoakTextbox.Text = Me.Fish.Soak
@@ -288,37 +288,37 @@ Public Class HandheldCatchForm
             If WeightTextbox.Text.Trim <> "" Then
                 Weight = WeightTextbox.Text.Trim
             Else
-                Weight = -9999.9999D
+                Weight = NullDec
             End If
 
             'Length
             If LengthTextbox.Text.Trim <> "" Then
                 Length = LengthTextbox.Text.Trim
             Else
-                Length = -9999.9999D
+                Length = NullDec
             End If
 
             'Girth
             If GirthTextbox.Text.Trim <> "" Then
                 Girth = GirthTextbox.Text.Trim
             Else
-                Girth = -9999.9999D
+                Girth = NullDec
             End If
 
             'Pieces
-            Piece = -9999
+            Piece = NullInt
             If PiecesTextbox.Text.Trim <> "" Then
                 Piece = PiecesTextbox.Text.Trim
             End If
 
             'Traps
-            Traps = -9999
+            Traps = NullInt
             If TrapsTextbox.Text.Trim <> "" Then
                 Traps = TrapsTextbox.Text.Trim
             End If
 
             'Soak
-            Soak = -9999
+            Soak = NullInt
             If SoakTextbox.Text.Trim <> "" Then
                 Soak = SoakTextbox.Text.Trim
             End If
