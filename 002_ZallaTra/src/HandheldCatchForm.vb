@@ -88,21 +88,21 @@ Public Class HandheldCatchForm
 
         'SpeciesNameComboBox
         Dim SB As New SpeciesBroker
-        Dim xSpecies As List(Of Species) = SB.GetRecords(True, "")
+        Dim SpeciesList As List(Of Species) = SB.GetRecords(True, "")
         ' These shellfish entries need names that match IsShellfish exactly, or they are treated
         ' as finfish.
-        xSpecies.Add(New Species("Dungeness", "XKG"))
-        xSpecies.Add(New Species("Rock", "XKG"))
-        xSpecies.Add(New Species("Shrimp", "XKG"))
-        xSpecies.Add(New Species("Prawn", "XKG"))
+        SpeciesList.Add(New Species("Dungeness", "XKG"))
+        SpeciesList.Add(New Species("Rock", "XKG"))
+        SpeciesList.Add(New Species("Shrimp", "XKG"))
+        SpeciesList.Add(New Species("Prawn", "XKG"))
 
         'Add the species to the combobox
         SpeciesNameComboBox.Items.Clear()
 
-        For index As Integer = 0 To xSpecies.Count - 1
-            SpeciesNameComboBox.Items.Add(xSpecies(index))
+        For index As Integer = 0 To SpeciesList.Count - 1
+            SpeciesNameComboBox.Items.Add(SpeciesList(index))
             ' If more than one species has the same name, the last one is selected.
-            If xSpecies(index).SpeciesName = Me.Fish.SpeciesName Then
+            If SpeciesList(index).SpeciesName = Me.Fish.SpeciesName Then
                 SpeciesNameComboBox.SelectedIndex = index
             End If
         Next
