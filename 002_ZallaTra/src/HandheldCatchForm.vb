@@ -197,8 +197,6 @@ Public Class HandheldCatchForm
         Dim ValidDecimal As New Regex("^\d{1,6}($|\.\d{1,2}$)")
         ' Also matches an empty string, so blank pieces, soak and traps pass.
         Dim ValidNumber As New Regex("^\d*$")
-        Dim ValidLength4_2 As Regex = ValidDecimal
-        Dim ValidGirth4_2 As Regex = ValidDecimal
 
         'SpeciesNameComboBox - not null
         If SpeciesNameComboBox.SelectedItem Is Nothing OrElse SpeciesNameComboBox.Text = "" Then
@@ -225,7 +223,7 @@ Public Class HandheldCatchForm
         End If
 
         'LengthTextbox - decimal format
-        If LengthTextbox.Text.Trim() <> "" And Not ValidLength4_2.IsMatch(LengthTextbox.Text.Trim()) Then
+        If LengthTextbox.Text.Trim() <> "" And Not ValidDecimal.IsMatch(LengthTextbox.Text.Trim()) Then
             LengthTextbox.BackColor = Color.Pink
             Valid = False
         Else
@@ -233,7 +231,7 @@ Public Class HandheldCatchForm
         End If
 
         'GirthTextbox - decimal format
-        If GirthTextbox.Text.Trim() <> "" And Not ValidGirth4_2.IsMatch(GirthTextbox.Text.Trim()) Then
+        If GirthTextbox.Text.Trim() <> "" And Not ValidDecimal.IsMatch(GirthTextbox.Text.Trim()) Then
             GirthTextbox.BackColor = Color.Pink
             Valid = False
         Else
