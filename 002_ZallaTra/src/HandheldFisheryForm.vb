@@ -110,7 +110,7 @@ Public Class HandheldFisheryForm
         End If
     End Function
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+    Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
         If SaveForm() Then
             ' Save is disabled only after success, so a failed attempt can be retried.
             Me.SaveToolStripButton.Enabled = False
