@@ -108,8 +108,8 @@ Public Class HandheldSettingsBroker
     ''' DeleteHandheldSettings and InsertHandheldSettings run through these fields. They only work
     ''' after StartTransaction in ManageHandheldSettings has set the fields up.
     ''' </summary>
-    Private speciesCommand As SQLiteCommand
-    Private speciesTran As SQLiteTransaction
+    Private settingsCommand As SQLiteCommand
+    Private settingsTran As SQLiteTransaction
 
     ''' <summary>
     ''' Replaces the whole table with the given list inside one transaction. On any exception it
@@ -122,7 +122,7 @@ Public Class HandheldSettingsBroker
         Dim SQLiteConn As SQLiteConnection = GetConnection()
 
         Try
-            StartTransaction(SQLiteConn, speciesCommand, speciesTran)
+            StartTransaction(SQLiteConn, settingsCommand, settingsTran)
             ' The delete runs before the inserts so the list becomes the complete contents of the
             ' table.
             DeleteHandheldSettings()
@@ -134,12 +134,12 @@ Public Class HandheldSettingsBroker
                 InsertHandheldSettings(record.TrackCondition, record.TrackDNA)
             Next
 
-            speciesTran.Commit()
+            settingsTran.Commit()
             success = True
         Catch ex As Exception
             LogManager.LogException(ex.Message)
             Try
-                If speciesTran IsNot Nothing Then speciesTran.Rollback()
+                If settingsTran IsNot Nothing Then settingsTran.Rollback()
             Catch rollbackEx As Exception
                 LogManager.LogException(rollbackEx.Message)
             End Try
@@ -151,17 +151,17 @@ Public Class HandheldSettingsBroker
     End Function
 
     Public Sub DeleteHandheldSettings()
-        speciesCommand.CommandText = "DELETE FROM handheld_settings"
-        speciesCommand.ExecuteNonQuery()
+        settingsCommand.CommandText = "DELETE FROM handheld_settings"
+        settingsCommand.ExecuteNonQuery()
     End Sub
 
     Public Sub InsertHandheldSettings(ByVal TrackCondition As String, ByVal TrackDNA As String)
 
-        speciesCommand.CommandText = "INSERT INTO handheld_settings (track_condition, track_dna) Values(@TrackCondition, @TrackDNA)"
-        speciesCommand.Parameters.Clear()
-        speciesCommand.Parameters.AddWithValue("TrackCondition", TrackCondition)
-        speciesCommand.Parameters.AddWithValue("TrackDNA", TrackDNA)
-        speciesCommand.ExecuteNonQuery()
+        settingsCommand.CommandText = "INSERT INTO handheld_settings (track_condition, track_dna) Values(@TrackCondition, @TrackDNA)"
+        settingsCommand.Parameters.Clear()
+        settingsCommand.Parameters.AddWithValue("TrackCondition", TrackCondition)
+        settingsCommand.Parameters.AddWithValue("TrackDNA", TrackDNA)
+        settingsCommand.ExecuteNonQuery()
 
     End Sub
 
