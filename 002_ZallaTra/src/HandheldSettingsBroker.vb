@@ -77,7 +77,6 @@ Public Class HandheldSettingsBroker
     ''' </summary>
     Public Function GetExportRecordsForXML() As SQLiteCommand
 
-        Dim Entities As New List(Of Guide)
         Dim ExportCommand As New SQLiteCommand
 
         ExportCommand.CommandText = "SELECT * FROM handheld_settings"
