@@ -76,10 +76,10 @@ Public Class HelpForm
 
     Private Sub SendRequestToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendRequestToolStripButton.Click
 
-        Dim chk As New Regex("^([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,}|[0-9]{1,3})(\]?)$")
-        Dim PhoneNoDashRqrd As New Regex("^\(\d\d\d\) \d\d\d\-\d\d\d\d$")
+        Dim EmailRegex As New Regex("^([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\.)+))([a-zA-Z]{2,}|[0-9]{1,3})(\]?)$")
+        Dim PhoneRegex As New Regex("^\(\d\d\d\) \d\d\d\-\d\d\d\d$")
         ' A match here counts as a blank phone: it passes validation and adds no contact number.
-        Dim PhoneNoDash As New Regex("^\(\s\s\s\)\s\s\s\s-$")
+        Dim BlankPhoneRegex As New Regex("^\(\s\s\s\)\s\s\s\s-$")
         Dim ErrorFound As Boolean = False
 
         'Make sure the user has Supplied a name
@@ -100,7 +100,7 @@ Public Class HelpForm
 
         'Make sure the email address is semi accurate
         If EmailTextBox.Text.Trim <> "" Then
-            If Not chk.IsMatch(EmailTextBox.Text.Trim) Then
+            If Not EmailRegex.IsMatch(EmailTextBox.Text.Trim) Then
                 EmailTextBox.BackColor = Color.Pink
                 ErrorFound = True
             Else
@@ -112,7 +112,7 @@ Public Class HelpForm
         End If
 
         ' The phone is accepted either fully filled in or left blank.
-        If Not PhoneNoDashRqrd.IsMatch(PhoneTextBox.Text) And Not PhoneNoDash.IsMatch(PhoneTextBox.Text) Then
+        If Not PhoneRegex.IsMatch(PhoneTextBox.Text) And Not BlankPhoneRegex.IsMatch(PhoneTextBox.Text) Then
             PhoneTextBox.BackColor = Color.Pink
             ErrorFound = True
         Else
@@ -135,7 +135,7 @@ Public Class HelpForm
             Message.MessageFrom = NameTextBox.Text.Trim
             Message.MessageFromEMailAddress = EmailTextBox.Text.Trim
             Message.Message = CommentsTextBox.Text.Trim
-            If Not PhoneNoDash.IsMatch(PhoneTextBox.Text) Then
+            If Not BlankPhoneRegex.IsMatch(PhoneTextBox.Text) Then
                 Message.Message += vbCrLf & vbCrLf & "Contact number: " & PhoneTextBox.Text.Trim
             End If
 
