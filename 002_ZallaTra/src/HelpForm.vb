@@ -142,14 +142,14 @@ Public Class HelpForm
             Dim Sent As Boolean = False
 
             ' Settings are read again, so the route follows the stored config at send time.
-            Dim ConfigStaff As Config = ConfigBroker.GetRecord
+            Dim StoredConfig As Config = ConfigBroker.GetRecord
             Dim EmailManager As New EmailManager
             ' Outlook is used only if it is also installed; otherwise Thunderbird is tried, then
             ' SMTP.
-            If ConfigStaff.UseOutlook AndAlso EmailManager.OutlookInstalled = True Then
-                Sent = EmailManager.CreateEmail(Message, ConfigStaff.UseThunderbird)
-            ElseIf ConfigStaff.UseThunderbird Then
-                Sent = EmailManager.CreateEmail(Message, ConfigStaff.UseThunderbird)
+            If StoredConfig.UseOutlook AndAlso EmailManager.OutlookInstalled = True Then
+                Sent = EmailManager.CreateEmail(Message, StoredConfig.UseThunderbird)
+            ElseIf StoredConfig.UseThunderbird Then
+                Sent = EmailManager.CreateEmail(Message, StoredConfig.UseThunderbird)
             Else
                 Sent = Communicator.SendStandardMessage(ConfigBroker.GetRecord.SMTP, Message)
             End If
