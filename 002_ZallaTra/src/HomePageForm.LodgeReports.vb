@@ -700,7 +700,7 @@ Partial Public Class HomePageForm
         ' uses.
         If e.ListItem IsNot Nothing Then
             Dim c As Client = CType(e.ListItem, Client)
-            If c.ClientID = -9999 Then
+            If c.ClientID = NullInt Then
                 e.Value = "-- All --"
             End If
         End If
@@ -897,7 +897,7 @@ Partial Public Class HomePageForm
                 End If
                 ' -9999 means no client is chosen. The tag choice is read after the name choice,
                 ' so a tag wins if both were set.
-                Dim fishClientID As Integer = -9999
+                Dim fishClientID As Integer = NullInt
                 If ZaldarenClientNameComboBox.SelectedIndex > 0 Then
                     fishClientID = CInt(CType(ZaldarenClientNameComboBox.SelectedItem, Client).ClientID)
                 End If
