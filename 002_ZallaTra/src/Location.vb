@@ -5,7 +5,7 @@ Public Class Location
 
 #Region " Private Fields "
 
-    Private m_stat_area As Integer = -9999
+    Private m_stat_area As Integer = NullInt
     Private m_sub_area As String = ""
     Private m_location_name As String = ""
 
