@@ -125,7 +125,7 @@ Public Class LocationBroker
 
         ' -9999 means no stat area filter. The StatArea parameter is still bound in that case
         ' but is not referenced.
-        If (StatArea <> -9999) Then
+        If (StatArea <> NullInt) Then
             ' Only sub-areas that are not 'All' and that pass Contains(sub_area, '-') or
             ' ContainsLetter are returned.
             sql = "WHERE stat_area = @StatArea AND sub_area <> 'All' AND (Contains(sub_area, '-') OR ContainsLetter(sub_area))"
