@@ -899,7 +899,7 @@ Partial Public Class HomePageForm
                 ' so a tag wins if both were set.
                 Dim fishClientID As Integer = NullInt
                 If ZaldarenClientNameComboBox.SelectedIndex > 0 Then
-                    fishClientID = CInt(CType(ZaldarenClientNameComboBox.SelectedItem, Client).ClientID)
+                    fishClientID = CType(ZaldarenClientNameComboBox.SelectedItem, Client).ClientID
                 End If
                 If ZaldarenTagNumberCombobox.SelectedIndex > 0 Then
                     fishClientID = CType(ZaldarenTagNumberCombobox.SelectedItem, Client).ClientID
