@@ -386,7 +386,7 @@ Partial Public Class HomePageForm
 
                         ' A trip whose end time still equals this midnight value counts as not
                         ' ended. One such trip blocks the whole import.
-                        If currentTrip.TripEndTime = CDate("#12:00:00 AM#") Then
+                        If currentTrip.TripEndTime = CDate(BlankDate) Then
                             readyToSynch = False
                             ' Setting the counter to the last index ends the loop after this pass.
                             ' The remaining trips are not checked.
