@@ -808,7 +808,7 @@ Partial Public Class HomePageForm
 
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomExtentsToolStripButton.Click
+    Private Sub ZoomExtentsToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomExtentsToolStripButton.Click
         Dim currentExtent As RectangleShape = WinformsMap1.CurrentExtent
         Dim mapRecordBroker As New MapBroker
         Dim result As Boolean = False
