@@ -71,8 +71,8 @@ Partial Public Class HomePageForm
             End If
             ' Every drop-down item is cast to ToolStripMenuItem. Adding a separator or any other
             ' item type here would throw InvalidCastException.
-            For Idex As Integer = 0 To TrackCatchToolStripMenuItem.DropDownItems.Count - 1
-                CType(TrackCatchToolStripMenuItem.DropDownItems(Idex), ToolStripMenuItem).Checked = False
+            For Index As Integer = 0 To TrackCatchToolStripMenuItem.DropDownItems.Count - 1
+                CType(TrackCatchToolStripMenuItem.DropDownItems(Index), ToolStripMenuItem).Checked = False
             Next
             CType(sender, ToolStripMenuItem).Checked = True
             CatchBy = CType(sender, ToolStripMenuItem).Text
