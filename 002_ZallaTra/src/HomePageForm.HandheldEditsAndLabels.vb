@@ -112,36 +112,36 @@ Partial Public Class HomePageForm
         Try
             ' Both objects are late-bound COM objects created by ProgID, so member names on them
             ' are resolved only at run time.
-            Dim label_dymo_object = CreateObject("Dymo.Dymoaddin")
-            Dim label_dymo_objectobject = CreateObject("Dymo.Dymolabels")
+            Dim label_dymo_addin = CreateObject("Dymo.Dymoaddin")
+            Dim label_dymo_labels = CreateObject("Dymo.Dymolabels")
 
             Dim label_filepath As String = GetApplicationPath() + "label_template.lwt"
-            Dim printers As String = label_dymo_object.GetDymoPrinters()
+            Dim printers As String = label_dymo_addin.GetDymoPrinters()
             ' The add-in reports its printers as one pipe-separated string, and the first entry is
             ' the one selected.
             Dim p() As String = printers.Split("|"c)
             If p.Length > 0 Then
-                label_dymo_object.SelectPrinter(p(0))
+                label_dymo_addin.SelectPrinter(p(0))
             End If
             ' If the .lwt template cannot be opened, FishLabel.label in the same folder is tried
             ' instead.
-            If Not label_dymo_object.Open(label_filepath) Then
+            If Not label_dymo_addin.Open(label_filepath) Then
                 label_filepath = GetApplicationPath() + "FishLabel.label"
-                label_dymo_object.Open(label_filepath)
+                label_dymo_addin.Open(label_filepath)
             End If
             ' Field values go through the Dymolabels object, while printer selection, template
             ' opening and printing go through the add-in object.
-            label_dymo_objectobject.SetField("lodge_value", lodge_value)
-            label_dymo_objectobject.SetField("name_value", "Name: " + name_value)
-            label_dymo_objectobject.SetField("license_value", "License: " + license_value)
-            label_dymo_objectobject.SetField("species_value", "Species: " + species_value)
-            label_dymo_objectobject.SetField("date_value", "Date: " + date_value)
-            label_dymo_objectobject.SetField("piece_value", "Piece: " + piece_value)
-            label_dymo_objectobject.SetField("side_value", "Side: " + side_value)
-            label_dymo_objectobject.SetField("area_value", "Area: " + area_value)
+            label_dymo_labels.SetField("lodge_value", lodge_value)
+            label_dymo_labels.SetField("name_value", "Name: " + name_value)
+            label_dymo_labels.SetField("license_value", "License: " + license_value)
+            label_dymo_labels.SetField("species_value", "Species: " + species_value)
+            label_dymo_labels.SetField("date_value", "Date: " + date_value)
+            label_dymo_labels.SetField("piece_value", "Piece: " + piece_value)
+            label_dymo_labels.SetField("side_value", "Side: " + side_value)
+            label_dymo_labels.SetField("area_value", "Area: " + area_value)
 
             ' labnum is passed straight through as the first Print argument.
-            label_dymo_object.Print(labnum, True)
+            label_dymo_addin.Print(labnum, True)
         Catch ex As Exception
             Globals.MessageForm.SetupException(ex)
             Globals.MessageForm.ShowDialog()
@@ -163,29 +163,29 @@ Partial Public Class HomePageForm
 
         Try
 
-            Dim label_dymo_object = CreateObject("Dymo.Dymoaddin")
-            Dim label_dymo_objectobject = CreateObject("Dymo.Dymolabels")
+            Dim label_dymo_addin = CreateObject("Dymo.Dymoaddin")
+            Dim label_dymo_labels = CreateObject("Dymo.Dymolabels")
 
             Dim label_filepath As String = GetApplicationPath() + "label_template.lwt"
-            Dim printers As String = label_dymo_object.GetDymoPrinters()
+            Dim printers As String = label_dymo_addin.GetDymoPrinters()
             Dim p() As String = printers.Split("|"c)
             If p.Length > 0 Then
-                label_dymo_object.SelectPrinter(p(0))
+                label_dymo_addin.SelectPrinter(p(0))
             End If
-            If Not label_dymo_object.Open(label_filepath) Then
+            If Not label_dymo_addin.Open(label_filepath) Then
                 label_filepath = GetApplicationPath() + "FishLabel.label"
-                label_dymo_object.Open(label_filepath)
+                label_dymo_addin.Open(label_filepath)
             End If
-            label_dymo_objectobject.SetField("lodge_value", LodgeValue)
-            label_dymo_objectobject.SetField("name_value", "Room Number: " + RoomNumber)
-            label_dymo_objectobject.SetField("license_value", "Occupants: " + Occupants)
-            label_dymo_objectobject.SetField("species_value", "Species: " + SpeciesValue)
-            label_dymo_objectobject.SetField("date_value", "Date: " + DateValue)
-            label_dymo_objectobject.SetField("piece_value", "Piece: " + PieceValue)
-            label_dymo_objectobject.SetField("side_value", "Side: " + SideValue)
-            label_dymo_objectobject.SetField("area_value", "Area: " + AreaValue)
+            label_dymo_labels.SetField("lodge_value", LodgeValue)
+            label_dymo_labels.SetField("name_value", "Room Number: " + RoomNumber)
+            label_dymo_labels.SetField("license_value", "Occupants: " + Occupants)
+            label_dymo_labels.SetField("species_value", "Species: " + SpeciesValue)
+            label_dymo_labels.SetField("date_value", "Date: " + DateValue)
+            label_dymo_labels.SetField("piece_value", "Piece: " + PieceValue)
+            label_dymo_labels.SetField("side_value", "Side: " + SideValue)
+            label_dymo_labels.SetField("area_value", "Area: " + AreaValue)
 
-            label_dymo_object.Print(LabNum, True)
+            label_dymo_addin.Print(LabNum, True)
 
         Catch ex As Exception
             Globals.MessageForm.SetupException(ex)
