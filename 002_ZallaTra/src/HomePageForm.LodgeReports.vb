@@ -326,7 +326,7 @@ Partial Public Class HomePageForm
         Dim cb As New ClientBroker
         Dim cblist As List(Of Client)
         Dim cnull As New Client
-        Dim cnullcount As Client
+        Dim cnulltag As Client
 
         cblist = cb.GetRecords
 
@@ -346,17 +346,17 @@ Partial Public Class HomePageForm
 
         TagNumberCombobox.Items.Clear()
 
-        cnullcount = New Client
+        cnulltag = New Client
 
         ' The tag combo lists the same clients shown by TagNumber. Its placeholder label follows
         ' CatchBy, so room numbers are named in "By Room" mode.
         If CatchBy = "By Room" Then
-            cnullcount.TagNumber = "-- All Room # --"
+            cnulltag.TagNumber = "-- All Room # --"
         Else
-            cnullcount.TagNumber = "-- All Tag # --"
+            cnulltag.TagNumber = "-- All Tag # --"
         End If
 
-        TagNumberCombobox.Items.Add(cnullcount)
+        TagNumberCombobox.Items.Add(cnulltag)
         TagNumberCombobox.Items.AddRange(cblist.ToArray)
         TagNumberCombobox.SelectedIndex = 0
         TagNumberCombobox.DisplayMember = "TagNumber"
