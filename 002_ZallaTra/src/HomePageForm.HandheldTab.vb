@@ -555,15 +555,15 @@ Partial Public Class HomePageForm
                 Dim listItem As ListViewItem = New ListViewItem(Record.SpeciesName)
                 listItem.Tag = Record
 
-                Dim MarkedSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
                 Dim ReleasedSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
+                Dim MarkedSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
                 Dim WeightSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
                 Dim TimeSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
                 Dim LatitudeSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
                 Dim LongitudeSubItem As ListViewItem.ListViewSubItem = New ListViewItem.ListViewSubItem
 
-                MarkedSubItem.Text = Record.Released
-                ReleasedSubItem.Text = Record.Marked
+                ReleasedSubItem.Text = Record.Released
+                MarkedSubItem.Text = Record.Marked
                 ' A zero or negative weight is shown as a blank cell.
                 If Record.Weight > 0 Then
                     WeightSubItem.Text = Record.Weight
@@ -576,8 +576,8 @@ Partial Public Class HomePageForm
                 LongitudeSubItem.Text = Record.Longitude
 
 
-                listItem.SubItems.Add(MarkedSubItem)
                 listItem.SubItems.Add(ReleasedSubItem)
+                listItem.SubItems.Add(MarkedSubItem)
                 listItem.SubItems.Add(WeightSubItem)
                 listItem.SubItems.Add(TimeSubItem)
                 listItem.SubItems.Add(LatitudeSubItem)
