@@ -206,7 +206,7 @@ Partial Public Class HomePageForm
 
         Dim Broker As New ClientBroker
         Dim tripnames As List(Of String)
-        Dim selectedIndex As Integer
+        Dim nameIndex As Integer
         Dim filter As String
         filter = ""
 
@@ -246,10 +246,10 @@ Partial Public Class HomePageForm
             tripnames = Broker.GetTripNames(Year)
             BoardTripNameComboBox.Items.Clear()
             BoardTripNameComboBox.Items.Add("-- All --")
-            For selectedIndex = 0 To tripnames.Count - 1
+            For nameIndex = 0 To tripnames.Count - 1
                 ' Blank trip names are skipped. Index 0 is always "-- All --".
-                If tripnames.Item(selectedIndex).Trim <> "" Then
-                    BoardTripNameComboBox.Items.Add(tripnames.Item(selectedIndex))
+                If tripnames.Item(nameIndex).Trim <> "" Then
+                    BoardTripNameComboBox.Items.Add(tripnames.Item(nameIndex))
                 End If
             Next
             BoardTripNameComboBox.SelectedIndex = 0
@@ -499,8 +499,8 @@ Partial Public Class HomePageForm
         Dim ReportManager As New ReportManager(Me)
         CurrentSubReportName = "Sportfish Catch Report"
         ' The report is written to the same HTML file that the browser then loads.
-        Dim stringWriter As StreamWriter = openFile(ReportManager.HTMLFileName)
-        ReportManager.writeSportfishCatchReport("Sportfish Catch Report", filter, "", stringWriter, False)
+        Dim reportWriter As StreamWriter = openFile(ReportManager.HTMLFileName)
+        ReportManager.writeSportfishCatchReport("Sportfish Catch Report", filter, "", reportWriter, False)
         ReportWebBrowser.Url = New Uri("File:///" & ReportManager.HTMLFileName)
 
         YearComboBox.Items.Clear()
