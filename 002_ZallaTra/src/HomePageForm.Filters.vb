@@ -25,23 +25,23 @@ Partial Public Class HomePageForm
 
                     If (Item.SubItems(1).Tag.ToString.Contains("guide_name") Or Item.SubItems(1).Tag = "trip_start_time" Or Item.SubItems(1).Tag = "trip_date") Then
 
-                        Dim date1 As String = ""
+                        Dim dateText As String = ""
 
                         If (Item.SubItems(1).Tag = "trip_start_time" Or Item.SubItems(1).Tag = "trip_date") Then
 
-                            Dim date2 As Date = Item.SubItems(3).Text
-                            date1 = date2.Year & CDate(Item.SubItems(3).Text).Month.ToString.PadLeft(2, "0") & CDate(Item.SubItems(3).Text).Day.ToString.PadLeft(2, "0")
+                            Dim filterDate As Date = Item.SubItems(3).Text
+                            dateText = filterDate.Year & CDate(Item.SubItems(3).Text).Month.ToString.PadLeft(2, "0") & CDate(Item.SubItems(3).Text).Day.ToString.PadLeft(2, "0")
 
                         End If
 
 
-                        If (Not date1 = "") Then
+                        If (Not dateText = "") Then
                             If firstFilter = 0 Then
                                 Filter = "WHERE "
-                                Filter = Filter & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & date1 & "'"
+                                Filter = Filter & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & dateText & "'"
                                 firstFilter = firstFilter + 1
                             Else
-                                Filter = Filter & " " & Item.SubItems(0).Text & " " & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & date1 & "'"
+                                Filter = Filter & " " & Item.SubItems(0).Text & " " & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & dateText & "'"
 
                             End If
                         Else
@@ -124,19 +124,19 @@ Partial Public Class HomePageForm
                 For i As Integer = 0 To ListViewItems.Count - 2
                     Dim Item As ListViewItem = ListViewItems(i)
                     If Item.SubItems(1).Text <> "Hide Mammal" And Item.SubItems(1).Text <> "Hide Fish" Then
-                        Dim date1 As String = ""
+                        Dim dateText As String = ""
                         If Item.SubItems(1).Tag = "fish.time" Then
-                            date1 = CDate(Item.SubItems(3).Text).Year & CDate(Item.SubItems(3).Text).Month.ToString.PadLeft(2, "0") & CDate(Item.SubItems(3).Text).Day.ToString.PadLeft(2, "0")
+                            dateText = CDate(Item.SubItems(3).Text).Year & CDate(Item.SubItems(3).Text).Month.ToString.PadLeft(2, "0") & CDate(Item.SubItems(3).Text).Day.ToString.PadLeft(2, "0")
 
                         End If
-                        If (Not date1 = "") Then
+                        If (Not dateText = "") Then
                             If firstFilter = 0 Then
                                 MapFilter(0) = "WHERE ("
-                                MapFilter(0) = MapFilter(0) & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & date1 & "'"
+                                MapFilter(0) = MapFilter(0) & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & dateText & "'"
 
                                 firstFilter = firstFilter + 1
                             Else
-                                MapFilter(0) = MapFilter(0) & " " & Item.SubItems(0).Text & " " & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & date1 & "'"
+                                MapFilter(0) = MapFilter(0) & " " & Item.SubItems(0).Text & " " & "LTrim(STRFTIME('%Y', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%m', " & Item.SubItems(1).Tag & ")) || " & "LTRIM(STRFTIME('%d', " & Item.SubItems(1).Tag & "))" & " " & Item.SubItems(2).Text & " '" & dateText & "'"
 
                             End If
                         Else
@@ -166,39 +166,39 @@ Partial Public Class HomePageForm
         Return MapFilter
     End Function
     Public Sub RefreshReport(ByVal Filter As String)
-        Dim testReport As ReportManager = New ReportManager(Me)
+        Dim report As ReportManager = New ReportManager(Me)
         Dim StreamWriter As StreamWriter = openFile(ReportManager.HTMLFileName)
 
         If Globals.CurrentSubReportName = "Sportfish Catch Report" Then
-            testReport.writeSportfishCatchReport("Sportfish Catch Report", Filter, TripNameComboBox.Text, StreamWriter, False)
+            report.writeSportfishCatchReport("Sportfish Catch Report", Filter, TripNameComboBox.Text, StreamWriter, False)
         ElseIf Globals.CurrentSubReportName = "Staff Sportfish Catch Report" Then
-            testReport.writeSportfishCatchReport("Staff Sportfish Catch Report", Filter, TripNameComboBox.Text, StreamWriter, False)
+            report.writeSportfishCatchReport("Staff Sportfish Catch Report", Filter, TripNameComboBox.Text, StreamWriter, False)
         ElseIf Globals.CurrentSubReportName = "Halibut Biosample Report" Then
-            testReport.writeBiosampleReport("Halibut Biosample Report", Filter, BioSamplePageNumber + 1, StreamWriter, False)
+            report.writeBiosampleReport("Halibut Biosample Report", Filter, BioSamplePageNumber + 1, StreamWriter, False)
         ElseIf (Globals.CurrentReportName = "Guest Report") Then
-            testReport.WriteGuestReport(Filter, StreamWriter)
+            report.WriteGuestReport(Filter, StreamWriter)
         ElseIf (Globals.CurrentSubReportName = "Trip Weight Report") Then
-            testReport.WriteTripWeightReport(Filter, StreamWriter)
+            report.WriteTripWeightReport(Filter, StreamWriter)
         ElseIf (Globals.CurrentReportName = "Trip Catch Report") Then
-            testReport.WriteLodgeGuestReport("Trip Catch Report", Filter, StreamWriter, False)
+            report.WriteLodgeGuestReport("Trip Catch Report", Filter, StreamWriter, False)
         ElseIf (Globals.CurrentReportName = "Guest Catch Report") Then
-            testReport.WriteMurphysGuestReport("Guest Catch Report", Filter, StreamWriter, False)
+            report.WriteMurphysGuestReport("Guest Catch Report", Filter, StreamWriter, False)
         ElseIf (Globals.CurrentReportName = "On Water Trip Report") Then
             If Not IsPiecesReport Then
-                testReport.writeReport("On Water Trip Report", Filter, "", StreamWriter)
+                report.writeReport("On Water Trip Report", Filter, "", StreamWriter)
             Else
-                testReport.writeReport("On Water Trip Report", Filter, "PIECES", StreamWriter)
+                report.writeReport("On Water Trip Report", Filter, "PIECES", StreamWriter)
             End If
         ElseIf (Globals.CurrentReportName = "Dock Side Trip Report") Then
             If Not IsPiecesReport Then
-                testReport.writeReport("Dock Side Trip Report", Filter, "", StreamWriter)
+                report.writeReport("Dock Side Trip Report", Filter, "", StreamWriter)
             Else
-                testReport.writeReport("Dock Side Trip Report", Filter, "PIECES", StreamWriter)
+                report.writeReport("Dock Side Trip Report", Filter, "PIECES", StreamWriter)
             End If
         ElseIf (Globals.CurrentReportName = "Dock Side Released Report") Then
-            testReport.writeReport("Dock Side Released Report", Filter, "", StreamWriter)
+            report.writeReport("Dock Side Released Report", Filter, "", StreamWriter)
         ElseIf (Globals.CurrentReportName = "Fish Board Report") Then
-            testReport.writeFishBoardReport("Fish Board Report", Filter, StreamWriter)
+            report.writeFishBoardReport("Fish Board Report", Filter, StreamWriter)
         End If
 
         LastFilter = Filter
