@@ -163,10 +163,10 @@ Partial Public Class HomePageForm
     ''' </summary>
     Private Sub SendToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendToolStripButton.Click
         Try
-            Dim Record As ReportSendForm = New ReportSendForm
+            Dim SendForm As ReportSendForm = New ReportSendForm
             ' Cancelling here exits before any lodge or config lookup. The Finally block still
             ' runs.
-            If Not Record.ShowDialog(Me) = DialogResult.OK Then Exit Sub
+            If Not SendForm.ShowDialog(Me) = DialogResult.OK Then Exit Sub
 
             Dim LodgeBroker As LodgeBroker = New LodgeBroker
             Dim LodgeCollection As List(Of Lodge) = LodgeBroker.GetRecords
@@ -280,14 +280,14 @@ Partial Public Class HomePageForm
                             ' Recipients are joined with commas in the order agency, head office,
                             ' fishery manager. A comma is added only when an address precedes it,
                             ' e.g. agency and manager ticked gives "agency,manager".
-                            If Record.SendBRAVETRACheckBox.Checked Then
+                            If SendForm.SendBRAVETRACheckBox.Checked Then
                                 EmailTo = Config.BRAVETRAEmail
                             End If
-                            If Record.SendHOCheckBox.Checked Then
+                            If SendForm.SendHOCheckBox.Checked Then
                                 If Not EmailTo = "" Then EmailTo &= ","
                                 EmailTo &= Config.HeadOfficeEmail
                             End If
-                            If Record.SendToFisheryManagerCheckbox.Checked Then
+                            If SendForm.SendToFisheryManagerCheckbox.Checked Then
                                 If Not EmailTo = "" Then EmailTo &= ","
                                 EmailTo &= Config.FisheryManagerEmail
                             End If
