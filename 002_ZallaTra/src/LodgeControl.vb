@@ -17,7 +17,7 @@ Public Class LodgeControl
 
     Private Sub LodgeControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim LodgeBroker As New LodgeBroker, LodgeRecords As List(Of Lodge) = LodgeBroker.GetRecords()
-        PopulationParties()
+        PopulateParties()
         PopulatePrograms()
         If LodgeRecords.Count > 0 Then
             ' An empty party code means the name was typed freely, so it is restored as text.
@@ -36,7 +36,7 @@ Public Class LodgeControl
         End If
     End Sub
 
-    Private Sub PopulationParties()
+    Private Sub PopulateParties()
         Dim partyBroker As New PartyBroker, parties As List(Of Party) = partyBroker.GetRecords()
         PartyComboBox.Items.AddRange(parties.ToArray)
     End Sub
