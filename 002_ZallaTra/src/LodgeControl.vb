@@ -96,18 +96,18 @@ Public Class LodgeControl
     End Function
 
     Public Function IsValid() As Boolean
-        Dim valid As Boolean = True, phonePattern1 As Regex = New Regex("^\(\d\d\d\) \d\d\d\-\d\d\d\d$"), blankphonePattern As Regex = New Regex("^\(\s\s\s\)\s\s\s\s-$")
+        Dim valid As Boolean = True, phonePattern As Regex = New Regex("^\(\d\d\d\) \d\d\d\-\d\d\d\d$"), blankphonePattern As Regex = New Regex("^\(\s\s\s\)\s\s\s\s-$")
         ' not valid if the lodgeName is not provided
         If PartyComboBox.SelectedItem Is Nothing AndAlso PartyComboBox.Text = "" Then
             PartyComboBox.BackColor = Color.Pink
             valid = False
         Else
             ' A default Color is Color.Empty, which makes the box use its normal background again.
-            Dim parseColor As Color
-            PartyComboBox.BackColor = parseColor
+            Dim defaultColor As Color
+            PartyComboBox.BackColor = defaultColor
         End If
         ' not valid if the phone number is not
-        If Not phonePattern1.IsMatch(PhoneTextBox.Text) And Not blankphonePattern.IsMatch(PhoneTextBox.Text) Then
+        If Not phonePattern.IsMatch(PhoneTextBox.Text) And Not blankphonePattern.IsMatch(PhoneTextBox.Text) Then
             PhoneTextBox.BackColor = Color.Pink
             valid = False
         Else
