@@ -112,9 +112,9 @@ Public Class LabelManager
             ' The cast exposes ObjectBounds. The first_name box keeps its X, Y and height but its
             ' width grows 2.5 times, so 100 becomes 250; last_name is blanked below.
             Dim ThisDieCutLabel As DYMO.Label.Framework.IDieCutLabel = ThisLabel
-            Dim lastNameRect As DYMO.Label.Framework.IRect = ThisDieCutLabel.ObjectBounds("first_name")
-            ThisDieCutLabel.ObjectBounds("first_name") = New DYMO.Label.Framework.Rect(lastNameRect.X, _
-                lastNameRect.Y, lastNameRect.Width * 2.5, lastNameRect.Height)
+            Dim firstNameRect As DYMO.Label.Framework.IRect = ThisDieCutLabel.ObjectBounds("first_name")
+            ThisDieCutLabel.ObjectBounds("first_name") = New DYMO.Label.Framework.Rect(firstNameRect.X, _
+                firstNameRect.Y, firstNameRect.Width * 2.5, firstNameRect.Height)
 
             ThisLabel.SetObjectText("first_name", ThisClient.FirstName)
             ThisLabel.SetObjectText("last_name", "")
