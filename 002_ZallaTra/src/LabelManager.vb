@@ -15,14 +15,14 @@ Public Class LabelManager
 
             Dymo.Open(LabelPath)
 
-            Dim AllValues As String = Dymo.GetDymoPrinters
+            Dim PrinterNames As String = Dymo.GetDymoPrinters
             ' The printer names arrive separated by "|". Split always yields at least one element,
             ' so the first entry is selected even when no names come back.
-            Dim AllValuesArray() As String = AllValues.Split("|")
+            Dim PrinterNameArray() As String = PrinterNames.Split("|")
 
 
-            If AllValuesArray.Length > 0 Then
-                Dymo.SelectPrinter(AllValuesArray(0))
+            If PrinterNameArray.Length > 0 Then
+                Dymo.SelectPrinter(PrinterNameArray(0))
 
             End If
 
@@ -90,12 +90,12 @@ Public Class LabelManager
             Dim ThisLabel As DYMO.Label.Framework.ILabel = DYMO.Label.Framework.Label.Open(LabelPath)
 
 
-            Dim AllValues As String = DymoAddin.GetDymoPrinters
-            Dim AllValuesArray() As String = AllValues.Split("|")
+            Dim PrinterNames As String = DymoAddin.GetDymoPrinters
+            Dim PrinterNameArray() As String = PrinterNames.Split("|")
 
 
-            If AllValuesArray.Length > 0 Then
-                DymoAddin.SelectPrinter(AllValuesArray(0))
+            If PrinterNameArray.Length > 0 Then
+                DymoAddin.SelectPrinter(PrinterNameArray(0))
 
             End If
 
@@ -147,7 +147,7 @@ Public Class LabelManager
 
             ' Prints to the first name returned by GetDymoPrinters, the same printer selected on
             ' the add-in.
-            ThisLabel.Print(AllValuesArray(0))
+            ThisLabel.Print(PrinterNameArray(0))
 
             Return True
 
