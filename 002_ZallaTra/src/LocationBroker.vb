@@ -397,9 +397,9 @@ Public Class LocationBroker
         Try
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader()
-            Dim locationKey As String = ""
+            Dim rangeText As String = ""
 
-            Dim beforeKey As String = ""
+            Dim currentArea As String = ""
 
             Dim count As Integer = 0
 
@@ -407,18 +407,18 @@ Public Class LocationBroker
             ' "1 - 5", "6 - 10" and "11 - 12". A single leftover area gives a range like "11 -
             ' 11", and an empty table gives an empty list.
             While reader.Read
-                beforeKey = reader("stat_area").ToString
+                currentArea = reader("stat_area").ToString
 
                 If (count = 0) Then
-                    locationKey = reader("stat_area").ToString
+                    rangeText = reader("stat_area").ToString
 
                 ElseIf (count = 4) Then
 
-                    locationKey = locationKey & " - " & beforeKey
+                    rangeText = rangeText & " - " & currentArea
                     ' Setting count to -1 makes the increment below reset it to 0, so the next
                     ' area starts a new range.
                     count = -1
-                    StatAreaRanges.Add(locationKey)
+                    StatAreaRanges.Add(rangeText)
 
                 End If
 
@@ -429,8 +429,8 @@ Public Class LocationBroker
             ' A non-zero count means the last group had fewer than five areas and has not been
             ' added yet.
             If (count <> 0) Then
-                locationKey = locationKey & " - " & beforeKey
-                StatAreaRanges.Add(locationKey)
+                rangeText = rangeText & " - " & currentArea
+                StatAreaRanges.Add(rangeText)
             End If
 
             reader.Close()
