@@ -88,15 +88,15 @@ Public Class LocationSelect
             Dim CurrentStatArea As String = ""
             ' "10 - 19" gives 10 and 19 after Trim, and both ends are inclusive. An entry with no
             ' dash, or with non-numeric parts, throws here.
-            Dim startlocation As Integer = CInt(m_StatAreas(m_RangeNumber).Split("-"c)(0).Trim)
-            Dim endlocation As Integer = CInt(m_StatAreas(m_RangeNumber).Split("-"c)(1).Trim)
+            Dim startStatArea As Integer = CInt(m_StatAreas(m_RangeNumber).Split("-"c)(0).Trim)
+            Dim endStatArea As Integer = CInt(m_StatAreas(m_RangeNumber).Split("-"c)(1).Trim)
 
             ' -1 means no location has matched yet. After the first match this counts matches from
             ' 0, so checkbox ids run without gaps. For range 2 they are LocSel_Location2_0,
             ' LocSel_Location2_1 and so on, which the script's id walk depends on.
             Dim index As Integer = -1
             For i = 0 To locationList.Count - 1
-                If locationList(i).StatArea >= startlocation AndAlso locationList(i).StatArea <= endlocation Then
+                If locationList(i).StatArea >= startStatArea AndAlso locationList(i).StatArea <= endStatArea Then
                     If index = -1 Then index = 0
                     ' A new collapsible section opens whenever StatArea differs from the previous
                     ' matching record. Records with the same StatArea that are not adjacent in the
