@@ -30,7 +30,7 @@ Public Module LogManager
     ''' <summary>
     ''' Appends Message with no time stamp or newline. It does not truncate the log.
     ''' </summary>
-    Public Function ClearLog(ByVal Message As String)
+    Public Function AppendToLog(ByVal Message As String)
         Dim LogPath As String = GetApplicationPath() & "Logs\error_log.txt"
         Try
 
