@@ -20,11 +20,8 @@ Public Class ImportBroker
             ImportTran = Nothing
             StartTransaction(SQLiteConn, ImportCommand, ImportTran)
 
-            Dim strSQL As String
-
             For index As Integer = 0 To InsertList.Count - 1
-                strSQL = InsertList(index)
-                RunScript(strSQL)
+                RunScript(InsertList(index))
             Next
 
             ImportTran.Commit()
