@@ -71,8 +71,7 @@ Public Class LocationBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
             While reader.Read
-                Dim Location As Location = GetLocation(reader)
-                Locations.Add(Location)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -99,10 +98,8 @@ Public Class LocationBroker
         Try
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
-            Dim SelectedLocation As Location = Nothing
             While reader.Read
-                SelectedLocation = GetLocation(reader)
-                Locations.Add(SelectedLocation)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -142,10 +139,8 @@ Public Class LocationBroker
         Try
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
-            Dim SelectedLocation As Location = Nothing
             While reader.Read
-                SelectedLocation = GetLocation(reader)
-                Locations.Add(SelectedLocation)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -170,8 +165,7 @@ Public Class LocationBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
             While reader.Read
-                Dim SelectedLocation As Location = GetLocation(reader)
-                Locations.Add(SelectedLocation)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -208,10 +202,8 @@ Public Class LocationBroker
         Try
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
-            Dim SelectedLocation As Location = Nothing
             While reader.Read
-                SelectedLocation = GetLocation(reader)
-                Locations.Add(SelectedLocation)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -249,10 +241,8 @@ Public Class LocationBroker
         Try
             Connection.Open()
             Dim reader As SQLiteDataReader = command.ExecuteReader
-            Dim SelectedLocation As Location = Nothing
             While reader.Read
-                SelectedLocation = GetLocation(reader)
-                Locations.Add(SelectedLocation)
+                Locations.Add(GetLocation(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
