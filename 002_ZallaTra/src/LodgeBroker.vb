@@ -56,7 +56,6 @@ Public Class LodgeBroker
     End Function
     Public Function GetRecords() As List(Of Lodge)
 
-        Dim oLodge As Lodge
         Dim oLodgeList As New List(Of Lodge)
 
         Dim oConnection As SQLite.SQLiteConnection = GetConnection()
@@ -72,8 +71,7 @@ Public Class LodgeBroker
 
             oReader = oCommand.ExecuteReader
             While oReader.Read
-                oLodge = GetLodge(oReader)
-                oLodgeList.Add(oLodge)
+                oLodgeList.Add(GetLodge(oReader))
             End While
             oReader.Close()
         Catch ex As SQLite.SQLiteException
