@@ -844,14 +844,12 @@ Partial Public Class HomePageForm
     Private Function openFile(ByVal ReportFileName As String) As System.IO.StreamWriter
         'Function to open a file stream for output 
         Dim fs As System.IO.FileStream
-        Dim sw As System.IO.StreamWriter
 
         'open a text stream for writing 
         fs = New System.IO.FileStream(ReportFileName, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite, IO.FileShare.Read)
-        sw = New System.IO.StreamWriter(fs)
         ' The caller owns the returned writer and must close it to flush output and release the
         ' file.
-        Return sw
+        Return New System.IO.StreamWriter(fs)
 
     End Function
 
