@@ -23,7 +23,7 @@ Partial Public Class LogbookControl
     Dim DecRegex As New Regex("^[0-9]{1,7}(\.[0-9]{0,2})?$")
 
     Private m_LogIndex As Integer = 0
-    Private m_RoundWtValue As Decimal = -9999.9999D
+    Private m_RoundWtValue As Decimal = NullDec
 
     Public Sub New(ByVal HomePageForm As HomePageForm, ByVal Mainform As HalibutModuleControl)
 
@@ -326,8 +326,8 @@ Partial Public Class LogbookControl
             ' for example "CreelArea2ComboBox".
             Dim CreelAreaCB As ComboBox = DirectCast(ControlsPanel.Controls.Item("CreelArea" & IIf(CreelAreaComboBoxIndex = 1, "", CreelAreaComboBoxIndex) & "ComboBox"), ComboBox)
             PopulateAreaCB(CreelAreaCB)
-            Me.PopulateSubAreaCB(-9999, DirectCast(ControlsPanel.Controls.Item("SubArea" & IIf(CreelAreaComboBoxIndex = 1, "", CreelAreaComboBoxIndex) & "ComboBox"), ComboBox))
-            Me.PopulateFishingLocationCB(-9999, "All", DirectCast(ControlsPanel.Controls.Item("FishingLocation" & IIf(CreelAreaComboBoxIndex = 1, "", CreelAreaComboBoxIndex) & "ComboBox"), ComboBox))
+            Me.PopulateSubAreaCB(NullInt, DirectCast(ControlsPanel.Controls.Item("SubArea" & IIf(CreelAreaComboBoxIndex = 1, "", CreelAreaComboBoxIndex) & "ComboBox"), ComboBox))
+            Me.PopulateFishingLocationCB(NullInt, "All", DirectCast(ControlsPanel.Controls.Item("FishingLocation" & IIf(CreelAreaComboBoxIndex = 1, "", CreelAreaComboBoxIndex) & "ComboBox"), ComboBox))
         Next
         PopulateTargetSpeciesCB()
 

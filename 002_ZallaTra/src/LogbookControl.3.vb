@@ -69,7 +69,7 @@ Partial Public Class LogbookControl
         Dim CreelAreaCB As ComboBox = CType(ControlsPanel.Controls.Item("CreelArea" + sourceIndexString + "ComboBox"), ComboBox)
         Dim FishingLocationCB As ComboBox = CType(ControlsPanel.Controls.Item("FishingLocation" + sourceIndexString + "ComboBox"), ComboBox)
         ' This stays -9999 when nothing is selected or the text is not an integer, such as "All".
-        Dim CreelArea As Integer = -9999
+        Dim CreelArea As Integer = NullInt
         If Not CreelAreaCB.SelectedItem Is Nothing Then
             If IntRegex.IsMatch(CreelAreaCB.Text.Trim) Then
                 CreelArea = CInt(CreelAreaCB.Text.Trim)
@@ -115,7 +115,7 @@ Partial Public Class LogbookControl
         Dim SubAreaCB As ComboBox = CType(ControlsPanel.Controls.Item("SubArea" + sourceIndexString + "ComboBox"), ComboBox)
         Dim FishingLocationCB As ComboBox = CType(ControlsPanel.Controls.Item("FishingLocation" + sourceIndexString + "ComboBox"), ComboBox)
         ' This stays -9999 when nothing is selected or the text is not an integer, such as "All".
-        Dim CreelArea As Integer = -9999
+        Dim CreelArea As Integer = NullInt
         If Not senderComboBox.SelectedItem Is Nothing Then
             If IntRegex.IsMatch(senderComboBox.Text.Trim) Then
                 CreelArea = CInt(senderComboBox.Text.Trim)

@@ -251,7 +251,7 @@ Partial Public Class LogbookControl
             Dim subArea As String = CType(SubAreaComboBox.SelectedItem, Area).SubArea
             ' -9999 is the marker for "no second area". The integer fields elsewhere in this file
             ' use -9999 for "not entered", and the decimal fields use -9999.9999D.
-            Dim statArea2 As Integer = -9999
+            Dim statArea2 As Integer = NullInt
             Dim subArea2 As String = ""
 
             ' The second area is taken only when both the creel area and the sub area have a
@@ -275,7 +275,7 @@ Partial Public Class LogbookControl
 
             Dim row As Integer
             'if the Area2 code is invalid, then clear it out by setting it to its original setting, and clear out the fishing location2 code
-            If statArea2 = -9999 AndAlso subArea2 = "" Then
+            If statArea2 = NullInt AndAlso subArea2 = "" Then
                 secondFishingLocation = ""
                 For row = 0 To BiologicalDataDataGridView.Rows.Count - 1 Step 1
                     'If the catch is from the second fishing location then clear the catch location
@@ -289,7 +289,7 @@ Partial Public Class LogbookControl
             ' second-area fields are cleared and samples tagged "2" are retagged "1". An empty
             ' second location typed against an empty first location also counts as identical.
             If (statArea2 = statArea AndAlso subArea2 = subArea) AndAlso (secondFishingLocation = fishingLocation) Then
-                statArea2 = -9999
+                statArea2 = NullInt
                 subArea2 = ""
                 secondFishingLocation = ""
 
@@ -311,7 +311,7 @@ Partial Public Class LogbookControl
                 ' read the grids after the location adjustments above. CDec and CInt throw on
                 ' non-numeric text, so IsValid must already have checked hours fished and the
                 ' angler count.
-                returnValue = logbookBroker.InsertTripVesselCatchInfo(-9999, _
+                returnValue = logbookBroker.InsertTripVesselCatchInfo(NullInt, _
                                                                       OperatorsNameTextbox.Text.Trim, _
                                                                       DateFishedPicker.Value.Date, _
                                                                       InterviewedYesRadioButton.Checked, _
@@ -353,7 +353,7 @@ Partial Public Class LogbookControl
                 End If
             Else
 
-                returnValue = logbookBroker.UpdateTripVesselInfo(-9999, _
+                returnValue = logbookBroker.UpdateTripVesselInfo(NullInt, _
                                                                  OperatorsNameTextbox.Text.Trim, _
                                                                  DateFishedPicker.Value.Date, _
                                                                  InterviewedYesRadioButton.Checked, _
@@ -384,7 +384,7 @@ Partial Public Class LogbookControl
                 If returnValue Then
                     'update the record m_HalibutTripInfo points at, changing just the fields which you can set with the UI
                     With m_HalibutTripInfo
-                        .VesselID = -9999
+                        .VesselID = NullInt
                         .OperatorsName = OperatorsNameTextbox.Text.Trim
                         .DateFished = DateFishedPicker.Value.Date
                         .Interviewed = InterviewedYesRadioButton.Checked
@@ -471,13 +471,13 @@ Partial Public Class LogbookControl
                 If Not row.Cells(1).Value Is Nothing AndAlso row.Cells(1).Value.ToString <> "" Then
                     catchItem.Kept = CInt(row.Cells(1).Value.ToString)
                 Else
-                    catchItem.Kept = -9999
+                    catchItem.Kept = NullInt
                 End If
 
                 If Not row.Cells(2).Value Is Nothing AndAlso row.Cells(2).Value.ToString <> "" Then
                     catchItem.Released = CInt(row.Cells(2).Value.ToString)
                 Else
-                    catchItem.Released = -9999
+                    catchItem.Released = NullInt
                 End If
                 halibutCatchList.Add(catchItem)
             End If
@@ -515,31 +515,31 @@ Partial Public Class LogbookControl
             If Not row.Cells(1).Value Is Nothing AndAlso row.Cells(1).Value.ToString <> "" Then
                 catchItem.PresentKept = CInt(row.Cells(1).Value.ToString)
             Else
-                catchItem.PresentKept = -9999
+                catchItem.PresentKept = NullInt
             End If
 
             If Not row.Cells(2).Value Is Nothing AndAlso row.Cells(2).Value.ToString <> "" Then
                 catchItem.AbsentKept = CInt(row.Cells(2).Value.ToString)
             Else
-                catchItem.AbsentKept = -9999
+                catchItem.AbsentKept = NullInt
             End If
 
             If Not row.Cells(3).Value Is Nothing AndAlso row.Cells(3).Value.ToString <> "" Then
                 catchItem.PresentReleased = CInt(row.Cells(3).Value.ToString)
             Else
-                catchItem.PresentReleased = -9999
+                catchItem.PresentReleased = NullInt
             End If
 
             If Not row.Cells(4).Value Is Nothing AndAlso row.Cells(4).Value.ToString <> "" Then
                 catchItem.AbsentReleased = CInt(row.Cells(4).Value.ToString)
             Else
-                catchItem.AbsentReleased = -9999
+                catchItem.AbsentReleased = NullInt
             End If
 
             If Not row.Cells(5).Value Is Nothing AndAlso row.Cells(5).Value.ToString <> "" Then
                 catchItem.UnknownReleased = CInt(row.Cells(5).Value.ToString)
             Else
-                catchItem.UnknownReleased = -9999
+                catchItem.UnknownReleased = NullInt
             End If
 
             salmonCatchList.Add(catchItem)
@@ -590,7 +590,7 @@ Partial Public Class LogbookControl
                 End If
 
                 If row.Cells(1).Value Is Nothing OrElse row.Cells(1).Value.ToString = "" Then
-                    bioDataitem.FishingLocationIndex = -9999
+                    bioDataitem.FishingLocationIndex = NullInt
                 Else
                     ' The location index is "1" or "2", or empty, after the adjustments made in
                     ' SaveForm.
@@ -613,7 +613,7 @@ Partial Public Class LogbookControl
                     ' expected to hold a value whenever a length is present.
                     bioDataitem.ForkLengthUnit = row.Cells(4).Value.ToString
                 Else
-                    bioDataitem.ForkLength = -9999.9999D
+                    bioDataitem.ForkLength = NullDec
                     bioDataitem.ForkLengthUnit = ""
                 End If
 
@@ -626,7 +626,7 @@ Partial Public Class LogbookControl
                     ' present, on the same basis as the length unit.
                     bioDataitem.WeightUnit = row.Cells(6).Value.ToString
                 Else
-                    bioDataitem.Weight = -9999.9999D
+                    bioDataitem.Weight = NullDec
                     bioDataitem.WeightUnit = ""
                 End If
 
@@ -653,7 +653,7 @@ Partial Public Class LogbookControl
 
                 '#DNA Number
                 If row.Cells(10).Value Is Nothing OrElse row.Cells(10).Value.ToString = "" Then
-                    bioDataitem.DNANumber = -9999
+                    bioDataitem.DNANumber = NullInt
                 Else
                     ' DNA, sample book and scale numbers must be whole numbers when present,
                     ' otherwise CInt throws.
@@ -662,21 +662,21 @@ Partial Public Class LogbookControl
 
                 '#Sample Book Number
                 If row.Cells(11).Value Is Nothing OrElse row.Cells(11).Value.ToString = "" Then
-                    bioDataitem.SampleBookNumber = -9999
+                    bioDataitem.SampleBookNumber = NullInt
                 Else
                     bioDataitem.SampleBookNumber = CInt(row.Cells(11).Value.ToString)
                 End If
 
                 '#Scale Number
                 If row.Cells(12).Value Is Nothing OrElse row.Cells(12).Value.ToString = "" Then
-                    bioDataitem.ScaleNumber = -9999
+                    bioDataitem.ScaleNumber = NullInt
                 Else
                     bioDataitem.ScaleNumber = CInt(row.Cells(12).Value.ToString)
                 End If
 
                 '#Flesh Color
                 If row.Cells(FleshColorColumn.Index).Value Is Nothing Then
-                    bioDataitem.FleshColor = -9999
+                    bioDataitem.FleshColor = NullInt
                 Else
                     ' The flesh colour cell holds a FleshColor object, and only its ID is stored.
                     bioDataitem.FleshColor = CType(row.Cells(FleshColorColumn.Index).Value, FleshColor).FleshColorID

@@ -368,13 +368,13 @@ Partial Public Class LogbookControl
             TempArea2.SubArea = .SubArea2
 
             ' Set our Creel Area to just the Stat Area number
-            If TempArea2.StatArea <> -9999 Then
+            If TempArea2.StatArea <> NullInt Then
                 ' A StatArea2 of -9999 means no second area, so the first entry is selected.
                 CreelArea2ComboBox.SelectedItem = TempArea2.StatArea.ToString()
             Else : CreelArea2ComboBox.SelectedIndex = 0
             End If
             ' Our Sub Area is fully qualified
-            If TempArea2.StatArea <> -9999 AndAlso TempArea2.SubArea.ToString() <> "" Then
+            If TempArea2.StatArea <> NullInt AndAlso TempArea2.SubArea.ToString() <> "" Then
                 ' The second sub area is selected only when both the stat area and the sub area
                 ' are set.
                 SubArea2ComboBox.SelectedItem = TempArea2
@@ -441,23 +441,23 @@ Partial Public Class LogbookControl
                             New Species(.SpeciesName, "")) Then
                         ' -9999 marks a count that was not entered, and it is shown as a blank
                         ' cell.
-                        If .PresentKept <> -9999 Then
+                        If .PresentKept <> NullInt Then
                             Row.Cells(1).Value = .PresentKept
                         Else : Row.Cells(1).Value = ""
                         End If
-                        If .AbsentKept = -9999 Then
+                        If .AbsentKept = NullInt Then
                             Row.Cells(2).Value = ""
                         Else : Row.Cells(2).Value = .AbsentKept
                         End If
-                        If .PresentReleased = -9999 Then
+                        If .PresentReleased = NullInt Then
                             Row.Cells(3).Value = ""
                         Else : Row.Cells(3).Value = .PresentReleased
                         End If
-                        If .AbsentReleased = -9999 Then
+                        If .AbsentReleased = NullInt Then
                             Row.Cells(4).Value = ""
                         Else : Row.Cells(4).Value = .AbsentReleased
                         End If
-                        If .UnknownReleased = -9999 Then
+                        If .UnknownReleased = NullInt Then
                             Row.Cells(5).Value = ""
                         Else : Row.Cells(5).Value = .UnknownReleased
                         End If
@@ -484,12 +484,12 @@ Partial Public Class LogbookControl
 
                     If Not Row.Cells(0).Tag Is Nothing AndAlso Row.Cells(0).Tag.Equals( _
                             New Species(.SpeciesName, "")) Then
-                        If .Kept = -9999 Then
+                        If .Kept = NullInt Then
                             Row.Cells(1).Value = ""
                         Else : Row.Cells(1).Value = .Kept
                         End If
 
-                        If .Released = -9999 Then
+                        If .Released = NullInt Then
                             Row.Cells(2).Value = ""
                         Else : Row.Cells(2).Value = .Released
                         End If
@@ -502,12 +502,12 @@ Partial Public Class LogbookControl
                 ' A species with no fixed row goes into the last grid row, and its cell 0 gets the
                 ' Species as both Tag and Value, because that species is not in the database.
                 If Not RowFound Then
-                    If .Kept = -9999 Then
+                    If .Kept = NullInt Then
                         OtherCatchDataGridView.Rows.Item(OtherCatchDataGridView.RowCount - 1).Cells(1).Value = ""
                     Else : OtherCatchDataGridView.Rows.Item(OtherCatchDataGridView.RowCount - 1).Cells(1).Value = .Kept
                     End If
 
-                    If .Released = -9999 Then
+                    If .Released = NullInt Then
                         OtherCatchDataGridView.Rows.Item(OtherCatchDataGridView.RowCount - 1).Cells(2).Value = ""
                     Else : OtherCatchDataGridView.Rows.Item(OtherCatchDataGridView.RowCount - 1).Cells(2).Value = .Released
                     End If
@@ -556,7 +556,7 @@ Partial Public Class LogbookControl
                 Else : BiologicalDataDataGridView.Rows(count).Cells(0).Value = ThisSpecies.ToString()
                 End If
 
-                If .FishingLocationIndex = -9999 Then
+                If .FishingLocationIndex = NullInt Then
                     BiologicalDataDataGridView.Rows(count).Cells(1).Value = ""
                 Else : BiologicalDataDataGridView.Rows(count).Cells(1).Value = .FishingLocationIndex
                 End If
@@ -580,7 +580,7 @@ Partial Public Class LogbookControl
                 End If
 
                 ' The unit is shown only together with a length; -9999.9999 marks a missing value.
-                If .ForkLength <> -9999.9999D Then
+                If .ForkLength <> NullDec Then
                     BiologicalDataDataGridView.Rows(count).Cells(3).Value = .ForkLength
                     BiologicalDataDataGridView.Rows(count).Cells(4).Value = .ForkLengthUnit
                 Else
@@ -588,7 +588,7 @@ Partial Public Class LogbookControl
                     BiologicalDataDataGridView.Rows(count).Cells(4).Value = ""
                 End If
 
-                If .Weight <> -9999.9999D Then
+                If .Weight <> NullDec Then
                     BiologicalDataDataGridView.Rows(count).Cells(6).Value = .WeightUnit
                     BiologicalDataDataGridView.Rows(count).Cells(5).Value = .Weight
 
@@ -614,31 +614,31 @@ Partial Public Class LogbookControl
                 BiologicalDataDataGridView.Rows(count).Cells(8).Value = .AdiposeFIN
 
                 ' A head tag counts as missing when it is empty or the text "-9999".
-                If .HeadTagNumber = "" OrElse .HeadTagNumber = (-9999).ToString() Then
+                If .HeadTagNumber = "" OrElse .HeadTagNumber = NullInt.ToString() Then
                     BiologicalDataDataGridView.Rows(count).Cells(9).Value = ""
                 Else : BiologicalDataDataGridView.Rows(count).Cells(9).Value = .HeadTagNumber
 
                 End If
 
-                If .DNANumber = -9999 Then
+                If .DNANumber = NullInt Then
                     BiologicalDataDataGridView.Rows(count).Cells(10).Value = ""
                 Else : BiologicalDataDataGridView.Rows(count).Cells(10).Value = .DNANumber
 
                 End If
 
-                If .SampleBookNumber = -9999 Then
+                If .SampleBookNumber = NullInt Then
                     BiologicalDataDataGridView.Rows(count).Cells(11).Value = ""
                 Else : BiologicalDataDataGridView.Rows(count).Cells(11).Value = .SampleBookNumber
 
                 End If
 
-                If .ScaleNumber = -9999 Then
+                If .ScaleNumber = NullInt Then
                     BiologicalDataDataGridView.Rows(count).Cells(12).Value = ""
                 Else : BiologicalDataDataGridView.Rows(count).Cells(12).Value = .ScaleNumber
 
                 End If
 
-                If .FleshColor = -9999 Then
+                If .FleshColor = NullInt Then
                     ' FleshColor is stored 1-based, so code 1 maps to m_FleshColorList(0). The
                     ' list must be loaded, in stored-code order, before this runs; 0 or a code
                     ' above the list count throws.

@@ -248,9 +248,9 @@ Partial Public Class LogbookControl
             With BiologicalDataDataGridView.Rows(e.RowIndex)
 
               ' -9999.9999 marks a length or weight that was left blank.
-              Dim size As Double = -9999.9999
+              Dim size As Double = NullDbl
               Dim sizeUnit As String = ""
-              Dim weight As Double = -9999.9999
+              Dim weight As Double = NullDbl
               Dim weightUnit As String = ""
 
               ' A length or weight that is not a number throws here, because CType to Double does
@@ -262,7 +262,7 @@ Partial Public Class LogbookControl
 
               ' With no weight unit yet, the unit follows the length unit: inches give lbs and
               ' centimetres give kg.
-              If size <> -9999.9999 AndAlso sizeUnit <> "" AndAlso weightUnit = "" Then 'populate the associated weight
+              If size <> NullDbl AndAlso sizeUnit <> "" AndAlso weightUnit = "" Then 'populate the associated weight
                 If e.ColumnIndex <> 5 AndAlso sizeUnit = "in" Then
                   weightUnit = "lbs"
                   ' The length is converted to cm. Then 0.0009166 * cm ^ 3.24, rounded and divided
@@ -277,7 +277,7 @@ Partial Public Class LogbookControl
                 End If
                 .Cells(e.ColumnIndex).Tag = RoundWtValueType.AutoPopulated
 
-              ElseIf size <> -9999.9999 AndAlso sizeUnit <> "" AndAlso weightUnit = "kg" Then
+              ElseIf size <> NullDbl AndAlso sizeUnit <> "" AndAlso weightUnit = "kg" Then
                 ' An existing unit is kept, and the estimate is recomputed in that unit.
                 If sizeUnit = "in" Then
                   weight = Math.Round(0.0009166 * (size * 2.54) ^ 3.24) / 100 * 0.453592
@@ -286,7 +286,7 @@ Partial Public Class LogbookControl
                 End If
                 .Cells(e.ColumnIndex).Tag = RoundWtValueType.AutoPopulated
 
-              ElseIf size <> -9999.9999 AndAlso sizeUnit <> "" AndAlso weightUnit = "lbs" Then
+              ElseIf size <> NullDbl AndAlso sizeUnit <> "" AndAlso weightUnit = "lbs" Then
                 If sizeUnit = "in" Then
                   weight = Math.Round(0.0009166 * (size * 2.54) ^ 3.24) / 100
                 ElseIf sizeUnit = "cm" Then
@@ -297,7 +297,7 @@ Partial Public Class LogbookControl
 
               ' Rounds to two decimals. Math.Round without a mode rounds halves to even. A weight
               ' still at the blank marker is written back as blank.
-              .Cells(5).Value = IIf(weight = -9999.9999, "", Math.Round(weight * 100) / 100)
+              .Cells(5).Value = IIf(weight = NullDbl, "", Math.Round(weight * 100) / 100)
               .Cells(6).Value = weightUnit
             End With
 

@@ -284,7 +284,7 @@ Partial Public Class LogbookControl
                     Else
                         ' An empty cell uses a sentinel that no real weight will equal, so any
                         ' value typed into it counts as user-entered.
-                        m_RoundWtValue = -9999.9999D
+                        m_RoundWtValue = NullDec
                     End If
                 End If
             End If
