@@ -14,7 +14,7 @@ Public Class MammalBroker
             .SpeciesName = reader.Item("species_name").ToString
             .Time = CType(reader.Item("time"), Date)
             If (reader.Item("num_seen") Is DBNull.Value) Then
-                .NumSeen = -9999
+                .NumSeen = NullInt
             Else
                 .NumSeen = reader.Item("num_seen")
             End If
