@@ -379,14 +379,14 @@ Partial Public Class LogbookControl
             ' skipped for every row after it.
             If Valid = True Then
 
-                Dim ChinookKCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "P", "K")
-                Dim CohoKCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "A", "K")
-                Dim ChinookRCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "P", "R")
-                Dim CohoRCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "A", "R")
+                Dim AdiposePresentKeptCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "P", "K")
+                Dim AdiposeAbsentKeptCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "A", "K")
+                Dim AdiposePresentReleasedCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "P", "R")
+                Dim AdiposeAbsentReleasedCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "A", "R")
                 Dim RCount As Integer = GetBioDataSpeciesCount(CType(row.Cells(0).Tag, Species).SpeciesName, "", "R")
 
                 'salmon kept
-                If IntCoalesce(row.Cells(1).Value) < ChinookKCount Then
+                If IntCoalesce(row.Cells(1).Value) < AdiposePresentKeptCount Then
                     row.Cells(1).Style.BackColor = Color.Pink
                     row.Cells(1).Style.SelectionBackColor = Color.Pink
                     bioDataValid = False
@@ -397,7 +397,7 @@ Partial Public Class LogbookControl
                     row.Cells(1).Style.BackColor = Nothing
                     row.Cells(1).Style.SelectionBackColor = Nothing
                 End If
-                If IntCoalesce(row.Cells(2).Value) < CohoKCount Then
+                If IntCoalesce(row.Cells(2).Value) < AdiposeAbsentKeptCount Then
                     row.Cells(2).Style.BackColor = Color.Pink
                     row.Cells(2).Style.SelectionBackColor = Color.Pink
                     bioDataValid = False
@@ -410,7 +410,7 @@ Partial Public Class LogbookControl
                 End If
 
                 'salmon released
-                If IntCoalesce(row.Cells(3).Value) < ChinookRCount Then
+                If IntCoalesce(row.Cells(3).Value) < AdiposePresentReleasedCount Then
                     row.Cells(3).Style.BackColor = Color.Pink
                     row.Cells(3).Style.SelectionBackColor = Color.Pink
                     bioDataValid = False
@@ -421,7 +421,7 @@ Partial Public Class LogbookControl
                     row.Cells(3).Style.BackColor = Nothing
                     row.Cells(3).Style.SelectionBackColor = Nothing
                 End If
-                If IntCoalesce(row.Cells(4).Value) < CohoRCount Then
+                If IntCoalesce(row.Cells(4).Value) < AdiposeAbsentReleasedCount Then
                     row.Cells(4).Style.BackColor = Color.Pink
                     row.Cells(4).Style.SelectionBackColor = Color.Pink
                     bioDataValid = False
