@@ -361,7 +361,7 @@ Partial Public Class LogbookControl
   ''' </summary>
   Private Function GetBioDataSpeciesCount(ByVal SpeciesName As String, ByVal Adipose As String, ByVal Rel As String) As Integer
 
-    Dim NumImportAccepted As Integer = 0
+    Dim MatchingRowCount As Integer = 0
     Dim DataGridViewRow As DataGridViewRow
     Dim ADataGridViewComboBoxCell As DataGridViewComboBoxCell
     Dim iIndex As Integer
@@ -396,7 +396,7 @@ Partial Public Class LogbookControl
               End If
 
               If ASpecies.SpeciesName = SpeciesName Then
-                NumImportAccepted += 1
+                MatchingRowCount += 1
               End If
             End If
           End If
@@ -405,7 +405,7 @@ Partial Public Class LogbookControl
     Next
 
 
-    Return NumImportAccepted
+    Return MatchingRowCount
 
   End Function
 
@@ -415,7 +415,7 @@ Partial Public Class LogbookControl
   ''' </summary>
   Private Function GetBioDataSpeciesCount(ByVal SpeciesName As String, ByVal Rel As String) As Integer
 
-    Dim NumImportAccepted As Integer = 0
+    Dim MatchingRowCount As Integer = 0
     Dim DataGridViewRow As DataGridViewRow
     Dim ADataGridViewComboBoxCell As DataGridViewComboBoxCell
     Dim iIndex As Integer
@@ -441,13 +441,13 @@ Partial Public Class LogbookControl
           End If
 
           If ASpecies.SpeciesName = SpeciesName Then
-            NumImportAccepted += 1
+            MatchingRowCount += 1
           End If
         End If
       End If
     Next
 
-    Return NumImportAccepted
+    Return MatchingRowCount
 
   End Function
 
