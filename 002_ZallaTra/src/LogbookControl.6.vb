@@ -103,26 +103,26 @@ Partial Public Class LogbookControl
 
       ' A location counts only when both its creel area and sub-area are chosen and neither is
       ' "All". Otherwise it stays Nothing.
-      Dim ACurrentFishingLocation As Area = Nothing
-      Dim ABioDataFishingLocation As Area = Nothing
+      Dim AFirstFishingLocation As Area = Nothing
+      Dim ASecondFishingLocation As Area = Nothing
 
       If Not CreelAreaComboBox.SelectedItem Is Nothing AndAlso CreelAreaComboBox.Text.Trim <> "All" Then
         If Not SubAreaComboBox.SelectedItem Is Nothing AndAlso SubAreaComboBox.Text.Trim <> "All" Then
-          ACurrentFishingLocation = CType(SubAreaComboBox.SelectedItem, Area)
+          AFirstFishingLocation = CType(SubAreaComboBox.SelectedItem, Area)
         End If
       End If
 
       If Not CreelArea2ComboBox.SelectedItem Is Nothing AndAlso CreelArea2ComboBox.Text.Trim <> "All" Then
         If Not SubArea2ComboBox.SelectedItem Is Nothing AndAlso SubArea2ComboBox.Text.Trim <> "All" Then
-          ABioDataFishingLocation = CType(SubArea2ComboBox.SelectedItem, Area)
+          ASecondFishingLocation = CType(SubArea2ComboBox.SelectedItem, Area)
         End If
       End If
 
       With BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
-        ' Either only the current location is set, or both are set to the same sub-area and the
+        ' Either only the first location is set, or both are set to the same sub-area and the
         ' same fishing location. In both cases 1 is the only segment code offered.
-        If (Not ACurrentFishingLocation Is Nothing AndAlso ABioDataFishingLocation Is Nothing) OrElse _
-           (Not ACurrentFishingLocation Is Nothing AndAlso Not ABioDataFishingLocation Is Nothing AndAlso ACurrentFishingLocation.Equals(ABioDataFishingLocation) AndAlso FishingLocationComboBox.Text.Trim = FishingLocation2ComboBox.Text.Trim) Then
+        If (Not AFirstFishingLocation Is Nothing AndAlso ASecondFishingLocation Is Nothing) OrElse _
+           (Not AFirstFishingLocation Is Nothing AndAlso Not ASecondFishingLocation Is Nothing AndAlso AFirstFishingLocation.Equals(ASecondFishingLocation) AndAlso FishingLocationComboBox.Text.Trim = FishingLocation2ComboBox.Text.Trim) Then
 
           ' A 2 left from an earlier location choice is cleared first, so the step below turns it
           ' into 1.
@@ -139,14 +139,14 @@ Partial Public Class LogbookControl
 
           ' Only the second location is set, so 2 is the only code offered. When neither location
           ' is set, the click changes nothing.
-          If ACurrentFishingLocation Is Nothing AndAlso Not ABioDataFishingLocation Is Nothing Then
+          If AFirstFishingLocation Is Nothing AndAlso Not ASecondFishingLocation Is Nothing Then
             If .Value Is Nothing OrElse .Value.ToString = "" Then
               .Value = "2"
             ElseIf .Value.ToString = "2" Then
               .Value = ""
             End If
 
-          ElseIf Not ACurrentFishingLocation Is Nothing AndAlso Not ABioDataFishingLocation Is Nothing Then
+          ElseIf Not AFirstFishingLocation Is Nothing AndAlso Not ASecondFishingLocation Is Nothing Then
             ' The two locations differ, so both segments are offered, cycling blank, 1, 2, blank.
             If .Value Is Nothing OrElse .Value.ToString = "" Then
               .Value = "1"
