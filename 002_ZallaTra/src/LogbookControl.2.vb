@@ -215,30 +215,30 @@ Partial Public Class LogbookControl
 
         Dim SpeciesBroker As SpeciesBroker
 
-        Dim LingCodAreas5ABCDAndChinookList As List(Of Species)
+        Dim ChinookCodeSpeciesList As List(Of Species)
         Dim Filter As String = ""
         Dim OrderBy As String = ""
-        Dim LingCodAreas5DCodes As List(Of String) = SalmonCodes.ToList()
+        Dim ExcludedSpeciesCodes As List(Of String) = SalmonCodes.ToList()
         Dim ChinookGroupList As New List(Of String)
-        LingCodAreas5DCodes.AddRange(OtherSpeciesCodes)
+        ExcludedSpeciesCodes.AddRange(OtherSpeciesCodes)
         Dim Index As Integer
         ' The halibut code is taken out of the exclusion list so halibut is not excluded by code.
         ' Only the first match is removed, and Exit For stops the loop before RemoveAt shifts the
         ' later indexes.
-        For Index = 0 To LingCodAreas5DCodes.Count - 1 Step 1
-            If LingCodAreas5DCodes.Item(Index) = HALIBUT_SPECIES_CODE Then
-                LingCodAreas5DCodes.RemoveAt(Index)
+        For Index = 0 To ExcludedSpeciesCodes.Count - 1 Step 1
+            If ExcludedSpeciesCodes.Item(Index) = HALIBUT_SPECIES_CODE Then
+                ExcludedSpeciesCodes.RemoveAt(Index)
                 Exit For
             End If
         Next
-        Me.GetSpeciesFilterOrderBy(LingCodAreas5DCodes, "<>", Filter, OrderBy, True)
+        Me.GetSpeciesFilterOrderBy(ExcludedSpeciesCodes, "<>", Filter, OrderBy, True)
 
         SpeciesBroker = New SpeciesBroker
-        LingCodAreas5ABCDAndChinookList = SpeciesBroker.GetRecordsByModuleAndCode("PAPERLOGBOOK", CHINOOK_SPECIES_CODE, "", "")
+        ChinookCodeSpeciesList = SpeciesBroker.GetRecordsByModuleAndCode("PAPERLOGBOOK", CHINOOK_SPECIES_CODE, "", "")
         Dim Species As Species
         ' Every species returned for the Chinook code except the one named "Chinook" is excluded
         ' by name.
-        For Each Species In LingCodAreas5ABCDAndChinookList
+        For Each Species In ChinookCodeSpeciesList
             If Not Species.SpeciesName = "Chinook" Then
                 ChinookGroupList.Add(Species.SpeciesName)
             End If
