@@ -312,14 +312,14 @@ Partial Public Class LogbookControl
         TargetSpeciesCombobox.Items.AddRange(SpeciesList.ToArray())
     End Sub
 
-    Private Sub HalibutLogbookControl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub LogbookControl_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         ' Detaches from the home page so its event stops calling into this disposed control.
         If Not m_HomePage Is Nothing Then
             RemoveHandler m_HomePage.BringControlToFrontEvent, AddressOf FormExit
         End If
     End Sub
 
-    Private Sub HalibutLogbookControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub LogbookControl_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim CreelAreaComboBoxIndex As Integer
         For CreelAreaComboBoxIndex = 1 To 2 Step 1
             ' The first set of combo boxes has no number in its name, while the second uses "2",
