@@ -472,8 +472,8 @@ Partial Public Class LogbookControl
     Private Sub LoadOtherCatch(ByVal TripID As Integer)
 
         Dim HalibutCatchCol As List(Of HalibutCatch)
-        Dim m_HalibutCatchBroker As New HalibutCatchBroker()
-        HalibutCatchCol = m_HalibutCatchBroker.GetRecords(TripID)
+        Dim ThisHalibutCatchBroker As New HalibutCatchBroker()
+        HalibutCatchCol = ThisHalibutCatchBroker.GetRecords(TripID)
         Dim RowFound As Boolean = False
 
         For count As Integer = 0 To HalibutCatchCol.Count - 1
