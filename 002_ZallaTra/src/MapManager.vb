@@ -159,10 +159,10 @@ Partial Public Class MapManager
             Dim rFish As Fish
             Dim rMammal As Mammal
 
-            Dim m_CreelLayer As InMemoryFeatureLayer = CType(m_WinformsMap1.FindFeatureLayer("PointLayer"), InMemoryFeatureLayer)
+            Dim pointLayer As InMemoryFeatureLayer = CType(m_WinformsMap1.FindFeatureLayer("PointLayer"), InMemoryFeatureLayer)
             ' Clears the earlier points so that each call replaces them rather than adding to
             ' them.
-            m_CreelLayer.InternalFeatures.Clear()
+            pointLayer.InternalFeatures.Clear()
 
 
             HomePageForm.Enabled = False
@@ -245,7 +245,7 @@ Partial Public Class MapManager
 
                         ' Feature takes longitude first, then latitude, then the Id.
                         Dim aFeature As New Feature(CType(CDec(rFish.Longitude), Double), CType(CDec(rFish.Latitude), Double), toolTip)
-                        m_CreelLayer.InternalFeatures.Add(aFeature)
+                        pointLayer.InternalFeatures.Add(aFeature)
                         ' Resets the text so the next location starts empty.
                         toolTip = ""
                     End If
@@ -278,7 +278,7 @@ Partial Public Class MapManager
                         Next
 
                         Dim aFeature As New Feature(CType(CDec(rMammal.Longitude), Double), CType(CDec(rMammal.Latitude), Double), toolTip)
-                        m_CreelLayer.InternalFeatures.Add(aFeature)
+                        pointLayer.InternalFeatures.Add(aFeature)
                         toolTip = ""
                     End If
                     HomePageForm.ProgressBar.Value = (I / (MapFish.Count + MapMammal.Count)) * 100
