@@ -6,7 +6,7 @@ Public Class MapBroker
 
         Dim oConnection As SQLite.SQLiteConnection = GetConnection()
         Dim oCommand As New SQLite.SQLiteCommand
-        Dim iMaxDim As Integer = 0
+        Dim iMaxMapID As Integer = 0
 
         oCommand.Connection = oConnection
 
@@ -16,7 +16,7 @@ Public Class MapBroker
             oConnection.Open()
 
             If Not oCommand.ExecuteScalar Is DBNull.Value Then
-                iMaxDim = oCommand.ExecuteScalar
+                iMaxMapID = oCommand.ExecuteScalar
             End If
 
         Catch ex As Exception
@@ -26,7 +26,7 @@ Public Class MapBroker
             oConnection.Close()
         End Try
 
-        Return iMaxDim
+        Return iMaxMapID
 
     End Function
 #End Region
