@@ -32,8 +32,8 @@ Public Class MobileExportBroker
         End If
 
         'do the same thing for guides
-        Dim GuideBroke As New GuideBroker
-        Dim GuideList As List(Of Guide) = GuideBroke.GetRecords
+        Dim GuideBroker As New GuideBroker
+        Dim GuideList As List(Of Guide) = GuideBroker.GetRecords
         Dim i As Integer
         ' The guides wrapper is written only when there is at least one guide.
         If GuideList.Count > 0 Then
