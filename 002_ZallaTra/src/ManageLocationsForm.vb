@@ -37,7 +37,7 @@ Public Class ManageLocationsForm
     'Purpose: Setups different settings prior to loading the form
     Private Sub Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         PopulateUnassignedListView()
-        PopulateAssginedListView()
+        PopulateAssignedListView()
     End Sub
 
     'Purpose: Populates the unassgined list view from the database
@@ -71,7 +71,7 @@ Public Class ManageLocationsForm
     End Sub
 
     'Purpose: Populates the assigned list view from the database
-    Private Sub PopulateAssginedListView()
+    Private Sub PopulateAssignedListView()
         Dim lvwItem As ListViewItem = Nothing
         Dim asItems() As ListViewItem
         Dim sRowItem() As String
@@ -218,7 +218,7 @@ Public Class ManageLocationsForm
     End Sub
 
     'Purpose: Handles which column was clicked for sort on the unassigned listview
-    Private Sub UnassginedListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles UnassignedListView.ColumnClick
+    Private Sub UnassignedListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles UnassignedListView.ColumnClick
         ' Determine if clicked column is already the column that is being sorted.
         If (e.Column = UnassignedColumnSorter.SortColumn) Then
             ' Reverse the current sort direction for this column.

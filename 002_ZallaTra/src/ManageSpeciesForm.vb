@@ -17,7 +17,7 @@ Public Class ManageSpeciesForm
 
     Private Sub Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         PopulateUnassignedListView()
-        PopulateAssginedListView()
+        PopulateAssignedListView()
     End Sub
 
     Private Sub PopulateUnassignedListView()
@@ -43,7 +43,7 @@ Public Class ManageSpeciesForm
     ''' <summary>
     ''' Rows(index) matches the loop index only because the grid is empty when this runs at load.
     ''' </summary>
-    Private Sub PopulateAssginedListView()
+    Private Sub PopulateAssignedListView()
         Dim broker As New SetupTabletWeighBroker
         Dim records As List(Of SetupTabletWeigh) = broker.GetDisplayRecords
         Dim row As DataGridViewRow = Nothing
@@ -168,7 +168,7 @@ Public Class ManageSpeciesForm
         End If
     End Sub
 
-    Private Sub UnassginedListView_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles UnassignedListView.ColumnClick
+    Private Sub UnassignedListView_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles UnassignedListView.ColumnClick
         ' Clicking the same column flips the order; a new column always starts ascending.
         If e.Column = UnassignedColumnSorter.SortColumn Then
             If UnassignedColumnSorter.Order = SortOrder.Ascending Then
