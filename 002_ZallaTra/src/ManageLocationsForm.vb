@@ -105,7 +105,7 @@ Public Class ManageLocationsForm
         Dim lvwItem As ListViewItem = Nothing
         Dim location As Location = Nothing
         Dim locations As New List(Of Location)
-        Dim LocationBroker = New ModuleLocationBroker
+        Dim ModuleLocationBroker = New ModuleLocationBroker
         
         If UnassignedListView.SelectedItems IsNot Nothing Then
             ' Repainting of both lists is suspended while the batch moves, and each BeginUpdate is
@@ -142,7 +142,7 @@ Public Class ManageLocationsForm
 
             ' This runs once for the whole batch, after both lists have already changed. With
             ' nothing moved, it receives an empty list.
-            LocationBroker.InsertRecords(locations, ModuleName)
+            ModuleLocationBroker.InsertRecords(locations, ModuleName)
         End If
 
         UnassignedListView.Refresh()
@@ -154,7 +154,7 @@ Public Class ManageLocationsForm
         Dim lvwItem As ListViewItem = Nothing
         Dim location As Location = Nothing
         Dim locations As New List(Of Location)
-        Dim LocationBroker = New ModuleLocationBroker
+        Dim ModuleLocationBroker = New ModuleLocationBroker
 
         If AssignedListView.SelectedItems IsNot Nothing Then
             AssignedListView.BeginUpdate()
@@ -189,7 +189,7 @@ Public Class ManageLocationsForm
 
             ' This runs once for the whole batch, after both lists have already changed. With
             ' nothing moved, it receives an empty list.
-            LocationBroker.DeleteRecords(locations, ModuleName)
+            ModuleLocationBroker.DeleteRecords(locations, ModuleName)
         End If
 
         AssignedListView.Refresh()
