@@ -79,7 +79,7 @@ Public Class ManageSpeciesForm
     End Sub
 
     Private Sub AssignButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AssignButton.Click
-        Dim records As SetupTabletWeighBroker = New SetupTabletWeighBroker
+        Dim broker As SetupTabletWeighBroker = New SetupTabletWeighBroker
         Dim item As ListViewItem = Nothing
         Dim weighRecord As SetupTabletWeigh = Nothing
         Dim weighRecords As List(Of SetupTabletWeigh) = New List(Of SetupTabletWeigh)
@@ -123,7 +123,7 @@ Public Class ManageSpeciesForm
                     combobox.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
                     combobox.DisplayStyleForCurrentCellOnly = True
                 End If
-                records.AssignRecords(weighRecords)
+                broker.AssignRecords(weighRecords)
             Next
 
             UnassignedListView.EndUpdate()
