@@ -121,7 +121,7 @@ Public Class MammalBroker
         Return oMammalList
 
     End Function
-    Public Function GetMapRecordsByLocation(ByVal Latitude As String, ByVal Longtitude As String) As List(Of Mammal)
+    Public Function GetMapRecordsByLocation(ByVal Latitude As String, ByVal Longitude As String) As List(Of Mammal)
 
         Dim oMammal As Mammal
         Dim oMammalList As New List(Of Mammal)
@@ -137,7 +137,7 @@ Public Class MammalBroker
 
         oCommand.Parameters.Clear()
         oCommand.Parameters.AddWithValue("Latitude", Latitude)
-        oCommand.Parameters.AddWithValue("Longtitude", Longtitude)
+        oCommand.Parameters.AddWithValue("Longtitude", Longitude)
 
         Try
             oConnection.Open()
