@@ -285,7 +285,7 @@ Public Class RelationalBroker
         Inherits SQLiteFunction
         Public Overloads Overrides Function Invoke(ByVal args() As Object) As Object
             Dim MinuteDiff As Integer
-            Dim HourDiff As Decimal = -9999.9999D
+            Dim HourDiff As Decimal = NullDec
             If args(1).ToString <> "" AndAlso args(2).ToString <> "" Then
                 Dim dti As Date
                 Dim dto As Date
@@ -300,7 +300,7 @@ Public Class RelationalBroker
             End If
 
             ' Unparseable times give an empty string rather than NULL.
-            Return IIf(HourDiff <> -9999.9999D, HourDiff, "")
+            Return IIf(HourDiff <> NullDec, HourDiff, "")
         End Function
     End Class
     <System.Data.SQLite.SQLiteFunction(Name:="GetAdiposeClipped", Arguments:=1, FuncType:=System.Data.SQLite.FunctionType.Scalar)> Friend Class GetAdiposeClipped
