@@ -11,7 +11,7 @@ Public Class ModuleSpeciesBroker
             ' A NULL display order becomes -9999, so the integer property always holds a value
             ' that marks the order as unset.
             If reader("display_order") Is DBNull.Value Then
-                .DisplayOrder = -9999
+                .DisplayOrder = NullInt
             Else
                 .DisplayOrder = reader("display_order")
             End If

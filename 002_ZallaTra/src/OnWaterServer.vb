@@ -35,7 +35,7 @@ Public Class OnWaterServer
         Dim listener As Socket
         Dim MCB As MobileConfigBroker
         Dim MC As MobileConfig
-        Dim port As Integer = -9999
+        Dim port As Integer = NullInt
 
         MCB = New MobileConfigBroker
         MC = MCB.GetRecord

@@ -59,13 +59,13 @@ Public Class OpenTripForm
                 lvi.SubItems.Add(.GuideName)
                 lvi.SubItems.Add(.Area1)
                 ' A total of -9999 is shown as an empty cell rather than printed as a number.
-                If .TotalBoats = -9999 Then
+                If .TotalBoats = NullInt Then
                     lvi.SubItems.Add("")
                 Else
                     lvi.SubItems.Add(.TotalBoats)
                 End If
                 ' Same rule as the boat total: -9999 leaves the cell blank.
-                If .TotalFishers = -9999 Then
+                If .TotalFishers = NullInt Then
                     lvi.SubItems.Add("")
 
                 Else

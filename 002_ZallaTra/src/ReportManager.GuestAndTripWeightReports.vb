@@ -77,7 +77,7 @@ Partial Public Class ReportManager
                 Dim MemberData As String
 
                 'Catch Column and Row Header Setup
-                Dim CatchesByRow As Integer = -9999
+                Dim CatchesByRow As Integer = NullInt
                 MemberData = ""
                 StringData = ""
                 Dim GuestArrival As New DateTime()
@@ -296,7 +296,7 @@ Partial Public Class ReportManager
             Dim MemberData As String
 
             'Catch Column and Row Header Setup
-            Dim CatchesByRow As Integer = -9999
+            Dim CatchesByRow As Integer = NullInt
             MemberData = ""
             StringData = ""
             Dim GuestArrival As New DateTime()

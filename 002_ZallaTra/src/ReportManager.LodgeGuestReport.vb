@@ -101,7 +101,7 @@ Partial Public Class ReportManager
             Else
                 ' -9999 is passed when neither combo has a selection. The tag combo is checked
                 ' second, so a selected tag overrides a selected client name.
-                Dim AdultClientID As Integer = -9999
+                Dim AdultClientID As Integer = NullInt
                 If m_ParentForm.ZaldarenClientNameComboBox.SelectedIndex > 0 Then
                     AdultClientID = CType(m_ParentForm.ZaldarenClientNameComboBox.SelectedItem, Client).ClientID
                 End If

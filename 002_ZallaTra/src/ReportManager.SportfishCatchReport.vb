@@ -303,7 +303,7 @@ Partial Public Class ReportManager
                 Dim PreviousTripDate As Date = Nothing
                 ' "-9999" marks that no guide has been seen yet, so the first record does not
                 ' trigger a break.
-                Dim PreviousGuideName As String = (-9999).ToString
+                Dim PreviousGuideName As String = NullInt.ToString
                 Dim PreviousSubAreaName As String = ""
                 ' Rows are merged only while they arrive next to each other. Reading stops at the
                 ' end of the reader or at the first row whose trip_date equals Nothing
@@ -316,7 +316,7 @@ Partial Public Class ReportManager
                         GoTo WriteTotals
                     End If
 
-                    If (PreviousGuideName <> (-9999).ToString) AndAlso PreviousGuideName <> myDR.Item("guide_name").ToString Then
+                    If (PreviousGuideName <> NullInt.ToString) AndAlso PreviousGuideName <> myDR.Item("guide_name").ToString Then
                         GoTo WriteTotals
                     End If
 

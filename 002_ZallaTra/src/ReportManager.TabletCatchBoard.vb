@@ -56,7 +56,7 @@ Partial Public Class ReportManager
 
             ' Sentinel meaning no record has been read yet. It is compared as a string because
             ' ClientID holds client_id text.
-            Dim ClientID As String = (-9999).ToString
+            Dim ClientID As String = NullInt.ToString
             Dim RoomNumber As String = ""
             Dim BorderTop As Boolean = False
             Dim sStrTR As System.Text.StringBuilder = New System.Text.StringBuilder("")
@@ -68,7 +68,7 @@ Partial Public Class ReportManager
 
                 ' The first data row gets no top border because the header row above it already
                 ' draws a bottom border.
-                If ClientID = (-9999).ToString Then
+                If ClientID = NullInt.ToString Then
                     sStrTR.AppendLine("<TR>")
                     sStrTR.AppendLine("<TD CLASS='tablet_borderleft tablet_borderright tablet_data'>&nbsp;" & Reader("tag_number").ToString & "&nbsp;</TD>")
                     sStrTR.AppendLine("<TD CLASS='tablet_borderright tablet_data'>&nbsp;" & Reader("license_number").ToString & "&nbsp;</TD>")
@@ -147,7 +147,7 @@ Partial Public Class ReportManager
                     End If
                     sStrTR = sStrTR.AppendLine("</TR>")
                     BorderTop = False
-                ElseIf Not ClientID = (-9999).ToString AndAlso Not ClientID = Reader("client_id").ToString Then
+                ElseIf Not ClientID = NullInt.ToString AndAlso Not ClientID = Reader("client_id").ToString Then
                     If CType(Reader("kept"), Boolean) And (Reader("weigh_type").ToString.ToUpper = "POUNDS" Or Reader("weigh_type").ToString.ToUpper = "LBS") Then
                         sStrTR.AppendLine("<TD CLASS='tablet_data tablet_bordertop paddedcell'>&nbsp;<NOBR>" & Reader("species_name").ToString & " - " & CDec(Reader("weight")) & " lbs</NOBR>&nbsp;</TD>")
                     ElseIf CType(Reader("kept"), Boolean) And Reader("weigh_type").ToString.ToUpper = "INCHES" Then

@@ -45,8 +45,8 @@ Partial Public Class ReportManager
 
 			' Assigning -9999 to a String stores "-9999", which marks that no record has been read
 			' yet. The tests below compare against the same text.
-			TmpGuideName = -9999
-			TmpPeriod = -9999
+			TmpGuideName = NullInt
+			TmpPeriod = NullInt
 			RowStarted = False
 			RowString = ""
 			RowCount = 0
@@ -55,7 +55,7 @@ Partial Public Class ReportManager
 				RowString = ""
 				' First record only. The header already draws the line below it, so no top border
 				' is needed.
-				If TmpGuideName = (-9999).ToString() Or TmpPeriod = (-9999).ToString() Then
+				If TmpGuideName = NullInt.ToString() Or TmpPeriod = NullInt.ToString() Then
 					RowString = "<TR>"
 					RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright tablet_data'>&nbsp;" & dr("period").ToString() & "&nbsp;</TD>"
 					RowString = RowString & "<TD CLASS='tablet_borderright tablet_data'>&nbsp;<NOBR>" & dr("guide_name").ToString() & "</NOBR>&nbsp;</TD>"
@@ -127,7 +127,7 @@ done:
 done2:
 					RowString = RowString & "</TR>"
 					RowStarted = False
-				ElseIf (TmpGuideName <> (-9999).ToString() AndAlso TmpGuideName <> dr("guide_name").ToString()) OrElse (TmpPeriod <> (-9999).ToString() AndAlso TmpPeriod <> dr("period").ToString()) Then
+				ElseIf (TmpGuideName <> NullInt.ToString() AndAlso TmpGuideName <> dr("guide_name").ToString()) OrElse (TmpPeriod <> NullInt.ToString() AndAlso TmpPeriod <> dr("period").ToString()) Then
 
 
 					If CBool(dr("kept")) Then

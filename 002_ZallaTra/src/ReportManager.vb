@@ -172,7 +172,7 @@ Partial Public Class ReportManager
                 hasGPS = CInt(DataReader.Item("has_gps")) > 0
             End If
 
-            Dim catchTripID As Integer = -9999
+            Dim catchTripID As Integer = NullInt
             Dim tripStartDate As New DateTime
             sw.WriteLine("<TR>")
             sw.WriteLine("<TD>")
