@@ -996,11 +996,11 @@ Public Class MobileSyncManager : Inherits RelationalBroker
     ''' </summary>
     Private Shared Function GetCrestXML() As String
         Dim StuffToReturn As New Text.StringBuilder("")
-        Dim REHRQueryResults As String
-        Dim CatchResults As String
+        Dim CatchQuery As String
+        Dim BioQuery As String
         Dim BioResults As String = ""
+        Dim CatchResults As String
         Dim TripResults As String
-        Dim TripQueryResults As String
 
         With StuffToReturn
             .AppendLine("   var BioList = new Array();")
@@ -1043,7 +1043,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
 
         StuffToReturn = New Text.StringBuilder("")
 
-        CatchResults = ""
+        BioQuery = ""
         With StuffToReturn
             .AppendLine("   db.transaction(")
             .AppendLine("       function(transaction) {")
@@ -1058,10 +1058,10 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("       }")
             .AppendLine("   );")
         End With
-        CatchResults = StuffToReturn.ToString
+        BioQuery = StuffToReturn.ToString
 
 
-        TripResults = ""
+        CatchResults = ""
 
         StuffToReturn = New Text.StringBuilder("")
         With StuffToReturn
@@ -1079,12 +1079,12 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("       CR.TripID = row.trip_id;")
             .AppendLine("       CatchList[i] = CR;")
             .AppendLine("   }")
-            .AppendLine("   " & CatchResults)
+            .AppendLine("   " & BioQuery)
         End With
-        TripResults = StuffToReturn.ToString
+        CatchResults = StuffToReturn.ToString
         StuffToReturn = New Text.StringBuilder("")
 
-        REHRQueryResults = ""
+        CatchQuery = ""
         With StuffToReturn
             .AppendLine("   db.transaction(")
             .AppendLine("       function(transaction) {")
@@ -1092,15 +1092,15 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             ' function's parameter.
             .AppendLine("           transaction.executeSql('" & FishBroker.GetCrestCatchMobileQuery() & "'.replace('[WHERE]', TripIDs), ")
             .AppendLine("                                  [], ")
-            .AppendLine("                                  function(transaction, result) {" & TripResults & "},")
+            .AppendLine("                                  function(transaction, result) {" & CatchResults & "},")
             .AppendLine("                                  errorHandler")
             .AppendLine("                                  );")
             .AppendLine("       }")
             .AppendLine("   );")
         End With
-        REHRQueryResults = StuffToReturn.ToString
+        CatchQuery = StuffToReturn.ToString
 
-        TripQueryResults = ""
+        TripResults = ""
         StuffToReturn = New Text.StringBuilder("")
         With StuffToReturn
             .AppendLine("   var REHRList = new Array();")
@@ -1144,9 +1144,9 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("           TripIDs += ',' + REHR.TripID;")
             .AppendLine("       }")
             .AppendLine("   }")
-            .AppendLine("   " & REHRQueryResults)
+            .AppendLine("   " & CatchQuery)
         End With
-        TripQueryResults = StuffToReturn.ToString
+        TripResults = StuffToReturn.ToString
 
         StuffToReturn = New Text.StringBuilder("")
         With StuffToReturn
@@ -1155,7 +1155,7 @@ Public Class MobileSyncManager : Inherits RelationalBroker
             .AppendLine("       function(transaction) {")
             .AppendLine("           transaction.executeSql('" & TripBroker.GetCRESTMobileSelectQuery() & "'.replace('[WHERE]', TripIDs), ")
             .AppendLine("                                  [], ")
-            .AppendLine("                                  function(transaction, result){" & TripQueryResults & "},")
+            .AppendLine("                                  function(transaction, result){" & TripResults & "},")
             .AppendLine("                                  errorHandler")
             .AppendLine("                                  );")
             .AppendLine("       }")
