@@ -1,7 +1,7 @@
 Public Class NumberPadControl
     Private m_LastControl As Control = Nothing
 
-    Private Sub Num1Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Num1Button.Click, Num0Button.Click, Num2Button.Click, Num3Button.Click, Num4Button.Click, Num5Button.Click, Num6Button.Click, Num7Button.Click, Num8Button.Click, Num9Button.Click, DecimalButton.Click
+    Private Sub NumberButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Num1Button.Click, Num0Button.Click, Num2Button.Click, Num3Button.Click, Num4Button.Click, Num5Button.Click, Num6Button.Click, Num7Button.Click, Num8Button.Click, Num9Button.Click, DecimalButton.Click
         If Not m_LastControl Is Nothing Then
             ' Do a kludge to get the datagridview to work here
             If (LastControl.GetType Is GetType(DataGridView)) Then
