@@ -136,15 +136,15 @@ Public Class OnWaterServer
                     End If
                 Next
 
-                Dim Foobar As String = ""
+                Dim PostBody As String = ""
                 If Lines.Length > 1 Then
                     If Lines(Lines.Length - 1).Trim.StartsWith("type") AndAlso Lines(Lines.Length - 2).Trim = "" Then
-                        Foobar = Lines(Lines.Length - 1).Trim
+                        PostBody = Lines(Lines.Length - 1).Trim
 
                     End If
                 End If
 
-                If Foobar.Length >= ContentLength Then
+                If PostBody.Length >= ContentLength Then
                     HandleConnection(Handler, Content)
 
                 Else
@@ -176,7 +176,7 @@ Public Class OnWaterServer
         Dim MimeType As String
         Dim MimeBytes() As Byte
         Dim TotBytes As Integer
-        Dim Wordarray As String
+        Dim RequestText As String
         Dim ReceiveBytes() As Byte
         Dim HttpVersion As String
 
@@ -185,19 +185,19 @@ Public Class OnWaterServer
         ReDim ReceiveBytes(1024)
 
 
-        Wordarray = Content
-        I = Wordarray.IndexOf("HTTP", 1)
-        HttpVersion = Wordarray.Substring(I, 8)
+        RequestText = Content
+        I = RequestText.IndexOf("HTTP", 1)
+        HttpVersion = RequestText.Substring(I, 8)
 
-        If Mid(LCase(Wordarray), 1, 3) <> "get" And Mid(LCase(Wordarray), 1, 4) <> "post" Then
-            MsgBox(Mid(LCase(Wordarray), 1, 4))
+        If Mid(LCase(RequestText), 1, 3) <> "get" And Mid(LCase(RequestText), 1, 4) <> "post" Then
+            MsgBox(Mid(LCase(RequestText), 1, 4))
             Handler.Shutdown(SocketShutdown.Both)
             Handler.Close()
             Return
         End If
 
         ' Extract the Requested Type and URI from the initial GET/POST Request line:
-        URI = Wordarray.Substring(0, I - 1) '	Get the URI from the request line
+        URI = RequestText.Substring(0, I - 1) '	Get the URI from the request line
         URI.Replace("\\", "/")  '	Replace \ characters with /.
 
         If URI.IndexOf(".") < 1 AndAlso URI.EndsWith("/") = False Then
@@ -419,9 +419,9 @@ Public Class OnWaterServer
     End Function
 
     Private Function StringToByteArr(ByVal str As String) As Byte()
-        Dim ascii As New System.Text.UTF8Encoding
+        Dim utf8 As New System.Text.UTF8Encoding
 
-        Return ascii.GetBytes(str)
+        Return utf8.GetBytes(str)
     End Function
 
     Private Sub SendPHPData(ByVal Handler As Socket, ByVal HttpVersion As String, ByVal TotBytes As Integer, ByVal StatusCode As String, ByVal Info As Byte())
