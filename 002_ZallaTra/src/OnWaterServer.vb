@@ -482,7 +482,7 @@ Public Class OnWaterServer
             Dim SendWebPage As SendWebPage = DirectCast(AR.AsyncState, SendWebPage)
 
             Handler = SendWebPage.Handler
-            CType(Handler, Socket).EndSend(AR)
+            Handler.EndSend(AR)
 
             ' Everything has been sent for the header, so send the actual web page:
             Handler.BeginSend(SendWebPage.Info, 0, SendWebPage.Info.Length, 0, AddressOf SendCallback, Handler)
