@@ -37,13 +37,13 @@ Public Class OrderByForm
 
         Try
 
-            Dim FilterListItem As ListViewItem = Nothing
+            Dim OrderByListItem As ListViewItem = Nothing
             For INCX As Integer = 0 To m_ReportSettings.OrderByListViewItems.Count - 1
                 ' Each saved item is cloned because a ListViewItem can belong to only one
                 ' ListView, and adding the stored item itself would throw while another list still
                 ' owns it.
-                FilterListItem = m_ReportSettings.OrderByListViewItems(INCX).Clone
-                OrderByListView.Items.Add(FilterListItem)
+                OrderByListItem = m_ReportSettings.OrderByListViewItems(INCX).Clone
+                OrderByListView.Items.Add(OrderByListItem)
             Next
 
         Catch ex As Exception
@@ -165,7 +165,7 @@ Skip:
         If m_ReportSettings IsNot Nothing Then m_ReportSettings.OrderByListViewItems = OrderByListView.Items
     End Sub
 
-    Private Sub RefreshAllToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyToolStripButton.Click
+    Private Sub ApplyToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyToolStripButton.Click
         ' Only Apply returns Yes and marks the order as used. Closing any other way leaves
         ' OrderByUsed as it was.
         Me.DialogResult = Windows.Forms.DialogResult.Yes
