@@ -264,8 +264,8 @@ Public Class RecFilterForm
         Else
             ' The result is indexed 0 to 2, so ProcessMapFilter must return at least three
             ' strings.
-            Dim HomeText As String() = m_ParentForm.ProcessMapFilter(MapFilterBy)
-            m_ParentForm.RefreshMap(HomeText(0), HomeText(1), HomeText(2))
+            Dim MapFilterParts As String() = m_ParentForm.ProcessMapFilter(MapFilterBy)
+            m_ParentForm.RefreshMap(MapFilterParts(0), MapFilterParts(1), MapFilterParts(2))
 
         End If
 
@@ -275,7 +275,7 @@ Public Class RecFilterForm
 
     End Sub
 
-    Private Sub FilterForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub RecFilterForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = m_Title
         If FilterListView.Items.Count = 0 Then
             ConditionComboBox.Enabled = False
@@ -358,10 +358,10 @@ Public Class RecFilterForm
             Girth.SetValue("fish.girth")
             FilterComboBox.Items.Add(Girth)
 
-            Dim Preditor As New VariableStructure
-            Preditor.SetText("Predator")
-            Preditor.SetValue("fish.preditor")
-            FilterComboBox.Items.Add(Preditor)
+            Dim Predator As New VariableStructure
+            Predator.SetText("Predator")
+            Predator.SetValue("fish.preditor")
+            FilterComboBox.Items.Add(Predator)
 
 
         ElseIf Type = "TABFISH" Then
@@ -473,10 +473,10 @@ Public Class RecFilterForm
             Girth.SetValue("fish.girth")
             FilterComboBox.Items.Add(Girth)
 
-            Dim Preditor As New VariableStructure
-            Preditor.SetText("Predator")
-            Preditor.SetValue("fish.preditor")
-            FilterComboBox.Items.Add(Preditor)
+            Dim Predator As New VariableStructure
+            Predator.SetText("Predator")
+            Predator.SetValue("fish.preditor")
+            FilterComboBox.Items.Add(Predator)
 
             Dim Mammal As New VariableStructure
             Mammal.SetText("Hide Mammal")
@@ -594,8 +594,8 @@ Public Class RecFilterForm
             Dim ReportLookupForm As New RecLookupForm("Marked Options", "Marked", ListOfMarked, ValueTextBox)
             ReportLookupForm.ShowDialog(Me)
         ElseIf FilterVariable.GetText = "Predator" Then
-            Dim ListOfMarked() As String = {"Seal", "Sea Lion", "Killer Whale", "Other"}
-            Dim ReportLookupForm As New RecLookupForm("List of Predators", "Predator Name", ListOfMarked, ValueTextBox)
+            Dim ListOfPredators() As String = {"Seal", "Sea Lion", "Killer Whale", "Other"}
+            Dim ReportLookupForm As New RecLookupForm("List of Predators", "Predator Name", ListOfPredators, ValueTextBox)
             ReportLookupForm.ShowDialog(Me)
         ElseIf FilterVariable.GetText = "Group Name" Then
             Dim ClientBroker As New ClientBroker
