@@ -37,13 +37,13 @@ Module RecMessages
     Public Const Msg_ReportCouldNotBeCreated As String = "The report could not be created"
     Public Const Msg_ErrorRestoringDefault As String = "There was an error restoring the default values."
     Public Const Msg_TripDeletedSuccessfully As String = "The trip was deleted successfully"
-    Public Const Msg_ErrorrDeletingTripAndCatches As String = "There was an error deleting the trip"
+    Public Const Msg_ErrorDeletingTripAndCatches As String = "There was an error deleting the trip"
     Public Const Msg_ConflictBioDataAndCatch As String = "Number of species kept/released in Biological Data table cannot be greater than the kept/released value in Ground fish/Shellfish/Other Species table for corresponding species."
     ''' <summary>
     ''' For halibut the bio data count must equal the catch table value. For other species and
     ''' salmon it only must not exceed it.
     ''' </summary>
-    Public Const Msg_ConflictBioDataAndHablibut As String = "Number of species kept/released in Biological Data table must be equal to the kept/released value for Halibut in Ground fish/Shellfish/Other Species table."
+    Public Const Msg_ConflictBioDataAndHalibut As String = "Number of species kept/released in Biological Data table must be equal to the kept/released value for Halibut in Ground fish/Shellfish/Other Species table."
     Public Const Msg_InvalidBioDataforHalibut As String = "Round weight is required for halibut."
     Public Const Msg_ConflictBioDataAndSalmon As String = "Number of species kept/released in Biological Data table cannot be greater than the kept/released value in Salmon table for corresponding species."
     Public Const Msg_UnsuccessfulActivation As String = "Unable to activate the BRAVETRA Rec ELog 1.0.  View Details for further information."
