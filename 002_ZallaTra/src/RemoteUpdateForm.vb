@@ -17,7 +17,7 @@ Public Class RemoteUpdateForm
     Private Sub ApplyUpdateToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyUpdateToolStripButton.Click
         Dim EntryError As Boolean = False
         Dim UpgradeBrokerObj As New RemoteUpdateBroker()
-        Dim SuccessfullUpgrade As Boolean = False 'Flag
+        Dim SuccessfulUpgrade As Boolean = False 'Flag
 
         ' Only an empty path is rejected. Whitespace passes here, and the path is trimmed when the
         ' file is opened.
@@ -76,7 +76,7 @@ Public Class RemoteUpdateForm
                 System.Threading.Thread.Sleep(30)
                 System.Threading.Thread.Sleep(30)
                 'Perform the upgrade
-                SuccessfullUpgrade = UpgradeBrokerObj.ManageUpgrade(update)
+                SuccessfulUpgrade = UpgradeBrokerObj.ManageUpgrade(update)
 
             Catch ex As Exception
                 Globals.MessageForm.Message = "The database update failed."
@@ -94,7 +94,7 @@ Public Class RemoteUpdateForm
                     System.Threading.Thread.Sleep(30)
                 Next
 
-                If SuccessfullUpgrade = True Then
+                If SuccessfulUpgrade = True Then
                     ' Yes tells the caller the update was applied. On failure the form is
                     ' re-enabled so the user can retry.
                     Me.DialogResult = System.Windows.Forms.DialogResult.Yes
