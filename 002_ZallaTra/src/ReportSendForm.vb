@@ -34,7 +34,7 @@ Public Class ReportSendForm
         End If
     End Sub
 
-    Private Sub SendToFisheryManagerCheckbox_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendToFisheryManagerCheckbox.CheckedChanged
+    Private Sub SendToFisheryManagerCheckbox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendToFisheryManagerCheckbox.CheckedChanged
         If SendBRAVETRACheckBox.Checked Then
             SendToolStripButton.Enabled = True
         ElseIf SendHOCheckBox.Checked Then
