@@ -17,7 +17,7 @@ Public Class RecLookupForm
         Me.m_List = List
         Me.m_ValueTextBox = ValueTextBox
     End Sub
-    Private Sub LookupForm_Load(ByVal sender As Object, _
+    Private Sub RecLookupForm_Load(ByVal sender As Object, _
                                 ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Me.m_Title
 
