@@ -263,8 +263,8 @@ Public Class RelationalBroker
     <System.Data.SQLite.SQLiteFunction(Name:="CRESTIsGuided", Arguments:=1, FuncType:=System.Data.SQLite.FunctionType.Scalar)> Friend Class CRESTIsGuided
         Inherits SQLiteFunction
         Public Overloads Overrides Function Invoke(ByVal args() As Object) As Object
-            Dim OrgQueryVal As New IsGuided
-            Dim IsGuidedVal = OrgQueryVal.Invoke(args)
+            Dim IsGuidedFunction As New IsGuided
+            Dim IsGuidedVal = IsGuidedFunction.Invoke(args)
             ' Unknown and NULL both map to False here.
             If IsGuidedVal Is DBNull.Value Then
                 Return False
@@ -377,8 +377,8 @@ Public Class RelationalBroker
             Else
 
                 ' Only ASCII letters count; accented letters do not match.
-                Dim UpperCase As New Text.RegularExpressions.Regex("[a-zA-Z]+")
-                Return UpperCase.IsMatch(args(0).ToString())
+                Dim LetterPattern As New Text.RegularExpressions.Regex("[a-zA-Z]+")
+                Return LetterPattern.IsMatch(args(0).ToString())
             End If
         End Function
     End Class
