@@ -215,7 +215,7 @@ Public Class ReportControl
         End Set
     End Property
 
-    Public Property ShowVeriticalScrollBar() As Boolean
+    Public Property ShowVerticalScrollBar() As Boolean
         Get
             Return ReportWebBrowser.ScrollBarsEnabled
         End Get
