@@ -195,7 +195,7 @@ Partial Public Class ReportManager
                 SW.WriteLine("<TD COLSPAN=2 class='data_background borderright bordertop center header' sIndex='24'>&nbsp;Lingcod&nbsp;</TD>")
                 SW.WriteLine("<TD ROWSPAN=2 class='data_background borderright bordertop borderbottom center header' sIndex='26'>&nbsp;Rockfish&nbsp;</TD>")
 
-                'new 2602, write species columns here
+                'write species columns here
                 Dim moSpeciesBroker As New SpeciesBroker
                 Dim moSpeciesList As List(Of Species) = Nothing
                 'report is for tablet species then use tablet species
@@ -218,7 +218,6 @@ Partial Public Class ReportManager
                 ' gives empty arrays and no extra cells.
                 Dim myspecArray(moSpeciesList.Count - 1) As String 'array of strings(not object type)
                 Dim myIntArray(moSpeciesList.Count - 1) As Integer     'array of integers
-                'end new 2602
 
                 SW.WriteLine("</TR>")
 
