@@ -244,9 +244,9 @@ Partial Public Class ReportManager
                 ' written as a number.
                 Dim Lodge_ID As String = ""
                 Dim myAnglers As Integer = 0
-                Dim SocketKept As String = ""
+                Dim SockeyeKept As String = ""
 
-                Dim PinnsKept As String = ""
+                Dim PinkKept As String = ""
 
                 Dim ChumKept As String = ""
 
@@ -264,14 +264,14 @@ Partial Public Class ReportManager
                 Dim ChinookReleasedUnknown As String = ""
                 Dim HalibutKept As String = ""
                 Dim HalibutReleased As String = ""
-                Dim LingcoddKept As String = ""
-                Dim LingcoddReleased As String = ""
+                Dim LingcodKept As String = ""
+                Dim LingcodReleased As String = ""
                 Dim Rockfish As String = ""
 
                 Dim GrandAnglers As Integer = 0
 
-                Dim GrandSocketKept As Integer = 0
-                Dim GrandPinnKept As Integer = 0
+                Dim GrandSockeyeKept As Integer = 0
+                Dim GrandPinkKept As Integer = 0
                 Dim GrandChumKept As Integer = 0
                 Dim GrandCohoKeptUnmarked As Integer = 0
                 Dim GrandCohoReleasedUnmarked As Integer = 0
@@ -287,8 +287,8 @@ Partial Public Class ReportManager
                 Dim GrandChinookReleasedUnknown As Integer = 0
                 Dim GrandHalibutKept As Integer = 0
                 Dim GrandHalibutReleased As Integer = 0
-                Dim GrandLingcoddKept As Integer = 0
-                Dim GrandLingcoddReleased As Integer = 0
+                Dim GrandLingcodKept As Integer = 0
+                Dim GrandLingcodReleased As Integer = 0
                 Dim GrandRockFish As Integer = 0
                 Dim TripCounter As Integer = 0
                 If Not m_ParentForm Is Nothing Then
@@ -329,14 +329,14 @@ Partial Public Class ReportManager
 ' must match the header order: Sockeye, six Coho, Pink, Chum, six Chinook, Halibut pair, Lingcod
 ' pair, Rockfish, then the dynamic species.
 WriteTotals:
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(SocketKept = "", ">&nbsp;", " sType='Number'>" & SocketKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(SockeyeKept = "", ">&nbsp;", " sType='Number'>" & SockeyeKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptUnmarked = "", ">&nbsp;", " sType='Number'>" & CohoKeptUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedUnmarked = "", ">&nbsp;", " sType='Number'>" & CohoReleasedUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptMarked = "", ">&nbsp;", " sType='Number'>" & CohoKeptMarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedMarked = "", ">&nbsp;", " sType='Number'>" & CohoReleasedMarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptUnknown = "", ">&nbsp;", " sType='Number'>" & CohoKeptUnknown) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedUnknown = "", ">&nbsp;", " sType='Number'>" & CohoReleasedUnknown) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(PinnsKept = "", ">&nbsp;", " sType='Number'>" & PinnsKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(PinkKept = "", ">&nbsp;", " sType='Number'>" & PinkKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChumKept = "", ">&nbsp;", " sType='Number'>" & ChumKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookKeptUnmarked = "", ">&nbsp;", " sType='Number'>" & ChinookKeptUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookReleasedUnmarked = "", ">&nbsp;", " sType='Number'>" & ChinookReleasedUnmarked) & "</TD>")
@@ -346,8 +346,8 @@ WriteTotals:
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookReleasedUnknown = "", ">&nbsp;", " sType='Number'>" & ChinookReleasedUnknown) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(HalibutKept = "", ">&nbsp;", " sType='Number'>" & HalibutKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(HalibutReleased = "", ">&nbsp;", " sType='Number'>" & HalibutReleased) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcoddKept = "", ">&nbsp;", " sType='Number'>" & LingcoddKept) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcoddReleased = "", ">&nbsp;", " sType='Number'>" & LingcoddReleased) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcodKept = "", ">&nbsp;", " sType='Number'>" & LingcodKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcodReleased = "", ">&nbsp;", " sType='Number'>" & LingcodReleased) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(Rockfish = "", ">&nbsp;", " sType='Number'>" & Rockfish) & "</TD>")
 
                     For Each SpeciesCatchCount As String In myspecArray
@@ -403,8 +403,8 @@ FirstModification:
 
                         GrandAnglers += myAnglers
 
-                        SocketKept = ""
-                        PinnsKept = ""
+                        SockeyeKept = ""
+                        PinkKept = ""
                         ChumKept = ""
 
                         CohoKeptUnmarked = ""
@@ -421,8 +421,8 @@ FirstModification:
                         ChinookReleasedUnknown = ""
                         HalibutKept = ""
                         HalibutReleased = ""
-                        LingcoddKept = ""
-                        LingcoddReleased = ""
+                        LingcodKept = ""
+                        LingcodReleased = ""
                         Rockfish = ""
 
                         ' Clears the dynamic species cells so counts from the previous row do not
@@ -448,14 +448,14 @@ FirstModification:
                                 ' Sockeye, Pink, Chum and the dynamic species add up every record
                                 ' in the group. The row cell and the grand total therefore rise
                                 ' together.
-                                If SocketKept = "" Then
-                                    SocketKept = CInt(myKept)
+                                If SockeyeKept = "" Then
+                                    SockeyeKept = CInt(myKept)
                                 Else
-                                    Dim myInt As Integer = CInt(SocketKept)
+                                    Dim myInt As Integer = CInt(SockeyeKept)
                                     myInt = myInt + CInt(myKept)
-                                    SocketKept = myInt
+                                    SockeyeKept = myInt
                                 End If
-                                GrandSocketKept += CInt(myKept)
+                                GrandSockeyeKept += CInt(myKept)
                             End If
                         Case "Coho"
                             ' "Unmarked" and "Marked" pick their columns. Any other marked value,
@@ -490,14 +490,14 @@ FirstModification:
                             End If
                         Case "Pink"
                             If myKept <> 0 Then
-                                If PinnsKept = "" Then
-                                    PinnsKept = CInt(myKept)
+                                If PinkKept = "" Then
+                                    PinkKept = CInt(myKept)
                                 Else
-                                    Dim myInt As Integer = CInt(PinnsKept)
+                                    Dim myInt As Integer = CInt(PinkKept)
                                     myInt = myInt + CInt(myKept)
-                                    PinnsKept = myInt
+                                    PinkKept = myInt
                                 End If
-                                GrandPinnKept += CInt(myKept)
+                                GrandPinkKept += CInt(myKept)
                             End If
                         Case "Chum"
                             If myKept <> 0 Then
@@ -552,12 +552,12 @@ FirstModification:
                             End If
                         Case "Lingcod"
                             If myKept <> 0 Then
-                                LingcoddKept = CStr(CInt(myKept))
-                                GrandLingcoddKept += CInt(myKept)
+                                LingcodKept = CStr(CInt(myKept))
+                                GrandLingcodKept += CInt(myKept)
                             End If
                             If myReleased <> 0 Then
-                                LingcoddReleased = CInt(myReleased)
-                                GrandLingcoddReleased += CInt(myReleased)
+                                LingcodReleased = CInt(myReleased)
+                                GrandLingcodReleased += CInt(myReleased)
                             End If
                         Case "Rockfish"
                             If myKept <> 0 Then
@@ -596,14 +596,14 @@ FirstModification:
                 ' the reader returned no rows, no TR was opened and nothing is written.
                 If PreviousTripDate <> Nothing Then
 
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(SocketKept = "", ">&nbsp;", " sType='Number'>" & SocketKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(SockeyeKept = "", ">&nbsp;", " sType='Number'>" & SockeyeKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptUnmarked = "", ">&nbsp;", " sType='Number'>" & CohoKeptUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedUnmarked = "", ">&nbsp;", " sType='Number'>" & CohoReleasedUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptMarked = "", ">&nbsp;", " sType='Number'>" & CohoKeptMarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedMarked = "", ">&nbsp;", " sType='Number'>" & CohoReleasedMarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoKeptUnknown = "", ">&nbsp;", " sType='Number'>" & CohoKeptUnknown) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(CohoReleasedUnknown = "", ">&nbsp;", " sType='Number'>" & CohoReleasedUnknown) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(PinnsKept = "", ">&nbsp;", " sType='Number'>" & PinnsKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(PinkKept = "", ">&nbsp;", " sType='Number'>" & PinkKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChumKept = "", ">&nbsp;", " sType='Number'>" & ChumKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookKeptUnmarked = "", ">&nbsp;", " sType='Number'>" & ChinookKeptUnmarked) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookReleasedUnmarked = "", ">&nbsp;", " sType='Number'>" & ChinookReleasedUnmarked) & "</TD>")
@@ -613,8 +613,8 @@ FirstModification:
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(ChinookReleasedUnknown = "", ">&nbsp;", " sType='Number'>" & ChinookReleasedUnknown) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(HalibutKept = "", ">&nbsp;", " sType='Number'>" & HalibutKept) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(HalibutReleased = "", ">&nbsp;", " sType='Number'>" & HalibutReleased) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcoddKept = "", ">&nbsp;", " sType='Number'>" & LingcoddKept) & "</TD>")
-                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcoddReleased = "", ">&nbsp;", " sType='Number'>" & LingcoddReleased) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcodKept = "", ">&nbsp;", " sType='Number'>" & LingcodKept) & "</TD>")
+                    SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(LingcodReleased = "", ">&nbsp;", " sType='Number'>" & LingcodReleased) & "</TD>")
                     SW.WriteLine("<TD class='borderright borderbottom info' valign=top" & IIf(Rockfish = "", ">&nbsp;", " sType='Number'>" & Rockfish) & "</TD>")
 
                     For Each SpeciesCatchCount As String In myspecArray
@@ -632,14 +632,14 @@ FirstModification:
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandAnglers < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandAnglers)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'>&nbsp;</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'>&nbsp;</TD>")
-                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandSocketKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandSocketKept)) & "</TD>")
+                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandSockeyeKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandSockeyeKept)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoKeptUnmarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoKeptUnmarked)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoReleasedUnmarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoReleasedUnmarked)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoKeptMarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoKeptMarked)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoReleasedMarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoReleasedMarked)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoKeptUnknown < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoKeptUnknown)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandCohoReleasedUnknown < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandCohoReleasedUnknown)) & "</TD>")
-                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandPinnKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandPinnKept)) & "</TD>")
+                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandPinkKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandPinkKept)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandChumKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandChumKept)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandChinookKeptUnmarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandChinookKeptUnmarked)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandChinookReleasedUnmarked < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandChinookReleasedUnmarked)) & "</TD>")
@@ -649,8 +649,8 @@ FirstModification:
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandChinookReleasedUnknown < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandChinookReleasedUnknown)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandHalibutKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandHalibutKept)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandHalibutReleased < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandHalibutReleased)) & "</TD>")
-                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandLingcoddKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandLingcoddKept)) & "</TD>")
-                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandLingcoddReleased < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandLingcoddReleased)) & "</TD>")
+                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandLingcodKept < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandLingcodKept)) & "</TD>")
+                SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandLingcodReleased < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandLingcodReleased)) & "</TD>")
                 SW.WriteLine("<TD class='borderright borderbottom totals'" & IIf(GrandRockFish < 1, ">&nbsp;", " sType='Number'>" & CStr(GrandRockFish)) & "</TD>")
 
                 ' An Integer's text is never "", so every dynamic species total is written as a
