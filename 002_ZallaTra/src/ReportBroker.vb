@@ -672,14 +672,14 @@ Public Class ReportBroker
     Public Function GetTabletSportfishCatch(ByVal SeasonStart As Date, SeasonEnd As Date) As SQLiteDataReader
         Dim dataSelectCommand As New SQLiteCommand
         Dim dataReader As SQLiteDataReader = Nothing
-        Dim chinookSelect As String
+        Dim catchSelect As String
         Dim counter As Integer
         Dim Where As String = ""
         Dim WhereAnglers As String = ""
         Dim WhereFilter As String
         Dim day As String = ""
         Dim totalAnglers As String = ""
-        Dim orderBy As String
+        Dim recordByWhere As String
 
         m_Connection = GetConnection()
 
@@ -730,23 +730,23 @@ Public Class ReportBroker
                 "ON tmp.day = tmp2.day WHERE client.group_name <> @Staff GROUP BY tmp.day, tmp2.guide_name, tmp2.sub_area"
         End If
 
-        orderBy = ""
+        recordByWhere = ""
 
         If Globals.CatchBy = "By Client" Then
-            orderBy = " WHERE tablet_trip.record_by = 'client' "
+            recordByWhere = " WHERE tablet_trip.record_by = 'client' "
         ElseIf Globals.CatchBy = "By Guide" Then
-            orderBy = " WHERE tablet_trip.record_by = 'guide' "
+            recordByWhere = " WHERE tablet_trip.record_by = 'guide' "
         ElseIf Globals.CatchBy = "By Lodge" Then
-            orderBy = " WHERE tablet_trip.record_by = 'lodge' "
+            recordByWhere = " WHERE tablet_trip.record_by = 'lodge' "
         Else
-            orderBy = " WHERE tablet_trip.record_by = 'room' "
+            recordByWhere = " WHERE tablet_trip.record_by = 'room' "
         End If
 
 
-        chinookSelect = ""
+        catchSelect = ""
 
         If Globals.CatchBy = "By Room" Then
-            chinookSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
+            catchSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
             "SUM(COALESCE(total_released, 0)) + SUM(COALESCE(quantity_released, 0)) AS [Total Released], marked, trip_date, guide_name, sub_area FROM (SELECT SUM(quantity) AS quantity_released, 0 AS total_released, " & _
             "0 AS total_kept, species_name, lodge_name, date_entered, marked, trip_date, trip_guide_name AS guide_name, sub_area FROM (" & _
             "SELECT DISTINCT tablet_release.*, tablet_trip.lodge_name, 'Unknown' AS marked, tablet_trip.trip_date, tablet_trip.guide_name AS trip_guide_name, location.sub_area FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id LEFT JOIN client ON DATE(client.start_date) <= DATE(tablet_trip.trip_date) AND DATE(client.end_date) >= DATE(tablet_trip.trip_date) AND client.tag_number = tablet_release.room_number LEFT JOIN location ON location.location_name = tablet_release.location_name " & WhereAnglers.Replace("tablet_fish", "tablet_release") & Replace(WhereFilter.Replace("tablet_fish", "tablet_release"), "AND", "", 1, 1) & ") GROUP BY trip_id, trip_guide_name, sub_area, species_name, marked UNION ALL SELECT 0 AS quantity_released, COUNT(species_name) AS total_released, " & _
@@ -765,7 +765,7 @@ Public Class ReportBroker
                 guideField = "tablet_trip.guide_name"
             End If
 
-            chinookSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
+            catchSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
             "SUM(COALESCE(total_released, 0)) + SUM(COALESCE(quantity_released, 0)) AS [Total Released], marked, trip_date, guide_name, sub_area FROM (SELECT " & _
             "SUM(quantity) AS quantity_released, 0 AS total_released, 0 AS total_kept, species_name, tablet_trip.lodge_name, tablet_release.date_entered, " & _
             "tablet_release.marked AS marked, tablet_trip.trip_date, " & guideField.Replace("tablet_fish", "tablet_release") & " AS guide_name, location.sub_area FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id " & _
@@ -790,7 +790,7 @@ Public Class ReportBroker
 
         dataSelectCommand.CommandText = "SELECT catch.species_name, [Total Kept], [Total Released], marked, dq.day As trip_date, ang.anglers, catch.sub_area AS sub_area, area.stat_area AS stat_area, catch.guide_name  FROM (" & day & _
             ") dq LEFT JOIN (" & _
-            chinookSelect & _
+            catchSelect & _
             ") catch ON DATE(catch.trip_date) = DATE(dq.day)  LEFT JOIN (" & _
              totalAnglers & _
             ") ang ON DATE(dq.day) = DATE(ang.day) AND COALESCE(ang.guide_name, '') = COALESCE(catch.guide_name, '') AND catch.sub_area = ang.sub_area " & _
@@ -819,7 +819,7 @@ Public Class ReportBroker
     Public Function GetTabletSportfishCatchStaff(ByVal SeasonStart As Date, SeasonEnd As Date) As SQLiteDataReader
         Dim dataSelectCommand As New SQLiteCommand
         Dim dataReader As SQLiteDataReader = Nothing
-        Dim chinookSelect As String
+        Dim catchSelect As String
         Dim counter As Integer
         Dim Where As String = ""
         Dim WhereAnglersStaff As String = ""
@@ -859,9 +859,9 @@ Public Class ReportBroker
                 "SELECT DATE(trip_date) AS day, tablet_trip.guide_name, location.sub_area FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id LEFT JOIN location ON tablet_release.location_name = location.location_name GROUP BY tablet_release.trip_id, tablet_release.guide_name, location.sub_area)) tmp2 " & _
                 "ON tmp.day = tmp2.day WHERE client.group_name  = @Staff GROUP BY tmp.day, tmp2.guide_name, tmp2.sub_area"
 
-        chinookSelect = ""
+        catchSelect = ""
         If Globals.CatchBy = "By Room" Then
-            chinookSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
+            catchSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
             "SUM(COALESCE(total_released, 0)) + SUM(COALESCE(quantity_released, 0)) AS [Total Released], marked, trip_date, trip_guide_name AS guide_name, sub_area FROM (SELECT SUM(quantity) AS quantity_released, 0 AS total_released, " & _
             "0 AS total_kept, species_name, lodge_name, date_entered, marked, trip_date, trip_guide_name, sub_area FROM (" & _
             "SELECT DISTINCT tablet_release.*, tablet_trip.lodge_name, 'Unknown' AS marked, tablet_trip.trip_date, tablet_trip.guide_name AS trip_guide_name, location.sub_area FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id LEFT JOIN client ON DATE(client.start_date) <= DATE(tablet_trip.trip_date) AND DATE(client.end_date) >= DATE(tablet_trip.trip_date) AND client.tag_number = tablet_release.room_number LEFT JOIN location ON location.location_name = tablet_release.location_name " & WhereAnglersStaff.Replace("tablet_fish", "tablet_release") & Replace(WhereFilter.Replace("tablet_fish", "tablet_release"), "AND", "", 1, 1) & ") GROUP BY trip_id, trip_guide_name, sub_area, species_name, marked UNION ALL SELECT 0 AS quantity_released, COUNT(species_name) AS total_released, " & _
@@ -874,7 +874,7 @@ Public Class ReportBroker
             "SELECT DISTINCT tablet_fish.*, tablet_trip.lodge_name, tablet_trip.trip_date, tablet_trip.guide_name AS trip_guide_name, location.sub_area FROM tablet_fish AS tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON DATE(client.start_date) <= DATE(tablet_trip.trip_date) AND DATE(client.end_date) >= DATE(tablet_trip.trip_date) AND client.tag_number = tablet_fish.room_number LEFT JOIN location ON location.location_name = tablet_fish.location_name " & Where & " (kept = @True AND (weigh_type = 'Pieces' OR " & GetWeighTypePieces() & ")) " & WhereFilter & ") GROUP BY trip_id, trip_guide_name, sub_area, species_name, marked) AS derivedtbl_1 GROUP BY DATE(trip_date), guide_name, sub_area, species_name, COALESCE(NULLIF(marked, ''), 'Unknown')"
 
         Else
-            chinookSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
+            catchSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
            "SUM(COALESCE(total_released, 0)) + SUM(COALESCE(quantity_released, 0)) AS [Total Released], marked, trip_date, guide_name, sub_area FROM (SELECT " & _
            "SUM(quantity) AS quantity_released, 0 AS total_released, 0 AS total_kept, species_name, tablet_trip.lodge_name, tablet_release.date_entered, " & _
            "'Unknown' AS marked, tablet_trip.trip_date, tablet_trip.guide_name, location.sub_area FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id " & _
@@ -898,7 +898,7 @@ Public Class ReportBroker
 
         dataSelectCommand.CommandText = "SELECT catch.species_name, [Total Kept], [Total Released], marked, dq.day As trip_date, ang.anglers, ang.guide_name, area.stat_area, ang.sub_area  FROM (" & day & _
             ") dq LEFT JOIN (" & _
-            chinookSelect & _
+            catchSelect & _
             ") catch ON DATE(catch.trip_date) = DATE(dq.day) LEFT JOIN (" & _
             totalAnglersStaff & _
             ") ang ON DATE(dq.day) = DATE(ang.day) AND ang.guide_name = catch.guide_name AND ang.sub_area = catch.sub_area " & _
@@ -927,7 +927,7 @@ Public Class ReportBroker
     Public Function GetHandheldSportfishCatch(ByVal SeasonStart As Date, SeasonEnd As Date) As SQLiteDataReader
         Dim dataSelectCommand As New SQLiteCommand
         Dim dataReader As SQLiteDataReader = Nothing
-        Dim chinookSelect As String
+        Dim catchSelect As String
         Dim counter As Integer
         Dim day As String = ""
         Dim totalAnglers As String = ""
@@ -948,7 +948,7 @@ Public Class ReportBroker
         totalAnglers = "SELECT SUM(total_anglers) AS anglers, tmp.day, guide_name FROM (" & day & _
                 ") tmp LEFT JOIN trip ON DATE(trip_start_time) = tmp.day GROUP BY tmp.day, trip.guide_name"
 
-        chinookSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
+        catchSelect = "SELECT species_name, SUM(COALESCE(total_kept, 0)) AS [Total Kept], " & _
                 "SUM(COALESCE(total_released, 0)) AS [Total Released], marked, DATE(trip_start_time) AS trip_start_time, guide_name FROM (SELECT COUNT(species_name) AS total_released, " & _
                 "0 AS total_kept, species_name, Replace(marked, ' Legal', '') AS marked, trip_start_time, guide_name " & _
                 "FROM fish AS fish LEFT JOIN trip ON trip.trip_id = fish.trip_id WHERE (released = @True) GROUP BY fish.trip_id, " & _
@@ -963,7 +963,7 @@ Public Class ReportBroker
 
         dataSelectCommand.CommandText = "SELECT species_name, [Total Kept], [Total Released], marked, trip_start_time AS trip_date, ang.anglers, '' AS stat_area, '' AS sub_area, catch.guide_name FROM (" & day & _
             ") dq LEFT JOIN (" & _
-            chinookSelect & _
+            catchSelect & _
             ") catch ON DATE(dq.day) = DATE(catch.trip_start_time) LEFT JOIN (" & _
             totalAnglers & _
             ") ang ON DATE(ang.day) = DATE(dq.day) AND catch.guide_name = ang.guide_name WHERE NULLIF(trip_start_time, '') IS NOT NULL ORDER BY dq.day, catch.guide_name"
