@@ -1183,15 +1183,13 @@ Public Class ReportBroker
     End Function
 
     Public Function GetReport(ByVal SelectCommand As SQLiteCommand) As SQLiteDataReader
-        Dim DataReader As SQLiteDataReader = Nothing
         Dim connection As SQLiteConnection
 
         connection = GetConnection()
         SelectCommand.Connection = connection
 
         connection.Open()
-        DataReader = SelectCommand.ExecuteReader(CommandBehavior.CloseConnection)
-        Return DataReader
+        Return SelectCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
     End Function
 
