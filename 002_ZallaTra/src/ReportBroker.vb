@@ -1642,7 +1642,7 @@ Public Class ReportBroker
             Dim reader As SQLiteDataReader = dataSelect.ExecuteReader
             Dim item As String = ""
             Do While reader.Read
-                item = CStr(reader.Item(ColumnName).ToString)
+                item = reader.Item(ColumnName).ToString
                 list.Add(item)
             Loop
             reader.Close()
