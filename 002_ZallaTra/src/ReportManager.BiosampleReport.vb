@@ -13,11 +13,11 @@ Partial Public Class ReportManager
         Dim LodgeBroker As New LodgeBroker
         Dim LodgesList As List(Of Lodge) = LodgeBroker.GetRecords
 
-        ' Rows is the number of side-by-side column tables and Columns is the last row index in
-        ' each, so one page holds Rows * (Columns + 1) fish: 3 * 29 = 87 here, or 3 * 31 = 93 for
+        ' TableCount is the number of side-by-side column tables and LastRowIndex is the last row index in
+        ' each, so one page holds TableCount * (LastRowIndex + 1) fish: 3 * 29 = 87 here, or 3 * 31 = 93 for
         ' the On Water report.
-        Dim Rows As Integer = 3
-        Dim Columns As Integer = 28
+        Dim TableCount As Integer = 3
+        Dim LastRowIndex As Integer = 28
 
         Try
 
@@ -55,8 +55,8 @@ Partial Public Class ReportManager
                     DataReader = ReportBroker.GetHandheldHalibutByYear(Filter)
                     Me.m_ParentForm.ProgressBar.Maximum = ReportBroker.GetHandheldHalibutByYearCount(Filter)
 
-                    Rows = 3
-                    Columns = 30
+                    TableCount = 3
+                    LastRowIndex = 30
 
                     WeighType = "Pounds"
 
@@ -87,8 +87,8 @@ Partial Public Class ReportManager
                     ' without counting them. Any other value draws only that page.
                     If PageCount = PageNumber Or PageNumber = 0 Or PageNumber = -1 Then
                         ' A page break is written only when all pages are drawn and more than
-                        ' (Columns + 1) * Rows records are still unread by the progress count.
-                        If (Me.m_ParentForm.ProgressBar.Maximum - Me.m_ParentForm.ProgressBar.Value) > ((Columns + 1) * Rows) And PageNumber = 0 Then
+                        ' (LastRowIndex + 1) * TableCount records are still unread by the progress count.
+                        If (Me.m_ParentForm.ProgressBar.Maximum - Me.m_ParentForm.ProgressBar.Value) > ((LastRowIndex + 1) * TableCount) And PageNumber = 0 Then
                             If Not ForExcel Then SW.WriteLine("<P STYLE='page-break-after: ""always""'>")
                         ElseIf Not ForExcel Then
                             SW.WriteLine("<P>")
@@ -97,9 +97,9 @@ Partial Public Class ReportManager
                         SW.WriteLine("<TABLE BORDER=0 CELLPADDING=0 CELLSPACING=0>")
                         SW.WriteLine("<TR>")
 
-                        ' Each column table is followed by a spacer cell, so a row holds Rows * 2
+                        ' Each column table is followed by a spacer cell, so a row holds TableCount * 2
                         ' cells, which is 6 for three columns.
-                        SW.WriteLine("<TD class='title_background border center halibut_bio_title' COLSPAN=" & CStr(Rows * 2 - 1) & ">&nbsp;Catch&nbsp;Biosample&nbsp;Form&nbsp;")
+                        SW.WriteLine("<TD class='title_background border center halibut_bio_title' COLSPAN=" & CStr(TableCount * 2 - 1) & ">&nbsp;Catch&nbsp;Biosample&nbsp;Form&nbsp;")
 
                         ' Only the first lodge's name is shown in the title.
                         If LodgesList.Count > 0 Then
@@ -117,13 +117,13 @@ Partial Public Class ReportManager
                         SW.WriteLine("</TD>")
                         SW.WriteLine("</TR>")
                         SW.WriteLine("<TR>")
-                        SW.WriteLine("<TD COLSPAN=" & CStr(Rows * 2) & ">&nbsp;&nbsp;&nbsp;</TD>")
+                        SW.WriteLine("<TD COLSPAN=" & CStr(TableCount * 2) & ">&nbsp;&nbsp;&nbsp;</TD>")
                         SW.WriteLine("</TR>")
                         '********************* COLUMN Header *************************
                         If Not ForExcel Then SW.WriteLine("<TR>")
                         '********************* Data Fields **************************
                         'New Tables for each column
-                        For I As Integer = 0 To Rows - 1
+                        For I As Integer = 0 To TableCount - 1
                             If Not ForExcel Then SW.WriteLine("<TD>")
 
                             ' For Excel the nested tables are left out and the rows are written
@@ -140,7 +140,7 @@ Partial Public Class ReportManager
                             SW.WriteLine("</TR>")
 
 
-                            For K As Integer = 0 To Columns
+                            For K As Integer = 0 To LastRowIndex
                                 If DataReader.Read Then
                                     Me.m_ParentForm.ProgressBar.Value = Me.m_ParentForm.ProgressBar.Value + 1
 
@@ -209,10 +209,10 @@ Partial Public Class ReportManager
 
                     Else
 
-                        'skip past the Rows and Columns for this page
+                        'skip past the TableCount tables of LastRowIndex + 1 rows for this page
 
-                        For I As Integer = 0 To Rows - 1
-                            For K As Integer = 0 To Columns
+                        For I As Integer = 0 To TableCount - 1
+                            For K As Integer = 0 To LastRowIndex
                                 If DataReader.Read Then
                                     If Date1 <> CDate(DataReader.Item("trip_date")).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) Then
                                         Count = 1
