@@ -316,8 +316,7 @@ Partial Public Class ReportManager
     Private Function openFile(ByVal ReportFileName As String) As FileStream
         ' FileMode.Create empties an existing file, and FileShare.Read lets other readers open it
         ' while it is written.
-        Dim Stream As New FileStream(ReportFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
-        Return Stream
+        Return New FileStream(ReportFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
     End Function
 
     Public Shared Function IsInLBS(ByVal WeighType As String, ByVal Species As String) As Boolean
