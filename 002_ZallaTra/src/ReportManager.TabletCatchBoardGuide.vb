@@ -17,9 +17,9 @@ Partial Public Class ReportManager
 		Dim broker As New DocksideReportBroker
 		'Records
 		Dim RowString As String = ""
-		' RowCount counts catch cells. An even value puts the next cell in the left catch column,
+		' CellCount counts catch cells. An even value puts the next cell in the left catch column,
 		' and an odd value puts it in the right one.
-		Dim RowCount As Integer
+		Dim CellCount As Integer
 		Dim TmpGuideName As String
 		Dim TmpPeriod As String
 
@@ -49,7 +49,7 @@ Partial Public Class ReportManager
 			TmpPeriod = NullInt
 			RowStarted = False
 			RowString = ""
-			RowCount = 0
+			CellCount = 0
 
 			Do While dr.Read()
 				RowString = ""
@@ -60,7 +60,7 @@ Partial Public Class ReportManager
 					RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright tablet_data'>&nbsp;" & dr("period").ToString() & "&nbsp;</TD>"
 					RowString = RowString & "<TD CLASS='tablet_borderright tablet_data'>&nbsp;<NOBR>" & dr("guide_name").ToString() & "</NOBR>&nbsp;</TD>"
 					RowStarted = False
-				ElseIf ((TmpGuideName <> dr("guide_name").ToString()) Or (TmpPeriod <> dr("period").ToString())) And (RowCount Mod 2 = 0) Then
+				ElseIf ((TmpGuideName <> dr("guide_name").ToString()) Or (TmpPeriod <> dr("period").ToString())) And (CellCount Mod 2 = 0) Then
 					RowString = RowString & "<TR>"
 					RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright tablet_bordertop tablet_data'>&nbsp;" & dr("period").ToString() & "&nbsp;</TD>"
 					RowString = RowString & "<TD CLASS='tablet_borderright tablet_bordertop tablet_data'>&nbsp;<NOBR>" & dr("guide_name").ToString() & "</NOBR>&nbsp;</TD>"
@@ -71,13 +71,13 @@ Partial Public Class ReportManager
 					Else
 						sw.WriteLine("<TD CLASS='tablet_borderright'>&nbsp;&nbsp;&nbsp;</TD>")
 					End If
-					RowCount += 1
+					CellCount += 1
 					RowString = RowString & "</TR>"
 					RowString = RowString & "<TR>"
 					RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright tablet_bordertop tablet_data'>&nbsp;" & dr("period").ToString() & "&nbsp;</TD>"
 					RowString = RowString & "<TD CLASS='tablet_borderright tablet_bordertop tablet_data'>&nbsp;<NOBR>" & dr("guide_name").ToString() & "</NOBR>&nbsp;</TD>"
 					RowStarted = True
-				ElseIf RowCount Mod 2 = 0 Then
+				ElseIf CellCount Mod 2 = 0 Then
 					RowString = "<TR>"
 					RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright'>&nbsp;&nbsp;&nbsp;</TD>"
 					RowString = RowString & "<TD CLASS='tablet_borderright'>&nbsp;&nbsp;&nbsp;</TD>"
@@ -86,7 +86,7 @@ Partial Public Class ReportManager
 
 				Dim spliter As String
 				' Right column: this cell closes the row.
-				If RowCount Mod 2 <> 0 And RowStarted = False Then
+				If CellCount Mod 2 <> 0 And RowStarted = False Then
 
 					' The unit match ignores case, and POUNDS and LBS both print as lbs. The GoTo
 					' skips the other unit checks but still closes the row.
@@ -108,7 +108,7 @@ Partial Public Class ReportManager
 done:
 					RowString = RowString & "</TR>"
 
-				ElseIf RowCount Mod 2 <> 0 Then
+				ElseIf CellCount Mod 2 <> 0 Then
 
 					If CBool(dr("kept")) Then
 						If dr("weigh_type").ToString().ToUpper = "POUNDS" OrElse dr("weigh_type").ToString().ToUpper = "LBS" Then
@@ -167,11 +167,11 @@ done4:
 				TmpPeriod = dr("period").ToString()
 				sw.WriteLine(RowString)
 
-				RowCount += 1
+				CellCount += 1
 			Loop
 			' An odd count here means the last row holds only its left cell, so pad it and close
 			' it.
-			If RowCount Mod 2 = 1 Then
+			If CellCount Mod 2 = 1 Then
 				If RowStarted = True Then
 					sw.WriteLine("<TD CLASS='tablet_borderright tablet_bordertop'>&nbsp;&nbsp;&nbsp;</TD>")
 				Else
@@ -181,7 +181,7 @@ done4:
 			End If
 			' The bottom border row is written only if a record was read. An empty day gives just
 			' the header.
-			If RowCount > 0 Then
+			If CellCount > 0 Then
 				RowString = ""
 				RowString = RowString & "<TR>"
 				RowString = RowString & "<TD CLASS='tablet_borderleft tablet_borderright tablet_borderbottom'>&nbsp;&nbsp;&nbsp;</TD>"
