@@ -62,19 +62,19 @@ Partial Public Class ReportManager
                 SW.WriteLine("</TABLE>")
             End If
 
-            Dim rdr As TabletReportBroker = New TabletReportBroker()
+            Dim TRBroker As TabletReportBroker = New TabletReportBroker()
             ' Any CatchBy value other than "By Client" or "By Room" falls through to the by-guide
             ' queries. The count query must match the data query, because its result sets the
             ' progress bar maximum.
             If CatchBy = "By Client" Then
-                FinalDataReader = rdr.GetLodgeGuestFishReport(Filter)
-                NumberOfRows = rdr.GetLodgeGuestFishReportCount(Filter)
+                FinalDataReader = TRBroker.GetLodgeGuestFishReport(Filter)
+                NumberOfRows = TRBroker.GetLodgeGuestFishReportCount(Filter)
             ElseIf CatchBy = "By Room" Then
-                FinalDataReader = rdr.GetLodgeGuestFishReportByRoom(Filter)
-                NumberOfRows = rdr.GetLodgeGuestFishReportByRoomCount(Filter)
+                FinalDataReader = TRBroker.GetLodgeGuestFishReportByRoom(Filter)
+                NumberOfRows = TRBroker.GetLodgeGuestFishReportByRoomCount(Filter)
             Else
-                FinalDataReader = rdr.GetLodgeGuestFishReportByGuide(Filter)
-                NumberOfRows = rdr.GetLodgeGuideFishReportCountByGuide(Filter)
+                FinalDataReader = TRBroker.GetLodgeGuestFishReportByGuide(Filter)
+                NumberOfRows = TRBroker.GetLodgeGuideFishReportCountByGuide(Filter)
             End If
 
             ' The form stays disabled while the report is built. The Finally block re-enables it
@@ -108,8 +108,8 @@ Partial Public Class ReportManager
                 If m_ParentForm.ZaldarenTagNumberCombobox.SelectedIndex > 0 Then
                     AdultClientID = CType(m_ParentForm.ZaldarenTagNumberCombobox.SelectedItem, Client).ClientID
                 End If
-                Dim CliBrokerr As ClientBroker = New ClientBroker
-                Dim TripStartDate As Date = CliBrokerr.GetTripStartDate(m_ParentForm.ZaldarenTripNameCombobox.Text, AdultClientID)
+                Dim CliBroker As ClientBroker = New ClientBroker
+                Dim TripStartDate As Date = CliBroker.GetTripStartDate(m_ParentForm.ZaldarenTripNameCombobox.Text, AdultClientID)
 
                 ' Comparing a Date to Nothing tests for the default Date value. A broker returning
                 ' that default prints the label with no date.
