@@ -22,7 +22,7 @@ Public Class TabletBioDataBroker
             If reader.Item("fork_length") IsNot DBNull.Value Then
                 .ForkLength = CDec(reader.Item("fork_length"))
             Else
-                .ForkLength = -9999.9999D
+                .ForkLength = NullDec
             End If
             ' A NULL text column comes back as an empty string through DBNull.ToString. It is then
             ' written back as an empty string, not as NULL.
@@ -30,14 +30,14 @@ Public Class TabletBioDataBroker
             If reader.Item("weight") IsNot DBNull.Value Then
                 .Weight = CDec(reader.Item("weight"))
             Else
-                .Weight = -9999.9999D
+                .Weight = NullDec
             End If
             .WeightUnit = (reader.Item("weight_unit")).ToString()
             .Sex = (reader.Item("sex")).ToString()
             If reader.Item("head_tag_number") IsNot DBNull.Value Then
                 .HeadTagNumber = CInt(reader.Item("head_tag_number"))
             Else
-                .HeadTagNumber = -9999
+                .HeadTagNumber = NullInt
             End If
             ' A NULL quota_catch reads as False and is written back as False, so the null does not
             ' survive a round trip.
@@ -50,17 +50,17 @@ Public Class TabletBioDataBroker
             If reader.Item("dna_number") IsNot DBNull.Value Then
                 .DNANumber = CInt(reader.Item("dna_number"))
             Else
-                .DNANumber = -9999
+                .DNANumber = NullInt
             End If
             If reader.Item("scale_book_number") IsNot DBNull.Value Then
                 .ScaleBookNumber = CInt(reader.Item("scale_book_number"))
             Else
-                .ScaleBookNumber = -9999
+                .ScaleBookNumber = NullInt
             End If
             ' The test is reversed from the fields above, but the mapping is the same: NULL gives
             ' -9999, anything else is read as an integer.
             If reader.Item("scale_number") Is DBNull.Value Then
-                .ScaleNumber = -9999
+                .ScaleNumber = NullInt
             Else
                 .ScaleNumber = CInt(reader.Item("scale_number"))
             End If
@@ -71,19 +71,19 @@ Public Class TabletBioDataBroker
             If reader.GetOrdinal("weight_in_pound") <> -1 AndAlso reader.Item("weight_in_pound") IsNot DBNull.Value Then
                 .WeightInPound = CDec(reader.Item("weight_in_pound"))
             Else
-                .WeightInPound = -9999.9999D
+                .WeightInPound = NullDec
             End If
             'This field only exists for halibut, so when loading other species, this field will throw an exception
             If reader.GetOrdinal("length_in_inch") <> -1 AndAlso reader.Item("length_in_inch") IsNot DBNull.Value Then
                 .LengthInInch = CDec(reader.Item("length_in_inch"))
             Else
-                .LengthInInch = -9999.9999D
+                .LengthInInch = NullDec
             End If
             'This field only exists for halibut, so when loading other species, this field will throw an exception
             If reader.GetOrdinal("length_in_centimeter") <> -1 AndAlso reader.Item("length_in_centimeter") IsNot DBNull.Value Then
                 .LengthInCentimeter = CDec(reader.Item("length_in_centimeter"))
             Else
-                .LengthInCentimeter = -9999.9999D
+                .LengthInCentimeter = NullDec
             End If
 
         End With
@@ -320,37 +320,37 @@ Public Class TabletBioDataBroker
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
         ActionCommand.Parameters.AddWithValue("SpeciesName", SpeciesName)
-        If ForkLength <> -9999.9999D Then
+        If ForkLength <> NullDec Then
             ActionCommand.Parameters.AddWithValue("ForkLength", ForkLength)
         Else
             ActionCommand.Parameters.AddWithValue("ForkLength", DBNull.Value)
         End If
         ActionCommand.Parameters.AddWithValue("ForkLengthUnit", ForkLengthUnit)
-        If Weight <> -9999.9999D Then
+        If Weight <> NullDec Then
             ActionCommand.Parameters.AddWithValue("Weight", Weight)
         Else
             ActionCommand.Parameters.AddWithValue("Weight", DBNull.Value)
         End If
         ActionCommand.Parameters.AddWithValue("WeightUnit", WeightUnit)
         ActionCommand.Parameters.AddWithValue("Sex", Sex)
-        If HeadTagNumber <> -9999 Then
+        If HeadTagNumber <> NullInt Then
             ActionCommand.Parameters.AddWithValue("HeadTagNumber", HeadTagNumber)
         Else
             ActionCommand.Parameters.AddWithValue("HeadTagNumber", DBNull.Value)
         End If
         ActionCommand.Parameters.AddWithValue("QuotaCatch", QuotaCatch)
         ActionCommand.Parameters.AddWithValue("AdiposeFin", AdiposeFin)
-        If DNANumber <> -9999 Then
+        If DNANumber <> NullInt Then
             ActionCommand.Parameters.AddWithValue("DNANumber", DNANumber)
         Else
             ActionCommand.Parameters.AddWithValue("DNANumber", DBNull.Value)
         End If
-        If ScaleBookNumber <> -9999 Then
+        If ScaleBookNumber <> NullInt Then
             ActionCommand.Parameters.AddWithValue("ScaleBookNumber", ScaleBookNumber)
         Else
             ActionCommand.Parameters.AddWithValue("ScaleBookNumber", DBNull.Value)
         End If
-        If ScaleNumber = -9999 Then
+        If ScaleNumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("ScaleNumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ScaleNumber", ScaleNumber)
@@ -405,7 +405,7 @@ Public Class TabletBioDataBroker
         cmd.Parameters.Clear()
         cmd.Parameters.AddWithValue("TripID", TripID)
         cmd.Parameters.AddWithValue("SpeciesName", SpeciesName)
-        If ForkLength = -9999.9999D Then
+        If ForkLength = NullDec Then
             cmd.Parameters.AddWithValue("ForkLength", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("ForkLength", ForkLength)
@@ -413,7 +413,7 @@ Public Class TabletBioDataBroker
 
         cmd.Parameters.AddWithValue("ForkLengthUnit", ForkLengthUnit)
 
-        If Weight = -9999.9999D Then
+        If Weight = NullDec Then
             cmd.Parameters.AddWithValue("Weight", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("Weight", Weight)
@@ -421,7 +421,7 @@ Public Class TabletBioDataBroker
         cmd.Parameters.AddWithValue("WeightUnit", WeightUnit)
 
         cmd.Parameters.AddWithValue("Sex", Sex)
-        If HeadTagNumber = -9999 Then
+        If HeadTagNumber = NullInt Then
             cmd.Parameters.AddWithValue("HeadTagNumber", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("HeadTagNumber", HeadTagNumber)
@@ -431,17 +431,17 @@ Public Class TabletBioDataBroker
 
         cmd.Parameters.AddWithValue("AdiposeFIN", AdiposeFIN)
 
-        If DNANumber = -9999 Then
+        If DNANumber = NullInt Then
             cmd.Parameters.AddWithValue("DNANumber", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("DNANumber", DNANumber)
         End If
-        If ScaleBookNumber = -9999 Then
+        If ScaleBookNumber = NullInt Then
             cmd.Parameters.AddWithValue("ScaleBookNumber", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("ScaleBookNumber", ScaleBookNumber)
         End If
-        If ScaleNumber = -9999 Then
+        If ScaleNumber = NullInt Then
             cmd.Parameters.AddWithValue("ScaleNumber", DBNull.Value)
         Else
             cmd.Parameters.AddWithValue("ScaleNumber", ScaleNumber)
