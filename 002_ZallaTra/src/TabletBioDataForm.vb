@@ -60,14 +60,14 @@ Public Class TabletBioDataForm
         With Me.TabletBioData
             ' -9999.9999 is the "no value" marker for decimal fields and is shown as a blank box.
             ' SaveForm writes the same marker back when the box is left blank.
-            If .ForkLength = -9999.9999D Then
+            If .ForkLength = NullDec Then
                 Me.ForkLengthTextbox.Text = ""
             Else
                 Me.ForkLengthTextbox.Text = .ForkLength
             End If
             ForkLengthUnitComboBox.SelectedItem = Me.TabletBioData.ForkLengthUnit
 
-            If .Weight = -9999.9999D Then
+            If .Weight = NullDec Then
                 Me.WeightTextbox.Text = ""
             Else
                 Me.WeightTextbox.Text = .Weight
@@ -78,24 +78,24 @@ Public Class TabletBioDataForm
 
             ' -9999 is the "no value" marker for the integer fields, kept both ways like the
             ' decimal marker.
-            If .HeadTagNumber = -9999 Then
+            If .HeadTagNumber = NullInt Then
                 Me.HeadTagNumberTextbox.Text = ""
             Else
                 Me.HeadTagNumberTextbox.Text = .HeadTagNumber
             End If
             AdiposeFinCombobox.SelectedItem = Me.TabletBioData.AdiposeFin
 
-            If .DNANumber = -9999 Then
+            If .DNANumber = NullInt Then
                 Me.DNANumberTextbox.Text = ""
             Else
                 Me.DNANumberTextbox.Text = .DNANumber
             End If
-            If .ScaleBookNumber = -9999 Then
+            If .ScaleBookNumber = NullInt Then
                 Me.ScaleBookNumberTextbox.Text = ""
             Else
                 Me.ScaleBookNumberTextbox.Text = .ScaleBookNumber
             End If
-            If .ScaleNumber = -9999 Then
+            If .ScaleNumber = NullInt Then
                 Me.ScaleNumberTextbox.Text = ""
             Else
                 Me.ScaleNumberTextbox.Text = .ScaleNumber
@@ -233,33 +233,33 @@ Public Class TabletBioDataForm
             Dim tabletBioDataBroker As New TabletBioDataBroker
             Dim bioDataSaved As Boolean = False
 
-            Dim forkLength As Decimal = -9999.9999D
+            Dim forkLength As Decimal = NullDec
             If Not ForkLengthTextbox.Text.Trim = "" Then
                 forkLength = CDec(ForkLengthTextbox.Text.Trim)
             End If
 
-            Dim weight As Decimal = -9999.9999D
+            Dim weight As Decimal = NullDec
             If Not WeightTextbox.Text.Trim = "" Then
                 weight = CDec(WeightTextbox.Text.Trim)
             End If
 
-            Dim HeadTagNumber As Integer = -9999
+            Dim HeadTagNumber As Integer = NullInt
             If Not HeadTagNumberTextbox.Text.Trim = "" Then
                 HeadTagNumber = CInt(HeadTagNumberTextbox.Text.Trim)
             End If
 
 
-            Dim DNANumber As Integer = -9999
+            Dim DNANumber As Integer = NullInt
             If Not DNANumberTextbox.Text.Trim = "" Then
                 DNANumber = CInt(DNANumberTextbox.Text.Trim)
             End If
 
-            Dim ScaleBookNumber As Integer = -9999
+            Dim ScaleBookNumber As Integer = NullInt
             If Not ScaleBookNumberTextbox.Text.Trim = "" Then
                 ScaleBookNumber = CInt(ScaleBookNumberTextbox.Text.Trim)
             End If
 
-            Dim ScaleNumber As Integer = -9999
+            Dim ScaleNumber As Integer = NullInt
             If Not ScaleNumberTextbox.Text.Trim = "" Then
                 ScaleNumber = CInt(ScaleNumberTextbox.Text.Trim)
             End If
