@@ -40,7 +40,7 @@ Public Class ShellfishEffortBroker
                     ' A NULL percent becomes -9999, so callers must check for it before doing any
                     ' arithmetic.
                     If dr.Item("percent_complete") Is DBNull.Value Then
-                        .PercentComplete = -9999
+                        .PercentComplete = NullInt
                     Else
                         .PercentComplete = dr.Item("percent_complete")
                     End If
@@ -84,7 +84,7 @@ Public Class ShellfishEffortBroker
                         .EndTime = dr.Item("end_time")
                     End If
                     If dr.Item("percent_complete") Is DBNull.Value Then
-                        .PercentComplete = -9999
+                        .PercentComplete = NullInt
                     Else
                         .PercentComplete = dr.Item("percent_complete")
                     End If
