@@ -56,7 +56,7 @@ Public Class SpeciesBroker
             End If
             If reader("mobile_order_by") Is DBNull.Value Then
                 ' -9999 marks a species with no mobile order.
-                .MobileOrderBy = -9999
+                .MobileOrderBy = NullInt
             Else
                 .MobileOrderBy = CInt(reader("mobile_order_by"))
             End If
