@@ -36,7 +36,7 @@ Public Class SyncMobileControl
         Dim MobileConfigBroker As New MobileConfigBroker
         Dim MobileConfig As MobileConfig = MobileConfigBroker.GetRecord
         Dim IPAddress As System.Net.IPAddress = Nothing
-        Dim PortNumber As Integer = -9999
+        Dim PortNumber As Integer = NullInt
 
         Dim strHostName As String
         Dim iphostentry As System.Net.IPHostEntry
