@@ -256,8 +256,8 @@ Public Class TabletCatchForm
             If GuideNameCombobox.SelectedItem IsNot Nothing Then GuideName = CType(GuideNameCombobox.SelectedItem, Guide).GuideName
 
             ' -9999 is the value sent to the brokers when no client or dock hand is chosen.
-            Dim ClientID As Integer = -9999 'Nullable
-            Dim DockHandID As Integer = -9999 'Nullable
+            Dim ClientID As Integer = NullInt 'Nullable
+            Dim DockHandID As Integer = NullInt 'Nullable
             Dim RoomNumStr As String = ""
 
             ' The "Room #" label text is what marks room mode: there the list holds room number
