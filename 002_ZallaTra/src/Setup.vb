@@ -203,7 +203,7 @@ Public Class Setup
             .AppendLine("   " & GUIBuilder.GetCSSFont(8, False, False))
             .AppendLine("}")
 
-            .AppendLine(GUIBuilder.GetComboboxCSS("Setup_AdminCombobox", New Point(8, CInt(IIf(False, 295, 305))), New Size(224, 28), 12, False, False, -9999))
+            .AppendLine(GUIBuilder.GetComboboxCSS("Setup_AdminCombobox", New Point(8, CInt(IIf(False, 295, 305))), New Size(224, 28), 12, False, False, NullInt))
         End With
         Return Builder.ToString()
     End Function
