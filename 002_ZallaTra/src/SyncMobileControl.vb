@@ -284,7 +284,7 @@ Public Class SyncMobileControl
                     ' Crest.php is written as the raw resource bytes, not rendered by the server.
                     If FileList.Item(Index) = "Crest.php" Then
                         Dim fStream As New System.IO.FileStream(oFolderBrowserDialog.SelectedPath & "\App\" & FileList.Item(Index), System.IO.FileMode.Create)
-                        fStream.Write(My.Resources.Crest, 0, System.Convert.ToInt32(My.Resources.Crest.Length))
+                        fStream.Write(My.Resources.Crest, 0, My.Resources.Crest.Length)
                         fStream.Close()
                     ElseIf (FileList.Item(Index) = "setupcache.manifest") Then
                         Writer = New StreamWriter(oFolderBrowserDialog.SelectedPath & "\" & FileList.Item(Index), False)
