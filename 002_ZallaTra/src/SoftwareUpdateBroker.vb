@@ -52,8 +52,7 @@ Public Class SoftwareUpdateBroker
 
         Try
             sqlConnection.Open()
-            Dim RecordCount As Integer = CInt(cmd.ExecuteScalar())
-            Return RecordCount
+            Return CInt(cmd.ExecuteScalar())
         Catch ex As SQLiteException
             LogManager.LogException(ex.Message)
             Throw ex
