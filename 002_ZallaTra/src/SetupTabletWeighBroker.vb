@@ -259,8 +259,6 @@ Public Class SetupTabletWeighBroker
     ''' The command has no connection, so the caller must attach one before executing it.
     ''' </summary>
     Public Function GetExportRecordsForXML() As SQLiteCommand
-        Dim g As New List(Of Guide)
-
         Dim c As New SQLiteCommand
         c.CommandText = _
           "SELECT * FROM tablet_setup_species_weight ORDER BY species_name"

@@ -49,8 +49,6 @@ Public Class SetupWeighBroker
     End Function
 
     Public Function GetExportRecordsForXML() As SQLiteCommand
-        Dim g As New List(Of Guide)
-
         Dim c As New SQLiteCommand
         c.CommandText = _
           "SELECT * FROM setup_weigh ORDER BY species_name"

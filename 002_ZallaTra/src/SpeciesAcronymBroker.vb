@@ -75,7 +75,6 @@ Public Class SpeciesAcronymBroker
     ''' Returns an unexecuted command with no connection, so the caller must attach one.
     ''' </summary>
     Public Function GetExportRecordsForXML() As SQLiteCommand
-        Dim list_of_species As New List(Of Guide)
         Dim cmd As SQLiteCommand = New SQLiteCommand
 
         cmd.CommandText = "SELECT * FROM setup_species_acronym ORDER BY species_name"
