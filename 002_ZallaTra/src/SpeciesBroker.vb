@@ -229,7 +229,6 @@ Public Class SpeciesBroker
         Dim strSQLOtherCatchDefaultList As String = ""
         Dim strOrderByOtherCatchDefaultList As String = ""
         Dim strSQLOtherCatchDropDownList As String = ""
-        Dim strOrderByOtherCatchDropDownList As String = ""
 
         'strSQLSalmonCatchList
         Dim strSalmonCatchListWhere As String = ""
