@@ -67,7 +67,6 @@ Public Class TabletCatchForm
         Dim i As Integer = 0
         Dim n As Integer = 0
         Dim s As Integer = 0
-        Dim c As Integer = 0
 
         For i = 0 To mArray.Length - 1
             strMarked = mArray(i)
@@ -252,7 +251,6 @@ Public Class TabletCatchForm
             Dim TabletReleaseBroker As New TabletReleaseBroker
             Dim Result As Boolean = False
             Dim GuideName As String = ""
-            Dim RoomNum As String = ""
             If GuideNameCombobox.SelectedItem IsNot Nothing Then GuideName = CType(GuideNameCombobox.SelectedItem, Guide).GuideName
 
             ' -9999 is the value sent to the brokers when no client or dock hand is chosen.
