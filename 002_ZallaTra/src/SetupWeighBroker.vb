@@ -80,12 +80,12 @@ Public Class SetupWeighBroker
         Try
             StartTransaction(c, speciesCommand, speciesTran)
 
-            DeleteOtherSpecies()
+            DeleteSpecies()
             Dim i As Integer
             Dim s As SetupWeigh
             For i = 0 To SetupWeighList.Count - 1
                 s = SetupWeighList(i)
-                InsertOtherSpecies(s.SpeciesName)
+                InsertSpecies(s.SpeciesName)
             Next
 
             speciesTran.Commit()
@@ -101,7 +101,7 @@ Public Class SetupWeighBroker
         Return success
     End Function
 
-    Public Sub DeleteOtherSpecies()
+    Public Sub DeleteSpecies()
         speciesCommand.CommandText = "DELETE FROM setup_weigh"
 
         speciesCommand.ExecuteNonQuery()
@@ -110,7 +110,7 @@ Public Class SetupWeighBroker
     ''' <summary>
     ''' The parameters are cleared because speciesCommand is reused for each inserted name.
     ''' </summary>
-    Public Sub InsertOtherSpecies(ByVal SpeciesName As String)
+    Public Sub InsertSpecies(ByVal SpeciesName As String)
         speciesCommand.CommandText = _
                 "INSERT INTO setup_weigh " & _
                 "(species_name) Values(@SpeciesName)"
