@@ -62,7 +62,7 @@ Public Class ShellfishEffortLocationBroker
     ''' empty table gives an empty list.
     ''' </summary>
     Public Function GetRecords() As List(Of ShellfishEffortLocation)
-        Dim captures As New List(Of ShellfishEffortLocation)
+        Dim locations As New List(Of ShellfishEffortLocation)
         Dim sqlConnection As SQLiteConnection = GetConnection()
         Dim cmd As SQLiteCommand = New SQLiteCommand
         cmd.Connection = sqlConnection
@@ -82,7 +82,7 @@ Public Class ShellfishEffortLocationBroker
                 shellfish_effort_location.Kind = reader("kind").ToString()
                 shellfish_effort_location.Latitude = reader("latitude").ToString()
                 shellfish_effort_location.Longitude = reader("longitude").ToString()
-                captures.Add(shellfish_effort_location)
+                locations.Add(shellfish_effort_location)
             End While
             reader.Close()
 
@@ -92,7 +92,7 @@ Public Class ShellfishEffortLocationBroker
         Finally
             sqlConnection.Close()
         End Try
-        Return captures
+        Return locations
     End Function
 
     ''' <summary>
@@ -100,7 +100,7 @@ Public Class ShellfishEffortLocationBroker
     ''' the rows come back ordered by point time.
     ''' </summary>
     Public Function GetRecords(ByVal LodgeName As String, ByVal Device As String, ByVal StartTime As Date) As List(Of ShellfishEffortLocation)
-        Dim captures As New List(Of ShellfishEffortLocation)
+        Dim locations As New List(Of ShellfishEffortLocation)
         Dim sqlConnection As SQLiteConnection = GetConnection()
         Dim cmd As SQLiteCommand = New SQLiteCommand
         cmd.Connection = sqlConnection
@@ -124,7 +124,7 @@ Public Class ShellfishEffortLocationBroker
                 shellfish_effort_location.Kind = reader("kind").ToString()
                 shellfish_effort_location.Latitude = reader("latitude").ToString()
                 shellfish_effort_location.Longitude = reader("longitude").ToString()
-                captures.Add(shellfish_effort_location)
+                locations.Add(shellfish_effort_location)
             End While
             reader.Close()
 
@@ -134,7 +134,7 @@ Public Class ShellfishEffortLocationBroker
         Finally
             sqlConnection.Close()
         End Try
-        Return captures
+        Return locations
     End Function
 
     ''' <summary>
