@@ -11,7 +11,7 @@ Public Class ShellfishEffortBroker
     ''' back, so callers cannot test for Nothing.
     ''' </summary>
     Public Function GetRecord(ByVal LodgeName As String, Device As String, ByVal StartTime As Date) As ShellfishEffort
-        Dim i As New ShellfishEffort
+        Dim effort As New ShellfishEffort
         Dim c As SQLiteConnection = GetConnection()
         Dim cm As New SQLiteCommand
         cm.Connection = c
@@ -26,7 +26,7 @@ Public Class ShellfishEffortBroker
             c.Open()
             Dim dr As SQLiteDataReader
             dr = cm.ExecuteReader()
-            With i
+            With effort
                 While dr.Read()
                     .LodgeName = dr.Item("lodge_name")
                     .Device = dr.Item("device").ToString
@@ -54,14 +54,14 @@ Public Class ShellfishEffortBroker
             c.Close()
         End Try
 
-        Return i
+        Return effort
     End Function
 
     ''' <summary>
     ''' Applies the same NULL rules as GetRecord and orders by lodge, device, then start time.
     ''' </summary>
     Public Function GetRecords() As List(Of ShellfishEffort)
-        Dim m As New List(Of ShellfishEffort)
+        Dim efforts As New List(Of ShellfishEffort)
         Dim c As SQLiteConnection = GetConnection()
         Dim cm As New SQLiteCommand
         cm.Connection = c
@@ -73,8 +73,8 @@ Public Class ShellfishEffortBroker
 
 
             While dr.Read()
-                Dim i As New ShellfishEffort
-                With i
+                Dim effort As New ShellfishEffort
+                With effort
                     .LodgeName = dr.Item("lodge_name")
                     .Device = dr.Item("device").ToString
                     .StartTime = dr.Item("start_time")
@@ -89,7 +89,7 @@ Public Class ShellfishEffortBroker
                         .PercentComplete = dr.Item("percent_complete")
                     End If
                 End With
-                m.Add(i)
+                efforts.Add(effort)
             End While
 
             dr.Close()
@@ -100,7 +100,7 @@ Public Class ShellfishEffortBroker
             c.Close()
         End Try
 
-        Return m
+        Return efforts
     End Function
 
     Public Function GetImportRecordsForXML() As SQLiteCommand
