@@ -11,12 +11,12 @@ Public Class SexBroker
     ''' Maps the code column to Code and the sex column to Value.
     ''' </summary>
     Private Function GetSex(ByVal reader As SQLiteDataReader) As Sex
-        Dim i As New Sex
-        With i
+        Dim sex As New Sex
+        With sex
             .Code = reader.Item("code").ToString
             .Value = reader.Item("sex").ToString
         End With
-        Return i
+        Return sex
     End Function
 
 #End Region
