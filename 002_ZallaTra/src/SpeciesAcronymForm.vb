@@ -69,7 +69,7 @@ Public Class SpeciesAcronymForm
                 ' Near-square grid. For example, 8 species gives Sqrt 2.83, so 3 columns.
                 cols = Math.Ceiling(Math.Sqrt(speciesList.Count))
             End If
-            Dim tempSpeciesButton As Panel = Nothing
+            Dim tempSpeciesPanel As Panel = Nothing
             Dim tempSpeciesLabel As Label = Nothing
             Dim tempSpeciesTextBox As TextBox = Nothing
             Dim top As Integer = 20
@@ -94,11 +94,11 @@ Public Class SpeciesAcronymForm
                 ' Panels are added in this order, so group box child index k is species k, as the
                 ' two passes below assume.
                 For k As Integer = Math.Ceiling((speciesList.Count / cols * (j))) To Math.Ceiling((speciesList.Count / cols * (j + 1))) - 1
-                    tempSpeciesButton = New Panel
-                    tempSpeciesButton.Tag = speciesList.Item(k)
-                    tempSpeciesButton.Location = New Point(left, top)
-                    tempSpeciesButton.Height = 27
-                    tempSpeciesButton.Name = speciesList.Item(k).SpeciesName
+                    tempSpeciesPanel = New Panel
+                    tempSpeciesPanel.Tag = speciesList.Item(k)
+                    tempSpeciesPanel.Location = New Point(left, top)
+                    tempSpeciesPanel.Height = 27
+                    tempSpeciesPanel.Name = speciesList.Item(k).SpeciesName
                     tempSpeciesLabel = New Label
                     tempSpeciesLabel.AutoSize = True
                     tempSpeciesLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -121,17 +121,17 @@ Public Class SpeciesAcronymForm
                     tempSpeciesTextBox.Size = New System.Drawing.Size(50, 22)
                     tempSpeciesTextBox.TabIndex = 8
                     AddHandler tempSpeciesTextBox.TextChanged, AddressOf FormChanged
-                    tempSpeciesButton.Controls.Add(tempSpeciesLabel)
-                    tempSpeciesButton.Controls.Add(tempSpeciesTextBox)
-                    tempSpeciesButton.Width = tempSpeciesTextBox.Location.X + tempSpeciesTextBox.Width
-                    tempSpeciesButton.Height = tempSpeciesTextBox.Location.Y + tempSpeciesTextBox.Height
-                    If tempSpeciesButton.Width > maxPanelWidth Then
-                        maxPanelWidth = tempSpeciesButton.Width
+                    tempSpeciesPanel.Controls.Add(tempSpeciesLabel)
+                    tempSpeciesPanel.Controls.Add(tempSpeciesTextBox)
+                    tempSpeciesPanel.Width = tempSpeciesTextBox.Location.X + tempSpeciesTextBox.Width
+                    tempSpeciesPanel.Height = tempSpeciesTextBox.Location.Y + tempSpeciesTextBox.Height
+                    If tempSpeciesPanel.Width > maxPanelWidth Then
+                        maxPanelWidth = tempSpeciesPanel.Width
                     End If
-                    SpeciesAcroynmGroupBox.Controls.Add(tempSpeciesButton)
+                    SpeciesAcroynmGroupBox.Controls.Add(tempSpeciesPanel)
                     ' 12 pixels between rows. The group box only ever grows to fit the tallest
                     ' column.
-                    top += tempSpeciesButton.Height + 12
+                    top += tempSpeciesPanel.Height + 12
                     If SpeciesAcroynmGroupBox.Height < top Then
                         SpeciesAcroynmGroupBox.Height = top
                     End If
@@ -139,36 +139,36 @@ Public Class SpeciesAcronymForm
                 'align all the text boxes
                 For k As Integer = Math.Ceiling((speciesList.Count / cols * (j))) To Math.Ceiling((speciesList.Count / cols * (j + 1))) - 1
                     If k < SpeciesAcroynmGroupBox.Controls.Count Then
-                        tempSpeciesButton = SpeciesAcroynmGroupBox.Controls.Item(k)
-                        tempSpeciesLabel = tempSpeciesButton.Controls.Item(0)
+                        tempSpeciesPanel = SpeciesAcroynmGroupBox.Controls.Item(k)
+                        tempSpeciesLabel = tempSpeciesPanel.Controls.Item(0)
                         graphic = tempSpeciesLabel.CreateGraphics()
                         width = CInt(graphic.MeasureString(tempSpeciesLabel.Text, tempSpeciesLabel.Font).Width)
                         graphic.Dispose()
                         ' Right-aligns the labels so they all end at the same x. With a widest
                         ' label of 71 and this one 40, X becomes 31.
                         tempSpeciesLabel.Location = New Point(maxLabelLength - width, tempSpeciesLabel.Location.Y)
-                        tempSpeciesTextBox = tempSpeciesButton.Controls.Item(1)
+                        tempSpeciesTextBox = tempSpeciesPanel.Controls.Item(1)
                         ' The single-argument Point uses the low 16 bits as X and the high 16 as
                         ' Y, so Y is 0 for these small widths.
                         tempSpeciesTextBox.Location = New Point(tempSpeciesLabel.Location.X + tempSpeciesLabel.Width)
                         ' The last child is the text box, so its right edge is the panel's needed
                         ' width.
-                        If (tempSpeciesButton.Controls.Item(tempSpeciesButton.Controls.Count - 1).Location.X + tempSpeciesButton.Controls.Item(tempSpeciesButton.Controls.Count - 1).Width) > maxPanelWidth Then
-                            maxPanelWidth = tempSpeciesButton.Controls.Item((tempSpeciesButton.Controls.Count - 1)).Location.X + tempSpeciesButton.Controls.Item((tempSpeciesButton.Controls.Count - 1)).Width
+                        If (tempSpeciesPanel.Controls.Item(tempSpeciesPanel.Controls.Count - 1).Location.X + tempSpeciesPanel.Controls.Item(tempSpeciesPanel.Controls.Count - 1).Width) > maxPanelWidth Then
+                            maxPanelWidth = tempSpeciesPanel.Controls.Item((tempSpeciesPanel.Controls.Count - 1)).Location.X + tempSpeciesPanel.Controls.Item((tempSpeciesPanel.Controls.Count - 1)).Width
                         End If
                     End If
                 Next
                 'align all the panels
                 For k As Integer = Math.Ceiling((speciesList.Count / cols * (j))) To Math.Ceiling((speciesList.Count / cols * (j + 1))) - 1
                     If k < SpeciesAcroynmGroupBox.Controls.Count Then
-                        tempSpeciesButton = SpeciesAcroynmGroupBox.Controls.Item(k)
+                        tempSpeciesPanel = SpeciesAcroynmGroupBox.Controls.Item(k)
                         ' Equal widths in a column let the next column start just past them.
-                        tempSpeciesButton.Width = maxPanelWidth
+                        tempSpeciesPanel.Width = maxPanelWidth
                     End If
                 Next
-                If Not tempSpeciesButton Is Nothing Then
+                If Not tempSpeciesPanel Is Nothing Then
                     ' Runs after every column, so after the last one the width covers them all.
-                    SpeciesAcroynmGroupBox.Width = tempSpeciesButton.Location.X + tempSpeciesButton.Width + 7
+                    SpeciesAcroynmGroupBox.Width = tempSpeciesPanel.Location.X + tempSpeciesPanel.Width + 7
                 End If
             Next
             ' The form grows to fit the group box but never shrinks.
@@ -244,12 +244,12 @@ Public Class SpeciesAcronymForm
     End Sub
 
     Private Sub ClearForm()
-        Dim tempButton As Panel = Nothing
+        Dim tempPanel As Panel = Nothing
         Dim tempTextBox As TextBox = Nothing
         For i As Integer = 0 To SpeciesAcroynmGroupBox.Controls.Count - 1
-            tempButton = CType(SpeciesAcroynmGroupBox.Controls.Item(i), Panel)
+            tempPanel = CType(SpeciesAcroynmGroupBox.Controls.Item(i), Panel)
             ' Throws if a child is not a Panel tagged with a Species.
-            tempTextBox = CType(tempButton.Controls.Item((CType(tempButton.Tag, Species)).SpeciesName & "Textbox"), TextBox)
+            tempTextBox = CType(tempPanel.Controls.Item((CType(tempPanel.Tag, Species)).SpeciesName & "Textbox"), TextBox)
             tempTextBox.Text = ""
         Next
     End Sub
