@@ -11,7 +11,7 @@ Public Class SyncMobileControl
     ''' Progress bar maximum. StartServer recomputes it before any server is built, so 150 only
     ''' stands until then.
     ''' </summary>
-    Private m_NumberOfForms As Integer = 150
+    Private m_ProgressMaximum As Integer = 150
     ''' <summary>
     ''' Saved "record mammals" value. RefreshForm restores it when leaving mammal mode, which forces
     ''' the box checked.
@@ -242,7 +242,7 @@ Public Class SyncMobileControl
         ' Total used as the progress bar maximum, so it must match what the server reports. It is
         ' computed before the server is built so that report 0 already sees it. Example for a
         ' mammal device: 22 forms * 3 + 18 brokers + 14 files = 98.
-        m_NumberOfForms = (FormList.Count * 3) + BrokerList.Count + FileList.Count
+        m_ProgressMaximum = (FormList.Count * 3) + BrokerList.Count + FileList.Count
 
         ' The worker always lands here with False. The export path shows a dialog owned by this
         ' control, so it is only reached from the UI-thread button handlers.
@@ -351,7 +351,7 @@ Public Class SyncMobileControl
             m_Mainform.ProgressBar.BringToFront()
 
             m_Mainform.ProgressBar.Value = 0
-            m_Mainform.ProgressBar.Maximum = m_NumberOfForms
+            m_Mainform.ProgressBar.Maximum = m_ProgressMaximum
             m_Mainform.ProgressBar.Step = 1
         ElseIf (e.ProgressPercentage < 100) Then
             m_Mainform.ProgressBar.Increment(1)
