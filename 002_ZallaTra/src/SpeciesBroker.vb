@@ -226,7 +226,7 @@ Public Class SpeciesBroker
         Dim collSQL As New List(Of String)
 
         Dim strSQLSalmonCatchList As String = ""
-        Dim strSQLOtherCatchDefaultList As String = ""
+        Dim strOtherCatchDefaultListWhere As String = ""
         Dim strOrderByOtherCatchDefaultList As String = ""
         Dim strSQLOtherCatchDropDownList As String = ""
 
@@ -250,11 +250,11 @@ Public Class SpeciesBroker
             " AND InProgramList(species.programs) = @True AND species.synced_with_CREST = @True " & strSalmonCatchListOrder
         collSQL.Add(strSQLSalmonCatchList)
 
-        'strSQLOtherCatchDefaultList 
+        'strSQLOtherCatchDefault
         If Not FilterByDict Is Nothing AndAlso FilterByDict.ContainsKey("OtherCatchDefaultList") AndAlso FilterByDict("OtherCatchDefaultList").ToString <> "" Then
             ' Unlike the other two queries, this one has no default ORDER BY, so its row order
             ' is whatever SQLite returns.
-            strSQLOtherCatchDefaultList = "WHERE (" & FilterByDict("OtherCatchDefaultList").ToString & ") "
+            strOtherCatchDefaultListWhere = "WHERE (" & FilterByDict("OtherCatchDefaultList").ToString & ") "
         End If
 
         If Not OrderByDict Is Nothing AndAlso OrderByDict.ContainsKey("OtherCatchDefaultList") AndAlso OrderByDict("OtherCatchDefaultList").ToString <> "" Then
@@ -263,8 +263,8 @@ Public Class SpeciesBroker
 
         Dim strSQLOtherCatchDefault As String = ""
         ' IIf chooses WHERE or AND depending on whether a filter clause was already written.
-        strSQLOtherCatchDefault = "SELECT DISTINCT species.*, '' AS alternative_display_name FROM species " & strSQLOtherCatchDefaultList & " " & _
-            IIf(strSQLOtherCatchDefaultList = "", "WHERE ", " AND ") & " InProgramList(species.programs) = @True AND " & _
+        strSQLOtherCatchDefault = "SELECT DISTINCT species.*, '' AS alternative_display_name FROM species " & strOtherCatchDefaultListWhere & " " & _
+            IIf(strOtherCatchDefaultListWhere = "", "WHERE ", " AND ") & " InProgramList(species.programs) = @True AND " & _
             "species.synced_with_CREST = @True " & strOrderByOtherCatchDefaultList
         collSQL.Add(strSQLOtherCatchDefault)
 
