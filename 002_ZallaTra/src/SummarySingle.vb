@@ -280,7 +280,8 @@ Public Class SummarySingle
             .AppendLine("       var SummaryFishTime = new Date();")
             .AppendLine("       var j = 0;")
             .AppendLine("       for(var i = 0; i<FishList.length;i++){")
-            ' Date comparison not seemed to want to work... changed to do a comparison on the string value instead of the date values themselves
+            ' The times are compared as strings, not as Date objects, which != would compare by
+            ' reference.
             .AppendLine("           if (FishList[i].Time.toString() != SummaryFishTime.toString()) {")
             ' j counts only the buttons actually added, so rows stay contiguous while i still
             ' indexes FishList. Consecutive entries with the same time share one button.
