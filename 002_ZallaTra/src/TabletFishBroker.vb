@@ -36,14 +36,14 @@ Public Class TabletFishBroker
         AnItem.DateEntered = CDate(reader("date_entered"))
         AnItem.FishID = CInt(reader("fish_id"))
         If reader("client_id") Is DBNull.Value Then
-            AnItem.ClientID = -9999
+            AnItem.ClientID = NullInt
         Else
             AnItem.ClientID = CInt(reader("client_id"))
         End If
         AnItem.TripID = CInt(reader("trip_id"))
         AnItem.SpeciesName = reader("species_name").ToString
         If reader("weight") Is DBNull.Value Then
-            AnItem.Weight = -9999.9999D
+            AnItem.Weight = NullDec
         Else
             AnItem.Weight = CDec(reader("weight"))
         End If
@@ -51,12 +51,12 @@ Public Class TabletFishBroker
         AnItem.Marked = reader("marked").ToString
         AnItem.LocationName = reader("location_name").ToString
         If reader("side_a") Is DBNull.Value Then
-            AnItem.SideA = -9999
+            AnItem.SideA = NullInt
         Else
             AnItem.SideA = CInt(reader("side_a"))
         End If
         If reader("side_b") Is DBNull.Value Then
-            AnItem.SideB = -9999
+            AnItem.SideB = NullInt
         Else
             AnItem.SideB = CInt(reader("side_b"))
         End If
@@ -64,38 +64,38 @@ Public Class TabletFishBroker
         AnItem.GuideName = reader("guide_name").ToString
         AnItem.RoomNumber = reader("room_number").ToString
         If reader("dock_hand") Is DBNull.Value Then
-            AnItem.DockHand = -9999
+            AnItem.DockHand = NullInt
         Else
             AnItem.DockHand = CInt(reader("dock_hand"))
         End If
         ' The six kept and released count columns follow the same rule: NULL reads as -9999.
         If (reader.GetOrdinal("kept_marked") = -1) OrElse (reader("kept_marked") Is DBNull.Value) Then
-            AnItem.KeptMarked = -9999
+            AnItem.KeptMarked = NullInt
         Else
             AnItem.KeptMarked = CInt(reader("kept_marked"))
         End If
         If (reader.GetOrdinal("kept_unmarked") = -1) OrElse (reader("kept_unmarked") Is DBNull.Value) Then
-            AnItem.KeptUnmarked = -9999
+            AnItem.KeptUnmarked = NullInt
         Else
             AnItem.KeptUnmarked = CInt(reader("kept_unmarked"))
         End If
         If (reader.GetOrdinal("kept_unknown") = -1) OrElse (reader("kept_unknown") Is DBNull.Value) Then
-            AnItem.KeptUnknown = -9999
+            AnItem.KeptUnknown = NullInt
         Else
             AnItem.KeptUnknown = CInt(reader("kept_unknown"))
         End If
         If (reader.GetOrdinal("rel_marked") = -1) OrElse (reader("rel_marked") Is DBNull.Value) Then
-            AnItem.RelMarked = -9999
+            AnItem.RelMarked = NullInt
         Else
             AnItem.RelMarked = CInt(reader("rel_marked"))
         End If
         If (reader.GetOrdinal("rel_unmarked") = -1) OrElse (reader("rel_unmarked") Is DBNull.Value) Then
-            AnItem.RelUnmarked = -9999
+            AnItem.RelUnmarked = NullInt
         Else
             AnItem.RelUnmarked = CInt(reader("rel_unmarked"))
         End If
         If (reader.GetOrdinal("rel_unknown") = -1) OrElse (reader("rel_unknown") Is DBNull.Value) Then
-            AnItem.RelUnknown = -9999
+            AnItem.RelUnknown = NullInt
         Else
             AnItem.RelUnknown = CInt(reader("rel_unknown"))
         End If
@@ -116,7 +116,7 @@ Public Class TabletFishBroker
             If (reader.GetOrdinal("client_id") <> -1) AndAlso (reader("client_id") IsNot DBNull.Value) Then
                 .ClientID = CInt(reader("client_id"))
             Else
-                .ClientID = -9999
+                .ClientID = NullInt
             End If
             If (reader.GetOrdinal("room_number") <> -1) AndAlso (reader("room_number") IsNot DBNull.Value) Then
                 .RoomNumber = reader("room_number").ToString
@@ -128,37 +128,37 @@ Public Class TabletFishBroker
             If (reader.GetOrdinal("kept_marked") <> -1) AndAlso (reader("kept_marked") IsNot DBNull.Value) Then
                 .KeptMarked = CInt(reader("kept_marked"))
             Else
-                .KeptMarked = -9999
+                .KeptMarked = NullInt
             End If
             If (reader.GetOrdinal("kept_unmarked") <> -1) AndAlso (reader("kept_unmarked") IsNot DBNull.Value) Then
                 .KeptUnmarked = CInt(reader("kept_unmarked"))
             Else
-                .KeptUnmarked = -9999
+                .KeptUnmarked = NullInt
             End If
             If (reader.GetOrdinal("kept_unknown") <> -1) AndAlso (reader("kept_unknown") IsNot DBNull.Value) Then
                 .KeptUnknown = CInt(reader("kept_unknown"))
             Else
-                .KeptUnknown = -9999
+                .KeptUnknown = NullInt
             End If
             If (reader.GetOrdinal("rel_marked") <> -1) AndAlso (reader("rel_marked") IsNot DBNull.Value) Then
                 .RelMarked = CInt(reader("rel_marked"))
             Else
-                .RelMarked = -9999
+                .RelMarked = NullInt
             End If
             If (reader.GetOrdinal("rel_unmarked") <> -1) AndAlso (reader("rel_unmarked") IsNot DBNull.Value) Then
                 .RelUnmarked = CInt(reader("rel_unmarked"))
             Else
-                .RelUnmarked = -9999
+                .RelUnmarked = NullInt
             End If
             If (reader.GetOrdinal("rel_unknown") <> -1) AndAlso (reader("rel_unknown") IsNot DBNull.Value) Then
                 .RelUnknown = CInt(reader("rel_unknown"))
             Else
-                .RelUnknown = -9999
+                .RelUnknown = NullInt
             End If
             If (reader.GetOrdinal("halibut_kept") <> -1) AndAlso (reader("halibut_kept") IsNot DBNull.Value) Then
                 .HalibutKept = CDec(reader("halibut_kept"))
             Else
-                .HalibutKept = -9999.9999D
+                .HalibutKept = NullDec
             End If
         End With
 
@@ -211,7 +211,7 @@ Public Class TabletFishBroker
         Dim whereClause As String = "WHERE trip_id = @TripID AND weigh_type = @Pieces AND species_name = @SpeciesName AND room_number = @RoomNumber AND marked = @Marked "
         ' SQL equality never matches NULL, so the -9999 client sentinel must become an IS NULL
         ' test instead of a bound value.
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             whereClause &= " AND client_id IS NULL"
         Else
             whereClause &= " AND client_id = @ClientID"
@@ -237,7 +237,7 @@ Public Class TabletFishBroker
                                     whereClause.Replace("weigh_type = @Pieces AND ", "") & " AND species_name = 'Halibut' " & _
                                     " GROUP BY trip_id, client_id, guide_name, room_number, dock_hand"
         SelectCommand.Parameters.Clear()
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             SelectCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             SelectCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -545,7 +545,7 @@ Public Class TabletFishBroker
         Dim SelectCommand As New SQLiteCommand
 
         Dim TripIDFilter As String = ""
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             TripIDFilter = " AND tablet_fish.client_id = @ClientID"
             SelectCommand.Parameters.AddWithValue("ClientID", ClientID)
         End If
@@ -565,7 +565,7 @@ Public Class TabletFishBroker
             TripIDFilter &= " AND tablet_fish.location_name = @LocationName"
             SelectCommand.Parameters.AddWithValue("LocationName", Location)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             TripIDFilter &= " AND tablet_fish.trip_id = @TripID"
             SelectCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -630,7 +630,7 @@ Public Class TabletFishBroker
             SelectCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
 
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             whereClause &= " AND tablet_fish.trip_id = @TripID"
             SelectCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -684,7 +684,7 @@ Public Class TabletFishBroker
             SelectCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
 
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             whereClause &= " AND tablet_fish.trip_id = @TripID"
             SelectCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -738,7 +738,7 @@ Public Class TabletFishBroker
             whereClause &= " AND tablet_fish.location_name = @LocationName"
             SelectCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             whereClause &= " AND tablet_fish.trip_id = @TripID"
             SelectCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -1487,7 +1487,7 @@ Public Class TabletFishBroker
         ' row. With ClientID -9999, the join text becomes "kept_marked.client_id IS NULL" and so
         ' on, so only fish with no client attach, whatever client the all_species row has.
         Dim sClientWhere As String = "IS NULL"
-        If ClientID <> -9999 Then sClientWhere = "= all_species.client_id"
+        If ClientID <> NullInt Then sClientWhere = "= all_species.client_id"
 
         Dim joinKeptMarked As String = "(SELECT trip_id, date_entered, species_name, weight, client_id,room_number " & _
                                              "FROM tablet_fish WHERE marked = 'Marked' " & _
@@ -1565,7 +1565,7 @@ Public Class TabletFishBroker
         Dim SelectFishList As String = "WHERE all_species.trip_id = @TripID "
         ' This is the only place @ClientID is referenced, so its value matters only when a client
         ' is given.
-        If ClientID <> -9999 Then SelectFishList &= " AND all_species.client_id = @ClientID"
+        If ClientID <> NullInt Then SelectFishList &= " AND all_species.client_id = @ClientID"
         If RoomNumber <> "" Then SelectFishList &= " AND all_species.room_number = @RoomNumber"
 
         SelectCommand.Connection = connection
@@ -1602,7 +1602,7 @@ Public Class TabletFishBroker
 
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             SelectCommand.Parameters.AddWithValue("ClientID", ClientID)
         Else
             SelectCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
@@ -1807,7 +1807,7 @@ Public Class TabletFishBroker
                                                     "guide_name = @GuideName, room_number = @RoomNumber, dock_hand = @DockHand " & _
                                                     "WHERE fish_id = @FishIDOld"
         ActionCommand.Parameters.Clear()
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -1818,12 +1818,12 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.AddWithValue("Marked", Marked)
         ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
-        If SideA = -9999 Then
+        If SideA = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideA", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideA", SideA)
         End If
-        If SideB = -9999 Then
+        If SideB = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideB", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideB", SideB)
@@ -1835,7 +1835,7 @@ Public Class TabletFishBroker
             ActionCommand.Parameters.AddWithValue("GuideName", GuideName)
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -1879,7 +1879,7 @@ Public Class TabletFishBroker
                                                     "side_a = @SideA, side_b = @SideB, guide_name = @GuideName, room_number = @RoomNumber, " & _
                                                     "dock_hand = @DockHand WHERE fish_id = @FishIDOld"
         TabletFishCommand.Parameters.Clear()
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             TabletFishCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             TabletFishCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -1889,12 +1889,12 @@ Public Class TabletFishBroker
         TabletFishCommand.Parameters.AddWithValue("Kept", Kept)
         TabletFishCommand.Parameters.AddWithValue("Marked", Marked)
         TabletFishCommand.Parameters.AddWithValue("LocationName", LocationName)
-        If SideA <> -9999 Then
+        If SideA <> NullInt Then
             TabletFishCommand.Parameters.AddWithValue("SideA", SideA)
         Else
             TabletFishCommand.Parameters.AddWithValue("SideA", DBNull.Value)
         End If
-        If SideB <> -9999 Then
+        If SideB <> NullInt Then
             TabletFishCommand.Parameters.AddWithValue("SideB", SideB)
         Else
             TabletFishCommand.Parameters.AddWithValue("SideB", DBNull.Value)
@@ -1906,7 +1906,7 @@ Public Class TabletFishBroker
             TabletFishCommand.Parameters.AddWithValue("GuideName", GuideName)
         End If
         TabletFishCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             TabletFishCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             TabletFishCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -1935,7 +1935,7 @@ Public Class TabletFishBroker
                          Kept, Marked, LocationName, SideA, SideB, WeighType, GuideName, RoomNumber, DockHand, Command)
 
             Dim TabletReleaseBroker As New TabletReleaseBroker
-            If ReleaseID <> -9999 Then
+            If ReleaseID <> NullInt Then
                 TabletReleaseBroker.DeleteTabletReleaseByReleaseID(ReleaseID, Command)
             End If
 
@@ -1967,7 +1967,7 @@ Public Class TabletFishBroker
             StartTransaction(Connection, Command, Tran)
             ' A client takes precedence over a guide, and a guide over a room. -9999 and "" mean
             ' absent.
-            If (FishList.Count > 0) AndAlso (FishList(0).ClientID <> -9999) Then
+            If (FishList.Count > 0) AndAlso (FishList(0).ClientID <> NullInt) Then
                 DeleteTabletFishByTripClient(FishList(0).TripID, FishList(0).ClientID, "Halibut", Command)
             ElseIf (FishList.Count > 0) AndAlso (FishList(0).GuideName <> "") Then
                 DeleteTabletFishByTripGuide(FishList(0).TripID, FishList(0).GuideName, "Halibut", Command)
@@ -2010,7 +2010,7 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
         ActionCommand.Parameters.AddWithValue("DateEntered", DateEntered)
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -2020,12 +2020,12 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.AddWithValue("Kept", Kept)
         ActionCommand.Parameters.AddWithValue("Marked", Marked)
         ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
-        If SideA = -9999 Then
+        If SideA = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideA", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideA", SideA)
         End If
-        If SideB = -9999 Then
+        If SideB = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideB", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideB", SideB)
@@ -2037,7 +2037,7 @@ Public Class TabletFishBroker
             ActionCommand.Parameters.AddWithValue("GuideName", GuideName)
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -2060,7 +2060,7 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
         ActionCommand.Parameters.AddWithValue("DateEntered", DateEntered)
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -2070,12 +2070,12 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.AddWithValue("Kept", Kept)
         ActionCommand.Parameters.AddWithValue("Marked", Marked)
         ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
-        If SideA = -9999 Then
+        If SideA = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideA", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideA", SideA)
         End If
-        If SideB = -9999 Then
+        If SideB = NullInt Then
             ActionCommand.Parameters.AddWithValue("SideB", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("SideB", SideB)
@@ -2083,7 +2083,7 @@ Public Class TabletFishBroker
         ActionCommand.Parameters.AddWithValue("WeighType", WeighType)
         ActionCommand.Parameters.AddWithValue("GuideName", GuideName)
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -2109,7 +2109,7 @@ Public Class TabletFishBroker
     ''' </summary>
     Public Sub DeleteTabletFish(ByVal TripID As Integer, ByVal ClientID As Integer, ByVal RoomNumber As String, ByVal ActionCommand As SQLiteCommand)
         Dim sSQL As String = "DELETE FROM tablet_fish WHERE trip_id = @TripID "
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             sSQL &= "AND client_id = @ClientID "
         End If
         If RoomNumber <> "" Then
@@ -2118,7 +2118,7 @@ Public Class TabletFishBroker
         ActionCommand.CommandText = sSQL
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
         End If
         If RoomNumber <> "" Then
