@@ -26,7 +26,7 @@ Public Class TabletReleaseBroker
         ' -9999 stands in for a NULL client_id. The insert and update write NULL back for -9999,
         ' so the value round-trips.
         If reader("client_id") Is DBNull.Value Then
-            ActionObject.ClientID = -9999
+            ActionObject.ClientID = NullInt
         Else
             ActionObject.ClientID = reader("client_id")
         End If
@@ -36,7 +36,7 @@ Public Class TabletReleaseBroker
         ActionObject.GuideName = reader("guide_name").ToString()
         ActionObject.RoomNumber = reader("room_number").ToString()
         If reader("dock_hand") Is DBNull.Value Then
-            ActionObject.DockHand = -9999
+            ActionObject.DockHand = NullInt
         Else
             ActionObject.DockHand = CInt(reader("dock_hand"))
         End If
@@ -227,7 +227,7 @@ Public Class TabletReleaseBroker
         Dim Where As String = "WHERE trip_id = @TripID AND species_name = @SpeciesName AND room_number = @RoomNumber "
         ' SQL "= NULL" never matches, so the blank markers switch the test to IS NULL. The room is
         ' always compared with =, so a NULL room_number is never found here.
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             Where += " AND client_id IS NULL"
         Else
             Where += " AND client_id = @ClientID"
@@ -240,7 +240,7 @@ Public Class TabletReleaseBroker
         ActionCommand.Connection = ActionConnection
         ActionCommand.CommandText = "SELECT * FROM tablet_release " & Where
         ActionCommand.Parameters.Clear()
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -429,7 +429,7 @@ Public Class TabletReleaseBroker
 
         Dim ActionCommand As SQLiteCommand = New SQLiteCommand
         Dim Where As String = ""
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             Where += " AND tablet_release.client_id = @ClientID"
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
         End If
@@ -451,7 +451,7 @@ Public Class TabletReleaseBroker
             Where += " AND tablet_release.location_name = @LocationName"
             ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             Where += " AND tablet_release.trip_id = @TripID"
             ActionCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -511,7 +511,7 @@ Public Class TabletReleaseBroker
             Where += " AND tablet_release.location_name = @LocationName"
             ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             Where += " AND tablet_release.trip_id = @TripID"
             ActionCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -564,7 +564,7 @@ Public Class TabletReleaseBroker
             Where += " AND location_name = @LocationName"
             ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             Where += " AND tablet_release.trip_id = @TripID"
             ActionCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -616,7 +616,7 @@ Public Class TabletReleaseBroker
             Where += " AND tablet_release.location_name = @LocationName"
             ActionCommand.Parameters.AddWithValue("LocationName", LocationName)
         End If
-        If TripID <> -9999 Then
+        If TripID <> NullInt Then
             Where += " AND tablet_release.trip_id = @TripID"
             ActionCommand.Parameters.AddWithValue("TripID", TripID)
         End If
@@ -898,7 +898,7 @@ Public Class TabletReleaseBroker
     Public Sub UpdateTabletRelease(ByVal ClientID As Integer, ByVal SpeciesName As String, ByVal Quantity As Integer, ByVal LocationName As String, ByVal TripID As Integer, ByVal GuideName As String, ByVal RoomNumber As String, ByVal DockHand As Integer, ByVal Marked As String, ByVal ReleaseIDOld As Integer, ByVal ActionCommand As SQLiteCommand)
         ActionCommand.CommandText = "UPDATE tablet_release SET client_id = @ClientID, species_name = @SpeciesName, trip_id = @TripID, quantity = @Quantity, location_name = @LocationName, guide_name = @GuideName, room_number = @RoomNumber, dock_hand = @DockHand, marked = @Marked WHERE release_id = @ReleaseIDOld"
         ActionCommand.Parameters.Clear()
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -913,7 +913,7 @@ Public Class TabletReleaseBroker
             ActionCommand.Parameters.AddWithValue("GuideName", GuideName)
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -944,7 +944,7 @@ Public Class TabletReleaseBroker
             InsertTabletRelease(TripID, DateEntered, ClientID, SpeciesName, Quantity, LocationName, GuideName, RoomNumber, DockHand, Marked, ActionCommand)
             Dim ChildBroker As TabletFishBroker = New TabletFishBroker
             ' -9999 means there is no entry to delete.
-            If FishID <> -9999 Then ChildBroker.DeleteTabletFishByFishID(FishID, ActionCommand)
+            If FishID <> NullInt Then ChildBroker.DeleteTabletFishByFishID(FishID, ActionCommand)
             Dim ParentBroker As TabletTripBroker = New TabletTripBroker
             ParentBroker.UpdateTotals(TotalFishers, TotalGuides, TotalBoats, NoCatch, TripID, ActionCommand)
             ActionTransaction.Commit()
@@ -969,7 +969,7 @@ Public Class TabletReleaseBroker
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
         ActionCommand.Parameters.AddWithValue("DateEntered", DateEntered)
-        If ClientID = -9999 Then
+        If ClientID = NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
@@ -983,7 +983,7 @@ Public Class TabletReleaseBroker
             ActionCommand.Parameters.AddWithValue("GuideName", GuideName)
         End If
         ActionCommand.Parameters.AddWithValue("RoomNumber", RoomNumber)
-        If DockHand = -9999 Then
+        If DockHand = NullInt Then
             ActionCommand.Parameters.AddWithValue("DockHand", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("DockHand", DockHand)
@@ -1032,14 +1032,14 @@ Public Class TabletReleaseBroker
     ''' </summary>
     Public Sub DeleteTabletRelease(ByVal TripID As Integer, ByVal ClientID As Integer, ByVal RoomNumber As String, ByVal ActionCommand As SQLiteCommand)
         Dim q As String = "DELETE FROM tablet_release WHERE trip_id = @TripID "
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             q += "AND client_id = @ClientID "
         End If
         If RoomNumber <> "" Then q += "AND room_number = @RoomNumber "
         ActionCommand.CommandText = q
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("TripID", TripID)
-        If ClientID <> -9999 Then
+        If ClientID <> NullInt Then
             ActionCommand.Parameters.AddWithValue("ClientID", ClientID)
         End If
         If RoomNumber <> "" Then
