@@ -231,10 +231,10 @@ Public Class TabletReleaseForm
         Dim UpdateSuccess As Boolean = False
         Dim TabletRelBroker As New TabletFishBroker
         ' -9999 marks "none selected" for client and dock hand IDs.
-        Dim ClientID As Integer = -9999
+        Dim ClientID As Integer = NullInt
         Dim RoomNum As String = ""
         Dim GuideName As String = ""
-        Dim DockID As Integer = -9999
+        Dim DockID As Integer = NullInt
 
         If Not Me.IsValid Then
             Globals.MessageForm.Message = "There is an error with the required fields."
@@ -265,7 +265,7 @@ Public Class TabletReleaseForm
             ' through the fish broker instead of the release broker. MoveToTabletFish then tells
             ' the Save click to close the dialog.
             If WeightTypeComBoBox.SelectedItem IsNot Nothing AndAlso WeightTypeComBoBox.SelectedItem <> "Pieces" Then
-                UpdateSuccess = TabletRelBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", LocationComboBox.Text, -9999, -9999, WeightTypeComBoBox.SelectedItem, GuideName, RoomNum, DockID, .ReleaseID)
+                UpdateSuccess = TabletRelBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", LocationComboBox.Text, NullInt, NullInt, WeightTypeComBoBox.SelectedItem, GuideName, RoomNum, DockID, .ReleaseID)
                 MoveToTabletFish = UpdateSuccess
             Else
                 UpdateSuccess = TabletReleaseBroker.UpdateRecord(TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text.Trim, LocationComboBox.Text, .TripID, GuideName, RoomNum, DockID, "", .ReleaseID)
