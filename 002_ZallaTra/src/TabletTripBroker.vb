@@ -39,12 +39,12 @@ Public Class TabletTripBroker
 				.RecordBy = reader("record_by").ToString
 			End If
 			If reader("total_fishers") Is DBNull.Value Then
-				.TotalFishers = -9999
+				.TotalFishers = NullInt
 			Else
 				.TotalFishers = reader("total_fishers")
 			End If
 			If reader("total_guides") Is DBNull.Value Then
-				.TotalGuides = -9999
+				.TotalGuides = NullInt
 			Else
 				.TotalGuides = reader("total_guides")
 			End If
@@ -52,7 +52,7 @@ Public Class TabletTripBroker
 			' carries them. GetNotUploadedRecords selects no period column, so its trips get an
 			' empty Period.
 			If reader.GetOrdinal("total_boats") = -1 OrElse reader("total_boats") Is DBNull.Value Then
-				.TotalBoats = -9999
+				.TotalBoats = NullInt
 			Else
 				.TotalBoats = reader("total_boats")
 			End If
@@ -73,7 +73,7 @@ Public Class TabletTripBroker
 				.StopTime = reader("stop_time")
 			End If
 			If reader.GetOrdinal("export_id") = -1 OrElse reader("export_id") Is DBNull.Value Then
-				.ExportID = -9999
+				.ExportID = NullInt
 			Else
 				.ExportID = reader("export_id")
 			End If
@@ -327,7 +327,7 @@ Public Class TabletTripBroker
 	''' leaves the -9999 sentinel.
 	''' </summary>
 	Public Function GetTotalFishers(ByVal TripID As Integer) As Integer
-		Dim result As Integer = -9999
+		Dim result As Integer = NullInt
 
 		Dim cn As SQLiteConnection = GetConnection()
 		Dim cmd As New SQLiteCommand
@@ -969,17 +969,17 @@ Public Class TabletTripBroker
 									   & "no_catch = @NoCatch " _
 								   & "WHERE trip_id = @TripIDOld"
 		ActionCommand.Parameters.Clear()
-		If TotalFishers = -9999 Then
+		If TotalFishers = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalFishers", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalFishers", TotalFishers)
 		End If
-		If TotalBoats = -9999 Then
+		If TotalBoats = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalBoats", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalBoats", TotalBoats)
 		End If
-		If TotalGuides = -9999 Then
+		If TotalGuides = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalGuides", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalGuides", TotalGuides)
@@ -1042,17 +1042,17 @@ Public Class TabletTripBroker
 		cmd.Parameters.AddWithValue("Comments", Comments)
 		cmd.Parameters.AddWithValue("LodgeName", LodgeName)
 		cmd.Parameters.AddWithValue("RecordBy", RecordBy)
-		If TotalFishers = -9999 Then
+		If TotalFishers = NullInt Then
 			cmd.Parameters.AddWithValue("TotalFishers", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalFishers", TotalFishers)
 		End If
-		If TotalGuides = -9999 Then
+		If TotalGuides = NullInt Then
 			cmd.Parameters.AddWithValue("TotalGuides", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalGuides", TotalGuides)
 		End If
-		If TotalBoats = -9999 Then
+		If TotalBoats = NullInt Then
 			cmd.Parameters.AddWithValue("TotalBoats", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalBoats", TotalBoats)
@@ -1075,7 +1075,7 @@ Public Class TabletTripBroker
 	''' -9999 means the table has no trips, because MAX over no rows is NULL.
 	''' </summary>
 	Private Function GetLastTripID() As Integer
-		GetLastTripID = -9999
+		GetLastTripID = NullInt
 		Dim cn As SQLiteConnection = GetConnection()
 		Dim cmd As New SQLiteCommand
 		cmd.Connection = cn
@@ -1136,7 +1136,7 @@ Public Class TabletTripBroker
 		' actually assigns, so the two must agree. On an empty table the prediction is 1; with
 		' trips 1 to 41 stored it is 42.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1151,7 +1151,7 @@ Public Class TabletTripBroker
 			Dim tabletFishBroker As New TabletFishBroker
 			tabletFishBroker.DeleteTabletFish(TripIDOld, ClientID, cmd)
 			For Each tabletFish As TabletFish In TabletFishes
-				tabletFishBroker.InsertTabletFish(tripID, DateEntered, tabletFish.ClientID, tabletFish.SpeciesName, tabletFish.Weight, tabletFish.Kept, tabletFish.Marked, tabletFish.LocationName, -9999, -9999, tabletFish.WeighType, tabletFish.GuideName, tabletFish.RoomNumber, tabletFish.DockHand, cmd)
+				tabletFishBroker.InsertTabletFish(tripID, DateEntered, tabletFish.ClientID, tabletFish.SpeciesName, tabletFish.Weight, tabletFish.Kept, tabletFish.Marked, tabletFish.LocationName, NullInt, NullInt, tabletFish.WeighType, tabletFish.GuideName, tabletFish.RoomNumber, tabletFish.DockHand, cmd)
 			Next
 
 			Dim tabletReleaseBroker As New TabletReleaseBroker
@@ -1190,7 +1190,7 @@ Public Class TabletTripBroker
 		' Predicted id, as in InsertRecordCatchDeleteCatch. Fish, releases, bio data and licence
 		' links are all keyed on it, so it must match the id the trip INSERT receives.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1202,7 +1202,7 @@ Public Class TabletTripBroker
 
 			Dim tabletFishBroker As New TabletFishBroker
 			For Each tabletFish As TabletFish In TabletFishes
-				tabletFishBroker.InsertTabletFish(tripID, DateEntered, tabletFish.ClientID, tabletFish.SpeciesName, tabletFish.Weight, tabletFish.Kept, tabletFish.Marked, tabletFish.LocationName, -9999, -9999, tabletFish.WeighType, tabletFish.GuideName, tabletFish.RoomNumber, tabletFish.DockHand, cmd)
+				tabletFishBroker.InsertTabletFish(tripID, DateEntered, tabletFish.ClientID, tabletFish.SpeciesName, tabletFish.Weight, tabletFish.Kept, tabletFish.Marked, tabletFish.LocationName, NullInt, NullInt, tabletFish.WeighType, tabletFish.GuideName, tabletFish.RoomNumber, tabletFish.DockHand, cmd)
 			Next
 
 			Dim tabletReleaseBroker As New TabletReleaseBroker
@@ -1264,7 +1264,7 @@ Public Class TabletTripBroker
 		' Predicted id. The moved fish is re-pointed to it, so it must match the id the trip
 		' INSERT receives.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1307,7 +1307,7 @@ Public Class TabletTripBroker
 		' Predicted id. The moved release is re-pointed to it, so it must match the id the trip
 		' INSERT receives.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1345,7 +1345,7 @@ Public Class TabletTripBroker
 		Dim cmd As SQLiteCommand = Nothing
 		' Predicted id, read outside the transaction like the other insert paths.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1386,7 +1386,7 @@ Public Class TabletTripBroker
 		Dim cmd As SQLiteCommand = Nothing
 		' Predicted id, read outside the transaction like the other insert paths.
 		Dim tripID As Integer = GetLastTripID()
-		If tripID = -9999 Then
+		If tripID = NullInt Then
 			tripID = 1
 		Else
 			tripID += 1
@@ -1456,17 +1456,17 @@ Public Class TabletTripBroker
 		cmd.Parameters.AddWithValue("Comments", Comments)
 		cmd.Parameters.AddWithValue("LodgeName", LodgeName)
 		cmd.Parameters.AddWithValue("RecordBy", RecordBy)
-		If TotalFishers = -9999 Then
+		If TotalFishers = NullInt Then
 			cmd.Parameters.AddWithValue("TotalFishers", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalFishers", TotalFishers)
 		End If
-		If TotalGuides = -9999 Then
+		If TotalGuides = NullInt Then
 			cmd.Parameters.AddWithValue("TotalGuides", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalGuides", TotalGuides)
 		End If
-		If TotalBoats = -9999 Then
+		If TotalBoats = NullInt Then
 			cmd.Parameters.AddWithValue("TotalBoats", DBNull.Value)
 		Else
 			cmd.Parameters.AddWithValue("TotalBoats", TotalBoats)
@@ -1524,17 +1524,17 @@ Public Class TabletTripBroker
 		ActionCommand.Parameters.AddWithValue("Comments", Comments)
 		ActionCommand.Parameters.AddWithValue("LodgeName", LodgeName)
 		ActionCommand.Parameters.AddWithValue("RecordBy", RecordBy)
-		If TotalFishers = -9999 Then
+		If TotalFishers = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalFishers", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalFishers", TotalFishers)
 		End If
-		If TotalGuides = -9999 Then
+		If TotalGuides = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalGuides", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalGuides", TotalGuides)
 		End If
-		If TotalBoats = -9999 Then
+		If TotalBoats = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalBoats", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalBoats", TotalBoats)
@@ -1770,17 +1770,17 @@ Public Class TabletTripBroker
 		ActionCommand.Parameters.AddWithValue("Comments", Comments)
 		ActionCommand.Parameters.AddWithValue("LodgeName", LodgeName)
 		ActionCommand.Parameters.AddWithValue("RecordBy", RecordBy)
-		If TotalFishers = -9999 Then
+		If TotalFishers = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalFishers", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalFishers", TotalFishers)
 		End If
-		If TotalGuides = -9999 Then
+		If TotalGuides = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalGuides", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalGuides", TotalGuides)
 		End If
-		If TotalBoats = -9999 Then
+		If TotalBoats = NullInt Then
 			ActionCommand.Parameters.AddWithValue("TotalBoats", DBNull.Value)
 		Else
 			ActionCommand.Parameters.AddWithValue("TotalBoats", TotalBoats)
