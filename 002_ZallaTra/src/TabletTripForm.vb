@@ -75,13 +75,13 @@ Public Class TabletTripForm
         RecordedByTextBox.Text = Me.TabletTrip.RecordedBy
         ' -9999 is the stored marker for "no value", and it is shown as a blank box rather than a
         ' number.
-        If (Me.TabletTrip.TotalBoats <> -9999) Then
+        If (Me.TabletTrip.TotalBoats <> NullInt) Then
             TotalNumBoatsTextbox.Text = CStr(Me.TabletTrip.TotalBoats)
         End If
 
         ' A trip stored with -9999 fishers gets a disabled box, so its count cannot be filled in
         ' here and it saves as -9999 again.
-        If (Me.TabletTrip.TotalFishers = -9999) Then
+        If (Me.TabletTrip.TotalFishers = NullInt) Then
             TotalNumFishersTextBox.Enabled = False
             TotalNumFishersTextBox.Text = ""
         Else
@@ -89,7 +89,7 @@ Public Class TabletTripForm
             TotalNumFishersTextBox.Text = CStr(Me.TabletTrip.TotalFishers)
         End If
 
-        If (Me.TabletTrip.TotalGuides = -9999) Then
+        If (Me.TabletTrip.TotalGuides = NullInt) Then
             TotalNumGuidesTextBox.Enabled = False
             TotalNumGuidesTextBox.Text = ""
         Else
@@ -222,8 +222,8 @@ Public Class TabletTripForm
             End If
 
             'Fields that blank values are allowed
-            Dim intTotalNumFishers As Integer = -9999
-            Dim intTotalNumGuides As Integer = -9999
+            Dim intTotalNumFishers As Integer = NullInt
+            Dim intTotalNumGuides As Integer = NullInt
             If (TotalNumFishersTextBox.Text <> "") Then
                 intTotalNumFishers = CInt(TotalNumFishersTextBox.Text)
             End If
@@ -232,7 +232,7 @@ Public Class TabletTripForm
             End If
 
             'Fields that values must exist
-            Dim intTotalNumBoats As Integer = -9999
+            Dim intTotalNumBoats As Integer = NullInt
             If (TotalNumBoatsTextbox.Text.Trim() <> "") Then
                 intTotalNumBoats = CInt(TotalNumBoatsTextbox.Text.Trim())
             End If
