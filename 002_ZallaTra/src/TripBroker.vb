@@ -23,10 +23,10 @@ Public Class TripBroker
             .Uploaded = reader("uploaded").ToString
             .TripEndTime = reader("trip_end_time")
             If reader.GetOrdinal("export_id") = -1 Then
-                .ExportID = -9999
+                .ExportID = NullInt
             Else
                 If reader("export_id") Is DBNull.Value Then
-                    .ExportID = -9999
+                    .ExportID = NullInt
                 Else
                     .ExportID = reader("export_id")
                 End If
@@ -575,7 +575,7 @@ Public Class TripBroker
         Command.Parameters.AddWithValue("Uploaded", Uploaded)
         Command.Parameters.AddWithValue("TripEndTime", TripEndTime)
 
-        If ExportID = -9999 Then
+        If ExportID = NullInt Then
             Command.Parameters.AddWithValue("ExportID", DBNull.Value)
         Else
             Command.Parameters.AddWithValue("ExportID", ExportID)
