@@ -34,12 +34,12 @@ Public Class TripFisheryBroker
                 .StartGPSReadTime = reader("start_gps_read_time")
             End If
             If reader("start_horizontal_accuracy") Is DBNull.Value Then
-                .StartHorizontalAccuracy = -9999
+                .StartHorizontalAccuracy = NullInt
             Else
                 .StartHorizontalAccuracy = reader("start_horizontal_accuracy")
             End If
             If reader("start_vertical_accuracy") Is DBNull.Value Then
-                .StartVerticalAccuracy = -9999
+                .StartVerticalAccuracy = NullInt
             Else
                 .StartVerticalAccuracy = reader("start_vertical_accuracy")
             End If
@@ -49,25 +49,25 @@ Public Class TripFisheryBroker
                 .EndGPSReadTime = reader("end_gps_read_time")
             End If
             If reader("end_horizontal_accuracy") Is DBNull.Value Then
-                .EndHorizontalAccuracy = -9999
+                .EndHorizontalAccuracy = NullInt
             Else
                 .EndHorizontalAccuracy = reader("end_horizontal_accuracy")
             End If
             If reader("end_vertical_accuracy") Is DBNull.Value Then
-                .EndVerticalAccuracy = -9999
+                .EndVerticalAccuracy = NullInt
             Else
                 .EndVerticalAccuracy = reader("end_vertical_accuracy")
             End If
             ' Stat areas use the -9999 marker, but sub areas read NULL as "". UpdateRecord writes
             ' "" back as NULL, so a sub area survives a read-then-update round trip.
             If reader("start_stat_area") Is DBNull.Value Then
-                .StartStatArea = -9999
+                .StartStatArea = NullInt
             Else
                 .StartStatArea = reader("start_stat_area")
             End If
             .StartSubArea = reader("start_sub_area").ToString
             If reader("end_stat_area") Is DBNull.Value Then
-                .EndStatArea = -9999
+                .EndStatArea = NullInt
             Else
                 .EndStatArea = reader("end_stat_area")
             End If
@@ -437,12 +437,12 @@ Public Class TripFisheryBroker
         Else
             SQLiteCommand.Parameters.AddWithValue("StartGPSReadTime", StartGPSReadTime)
         End If
-        If StartHorizontalAccuracy = -9999 Then
+        If StartHorizontalAccuracy = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("StartHorizontalAccuracy", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("StartHorizontalAccuracy", StartHorizontalAccuracy)
         End If
-        If StartVerticalAccuracy = -9999 Then
+        If StartVerticalAccuracy = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("StartVerticalAccuracy", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("StartVerticalAccuracy", StartVerticalAccuracy)
@@ -452,17 +452,17 @@ Public Class TripFisheryBroker
         Else
             SQLiteCommand.Parameters.AddWithValue("EndGPSReadTime", EndGPSReadTime)
         End If
-        If EndHorizontalAccuracy = -9999 Then
+        If EndHorizontalAccuracy = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("EndHorizontalAccuracy", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("EndHorizontalAccuracy", EndHorizontalAccuracy)
         End If
-        If EndVerticalAccuracy = -9999 Then
+        If EndVerticalAccuracy = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("EndVerticalAccuracy", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("EndVerticalAccuracy", EndVerticalAccuracy)
         End If
-        If StartStatArea = -9999 Then
+        If StartStatArea = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("StartStatArea", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("StartStatArea", StartStatArea)
@@ -472,7 +472,7 @@ Public Class TripFisheryBroker
         Else
             SQLiteCommand.Parameters.AddWithValue("StartSubArea", StartSubArea)
         End If
-        If EndStatArea = -9999 Then
+        If EndStatArea = NullInt Then
             SQLiteCommand.Parameters.AddWithValue("EndStatArea", DBNull.Value)
         Else
             SQLiteCommand.Parameters.AddWithValue("EndStatArea", EndStatArea)
