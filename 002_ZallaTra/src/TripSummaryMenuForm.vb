@@ -69,7 +69,7 @@ Public Class TripSummaryMenuForm
 			.AppendLine("color:white;}")
 
 			'Additional Trips Combobox
-			.AppendLine(GUIBuilder.GetComboboxCSS("TSM_AdditionalTripsCombobox", New Point(0, 251), New Size(240, 25), 11, True, False, -9999))
+			.AppendLine(GUIBuilder.GetComboboxCSS("TSM_AdditionalTripsCombobox", New Point(0, 251), New Size(240, 25), 11, True, False, NullInt))
 
 			' IIf(False, 293, 291) always yields 291.
 			.AppendLine(GUIBuilder.GetButtonCSS("TSM_BackButton", Color.LightBlue, Color.Black, New Point(1, IIf(False, 293, 291)), New Size(83, 32), False, 11, True, False))
