@@ -30,7 +30,7 @@ Public Class TripUploadSetting
             'Back Button
             .AppendLine(GUIBuilder.GetButtonCSS("TUS_BackButton", Drawing.Color.LightBlue, Drawing.Color.Black, New Drawing.Point(1, 291), New Drawing.Size(83, 34), False, 11, True, False))
             .AppendLine(GUIBuilder.GetButtonCSS("TUS_DisableButton", Drawing.Color.Green, Drawing.Color.Black, New Drawing.Point(8, 115), New Drawing.Size(224, 55), False, 16, True, False))
-            .AppendLine(GUIBuilder.GetComboboxCSS("TUS_TripCombobox", New Drawing.Point(8, 75), New Drawing.Size(224, 28), 12, False, False, -9999))
+            .AppendLine(GUIBuilder.GetComboboxCSS("TUS_TripCombobox", New Drawing.Point(8, 75), New Drawing.Size(224, 28), 12, False, False, NullInt))
         End With
         Return sb.ToString()
     End Function
