@@ -16,12 +16,12 @@ Public Class VesselInfoBroker
             .Name = reader("name").ToString
             .LicenceCategory = reader("licence_category").ToString
             If reader("licence_number") Is DBNull.Value OrElse reader("licence_number").ToString = "" Then
-                .LicenceNumber = -9999
+                .LicenceNumber = NullInt
             Else
                 .LicenceNumber = CType(reader("licence_number"), Integer)
             End If
             If reader("licence_year") Is DBNull.Value Then
-                .LicenceYear = -9999
+                .LicenceYear = NullInt
             Else
                 .LicenceYear = CType(reader("licence_year"), Integer)
             End If
@@ -256,12 +256,12 @@ Public Class VesselInfoBroker
         ActionCommand.Parameters.AddWithValue("Name", Name)
         ActionCommand.Parameters.AddWithValue("LicenceCategory", LicenceCategory)
         ' -9999 stands for no value and is stored as NULL.
-        If LicenceNumber = -9999 Then
+        If LicenceNumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("LicenceNumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("LicenceNumber", LicenceNumber)
         End If
-        If LicenceYear = -9999 Then
+        If LicenceYear = NullInt Then
             ActionCommand.Parameters.AddWithValue("LicenceYear", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("LicenceYear", LicenceYear)
@@ -281,12 +281,12 @@ Public Class VesselInfoBroker
         ActionCommand.Parameters.Clear()
         ActionCommand.Parameters.AddWithValue("Name", Name)
         ActionCommand.Parameters.AddWithValue("LicenceCategory", LicenceCategory)
-        If LicenceNumber = -9999 Then
+        If LicenceNumber = NullInt Then
             ActionCommand.Parameters.AddWithValue("LicenceNumber", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("LicenceNumber", LicenceNumber)
         End If
-        If LicenceYear = -9999 Then
+        If LicenceYear = NullInt Then
             ActionCommand.Parameters.AddWithValue("LicenceYear", DBNull.Value)
         Else
             ActionCommand.Parameters.AddWithValue("LicenceYear", LicenceYear)
