@@ -54,7 +54,7 @@ Public Class VesselSummaryInfoOpenForm
         For i As Integer = 0 To tripInfos.Count - 1
             With tripInfos(i)
                 ' A VesselID of -9999 skips the vessel lookup and leaves the first column blank.
-                If m_HalibutForm AndAlso .VesselID <> -9999 Then
+                If m_HalibutForm AndAlso .VesselID <> NullInt Then
                     vesselInfo = vesselInfoBroker.GetRecord(.VesselID)
                     item = New ListViewItem(vesselInfo.Name)
                 Else
