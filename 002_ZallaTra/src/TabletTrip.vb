@@ -28,12 +28,10 @@ Public Class TabletTrip
     'Mobile
     Public Shared Function GetAMStartTime(ByVal TripDate As DateTime) As DateTime
         ' The new DateTime has Kind Unspecified, whatever the Kind of TripDate.
-        Dim result As New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 0, 0, 0)
-        Return result
+        Return New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 0, 0, 0)
     End Function
     Public Shared Function GetAMEndTime(ByVal TripDate As DateTime) As DateTime
-        Dim result As New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 12, 0, 0)
-        Return result
+        Return New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 12, 0, 0)
     End Function
     Public Shared Function GetPMStartTime(ByVal TripDate As DateTime) As DateTime
         ' PM starts at the same instant AM ends, 12:00, so a time of exactly noon lies on both
@@ -42,8 +40,7 @@ Public Class TabletTrip
     End Function
     Public Shared Function GetPMEndTime(ByVal TripDate As DateTime) As DateTime
         ' The end is 23:59:59 with no fraction, so a time such as 23:59:59.5 falls after it.
-        Dim result As New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 23, 59, 59)
-        Return result
+        Return New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 23, 59, 59)
     End Function
     Public Shared Function GetAllDayStartTime(ByVal TripDate As DateTime) As DateTime
         ' All day spans from AM start to PM end, 00:00 to 23:59:59.
@@ -54,12 +51,10 @@ Public Class TabletTrip
     End Function
     Public Shared Function GetMidDayStartTime(ByVal TripDate As DateTime) As DateTime
         ' Mid day, 10:00 to 15:00, overlaps both the AM and the PM ranges.
-        Dim result As New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 10, 0, 0)
-        Return result
+        Return New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 10, 0, 0)
     End Function
     Public Shared Function GetMidDayEndTime(ByVal TripDate As DateTime) As DateTime
-        Dim result As New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 15, 0, 0)
-        Return result
+        Return New DateTime(TripDate.Year, TripDate.Month, TripDate.Day, 15, 0, 0)
     End Function
 
     Public Property TripID() As Integer
