@@ -31,7 +31,7 @@ Public Class TabletReleaseForm
 
         'Set variables
         Dim clientBroker As New ClientBroker
-        Dim Rooms As List(Of Client) = clientBroker.GetRecordsByDate(TabletTrip.TripDate)
+        Dim Clients As List(Of Client) = clientBroker.GetRecordsByDate(TabletTrip.TripDate)
         Dim SpeciesBroker As New SpeciesBroker
         Dim SpeciesNames As List(Of Species) = SpeciesBroker.GetRecords(True, "")
 
@@ -88,12 +88,12 @@ Public Class TabletReleaseForm
         If Globals.CatchBy = "By Client" Then
             Me.ClientNameComboBox.Items.Clear()
             'Add every row in the datatable to combobox
-            For i As Integer = 0 To Rooms.Count - 1
+            For i As Integer = 0 To Clients.Count - 1
                 'Add row to combo box
-                Me.ClientNameComboBox.Items.Add(Rooms(i))
+                Me.ClientNameComboBox.Items.Add(Clients(i))
 
                 'If this row is the release's client then select it in the combo box
-                If Rooms(i).ClientID = Me.TabletRelease.ClientID Then
+                If Clients(i).ClientID = Me.TabletRelease.ClientID Then
 
                     Me.ClientNameComboBox.SelectedIndex = i
                 End If
@@ -229,7 +229,7 @@ Public Class TabletReleaseForm
         'Set variables
         Dim TabletReleaseBroker As New TabletReleaseBroker
         Dim UpdateSuccess As Boolean = False
-        Dim TabletRelBroker As New TabletFishBroker
+        Dim FishBroker As New TabletFishBroker
         ' -9999 marks "none selected" for client and dock hand IDs.
         Dim ClientID As Integer = NullInt
         Dim RoomNum As String = ""
@@ -265,7 +265,7 @@ Public Class TabletReleaseForm
             ' through the fish broker instead of the release broker. MoveToTabletFish then tells
             ' the Save click to close the dialog.
             If WeightTypeComBoBox.SelectedItem IsNot Nothing AndAlso WeightTypeComBoBox.SelectedItem <> "Pieces" Then
-                UpdateSuccess = TabletRelBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", LocationComboBox.Text, NullInt, NullInt, WeightTypeComBoBox.SelectedItem, GuideName, RoomNum, DockID, .ReleaseID)
+                UpdateSuccess = FishBroker.InsertRecord(.TripID, TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, TabletTrip.DateEntered, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text, False, "", LocationComboBox.Text, NullInt, NullInt, WeightTypeComBoBox.SelectedItem, GuideName, RoomNum, DockID, .ReleaseID)
                 MoveToTabletFish = UpdateSuccess
             Else
                 UpdateSuccess = TabletReleaseBroker.UpdateRecord(TabletTrip.TotalFishers, TabletTrip.TotalGuides, TabletTrip.TotalBoats, TabletTrip.NoCatch, ClientID, SpeciesNameComboBox.Text, QuantityTextbox.Text.Trim, LocationComboBox.Text, .TripID, GuideName, RoomNum, DockID, "", .ReleaseID)
@@ -333,10 +333,7 @@ Public Class TabletReleaseForm
         Me.SaveToolStripButton.Enabled = True
     End Sub
 
-    ''' <summary>
-    ''' This handles SelectedValueChanged, despite its name.
-    ''' </summary>
-    Private Sub WeightTypeComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WeightTypeComBoBox.SelectedValueChanged
+    Private Sub WeightTypeComboBox_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WeightTypeComBoBox.SelectedValueChanged
         Me.SaveToolStripButton.Enabled = True
     End Sub
 
