@@ -544,29 +544,29 @@ Public Class TabletFishBroker
         Dim connection As SQLiteConnection = GetConnection()
         Dim SelectCommand As New SQLiteCommand
 
-        Dim TripIDFilter As String = ""
+        Dim whereClause As String = ""
         If ClientID <> NullInt Then
-            TripIDFilter = " AND tablet_fish.client_id = @ClientID"
+            whereClause = " AND tablet_fish.client_id = @ClientID"
             SelectCommand.Parameters.AddWithValue("ClientID", ClientID)
         End If
         If TripDate <> Nothing Then
-            TripIDFilter &= " AND tablet_trip.trip_date = @TripDate"
+            whereClause &= " AND tablet_trip.trip_date = @TripDate"
             SelectCommand.Parameters.AddWithValue("TripDate", TripDate)
         End If
         If Period <> "" Then
-            TripIDFilter &= " AND tablet_trip.period = @Period"
+            whereClause &= " AND tablet_trip.period = @Period"
             SelectCommand.Parameters.AddWithValue("Period", Period)
         End If
         If TripName <> "" Then
-            TripIDFilter &= " AND client.trip_name = @TripName"
+            whereClause &= " AND client.trip_name = @TripName"
             SelectCommand.Parameters.AddWithValue("TripName", TripName)
         End If
         If Location <> "" Then
-            TripIDFilter &= " AND tablet_fish.location_name = @LocationName"
+            whereClause &= " AND tablet_fish.location_name = @LocationName"
             SelectCommand.Parameters.AddWithValue("LocationName", Location)
         End If
         If TripID <> NullInt Then
-            TripIDFilter &= " AND tablet_fish.trip_id = @TripID"
+            whereClause &= " AND tablet_fish.trip_id = @TripID"
             SelectCommand.Parameters.AddWithValue("TripID", TripID)
         End If
         SelectCommand.Connection = connection
@@ -577,7 +577,7 @@ Public Class TabletFishBroker
         ' despite the LEFT JOIN.
         SelectCommand.CommandText = "SELECT tablet_fish.* " & _
                                     "FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON tablet_fish.client_id = client.client_id " & _
-                                    "WHERE tablet_trip.uploaded = @False AND tablet_trip.record_by = @RecordBy AND (client.first_name <> 'Client' OR group_name IS NOT NULL OR trip_name IS NOT NULL) " & TripIDFilter & _
+                                    "WHERE tablet_trip.uploaded = @False AND tablet_trip.record_by = @RecordBy AND (client.first_name <> 'Client' OR group_name IS NOT NULL OR trip_name IS NOT NULL) " & whereClause & _
                                     " ORDER BY client_id, tablet_fish.species_name, tablet_fish.weight"
         SelectCommand.Parameters.AddWithValue("False", False)
         SelectCommand.Parameters.AddWithValue("RecordBy", "client")
@@ -1013,13 +1013,13 @@ Public Class TabletFishBroker
                                         "rel_unknown.species_name = all_species.species_name "
 
         ' DISTINCT leaves one row per trip and species found in either kept or released records.
-        ' The trip filter is applied afterwards by SelectFishList.
+        ' The trip filter is applied afterwards by allSpeciesFilter.
         Dim unionSpecies As String = "SELECT DISTINCT * FROM(" & _
                                             "SELECT trip_id, species_name FROM tablet_fish " & _
                                             "UNION ALL " & _
                                             "SELECT trip_id, species_name FROM tablet_release " & _
                                         ")"
-        Dim SelectFishList As String = "WHERE all_species.trip_id = @TripID GROUP BY all_species.species_name "
+        Dim allSpeciesFilter As String = "WHERE all_species.trip_id = @TripID GROUP BY all_species.species_name "
 
         ' SUM(COALESCE(x, 0)) counts a missing match as 0. NULLIF(..., 0) then turns a zero total
         ' into NULL, so a species with no released marked fish reports NULL here, whereas the
@@ -1043,7 +1043,7 @@ Public Class TabletFishBroker
                                            ReleaseAdiposeAbsent & _
                                     "LEFT JOIN " & _
                                            ReleaseUnknown & _
-                                           SelectFishList
+                                           allSpeciesFilter
 
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
@@ -1111,7 +1111,7 @@ Public Class TabletFishBroker
                                             "UNION ALL " & _
                                             "SELECT trip_id, species_name FROM tablet_release " & _
                                         ")"
-        Dim SelectFishList As String = "WHERE all_species.trip_id = @TripID GROUP BY all_species.species_name "
+        Dim allSpeciesFilter As String = "WHERE all_species.trip_id = @TripID GROUP BY all_species.species_name "
 
         ' Totals stay 0 rather than NULL here. Species is the species table's code, and a species
         ' name with no species row exports a NULL code. SelectCommand must already exist. This Sub
@@ -1138,7 +1138,7 @@ Public Class TabletFishBroker
                                            ReleaseUnknown & _
                                     "LEFT JOIN species " & _
                                     "ON all_species.species_name = species.species_name " & _
-                                           SelectFishList
+                                           allSpeciesFilter
 
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
@@ -1158,7 +1158,7 @@ Public Class TabletFishBroker
         ' are converted to centimetres as fork_length. Centimeters rows pass through unchanged.
         ' Pounds rows are converted to kilograms and placed in weight with no length. Halibut rows
         ' of any other weigh type, such as Pieces, give no bio row.
-        Dim whereHalibutsBioData As String = "SELECT species_name, " & _
+        Dim halibutBioDataQuery As String = "SELECT species_name, " & _
                                             "ConvertLength(weight, 'in', 'cm', 2) AS fork_length, " & _
                                             "NULL AS weight, NULL AS sex, NULL AS head_tag_number, " & _
                                             "NULL AS adipose_fin, 'N' AS halibut_quota_catch, " & _
@@ -1183,7 +1183,7 @@ Public Class TabletFishBroker
         ' unchanged. The order of the REPLACE calls does not matter because no output digit is a
         ' letter being replaced. 'OT-' || NULLIF(otolith, '') gives 'OT-' followed by the otolith
         ' value, or NULL when otolith is blank or NULL, since || with NULL yields NULL.
-        Dim whereBioData As String = "SELECT species_name, " & _
+        Dim bioDataQuery As String = "SELECT species_name, " & _
                                     "ConvertLength(fork_length, fork_length_unit, 'cm',2) AS fork_length, " & _
                                     "ConvertWeight(weight, weight_unit, 'kgs',2) AS weight, sex, " & _
                                     "head_tag_number, " & _
@@ -1192,8 +1192,8 @@ Public Class TabletFishBroker
                                     "scale_number As scale_number, " & _
                                     "'OT-' || NULLIF(otolith, '') AS fish_tag " & _
                                     "FROM tablet_bio_data LEFT JOIN tablet_trip ON tablet_bio_data.trip_id = tablet_trip.trip_id " & _
-                                    "WHERE (tablet_bio_data.trip_id = @TripID) UNION ALL " & whereHalibutsBioData
-        SelectCommand.CommandText = "SELECT * FROM (" & whereBioData & ") " & _
+                                    "WHERE (tablet_bio_data.trip_id = @TripID) UNION ALL " & halibutBioDataQuery
+        SelectCommand.CommandText = "SELECT * FROM (" & bioDataQuery & ") " & _
                                     "ORDER BY species_name"
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
         Return SelectCommand
@@ -1210,7 +1210,7 @@ Public Class TabletFishBroker
         ' connects or runs it. The branches are paired by position, so each must list Species,
         ' Length, Weight, Sex, HeadTagNumber, AdiposeClipped and HalibutQuotaCatch in that order.
         ' Only Inches and Pounds Halibut rows are exported here.
-        Dim whereHalibutsBioData As String = "SELECT species_name AS Species, " & _
+        Dim halibutBioDataQuery As String = "SELECT species_name AS Species, " & _
                                              "ConvertLength(weight, 'in', 'cm', 2) AS Length, " & _
                                              "NULL AS Weight, " & _
                                              "'U' AS Sex, " & _
@@ -1234,7 +1234,7 @@ Public Class TabletFishBroker
         ' '0', and a blank or NULL value becomes 'U'. Example: 'A' exports as '1' here but as '0'
         ' there. The integer arguments to Replace are used as the text '1' and '0'. A blank or
         ' NULL sex likewise becomes 'U'.
-        Dim whereBioData As String = "SELECT species_name AS Species, " & _
+        Dim bioDataQuery As String = "SELECT species_name AS Species, " & _
                                     "ConvertLength(fork_length, fork_length_unit, 'cm',2) AS Length, " & _
                                     "ConvertWeight(weight, weight_unit, 'kgs',2) AS Weight, " & _
                                     "COALESCE(NullIf(sex, ''), 'U') AS Sex, " & _
@@ -1242,13 +1242,13 @@ Public Class TabletFishBroker
                                     "COALESCE(NULLIF(Replace(Replace(adipose_fin, 'A', 1), 'P', 0), ''), 'U') AS AdiposeClipped, " & _
                                     "0 AS HalibutQuotaCatch " & _
                                     "FROM tablet_bio_data LEFT JOIN tablet_trip ON tablet_bio_data.trip_id = tablet_trip.trip_id " & _
-                                    "WHERE (tablet_bio_data.trip_id = @TripID) UNION ALL " & whereHalibutsBioData
+                                    "WHERE (tablet_bio_data.trip_id = @TripID) UNION ALL " & halibutBioDataQuery
 
         ' SQLite column names are case-insensitive, so tmp.species refers to the inner Species
         ' alias, which holds species_name. The result has two columns called Species: the species
         ' code first, then the name from tmp.*. ORDER BY tmp.Species sorts by name. A name with no
         ' species row gets a NULL code.
-        SelectCommand.CommandText = "SELECT species.species_code AS Species, tmp.* FROM (" & whereBioData & ") tmp " & _
+        SelectCommand.CommandText = "SELECT species.species_code AS Species, tmp.* FROM (" & bioDataQuery & ") tmp " & _
                                     "LEFT JOIN species ON tmp.species = species.species_name " & _
                                     "ORDER BY tmp.Species"
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
@@ -1562,11 +1562,11 @@ Public Class TabletFishBroker
                                             "LEFT JOIN tablet_setup_species_weight ON tablet_setup_species_weight.species_name = tmp.species_name " & _
                                             sWhere
 
-        Dim SelectFishList As String = "WHERE all_species.trip_id = @TripID "
+        Dim allSpeciesFilter As String = "WHERE all_species.trip_id = @TripID "
         ' This is the only place @ClientID is referenced, so its value matters only when a client
         ' is given.
-        If ClientID <> NullInt Then SelectFishList &= " AND all_species.client_id = @ClientID"
-        If RoomNumber <> "" Then SelectFishList &= " AND all_species.room_number = @RoomNumber"
+        If ClientID <> NullInt Then allSpeciesFilter &= " AND all_species.client_id = @ClientID"
+        If RoomNumber <> "" Then allSpeciesFilter &= " AND all_species.room_number = @RoomNumber"
 
         SelectCommand.Connection = connection
         ' Each LEFT JOIN can match several fish or release rows for the same all_species row. One
@@ -1597,7 +1597,7 @@ Public Class TabletFishBroker
                                             joinRelUnknown & _
                                     "LEFT JOIN " & _
                                             joinHalibutKept & _
-                                            SelectFishList
+                                            allSpeciesFilter
 
 
         SelectCommand.Parameters.Clear()
@@ -1630,7 +1630,7 @@ Public Class TabletFishBroker
 
 
     ''' <summary>
-    ''' GetNonSalmonKeptAndReleaseRecords returns all kept and release records for the halibuts and non-salmon species on the specified trip
+    ''' GetNonSalmonKeptAndRelRecords returns all kept and release records for the halibuts and non-salmon species on the specified trip
     ''' </summary>
     ''' <param name="TripID">TripID is an integer. The id for the trip</param>
     ''' <returns>Returns a List(Of TabletFish)</returns>
