@@ -965,7 +965,7 @@ Public Class TabletFishBroker
         Return SelectCommand
     End Function
 
-    Public Function GetCatchInfoXML_New(ByVal TripID As Integer) As SQLiteCommand
+    Public Function GetCatchInfoXML(ByVal TripID As Integer) As SQLiteCommand
         Dim SelectCommand As New SQLiteCommand
         Dim connection As SQLiteConnection = GetConnection()
         SelectCommand.Connection = connection
@@ -1152,7 +1152,7 @@ Public Class TabletFishBroker
     ''' ConvertWeight are not built into SQLite and must be registered on the connection that runs
     ''' it.
     ''' </summary>
-    Public Function GetBioDataXMLNew(ByVal TripID As Integer) As SQLiteCommand
+    Public Function GetBioDataXML(ByVal TripID As Integer) As SQLiteCommand
         Dim SelectCommand As New SQLiteCommand
         ' For Halibut, weight holds the measurement in the unit named by weigh_type. Inches rows
         ' are converted to centimetres as fork_length. Centimeters rows pass through unchanged.
@@ -1230,7 +1230,7 @@ Public Class TabletFishBroker
                                              "FROM tablet_fish WHERE species_name = 'Halibut' " & _
                                              "AND weigh_type = 'Pounds' AND trip_id = @TripID "
 
-        ' These digits are the reverse of GetBioDataXMLNew's. Here A becomes '1' and P becomes
+        ' These digits are the reverse of GetBioDataXML's. Here A becomes '1' and P becomes
         ' '0', and a blank or NULL value becomes 'U'. Example: 'A' exports as '1' here but as '0'
         ' there. The integer arguments to Replace are used as the text '1' and '0'. A blank or
         ' NULL sex likewise becomes 'U'.

@@ -257,12 +257,12 @@ Public Class XMLManager
                 xml.AppendLine("<header_info>")
                 xml.AppendLine(xmlManager.GetTableRow(trips))
 
-                catchInfoCommand = fBroker.GetCatchInfoXML_New(trips("trip_id_actual"))
+                catchInfoCommand = fBroker.GetCatchInfoXML(trips("trip_id_actual"))
                 reportReader = reportBroker.GetReport(catchInfoCommand)
                 xml.AppendLine(xmlManager.GetAllRows(reportReader, "catch_info"))
                 reportReader.Close()
 
-                bioDataCommand = fBroker.GetBioDataXMLNew(trips("trip_id_actual"))
+                bioDataCommand = fBroker.GetBioDataXML(trips("trip_id_actual"))
                 reportReader = reportBroker.GetReport(bioDataCommand)
                 xml.AppendLine(xmlManager.GetAllRows(reportReader, "bio_data"))
                 reportReader.Close()
