@@ -54,9 +54,9 @@ Public Class TabletTripForm
         Dim GuideBroker As New GuideBroker
         Dim Locations As List(Of Location) = LocationBroker.GetRecordsOrderByName
         Dim Guides As List(Of Guide) = GuideBroker.GetRecords
-        Dim strExampleString As String = "AM,PM,Mid Day,All Day,Late Night"
-        Dim Split() As String = strExampleString.Split(","c)
-        PeriodComboBox.Items.AddRange(Split)
+        Dim strPeriods As String = "AM,PM,Mid Day,All Day,Late Night"
+        Dim Periods() As String = strPeriods.Split(","c)
+        PeriodComboBox.Items.AddRange(Periods)
 
         '-----------------------------
         'Set the form caption
