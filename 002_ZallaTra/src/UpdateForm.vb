@@ -4,11 +4,11 @@ Public Class UpdateForm
     ''' File name (BRAVETRA Rec ELog <version>.zip) that names both the remote file requested and
     ''' the local file written.
     ''' </summary>
-    Private m_VersionNumber As String
+    Private m_FileName As String
 #Region "Ctor"
-    Sub New(ByVal VersionNumber As String)
+    Sub New(ByVal FileName As String)
         InitializeComponent()
-        Me.m_VersionNumber = VersionNumber
+        Me.m_FileName = FileName
     End Sub
 
 #End Region
@@ -27,9 +27,9 @@ Public Class UpdateForm
         Dim filereader As System.IO.StreamReader = Nothing
         Dim objRequest As Net.HttpWebRequest = Nothing
         Dim objReply As Net.HttpWebResponse = Nothing
-        Dim objFtpStream As System.IO.Stream = Nothing
+        Dim objResponseStream As System.IO.Stream = Nothing
         Dim outFile As System.IO.StreamWriter = Nothing
-        Dim demoFile As System.IO.FileStream = Nothing
+        Dim downloadFile As System.IO.FileStream = Nothing
 
 
 
@@ -59,27 +59,27 @@ Public Class UpdateForm
                 ' The download runs on the UI thread, so this repaints the labels before the
                 ' blocking read starts.
                 Me.Refresh()
-                ' Request address is the stored base URL, a slash, then the version string.
-                objRequest = Net.WebRequest.Create(objSoftwareUpdate.UpdateURL + "/" + m_VersionNumber)
+                ' Request address is the stored base URL, a slash, then the file name.
+                objRequest = Net.WebRequest.Create(objSoftwareUpdate.UpdateURL + "/" + m_FileName)
                 objReply = objRequest.GetResponse()
                 contentLength = objReply.ContentLength
-                objFtpStream = objReply.GetResponseStream()
-                filereader = New System.IO.StreamReader(objFtpStream)
+                objResponseStream = objReply.GetResponseStream()
+                filereader = New System.IO.StreamReader(objResponseStream)
                 If Not IsNothing(filereader) Then
                     ' The second argument is the FileStream buffer size in bytes.
-                    demoFile = System.IO.File.Create(FolderBrowserDialog1.SelectedPath + "\" + m_VersionNumber, 2)
-                    readCount = objFtpStream.Read(buffer, 0, bufferSize)
+                    downloadFile = System.IO.File.Create(FolderBrowserDialog1.SelectedPath + "\" + m_FileName, 2)
+                    readCount = objResponseStream.Read(buffer, 0, bufferSize)
                     While readCount > 0
-                        demoFile.Write(buffer, 0, readCount)
-                        readCount = objFtpStream.Read(buffer, 0, bufferSize)
+                        downloadFile.Write(buffer, 0, readCount)
+                        readCount = objResponseStream.Read(buffer, 0, bufferSize)
                         ' ContentLength is -1 when the server sends no length; the bar then stays
                         ' put. Example: 512 KB written of 2 MB gives 25.
                         If contentLength > 0 Then
-                            Me.ProgressBar.Value = Math.Min(100, CInt((demoFile.Length / contentLength) * 100))
+                            Me.ProgressBar.Value = Math.Min(100, CInt((downloadFile.Length / contentLength) * 100))
                         End If
                     End While
-                    objFtpStream.Flush()
-                    demoFile.Flush()
+                    objResponseStream.Flush()
+                    downloadFile.Flush()
                 End If
             End If
         Catch ex As Exception
@@ -90,14 +90,14 @@ Public Class UpdateForm
             Globals.MessageForm.Icon = System.Drawing.SystemIcons.Error
             Globals.MessageForm.ShowDialog(Me)
         Finally
-            If Not IsNothing(objFtpStream) Then
-                objFtpStream.Close()
+            If Not IsNothing(objResponseStream) Then
+                objResponseStream.Close()
             End If
             If Not IsNothing(outFile) Then
                 outFile.Close()
             End If
-            If Not IsNothing(demoFile) Then
-                demoFile.Close()
+            If Not IsNothing(downloadFile) Then
+                downloadFile.Close()
             End If
             If Not IsNothing(objReply) Then
                 objReply.Close()
@@ -105,9 +105,9 @@ Public Class UpdateForm
             If Not IsNothing(filereader) Then
                 filereader.Close()
             End If
-            objFtpStream = Nothing
+            objResponseStream = Nothing
             outFile = Nothing
-            demoFile = Nothing
+            downloadFile = Nothing
             filereader = Nothing
             objRequest = Nothing
             objReply = Nothing
