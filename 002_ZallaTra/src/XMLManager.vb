@@ -185,7 +185,7 @@ Public Class XMLManager
         Try
             Dim xml As StringBuilder = New StringBuilder("")
             Dim tBroker As TripBroker = New TripBroker
-            Dim tripRows As System.Data.SQLite.SQLiteCommand = tBroker.GetExportRecordsForXML(GetSelectedTripsFilter)
+            Dim tripsCommand As System.Data.SQLite.SQLiteCommand = tBroker.GetExportRecordsForXML(GetSelectedTripsFilter)
             Dim fBroker As FishBroker = New FishBroker
             Dim catchInfoCommand As System.Data.SQLite.SQLiteCommand = Nothing
             Dim bioDataCommand As System.Data.SQLite.SQLiteCommand = Nothing
@@ -194,7 +194,7 @@ Public Class XMLManager
             Dim reportReader As SQLite.SQLiteDataReader = Nothing
             Dim xmlManager As XMLManager = New XMLManager
 
-            trips = reportBroker.GetReport(tripRows)
+            trips = reportBroker.GetReport(tripsCommand)
 
             xml.AppendLine("<RED2>")
 
@@ -240,7 +240,7 @@ Public Class XMLManager
         Try
             Dim xml As StringBuilder = New StringBuilder("")
             Dim tBroker As TabletTripBroker = New TabletTripBroker
-            Dim tripRows As System.Data.SQLite.SQLiteCommand = tBroker.GetExportRecordsForXML(GetSelectedTabletTripsFilter)
+            Dim tripsCommand As System.Data.SQLite.SQLiteCommand = tBroker.GetExportRecordsForXML(GetSelectedTabletTripsFilter)
             Dim fBroker As TabletFishBroker = New TabletFishBroker
             Dim catchInfoCommand As System.Data.SQLite.SQLiteCommand = Nothing
             Dim bioDataCommand As System.Data.SQLite.SQLiteCommand = Nothing
@@ -249,7 +249,7 @@ Public Class XMLManager
             Dim reportReader As SQLite.SQLiteDataReader = Nothing
             Dim xmlManager As XMLManager = New XMLManager
 
-            trips = reportBroker.GetReport(tripRows)
+            trips = reportBroker.GetReport(tripsCommand)
 
             xml.AppendLine("<RED2>")
 
@@ -821,7 +821,7 @@ Public Class XMLManager
         Dim lodges As List(Of Lodge) = lodgebroker.GetRecords
         Try
             Dim found As Boolean = False
-            Dim guideInserts As Boolean
+            Dim insertsOK As Boolean
             For Each trip As Trip In trips
                 For Each guide As Guide In guides
                     If guide.GuideName = trip.GuideName Then
@@ -838,9 +838,9 @@ Public Class XMLManager
                 End If
             Next
 
-            guideInserts = guideBroker.ManageGuideInserts(newGuides)
+            insertsOK = guideBroker.ManageGuideInserts(newGuides)
 
-            If Not guideInserts Then
+            If Not insertsOK Then
                 ImportExceptionMessage = "Could not import data because new guides from handheld failed to import"
                 Return False
             End If
@@ -869,9 +869,9 @@ Public Class XMLManager
                 End If
             Next
 
-            guideInserts = guideInserts And lodgebroker.InsertRecords(newLodges)
+            insertsOK = insertsOK And lodgebroker.InsertRecords(newLodges)
 
-            If Not guideInserts Then
+            If Not insertsOK Then
                 ImportExceptionMessage = "Could not import data because new lodges from handheld failed to import"
                 Return False
             End If
@@ -948,7 +948,7 @@ Public Class XMLManager
         Dim Device As String = ""
         Dim TripStartTime As DateTime = Nothing
         Dim filter As String = ""
-        Dim tripFilter As String = ""
+        Dim startTimeText As String = ""
 
         For tRow As Integer = 0 To m_HandheldRows.Count - 1
             If m_HandheldRows(tRow).Cells(3).Value = "True" Then
@@ -958,11 +958,11 @@ Public Class XMLManager
                 ' Builds the same text that STRFTIME('%Y%m%d %H:%M:%S') gives for the stored start
                 ' time, so trips match to the whole second and fractions are ignored. For example,
                 ' 7 h 5 min 9 s becomes "07:05:09" after the eight-digit date and a space.
-                tripFilter = TripStartTime.Year & PadZeros(TripStartTime.Month, 2) & PadZeros(TripStartTime.Day, 2) & " " & PadZeros(TripStartTime.Hour, 2) & ":" & PadZeros(TripStartTime.Minute, 2) & ":" & PadZeros(TripStartTime.Second, 2)
+                startTimeText = TripStartTime.Year & PadZeros(TripStartTime.Month, 2) & PadZeros(TripStartTime.Day, 2) & " " & PadZeros(TripStartTime.Hour, 2) & ":" & PadZeros(TripStartTime.Minute, 2) & ":" & PadZeros(TripStartTime.Second, 2)
                 ' Single quotes are doubled for SQL string literals. Every clause starts with " OR
                 ' ", so the query it is appended to must supply the leading condition. With no
                 ' rows checked, the result is "".
-                filter &= " OR (trip.lodge_name = '" & LodgeName.Replace("'", "''") & "'   AND trip.device = '" & Device.Replace("'", "''") & "'   AND STRFTIME('%Y%m%d %H:%M:%S', trip.trip_start_time) = '" & tripFilter & "')" & vbNewLine
+                filter &= " OR (trip.lodge_name = '" & LodgeName.Replace("'", "''") & "'   AND trip.device = '" & Device.Replace("'", "''") & "'   AND STRFTIME('%Y%m%d %H:%M:%S', trip.trip_start_time) = '" & startTimeText & "')" & vbNewLine
             End If
         Next
         Return filter
