@@ -74,7 +74,7 @@ Partial Public Class ReportManager
                 NumberOfRows = TRBroker.GetLodgeGuestFishReportByRoomCount(Filter)
             Else
                 FinalDataReader = TRBroker.GetLodgeGuestFishReportByGuide(Filter)
-                NumberOfRows = TRBroker.GetLodgeGuideFishReportCountByGuide(Filter)
+                NumberOfRows = TRBroker.GetLodgeGuestFishReportByGuideCount(Filter)
             End If
 
             ' The form stays disabled while the report is built. The Finally block re-enables it

@@ -899,7 +899,7 @@ Public Class TabletReportBroker
     End Function
 
 
-    Public Function GetLodgeGuideFishReportCountByGuide(Filter As String) As Integer
+    Public Function GetLodgeGuestFishReportByGuideCount(Filter As String) As Integer
         Dim Connection As SQLite.SQLiteConnection
         Dim Command As SQLite.SQLiteCommand
         Dim Where As String
