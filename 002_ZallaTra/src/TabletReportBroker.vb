@@ -17,7 +17,7 @@ Public Class TabletReportBroker
     End Function
 
     Private Function GetTabletHalibutByYearQuery(Filter As String) As String
-        Dim SQLQuery As String
+        Dim BioDataWhere As String
         Dim Where As String
 
         Where = GetWhere()
@@ -32,11 +32,11 @@ Public Class TabletReportBroker
 
         Where = Where.Replace("client.first_name <> 'Client'", "(client.first_name IS NULL OR client.first_name <> 'Client')")
 
-        SQLQuery = ""
+        BioDataWhere = ""
         If Filter = "" Then
-            SQLQuery = "WHERE "
+            BioDataWhere = "WHERE "
         Else
-            SQLQuery = Filter & " AND "
+            BioDataWhere = Filter & " AND "
         End If
 
         Return "SELECT tablet_trip.trip_date AS trip_date, tablet_fish.weigh_type AS weigh_type, tablet_fish.weight AS weight FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON client.client_id = tablet_fish.client_id " & _
@@ -45,7 +45,7 @@ Public Class TabletReportBroker
             "SELECT tablet_trip.trip_date AS trip_date, " & _
             "Replace(Replace(Replace(COALESCE(weight_unit, fork_length_unit), 'lbs', 'Pounds'), 'in', 'Inches'), 'cm', 'Centimeters') AS weigh_type, " & _
             "COALESCE(tablet_bio_data.weight, tablet_bio_data.fork_length) AS weight FROM tablet_bio_data LEFT JOIN tablet_trip ON tablet_bio_data.trip_id = tablet_trip.trip_id " & _
-            SQLQuery & " tablet_bio_data.species_name = 'Halibut' " & _
+            BioDataWhere & " tablet_bio_data.species_name = 'Halibut' " & _
             "ORDER BY trip_date"
     End Function
 
