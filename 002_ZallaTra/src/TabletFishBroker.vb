@@ -284,8 +284,7 @@ Public Class TabletFishBroker
             connection.Open()
             Dim reader As SQLiteDataReader = SelectCommand.ExecuteReader
             While reader.Read
-                Dim aTabletFish As TabletFish = GetTabletFish(reader)
-                FishList.Add(aTabletFish)
+                FishList.Add(GetTabletFish(reader))
             End While
             reader.Close()
         Catch uoe As SQLiteException
@@ -336,8 +335,7 @@ Public Class TabletFishBroker
             connection.Open()
             Dim reader As SQLiteDataReader = SelectCommand.ExecuteReader
             While reader.Read
-                Dim aTabletFish As TabletFish = GetTabletFish(reader)
-                FishList.Add(aTabletFish)
+                FishList.Add(GetTabletFish(reader))
             End While
             reader.Close()
         Catch uoe As SQLiteException
@@ -405,8 +403,7 @@ Public Class TabletFishBroker
             connection.Open()
             Dim reader As SQLiteDataReader = SelectCommand.ExecuteReader
             While reader.Read
-                Dim aTabletFish As TabletFish = GetTabletFish(reader)
-                FishList.Add(aTabletFish)
+                FishList.Add(GetTabletFish(reader))
             End While
             reader.Close()
         Catch uoe As SQLiteException
@@ -521,8 +518,7 @@ Public Class TabletFishBroker
             connection.Open()
             Dim reader As SQLiteDataReader = SelectCommand.ExecuteReader
             While reader.Read
-                Dim aTabletFish As TabletFish = GetTabletFish(reader)
-                FishList.Add(aTabletFish)
+                FishList.Add(GetTabletFish(reader))
             End While
             reader.Close()
         Catch uoe As SQLiteException
