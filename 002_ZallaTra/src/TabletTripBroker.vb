@@ -174,8 +174,7 @@ Public Class TabletTripBroker
 			cn.Open()
 			reader = cmd.ExecuteReader
 			Do While reader.Read
-				Dim trip As TabletTrip = GetTabletTrip(reader)
-				trips.Add(trip)
+				trips.Add(GetTabletTrip(reader))
 			Loop
 			reader.Close()
 
@@ -275,8 +274,7 @@ Public Class TabletTripBroker
 			cn.Open()
 			reader = cmd.ExecuteReader
 			Do While reader.Read
-				Dim trip As TabletTrip = GetTabletTrip(reader)
-				trips.Add(trip)
+				trips.Add(GetTabletTrip(reader))
 			Loop
 			reader.Close()
 
@@ -306,8 +304,7 @@ Public Class TabletTripBroker
 			cn.Open()
 			reader = cmd.ExecuteReader
 			Do While reader.Read
-				Dim trip As TabletTrip = GetTabletTrip(reader)
-				trips.Add(trip)
+				trips.Add(GetTabletTrip(reader))
 			Loop
 			reader.Close()
 
@@ -660,8 +657,7 @@ Public Class TabletTripBroker
 			cn.Open()
 			reader = cmd.ExecuteReader
 			Do While reader.Read
-				Dim trip As TabletTrip = GetTabletTrip(reader)
-				trips.Add(trip)
+				trips.Add(GetTabletTrip(reader))
 			Loop
 			reader.Close()
 
@@ -1425,8 +1421,7 @@ Public Class TabletTripBroker
 																ByVal TotalFishers As Integer, ByVal TotalGuides As Integer, ByVal TotalBoats As Integer, ByVal NoCatch As Boolean, ByVal StartTime As Date, ByVal StopTime As Date, ByVal TargetSpecies As String) As Boolean
 
 		Dim cmd As New SQLiteCommand
-		Dim sql As String = "INSERT INTO tablet_trip(date_entered, guide_name, uploaded, trip_date, period, recorded_by, area1, area2, area3, comments, lodge_name, record_by, total_fishers, total_guides, total_boats, no_catch, start_time, stop_time, target_species) VALUES(@DateEntered, @GuideName, @Uploaded, @TripDate, @Period, @RecordedBy, @Area1, @Area2, @Area3, @Comments, @LodgeName, @RecordBy, @TotalFishers, @TotalGuides, @TotalBoats, @NoCatch, @StartTime, @StopTime, @TargetSpecies)"
-		cmd.CommandText = sql
+		cmd.CommandText = "INSERT INTO tablet_trip(date_entered, guide_name, uploaded, trip_date, period, recorded_by, area1, area2, area3, comments, lodge_name, record_by, total_fishers, total_guides, total_boats, no_catch, start_time, stop_time, target_species) VALUES(@DateEntered, @GuideName, @Uploaded, @TripDate, @Period, @RecordedBy, @Area1, @Area2, @Area3, @Comments, @LodgeName, @RecordBy, @TotalFishers, @TotalGuides, @TotalBoats, @NoCatch, @StartTime, @StopTime, @TargetSpecies)"
 		cmd.Parameters.Clear()
 		cmd.Parameters.AddWithValue("DateEntered", DateEntered)
 		If GuideName = "" Then
@@ -1974,8 +1969,7 @@ Public Class TabletTripBroker
 	''' </summary>
 	Public Function DeleteRecord(ByVal TripID As Integer) As Boolean
 		Dim cmd As New SQLiteCommand
-		Dim sql As String = "DELETE FROM tablet_trip WHERE trip_id = @TripID"
-		cmd.CommandText = sql
+		cmd.CommandText = "DELETE FROM tablet_trip WHERE trip_id = @TripID"
 		cmd.Parameters.AddWithValue("TripID", TripID)
 
 		Dim result As Boolean = False
