@@ -197,8 +197,7 @@ Public Class TripBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = Command.ExecuteReader
             While reader.Read
-                Dim record As Trip = GetTrip(reader)
-                TripRecordList.Add(record)
+                TripRecordList.Add(GetTrip(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -221,8 +220,7 @@ Public Class TripBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = Command.ExecuteReader
             While reader.Read
-                Dim record As Trip = GetTrip(reader)
-                TripRecordList.Add(record)
+                TripRecordList.Add(GetTrip(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -245,8 +243,7 @@ Public Class TripBroker
             Connection.Open()
             Dim reader As SqlCeDataReader = Command.ExecuteReader
             While reader.Read
-                Dim record As Trip = GetTrip(reader)
-                TripRecordList.Add(record)
+                TripRecordList.Add(GetTrip(reader))
             End While
             reader.Close()
         Catch ex As SqlCeException
@@ -268,8 +265,7 @@ Public Class TripBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = Command.ExecuteReader
             While reader.Read
-                Dim record As Trip = GetTrip(reader)
-                TripRecordList.Add(record)
+                TripRecordList.Add(GetTrip(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
@@ -412,8 +408,7 @@ Public Class TripBroker
             Connection.Open()
             Dim reader As SQLiteDataReader = Command.ExecuteReader
             While reader.Read
-                Dim record As Trip = GetTrip(reader)
-                TripRecordList.Add(record)
+                TripRecordList.Add(GetTrip(reader))
             End While
             reader.Close()
         Catch ex As SQLiteException
