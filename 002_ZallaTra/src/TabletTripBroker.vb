@@ -395,9 +395,9 @@ Public Class TabletTripBroker
 		Dim trips As New List(Of TabletTrip)
 		Dim cn As SQLiteConnection = GetConnection()
 		Dim cmd As New SQLiteCommand
-		Dim ang As String = ""
+		Dim anglersQuery As String = ""
 		If Globals.CatchBy = "By Guide" Or Globals.CatchBy = "By Lodge" Then
-			ang = "SELECT SUM(tmp2.total_fishers) AS anglers, tmp.trip_id " _
+			anglersQuery = "SELECT SUM(tmp2.total_fishers) AS anglers, tmp.trip_id " _
 				& "FROM tablet_trip tmp " _
 				& "LEFT JOIN (SELECT DISTINCT trip_id, guide_name, sub_area, total_fishers " _
 							& "FROM (SELECT tablet_fish.trip_id, tablet_fish.guide_name, location.sub_area, total_fishers " _
@@ -410,7 +410,7 @@ Public Class TabletTripBroker
 				& "ON tmp.trip_id = tmp2.trip_id " _
 				& "GROUP BY tmp.trip_id"
 		ElseIf Globals.CatchBy = "By Client" Then
-			ang = "SELECT COUNT(tmp2.client_id) AS anglers, tmp.trip_id FROM tablet_trip tmp LEFT JOIN (" _
+			anglersQuery = "SELECT COUNT(tmp2.client_id) AS anglers, tmp.trip_id FROM tablet_trip tmp LEFT JOIN (" _
 									& "SELECT DISTINCT trip_id, client_id, guide_name, sub_area FROM (" _
 										& "SELECT tablet_trip.trip_id, tablet_trip.guide_name, location.sub_area, tablet_fish.client_id " _
 										& "FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN location ON tablet_fish.location_name = location.location_name " _
@@ -422,7 +422,7 @@ Public Class TabletTripBroker
 								& "ON tmp.trip_id = tmp2.trip_id LEFT JOIN client ON tmp2.client_id = client.client_id " _
 								& "WHERE client.group_name <> 'STAFF' GROUP BY tmp.trip_id"
 		Else
-			ang = "SELECT COUNT(client.client_id) AS anglers, tmp.trip_id FROM tablet_trip tmp " _
+			anglersQuery = "SELECT COUNT(client.client_id) AS anglers, tmp.trip_id FROM tablet_trip tmp " _
 								& "LEFT JOIN (SELECT DISTINCT trip_id, guide_name, sub_area, room_number " _
 											& "FROM (SELECT tablet_trip.trip_id, tablet_trip.guide_name, location.sub_area, tablet_fish.room_number " _
 														& "FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN location ON tablet_fish.location_name = location.location_name " _
@@ -437,7 +437,7 @@ Public Class TabletTripBroker
 
 		' Builds, per trip, a comma list of the distinct guide names found on its fish and
 		' releases.
-		Dim guide As String = "SELECT trip_id, GROUP_CONCAT(guide_name, ', ') AS guide " _
+		Dim guidesQuery As String = "SELECT trip_id, GROUP_CONCAT(guide_name, ', ') AS guide " _
 							& "FROM (SELECT DISTINCT trip_id, guide_name " _
 										   & "FROM (SELECT DISTINCT trip_id, guide_name FROM tablet_fish " _
 												   & "UNION SELECT DISTINCT trip_id, guide_name FROM tablet_release)) " _
@@ -450,8 +450,8 @@ Public Class TabletTripBroker
 		cmd.CommandText = "SELECT tablet_trip.trip_id, lodge_name, date_entered, COALESCE(NULLIF(guide_name, ''), tmp.guide) AS guide_name, uploaded, " _
 								& "trip_date, recorded_by, area1, area2, area3, comments, record_by, total_fishers, total_boats, total_guides, " _
 								& "no_catch, export_id, start_time, stop_time, target_species " _
-								& "FROM tablet_trip LEFT JOIN (" & guide & ") tmp ON tablet_trip.trip_id = tmp.trip_id " _
-													& "LEFT JOIN (" & ang & ") ang ON tablet_trip.trip_id = ang.trip_id " _
+								& "FROM tablet_trip LEFT JOIN (" & guidesQuery & ") tmp ON tablet_trip.trip_id = tmp.trip_id " _
+													& "LEFT JOIN (" & anglersQuery & ") ang ON tablet_trip.trip_id = ang.trip_id " _
 								& "WHERE uploaded = @False AND record_by = @RecordBy"
 		cmd.Parameters.Clear()
 		cmd.Parameters.AddWithValue("False", False)
@@ -676,7 +676,7 @@ Public Class TabletTripBroker
 		Dim subGuidedCount As String
 		Dim subGuides As String
 		Dim subAnglers As String
-		Dim sub_POG As String
+		Dim subUnguidedCount As String
 
 		' Trips with both totals filled in, or with no fish and no releases at all. Here
 		' total_anglers = total_fishers + total_guides; 3 fishers and 1 guide give 4. A trip with
@@ -757,7 +757,7 @@ Public Class TabletTripBroker
 
 		' Trips with catches, both totals NULL and no room numbers. Anglers are the distinct
 		' clients linked by client_id from the fish or release rows.
-		sub_POG = "SELECT COALESCE(tablet_trip.export_id, tablet_trip.trip_id) AS trip_id, " _
+		subUnguidedCount = "SELECT COALESCE(tablet_trip.export_id, tablet_trip.trip_id) AS trip_id, " _
 								  & "tablet_trip.trip_id AS trip_id_actual, tablet_trip.lodge_name, lodge.unique_key AS guid, " _
 								  & "STRFTIME('%d/%m/%Y %H:%M', tablet_trip.date_entered) AS 'when_inserted_timestamp', " _
 								  & "lodge.contact_name AS 'operators_name', NULL AS halibut_quota_license_category, " _
@@ -782,7 +782,7 @@ Public Class TabletTripBroker
 
 		' UNION removes rows that are identical across branches. Output is ordered by the exported
 		' trip id.
-		cmd.CommandText = "SELECT * FROM (" & subGuides & " UNION " & subAnglers & " UNION " & sub_POG & " UNION " & subGuidedCount & ") " _
+		cmd.CommandText = "SELECT * FROM (" & subGuides & " UNION " & subAnglers & " UNION " & subUnguidedCount & " UNION " & subGuidedCount & ") " _
 								 & "ORDER BY trip_id, when_inserted_timestamp"
 
 		cmd.Parameters.AddWithValue("False", False)
@@ -1314,8 +1314,8 @@ Public Class TabletTripBroker
 			InsertTabletTrip(DateEntered, GuideName, Uploaded, TripDate, RecordedBy, Area1, Area2, Area3, _
 				  Comments, LodgeName, RecordBy, TotalFishers, TotalGuides, TotalBoats, NoCatch, StartTime, StopTime, TargetSpecies, cmd)
 
-			Dim table As New TabletReleaseBroker
-			table.UpdateTabletRelease(TabletRelease.ClientID, TabletRelease.SpeciesName, TabletRelease.Quantity, TabletRelease.LocationName, tripID, TabletRelease.GuideName, TabletRelease.RoomNumber, TabletRelease.DockHand, TabletRelease.Marked, TabletRelease.ReleaseID, cmd)
+			Dim tabletReleaseBroker As New TabletReleaseBroker
+			tabletReleaseBroker.UpdateTabletRelease(TabletRelease.ClientID, TabletRelease.SpeciesName, TabletRelease.Quantity, TabletRelease.LocationName, tripID, TabletRelease.GuideName, TabletRelease.RoomNumber, TabletRelease.DockHand, TabletRelease.Marked, TabletRelease.ReleaseID, cmd)
 
 			trans.Commit()
 			result = True
