@@ -70,9 +70,9 @@ Public Class TripBroker
     Public Function GetInsertCommand(ByVal Content() As String) As SQLiteCommand
         Dim InsertCommand As New SQLiteCommand
         Dim i As Integer
-        Dim FishFields As String = "INSERT INTO trip("
-        Dim FishFieldNames As String = ""
-        Dim FishFieldNamesParams As String = ""
+        Dim TripFields As String = "INSERT INTO trip("
+        Dim TripFieldNames As String = ""
+        Dim TripFieldNamesParams As String = ""
         Dim ColumnName As String = ""
         Dim ParameterName As String = ""
         Dim ParameterValue As Object = Nothing
@@ -85,14 +85,14 @@ Public Class TripBroker
             ParameterName = ""
             If ColumnName = "transaction_id" OrElse ColumnName = "transaction_date" Then
                 TransactionAdd = True
-            ElseIf FishFieldNames = "" Then
+            ElseIf TripFieldNames = "" Then
                 ParameterName = "insert_field_" & i
-                FishFieldNames = QuoteIdentifier(ColumnName)
-                FishFieldNamesParams = "NULLIF(@" & ParameterName & ", '')"
+                TripFieldNames = QuoteIdentifier(ColumnName)
+                TripFieldNamesParams = "NULLIF(@" & ParameterName & ", '')"
             Else
                 ParameterName = "insert_field_" & i
-                FishFieldNames = FishFieldNames & ", " & QuoteIdentifier(ColumnName)
-                FishFieldNamesParams = FishFieldNamesParams & ", NULLIF(@" & ParameterName & ", '')"
+                TripFieldNames = TripFieldNames & ", " & QuoteIdentifier(ColumnName)
+                TripFieldNamesParams = TripFieldNamesParams & ", NULLIF(@" & ParameterName & ", '')"
             End If
             Value = FormatForInsertion(Content(i).Remove(0, Content(i).IndexOf("=") + 1).Trim)
             If ColumnName = "lodge_name" Then
@@ -112,7 +112,7 @@ Public Class TripBroker
                 InsertCommand.Parameters.AddWithValue(ParameterName, ParameterValue)
             End If
         Next
-        InsertCommand.CommandText = "INSERT INTO trip(" & FishFieldNames & ") Values (" & FishFieldNamesParams & ")"
+        InsertCommand.CommandText = "INSERT INTO trip(" & TripFieldNames & ") Values (" & TripFieldNamesParams & ")"
 
         Dim strLodgeCommand As String = ""
 
