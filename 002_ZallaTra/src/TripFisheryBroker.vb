@@ -275,10 +275,7 @@ Public Class TripFisheryBroker
 
             While SQLiteDataReader.Read
 
-                Dim TripFishery As TripFishery
-                TripFishery = GetTripFishery(SQLiteDataReader)
-
-                TripFisheries.Add(TripFishery)
+                TripFisheries.Add(GetTripFishery(SQLiteDataReader))
             End While
 
             'close the data reader
@@ -318,10 +315,7 @@ Public Class TripFisheryBroker
 
             While SQLiteDataReader.Read
 
-                Dim TripFishery As TripFishery
-                TripFishery = GetTripFishery(SQLiteDataReader)
-
-                TripFisheries.Add(TripFishery)
+                TripFisheries.Add(GetTripFishery(SQLiteDataReader))
             End While
 
             'close the data reader
