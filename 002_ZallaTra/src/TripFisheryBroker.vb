@@ -508,7 +508,7 @@ Public Class TripFisheryBroker
             Dim FishRecord As Fish = Nothing
 
             For i As Integer = 0 To DataSet.Tables("trip_fishery").Rows.Count - 1
-                InsertFish(DataSet.Tables("trip_fishery"), i, Command)
+                InsertTripFishery(DataSet.Tables("trip_fishery"), i, Command)
             Next
 
             'commit the transaction
@@ -534,7 +534,7 @@ Public Class TripFisheryBroker
 
     End Function
 
-    Private Sub InsertFish(ByVal Table As DataTable, Row As Integer, ByVal ActionCommand As SQLiteCommand)
+    Private Sub InsertTripFishery(ByVal Table As DataTable, Row As Integer, ByVal ActionCommand As SQLiteCommand)
         Dim ColumnsString As String = ""
         Dim ValuesString As String = ""
         Dim TripRecord As Trip
