@@ -244,7 +244,7 @@ Partial Public Class HomePageForm
     ''' </summary>
     Private Sub ManageHandheldSynchButtons()
         If m_rapi Is Nothing Then
-            m_rapi = New ZallaTra.HomePageForm.rapi2
+            m_rapi = New ZallaTra.HomePageForm.HandheldRapi
 
         End If
 

@@ -3,7 +3,7 @@ Imports OpenNETCF.Desktop.Communication
 Partial Public Class HomePageForm
     Inherits System.Windows.Forms.Form
 
-    Friend Class rapi2
+    Friend Class HandheldRapi
         Inherits RAPI
 
     End Class
