@@ -7,7 +7,7 @@
 set -euo pipefail
 [ $# -eq 1 ] || { echo "usage: $0 <outdir>" >&2; exit 2; }
 out=$1
-src=$(cd "$(dirname "$0")/../002_ZallaTra/src" && pwd)
+src=$(cd "$(dirname "$0")/../ZallaTra/src" && pwd)
 command -v sqlcipher >/dev/null || apt-get install -y sqlcipher >/dev/null
 
 # The password follows "Password=" in the connection string on the RelationalBroker.vb line matching $1.

@@ -4,7 +4,7 @@
 # program folder, and Version, the program's file version). "/dockside" opens DocksideMainform.
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
-app="$root/002_ZallaTra/src/bin/Debug/net48"
+app="$root/ZallaTra/src/bin/Debug/net48"
 [ -f "$app/ZallaTra.exe" ] || dotnet build "$root/ZallaTra.sln" -nologo -v q
 bash "$root/scripts/create-db.sh" "$app"
 csharp -e "var k = @\"HKEY_LOCAL_MACHINE\\SOFTWARE\\Fisheries and Oceans Canada\\BRAVETRA Rec ELog\";
