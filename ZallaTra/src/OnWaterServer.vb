@@ -214,7 +214,10 @@ Public Class OnWaterServer
 
 
         MimeType = GetMimeType(Request)
-        If MimeType = "" Then Return
+        If MimeType = "" Then
+            SendHeader(Handler, HttpVersion, "", 0, " 404 Not Found", New Byte() {})
+            Return
+        End If
 
         If SyncingManifest = True Then
             SyncingManifest = m_Mainform.StepProgressBar

@@ -316,4 +316,48 @@ Public Class DeviceSynchJobsTests
             Assert.Equal("", Text.RegularExpressions.Regex.Replace(folder.LoggedErrors(), ".* - constraint failed\nUNIQUE constraint failed: trip\..*\n", ""))
         End Using
     End Sub
+
+    ''' <summary>Sends raw text to the OnWaterServer on the port, ends the sending side and returns the first line of the reply ("" when the server closes without one).</summary>
+    Private Shared Function SendRaw(ByVal port As Integer, ByVal request As String) As String
+        Dim reply = Threading.Tasks.Task.Run(Function()
+                                                  For attempt As Integer = 1 To 100 ' while the server starts
+                                                      Try
+                                                          Using client As New Net.Sockets.TcpClient("127.0.0.1", port), reader As New StreamReader(client.GetStream())
+                                                              client.ReceiveTimeout = 20000
+                                                              client.Client.Send(Text.Encoding.ASCII.GetBytes(request))
+                                                              client.Client.Shutdown(Net.Sockets.SocketShutdown.Send)
+                                                              Return If(reader.ReadLine(), "")
+                                                          End Using
+                                                      Catch ex As Net.Sockets.SocketException When ex.SocketErrorCode = Net.Sockets.SocketError.ConnectionRefused
+                                                          Threading.Thread.Sleep(200)
+                                                      End Try
+                                                  Next
+                                                  Return "refused"
+                                              End Function)
+        Assert.True(RunUntil(Function() reply.IsCompleted, 30))
+        Return reply.Result
+    End Function
+
+    ''' <summary>
+    ''' What the tablet application server cannot serve still gets its answer and its connection
+    ''' closed, and the server takes the next request.
+    ''' </summary>
+    <Fact>
+    Public Sub MobileSyncAnswersWhatItCannotServeAndTakesTheNextRequest()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "18082"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchMobileHandheldToolStripButton.PerformClick()
+                form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single().SyncToolStripButton.PerformClick()
+                ' A file of a type the server does not know.
+                Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /notes.xml HTTP/1.1" & vbCrLf & vbCrLf))
+                Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
+            Finally
+                form.Timer1.Stop()
+                form.Close()
+            End Try
+        End Using
+    End Sub
 End Class
