@@ -248,7 +248,7 @@ Public Class OnWaterServer
                 TotBytes = MimeBytes.Length
                 SendHeader(Handler, HttpVersion, "text/xml", TotBytes, " 200 OK", MimeBytes)
             Else
-                'no reply back
+                SendHeader(Handler, HttpVersion, "", 0, " 404 Not Found", New Byte() {})
             End If
         End If
 

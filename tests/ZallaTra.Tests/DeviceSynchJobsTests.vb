@@ -353,6 +353,8 @@ Public Class DeviceSynchJobsTests
                 form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single().SyncToolStripButton.PerformClick()
                 ' A file of a type the server does not know.
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /notes.xml HTTP/1.1" & vbCrLf & vbCrLf))
+                ' A post to a page the server does not know.
+                Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "POST /notes.php HTTP/1.1" & vbCrLf & "Content-Length: 9" & vbCrLf & vbCrLf & "type=Trip"))
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
             Finally
                 form.Timer1.Stop()
