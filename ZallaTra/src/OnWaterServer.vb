@@ -153,6 +153,9 @@ Public Class OnWaterServer
                 End If
             Else
                 LogException(Content)
+                Handler.Shutdown(SocketShutdown.Both)
+                Handler.Close()
+                AllDone.Set()
 
             End If
         Else
