@@ -164,6 +164,9 @@ Public Class OnWaterServer
 
             Else
                 LogException("Shouldn't be here")
+                Handler.Shutdown(SocketShutdown.Both)
+                Handler.Close()
+                AllDone.Set()
 
             End If
         End If

@@ -357,6 +357,8 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "POST /notes.php HTTP/1.1" & vbCrLf & "Content-Length: 9" & vbCrLf & vbCrLf & "type=Trip"))
                 ' A request that is neither GET nor POST: the connection is closed.
                 Assert.Equal("", SendRaw(18082, "HEAD /index.html HTTP/1.1" & vbCrLf & vbCrLf))
+                ' A connection that sends nothing before it ends, as a browser's unused spare connection.
+                Assert.Equal("", SendRaw(18082, ""))
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
             Finally
                 form.Timer1.Stop()
