@@ -244,14 +244,14 @@ Public Class DeviceSynchJobsTests
     Private Shared LastRequest As Threading.Tasks.Task
 
     ''' <summary>Sends one request to the running OnWaterServer as the tablet's browser would, pumping the window meanwhile.</summary>
-    Private Shared Function Browse(ByVal page As String, Optional ByVal form As String = Nothing) As String
+    Private Shared Function Browse(ByVal page As String, Optional ByVal form As String = Nothing, Optional ByVal port As Integer = 18081) As String
         Dim request = Threading.Tasks.Task.Run(Function()
                                                     For attempt As Integer = 1 To 100 ' while the server starts
                                                         Try
                                                             Using web As New Net.WebClient
-                                                                If form Is Nothing Then Return web.DownloadString("http://127.0.0.1:18081/" & page)
+                                                                If form Is Nothing Then Return web.DownloadString("http://127.0.0.1:" & port & "/" & page)
                                                                 web.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
-                                                                Return web.UploadString("http://127.0.0.1:18081/" & page, form)
+                                                                Return web.UploadString("http://127.0.0.1:" & port & "/" & page, form)
                                                             End Using
                                                         Catch ex As Net.WebException When ex.Status = Net.WebExceptionStatus.ConnectFailure OrElse (form Is Nothing AndAlso ex.Status = Net.WebExceptionStatus.ReceiveFailure) ' a GET goes again, as a browser's does, when Mono's WebClient reuses a connection the server has closed
                                                             Threading.Thread.Sleep(200)
@@ -314,6 +314,39 @@ Public Class DeviceSynchJobsTests
             End Try
             ' The sync back logs the duplicate it passes over.
             Assert.Equal("", Text.RegularExpressions.Regex.Replace(folder.LoggedErrors(), ".* - constraint failed\nUNIQUE constraint failed: trip\..*\n", ""))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The Done Fishing page as served holds every element its script and stylesheet name, and
+    ''' its script holds every handler its buttons call.
+    ''' </summary>
+    <Fact>
+    Public Sub MobileSyncServesPagesThatHoldWhatTheirScriptsAndStylesheetsName()
+        Using folder As New ProgramFolder
+            Assert.True(New LodgeBroker().InsertRecord("Sunny Lodge", "", "", Guid.NewGuid.ToString, "", "", ""))
+            Assert.True(New MobileConfigBroker().InsertRecord("127.0.0.1", "18083"))
+            Dim form As HomePageForm = StartMainWindow()
+            Try
+                form.SynchMobileHandheldToolStripButton.PerformClick()
+                form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single().SyncToolStripButton.PerformClick()
+                For Each name As String In {"DoneFishing"}
+                    Dim page As String = Browse(name & ".html", port:=18083)
+                    Dim uses As String = Browse(name & ".js", port:=18083) & Browse(name & ".css", port:=18083)
+                    For Each id As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(uses, "getElementById\('(\w+)'\)|#(\w+) ?\{")
+                        Assert.Contains("ID=""" & id.Groups(1).Value & id.Groups(2).Value & """", page, StringComparison.OrdinalIgnoreCase)
+                    Next
+                    For Each handler As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(page, "onClick=""(\w+)\(", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                        Assert.Contains("function " & handler.Groups(1).Value & "(", uses)
+                    Next
+                Next
+            Finally
+                ' Each page served arms the timer that hides the main window's progress bar; it fires before the window closes.
+                RunUntil(Function() LastRequest Is Nothing OrElse LastRequest.IsCompleted, 120)
+                RunUntil(Function() False, 11)
+                form.Timer1.Stop()
+                form.Close()
+            End Try
         End Using
     End Sub
 
