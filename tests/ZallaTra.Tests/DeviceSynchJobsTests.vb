@@ -318,8 +318,8 @@ Public Class DeviceSynchJobsTests
     End Sub
 
     ''' <summary>
-    ''' The Done Fishing page as served holds every element its script and stylesheet name, and
-    ''' its script holds every handler its buttons call.
+    ''' The Done Fishing and Marked Chinook pages as served hold every element their scripts and
+    ''' stylesheets name, and their scripts hold every handler their buttons call.
     ''' </summary>
     <Fact>
     Public Sub MobileSyncServesPagesThatHoldWhatTheirScriptsAndStylesheetsName()
@@ -330,11 +330,11 @@ Public Class DeviceSynchJobsTests
             Try
                 form.SynchMobileHandheldToolStripButton.PerformClick()
                 form.SyncMobilePanel.Controls.OfType(Of SyncMobileControl)().Single().SyncToolStripButton.PerformClick()
-                For Each name As String In {"DoneFishing"}
+                For Each name As String In {"DoneFishing", "MarkedChinook"}
                     Dim page As String = Browse(name & ".html", port:=18083)
                     Dim uses As String = Browse(name & ".js", port:=18083) & Browse(name & ".css", port:=18083)
                     For Each id As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(uses, "getElementById\('(\w+)'\)|#(\w+) ?\{")
-                        Assert.Contains("ID=""" & id.Groups(1).Value & id.Groups(2).Value & """", page, StringComparison.OrdinalIgnoreCase)
+                        Assert.Matches("(?i)ID ?=""" & id.Groups(1).Value & id.Groups(2).Value & """", page)
                     Next
                     For Each handler As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(page, "onClick=""(\w+)\(", Text.RegularExpressions.RegexOptions.IgnoreCase)
                         Assert.Contains("function " & handler.Groups(1).Value & "(", uses)
