@@ -2,7 +2,7 @@ Imports System.Text
 
 ''' <summary>
 ''' Produces the script for ShellfishEffortLocationBroker, which holds a row mapper plus read,
-''' insert and update for shellfish_effort_location.
+''' insert, update and delete for shellfish_effort_location.
 ''' </summary>
 Public Class MobileShellfishEffortLocation
     Implements MobileBrokerInterface
@@ -28,6 +28,7 @@ Public Class MobileShellfishEffortLocation
             .AppendLine("   this.GetRecords = " & GetRecords() & ";")
             .AppendLine("   this.InsertShellfishEffortLocation = " & InsertShellfishEffortLocation() & ";")
             .AppendLine("   this.UpdateShellfishEffortLocation = " & UpdateShellfishEffortLocation() & ";")
+            .AppendLine("   this.DeleteShellfishEffortLocation = " & DeleteShellfishEffortLocation() & ";")
             .AppendLine("}")
 
         End With
@@ -110,6 +111,28 @@ Public Class MobileShellfishEffortLocation
             .AppendLine("               [SpeciesName, Kind, Latitude, Longitude,LodgeName, Device, ToDBDateTime(StartTime), ToDBDateTime(Time)],")
             .AppendLine("               GoodUpdate,")
             .AppendLine("               BadUpdate")
+            .AppendLine("           );")
+            .AppendLine("       }")
+            .AppendLine("   );")
+            .AppendLine("}")
+        End With
+        Return SB.ToString()
+    End Function
+    ''' <summary>
+    ''' Deletes the row of the kind inserted last for the lodge and device.
+    ''' </summary>
+    Private Shared Function DeleteShellfishEffortLocation() As String
+        Dim SB As New StringBuilder()
+        With SB
+            .AppendLine("function DeleteShellfishEffortLocation(LodgeName, Device, Kind, GoodDelete, BadDelete){")
+            .AppendLine("   db.transaction(")
+            .AppendLine("       function(transaction){")
+            .AppendLine("           transaction.executeSql(")
+            .AppendLine("               'DELETE FROM shellfish_effort_location WHERE rowid = (SELECT MAX(rowid) FROM shellfish_effort_location ' + ")
+            .AppendLine("               'WHERE lodge_name = ? AND device = ? AND kind = ?);',")
+            .AppendLine("               [LodgeName, Device, Kind],")
+            .AppendLine("               GoodDelete,")
+            .AppendLine("               BadDelete")
             .AppendLine("           );")
             .AppendLine("       }")
             .AppendLine("   );")

@@ -418,7 +418,7 @@ Public Class SfSurvey
             .AppendLine("}")
 
             ' The three tally handlers are identical apart from the counter, the text box and the
-            ' category string passed to the insert.
+            ' category string passed to the insert and the delete.
             .AppendLine("function SfSurvey_AddUnknownButtonClick(){")
             .AppendLine("   var shellfishEffortLocationBroker = new ShellfishEffortLocationBroker();")
             .AppendLine("   if (PlusOrMinus == 'Plus'){")
@@ -443,6 +443,7 @@ Public Class SfSurvey
             .AppendLine("           localStorage.NumUnknown--;")
             .AppendLine("           document.getElementById('SfSurvey_UnknownTextBox').innerHTML = localStorage.NumUnknown;")
             .AppendLine("           document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
+            .AppendLine("           shellfishEffortLocationBroker.DeleteShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', 'Unknown', SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("       }")
             .AppendLine("   }")
             .AppendLine("}")
@@ -463,6 +464,7 @@ Public Class SfSurvey
             .AppendLine("           localStorage.NumRecreation--;")
             .AppendLine("           document.getElementById('SfSurvey_RecreationTextBox').innerHTML = localStorage.NumRecreation;")
             .AppendLine("           document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
+            .AppendLine("           shellfishEffortLocationBroker.DeleteShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', 'Recreational', SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("       }")
             .AppendLine("   }")
             .AppendLine("}")
@@ -483,6 +485,7 @@ Public Class SfSurvey
             .AppendLine("           localStorage.NumFN--;")
             .AppendLine("           document.getElementById('SfSurvey_FirstNationTextBox').innerHTML = localStorage.NumFN;")
             .AppendLine("           document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
+            .AppendLine("           shellfishEffortLocationBroker.DeleteShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', 'First Nation', SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("       }")
             .AppendLine("   }")
             .AppendLine("}")
