@@ -340,9 +340,9 @@ Public Class TripFisheryBroker
     ''' <remarks></remarks>
     Public Function GetExportRecordsForXML(ByVal Filter As String) As SQLiteCommand
         Dim Command As New SQLiteCommand
-        Command.CommandText = "SELECT trip_fishery.lodge_name, " & _
-                                    "trip_fishery.trip_start_time, " & _
-                                    "trip_fishery.device, " & _
+        Command.CommandText = "SELECT trip.lodge_name, " & _
+                                    "trip.trip_start_time, " & _
+                                    "trip.device, " & _
                                     "trip_fishery.fishery, " & _
                                     "trip_fishery.start_time, " & _
                                     "trip_fishery.end_time, " & _
@@ -350,7 +350,7 @@ Public Class TripFisheryBroker
                                     "trip_fishery.start_longitude, " & _
                                     "trip_fishery.end_latitude, " & _
                                     "trip_fishery.end_longitude " & _
-                                "FROM trip_fishery trip_fishery INNER JOIN trip trip ON trip_fishery.lodge_name = trip.lodge_name AND trip_fishery.trip_start_time = trip.trip_start_time AND trip_fishery.device = trip.device " & _
+                                "FROM trip_fishery trip_fishery INNER JOIN trip trip ON trip_fishery.trip_id = trip.trip_id " & _
                                 "WHERE trip.uploaded = @False " & Filter & " ORDER BY trip.lodge_name, trip.device, trip.trip_start_time, fishery, start_time"
         Command.Parameters.AddWithValue("False", False)
 
