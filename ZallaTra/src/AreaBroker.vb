@@ -791,6 +791,8 @@ Public Class AreaBroker
                 ActionCommand.Parameters.Clear()
                 ActionCommand.Parameters.AddWithValue("Name", "Area " & LookupCode.Code)
                 ActionCommand.Parameters.AddWithValue("StatArea", LookupCode.Code)
+
+                ActionCommand.ExecuteNonQuery()
             End If
         Next 'i
 

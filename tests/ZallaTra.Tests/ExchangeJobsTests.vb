@@ -437,7 +437,7 @@ Public Class ExchangeJobsTests
             Assert.Equal(species, Rows("SELECT species_name FROM species ORDER BY species_name"))
             Assert.Equal({"115|Coho|Salmon", "124|Chinook|Salmon", "442|Yelloweye|Rockfish", "614|Halibut|Groundfish"}, Rows("SELECT species_code, MIN(species_name), species_type FROM species WHERE programs = 'RECELOG' GROUP BY species_code ORDER BY species_code"))
             Assert.Equal({"12|12-3|12-3", "12|All|12", "13|All|13"}, Rows("SELECT stat_area, sub_area, crest_code FROM area ORDER BY stat_area, sub_area"))
-            Assert.Equal({"Quadra Island|13|All", "Sub Area 12-3|12|12-3"}, Rows("SELECT * FROM location ORDER BY location_name"))
+            Assert.Equal({"Area 12|12|All", "Area 13|13|All", "Quadra Island|13|All", "Sub Area 12-3|12|12-3"}, Rows("SELECT * FROM location ORDER BY location_name"))
             Assert.Equal({"Marked|2", "Not checked|0", "Unmarked|1"}, Rows("SELECT adipose_name, adipose_code FROM adipose ORDER BY adipose_name"))
         End Using
     End Sub
