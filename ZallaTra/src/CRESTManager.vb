@@ -168,12 +168,13 @@ Public Class CRESTManager
     End Function
 
     ''' <summary>
-    ''' Writes CRESTDataImport &gt; RecELogRecords &gt; one RecELogHeaderRecord per trip. Always
-    ''' returns True; failures surface as exceptions.
+    ''' Writes CRESTDataImport &gt; RecELogRecords &gt; one RecELogHeaderRecord per trip. Returns
+    ''' False when the trips could not be read; other failures surface as exceptions.
     ''' </summary>
     Private Function CreateCRESTXML(ByVal MemoryStream As IO.MemoryStream, ByVal ExportType As CRESTManager.ExportType, ByVal Data As Object, ByVal TransGuid As Guid) As Boolean
         Dim CrestRecords As List(Of RecELogRecord) = Nothing
         CrestRecords = RecELogRecord.GetRecELogRecords(ExportType, Data)
+        If CrestRecords Is Nothing Then Return False
 
         ' With a Nothing encoding, XmlTextWriter writes UTF-8 and leaves the encoding
         ' attribute out of the declaration.
@@ -381,8 +382,8 @@ Public Class CRESTManager
             End With
         End Function
         ''' <summary>
-        ''' Opens its own connection and closes it in Finally. A SQLiteException is only logged,
-        ''' and the trips read so far are returned, possibly none. Other exceptions propagate.
+        ''' Opens its own connection and closes it in Finally. A SQLiteException is logged and
+        ''' Nothing is returned, so no trip is sent in part. Other exceptions propagate.
         ''' </summary>
         Public Shared Function GetRecELogRecords(ByVal ExportType As CRESTManager.ExportType, ByVal TripsList As List(Of Int32)) As List(Of RecELogRecord)
             Dim TripRecords As List(Of CRESTManager.RecELogRecord) = New List(Of CRESTManager.RecELogRecord)()
@@ -486,6 +487,7 @@ Public Class CRESTManager
                 Next iIndex
             Catch ex As SQLite.SQLiteException
                 LogManager.LogException(ex.Message)
+                TripRecords = Nothing
             Finally
                 ' The read transaction is ended before the close: the SQLite library used here keeps a
                 ' closed connection open, with the transaction's lock, while its command lives.

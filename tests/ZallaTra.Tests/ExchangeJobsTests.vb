@@ -404,6 +404,37 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' While another connection holds the database's write lock, the ticked trips cannot be read:
+    ''' nothing goes to CREST, the export says it failed and the trips stay waiting.
+    ''' </summary>
+    <Fact>
+    Public Sub ExportToCrestSendsNothingWhenTheTripsCannotBeRead()
+        Using folder As New ProgramFolder, crest As CrestService.CrestServiceHost = StartCrest(folder.Path & "crest")
+            Dim form As HomePageForm = OpenMainWindow()
+            SaveSettings(Sub(c)
+                             c.CrestUserName = "lodge"
+                             c.CrestPassWord = "secret"
+                         End Sub)
+            form.HandheldToolStripMenuItem2.PerformClick()
+            AddLodgeAndTwoTrips()
+            form.ExportToolStripButton.PerformClick()
+            For Each row As DataGridViewRow In form.ExportControl.ExportHandheldDataGridView.Rows
+                row.Cells(3).Value = "True"
+            Next
+            Using other As SQLiteConnection = RelationalBroker.GetConnection()
+                other.Open()
+                Using other.BeginTransaction()
+                    Press(Sub() form.ExportToCRESTToolStripButton.PerformClick())
+                End Using
+            End Using
+            form.Close()
+            Assert.Equal("The data could not be exported", form.ExportFailureLabel.Text)
+            Assert.False(IO.File.Exists(folder.Path & "crest/imports.log"))
+            Assert.Equal(2, New TripBroker().GetNotUploadedRecordCount())
+        End Using
+    End Sub
+
     Private Shared Function ImportDone(ByVal dialog As Form) As Boolean
         Dim import As SyncCRESTForm = TryCast(dialog, SyncCRESTForm)
         If import Is Nothing Then Return False
