@@ -747,6 +747,8 @@ Public Class CRESTManager
     ''' </summary>
     Public Function SyncDatabase() As Boolean
         Dim bReturn As Boolean = True
+        Dim ConnectionToDb As SQLite.SQLiteConnection = GetConnection()
+        Dim UpdateTransaction As SQLite.SQLiteTransaction = Nothing
         Try
             'Start by making sure that the username and password has been set
             Dim CB As ConfigBroker = New ConfigBroker()
@@ -762,9 +764,7 @@ Public Class CRESTManager
 
             Dim CrestRC As CrestRemoteClient = New CrestRemoteClient(Config.CrestUserName, Config.CrestPassWord)
             UpdateProgressLabelText("Getting lookup codes from KREST system.")
-            Dim ConnectionToDb As SQLite.SQLiteConnection = GetConnection()
             Dim UpdateCommand As SQLite.SQLiteCommand = Nothing
-            Dim UpdateTransaction As SQLite.SQLiteTransaction = Nothing
             Dim sError As String = ""
             StartTransaction(ConnectionToDb, UpdateCommand, UpdateTransaction)
             ' Taken once so every table is stamped with the same update time.
@@ -820,9 +820,12 @@ Public Class CRESTManager
             ' Also reached after a cancel, so tables updated before the cancel are committed.
             UpdateTransaction.Commit()
         Catch ex As Exception
+            If UpdateTransaction IsNot Nothing Then UpdateTransaction.Rollback()
             LogManager.LogException(ex.Message)
             bReturn = False
             m_ErrorMessage = m_ErrorMessage & ex.Message & vbCrLf
+        Finally
+            ConnectionToDb.Close()
         End Try
         m_ErrorMessage = m_ErrorMessage.Trim(vbCr)
         Return bReturn

@@ -473,6 +473,33 @@ Public Class ExchangeJobsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An import that cannot store its codes, because another connection is reading the database
+    ''' as it commits, says so and leaves the database free for the next change.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportDataFromKrestThatCannotStoreItsCodesLeavesTheDatabaseFree()
+        Using folder As New ProgramFolder, crest As CrestService.CrestServiceHost = StartCrest(folder.Path & "crest")
+            Dim form As HomePageForm = OpenMainWindow()
+            SaveSettings(Sub(c)
+                             c.CrestUserName = "lodge"
+                             c.CrestPassWord = "secret"
+                         End Sub)
+            Dialogs.Clear()
+            Using other As SQLiteConnection = RelationalBroker.GetConnection(), command As New SQLiteCommand("SELECT * FROM species", other)
+                other.Open()
+                Using reader As SQLiteDataReader = command.ExecuteReader()
+                    Assert.True(reader.Read())
+                    Press(Sub() form.ImportDataFromCRESTToolStripMenuItem.PerformClick(), answer:=AddressOf ImportDone)
+                End Using
+            End Using
+            form.Close()
+            Assert.Equal("There was an error syncing with KREST", Dialogs.Last())
+            Assert.True(New LodgeBroker().InsertRecord("Example Cove Resort", "Ann", "", Guid.NewGuid.ToString, "", "", "RECELOG"))
+            Assert.Empty(Rows("SELECT * FROM party"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ExportAndImportDatabaseCopyItOutAndBackWhenTheVersionsMatch()
         Using folder As New ProgramFolder
