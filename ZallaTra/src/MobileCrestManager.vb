@@ -12,8 +12,7 @@ Public Class MobileCrestManager
             .AppendLine("{")
             .AppendLine("   GetSexCodes: function(success, error)")
             .AppendLine("   {")
-            ' The service method called is GetAllAdiposeCodes.
-            .AppendLine("       this._doAjax(""GetAllAdiposeCodes"", null, success, error);")
+            .AppendLine("       this._doAjax(""GetAllSexCodes"", null, success, error);")
             .AppendLine("   },")
 
             .AppendLine("   _defaultErrorHandler: function(xhr, status, error)")
