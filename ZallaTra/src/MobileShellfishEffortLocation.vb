@@ -78,9 +78,9 @@ Public Class MobileShellfishEffortLocation
             .AppendLine("           transaction.executeSql(")
             .AppendLine("               'INSERT INTO shellfish_effort_location (lodge_name, device, start_time, time, species_name, kind, latitude, longitude) ' + ")
             .AppendLine("               'VALUES(?,?,?,?,?,?,?,?);',")
-            ' Values are bound exactly as passed, with no ToDBDateTime step. StartTime and
-            ' Time must therefore already be in the stored form.
-            .AppendLine("               [LodgeName, Device, StartTime, Time, SpeciesName, Kind, Latitude, Longitude],")
+            ' StartTime and Time go through ToDBDateTime so they are stored in the text form that
+            ' DBDateTimeToDate reads back.
+            .AppendLine("               [LodgeName, Device, ToDBDateTime(StartTime), ToDBDateTime(Time), SpeciesName, Kind, Latitude, Longitude],")
             .AppendLine("               GoodInsert,")
             .AppendLine("               BadInsert")
             .AppendLine("           );")

@@ -433,7 +433,7 @@ Public Class SfSurvey
             ' The category strings ('Unknown', 'Recreational', 'First Nation') are what the record
             ' stores, and they differ from the on-screen labels. The time recorded is the tap
             ' time, not the survey start.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Unknown', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', new Date(localStorage.SurveyStartTime), new Date(), localStorage.SurveySpecies, 'Unknown', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             ' Deleting only happens when the count is above zero, after a confirm, so the count
             ' never goes below 0.
@@ -456,7 +456,7 @@ Public Class SfSurvey
             .AppendLine("       document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
             .AppendLine("       document.getElementById('SfSurvey_StatusLabel').innerHTML = 'Inserting record...';")
             ' Stores 'Recreational', not the on-screen label 'Recreation'.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'Recreational', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', new Date(localStorage.SurveyStartTime), new Date(), localStorage.SurveySpecies, 'Recreational', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             .AppendLine("   else if (parseInt(localStorage.NumRecreation) > 0) {")
             .AppendLine("       var r = confirm('Are you sure?');")
@@ -477,7 +477,7 @@ Public Class SfSurvey
             .AppendLine("       document.getElementById('SfSurvey_TotalTextBox').innerHTML = parseInt(localStorage.NumUnknown) + parseInt(localStorage.NumRecreation) + parseInt(localStorage.NumFN);")
             .AppendLine("       document.getElementById('SfSurvey_StatusLabel').innerHTML = 'Inserting record...';")
             ' Stores 'First Nation', singular, unlike the on-screen label.
-            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', localStorage.SurveyStartTime, new Date(), localStorage.SurveySpecies, 'First Nation', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
+            .AppendLine("       shellfishEffortLocationBroker.InsertShellfishEffortLocation(localStorage.SurveyLodge, 'Mobile', new Date(localStorage.SurveyStartTime), new Date(), localStorage.SurveySpecies, 'First Nation', localStorage.LatitudeCaught, localStorage.LongitudeCaught, SfSurvey_GoodInsert, SfSurvey_BadInsert);")
             .AppendLine("   }")
             .AppendLine("   else if (parseInt(localStorage.NumFN) > 0){")
             .AppendLine("       var r = confirm('Are you sure?');")
