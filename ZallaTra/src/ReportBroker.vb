@@ -227,7 +227,7 @@ Public Class ReportBroker
         dataSelectCommand.CommandText = "SELECT COALESCE(NULLIF(tablet_fish.room_number, ''), client.tag_number) AS room_number, species_name, weight, kept AS 'Kept/Rel', marked, location_name, weigh_type FROM tablet_fish LEFT JOIN " & _
        "client ON tablet_fish.client_id = client.client_id WHERE (tablet_fish.trip_id = @TripID) " & WhereFilter & " " & Filter & " " & _
       "UNION ALL SELECT COALESCE(NULLIF(tablet_release.room_number, ''), client.tag_number) AS room_number, species_name, quantity AS weight, 0 AS 'Kept/Rel',  COALESCE(marked,''), location_name, 'Pieces' AS weigh_type FROM tablet_release LEFT JOIN client AS client ON tablet_release.client_id = client.client_id WHERE (tablet_release.trip_id = @TripID) " & _
-       WhereFilter.Replace("tablet_fish", "tablet_release") & " " & Filter & _
+       WhereFilter.Replace("tablet_fish", "tablet_release") & " " & Filter.Replace("tablet_fish.", "tablet_release.").Replace("tablet_release.weight", "tablet_release.quantity") & _
        " ORDER BY species_name "
 
         dataSelectCommand.Parameters.Clear()

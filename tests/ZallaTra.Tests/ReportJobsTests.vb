@@ -720,6 +720,32 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DockSideReportByRoomFilteredByWeightListsTheRoomsReleasesToo()
+        Using folder As New ProgramFolder
+            AddTabletTrip(New Date(Y, 7, 2))
+            Assert.True(New TabletFishBroker().InsertRecord(1, 2, 1, 1, False, New Date(Y, 7, 2), -9999, "Chinook", 12.5D, True, "", "", -9999, -9999, "Pounds", "", "R1", -9999, -9999))
+            Assert.True(New TabletReleaseBroker().InsertRecord(1, 2, 1, 1, False, New Date(Y, 7, 2), -9999, "Coho", 2, "", "", "R1", -9999, -9999, ""))
+            Dim form As HomePageForm = StartMainWindow()
+            form.ByRoomToolStripMenuItem.PerformClick()
+            form.ReportsToolStripButton.PerformClick()
+            Answering(Function(dialog)
+                          Dim filter As RecFilterForm = DirectCast(dialog, RecFilterForm)
+                          filter.FilterComboBox.SelectedIndex = filter.FilterComboBox.FindStringExact("Weight/Pieces")
+                          filter.OperatorComboBox.SelectedItem = ">"
+                          filter.ValueTextBox.Text = "1"
+                          filter.AddToolStripButton.PerformClick()
+                          filter.RefreshAllToolStripButton.PerformClick()
+                          Return True
+                      End Function, AddressOf form.ReportFilterToolStripButton.PerformClick)
+            Dim report As String = Shown()
+            Assert.Contains("R1 Chinook 12.50 lbs Kept Pounds", report)
+            Assert.Contains("R1 Coho 2 pcs Released Pieces", report)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("fish.weight", ">", "5.5", "<TRIPFILTER></TRIPFILTER><CATCHFILTER>AND (fish.weight > '5.5')</CATCHFILTER>")>
     <InlineData("fish.released", "=", "True", "<TRIPFILTER></TRIPFILTER><CATCHFILTER>AND (fish.released = 1 )</CATCHFILTER>")>
