@@ -312,15 +312,6 @@ Public Class ExcelXMLManager
             While ExcelManager.Peek(DR, FirstLine)
 
 
-                ' The row unit is taken once per worksheet, so every row on a sheet is formatted
-                ' with the same unit.
-                If Globals.CurrentReportName = "On Water Trip Report" Then
-                    _weightTypeFormatted = "Pounds"
-                Else
-                    _weightTypeFormatted = DR("weigh_type").ToString
-                End If
-
-
                 _file.WriteLine("<ss:Worksheet ss:Name=""Halibut Biosample Report " & WorksheetCount & """>")
                 _file.WriteLine("<ss:Table>")
                 _file.WriteLine("<ss:Row>")
@@ -353,6 +344,13 @@ Public Class ExcelXMLManager
                     _file.WriteLine("</ss:Row>")
                     While SheetRowCount < DR_TotalCount AndAlso DR.Read
                         ParentForm.ProgressBar.Value += 1
+
+                        ' Each row is formatted with the unit it was weighed in.
+                        If Globals.CurrentReportName = "On Water Trip Report" Then
+                            _weightTypeFormatted = "Pounds"
+                        Else
+                            _weightTypeFormatted = DR("weigh_type").ToString
+                        End If
 
                         ' Fish numbers restart at 1 whenever trip_date differs from the previous
                         ' row's. The counter carries across worksheets, so numbering continues

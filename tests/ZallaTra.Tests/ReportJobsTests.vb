@@ -340,6 +340,21 @@ Public Class ReportJobsTests
     End Sub
 
     <Fact>
+    Public Sub DockSideBiosampleSaveGivesEachRowTheUnitItWasWeighedIn()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            AddTabletTrip(New Date(Y, 8, 3), "3|Halibut|31.25|True|Inches")
+            form.BioSampleToolStripButton.PerformClick()
+            Press(AddressOf form.SaveToolStripButton.PerformClick, {folder.Path & "bio.xls"})
+            Assert.Equal("The Halibut Biosample report was saved successfully", form.ExportSuccessLabel.Text)
+            Dim ss As Xml.Linq.XNamespace = "urn:schemas-microsoft-com:office:spreadsheet"
+            Dim rows = Xml.Linq.XDocument.Load(folder.Path & "bio.xls").Descendants(ss + "Row").Select(Function(r) r.Attribute(ss + "Index")?.Value & "|" & String.Join("|", r.Elements().Select(Function(c) c.Value.Trim())))
+            Assert.Equal({"4|(DD/MM/YYYY)||Size", $"5|02/07/{Y}|1|22 lbs", $"6|02/08/{Y}|1|40 lbs", $"7|03/08/{Y}|1|31.3 in"}, rows.Skip(2))
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SportfishCatchReportGivesTheCatchOfADayWithNoSubAreaItsOwnRow()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
