@@ -87,12 +87,14 @@ Public Class ReportBroker
         Dim connection As SQLiteConnection = GetConnection()
         Dim dataSelectCommand As New SQLiteCommand
         Dim Count As Integer
-        Dim Where As String = ""
+        Dim Where As String = Filter
 
         dataSelectCommand.Connection = connection
         dataSelectCommand.CommandText = "SELECT COUNT(*) FROM (SELECT DISTINCT lodge_name, tablet_trip.trip_id, STRFTIME('%d/%m/%Y', trip_date) AS trip_date, " & _
                     "GetPeriod(tablet_trip.start_time, tablet_trip.stop_time) AS period, tablet_trip.guide_name, tablet_trip.date_entered FROM tablet_fish LEFT JOIN tablet_trip ON tablet_fish.trip_id = tablet_trip.trip_id " & _
-                    "LEFT JOIN client ON client.client_id = tablet_fish.client_id " & Where & " ORDER BY tablet_trip.date_entered desc, tablet_trip.trip_id desc)"
+                    "LEFT JOIN client ON client.client_id = tablet_fish.client_id " & Where & " UNION SELECT DISTINCT lodge_name, tablet_trip.trip_id, STRFTIME('%d/%m/%Y', trip_date) AS trip_date, " & _
+                    "GetPeriod(tablet_trip.start_time, tablet_trip.stop_time) AS period, tablet_trip.guide_name, tablet_trip.date_entered FROM tablet_release LEFT JOIN tablet_trip ON tablet_release.trip_id = tablet_trip.trip_id " & _
+                    "LEFT JOIN client ON client.client_id = tablet_release.client_id " & Where & ")"
 
         Try
             connection.Open()

@@ -212,6 +212,34 @@ Public Class ReportJobsTests
     End Sub
 
     <Fact>
+    Public Sub DockSideReportFilteredByTripDateListsTheTripsWhoseCatchWasAllReleased()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            ' Two more August trips, on which Cid released a Coho and kept nothing.
+            For Each dayOfMonth As Integer In {3, 4}
+                AddTabletTrip(New Date(Y, 8, dayOfMonth))
+                Assert.True(New TabletReleaseBroker().InsertRecord(New TabletTripBroker().GetRecordCount(), 2, 1, 1, False, New Date(Y, 8, dayOfMonth), 3, "Coho", dayOfMonth, "", "", "", -9999, -9999, ""))
+            Next
+            Answering(Function(dialog)
+                          Dim filter As RecFilterForm = DirectCast(dialog, RecFilterForm)
+                          filter.FilterComboBox.SelectedIndex = filter.FilterComboBox.FindStringExact("Trip Date")
+                          filter.OperatorComboBox.SelectedItem = ">="
+                          filter.ValueDateTimePicker.Value = New Date(Y, 8, 1)
+                          filter.AddToolStripButton.PerformClick()
+                          filter.RefreshAllToolStripButton.PerformClick()
+                          Return True
+                      End Function, AddressOf form.ReportFilterToolStripButton.PerformClick)
+            Dim report As String = Shown()
+            Assert.Contains($"Lodge A 04/08/{Y} AM Gus Client Name Species Name Size/Pieces Kept/Rel Marked Location Name Weigh Type Cid Caster Coho 4 pcs Released Pieces", report)
+            Assert.Contains($"Lodge A 03/08/{Y} AM Gus Client Name Species Name Size/Pieces Kept/Rel Marked Location Name Weigh Type Cid Caster Coho 3 pcs Released Pieces", report)
+            Assert.Contains("Cid Caster Halibut 40.00 lbs Kept Pounds", report)
+            Assert.DoesNotContain($"02/07/{Y}", report)
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GuestReportShowsEachGuestsDressedWeightsAndApplyFilterKeepsOneGuest()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
