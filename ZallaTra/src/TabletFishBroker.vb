@@ -464,14 +464,14 @@ Public Class TabletFishBroker
         Dim SelectCommand As New SQLiteCommand
         SelectCommand.Connection = connection
         SelectCommand.CommandText = "SELECT fish_id, trip_id, date_entered, client_id, species_name, " & _
-                                                         "SUM(weight) AS weight, kept, marked, location_name, side_a, side_b, weigh_type " & _
+                                                         "SUM(weight) AS weight, kept, marked, location_name, side_a, side_b, weigh_type, guide_name, room_number, dock_hand " & _
                                                          "FROM (SELECT fish_id, trip_id, date_entered, client_id, species_name, COUNT(weight) AS weight, " & _
-                                                             "kept, marked, location_name, side_a, side_b, weigh_type " & _
+                                                             "kept, marked, location_name, side_a, side_b, weigh_type, guide_name, room_number, dock_hand " & _
                                                              "FROM tablet_fish WHERE client_id = @ClientID AND (weigh_type = 'Pounds' OR weigh_type = 'Inches') AND kept = @True " & _
                                                              "GROUP BY species_name " & _
                                                              "UNION ALL " & _
                                                              "SELECT fish_id, trip_id, date_entered, client_id, species_name, SUM(weight) AS weight, " & _
-                                                               "kept, marked, location_name, side_a, side_b, weigh_type " & _
+                                                               "kept, marked, location_name, side_a, side_b, weigh_type, guide_name, room_number, dock_hand " & _
                                                              "FROM tablet_fish WHERE client_id = @ClientID AND (weigh_type = 'Pieces') AND kept = @True " & _
                                                             "GROUP BY species_name) " & _
                                                             "GROUP BY species_name"
