@@ -58,9 +58,9 @@ Public Class Communicate
                 Server.AuthMode = SMTPAuthMode.LoginTLS
                 Server.Account = Username
                 Server.Password = Password
-                ' Only -9999 selects the default SSL port 465; any other value, including 0, is
-                ' used as the port as given.
-                If OutboundPort = NullInt And OutboundPort <> 0 Then
+                ' A port that is not set (-9999) or 0 selects the default SSL port 465; any other
+                ' value is used as the port as given.
+                If OutboundPort = NullInt Or OutboundPort = 0 Then
                     Server.Port = 465
                 Else
                     Server.Port = OutboundPort
