@@ -99,12 +99,13 @@ Public Class EmailManager
         Dim sURL As String
         Dim sLocation As String = Globals.GetThunderBirdPath()
         ' Commas separate compose fields in this argument, so commas in recipients become
-        ' semicolons.
-        sURL = "-compose ""to=" & Message.MessageToEMailAddress.Replace(",", ";") & ",subject=" & Message.Subject & ",body='" & Message.Message & "'"
+        ' semicolons. Subject and body are given without quotes and percent-encoded, as Thunderbird
+        ' decodes such values, so no comma or quote in them ends the field or the argument.
+        sURL = "-compose ""to=" & Message.MessageToEMailAddress.Replace(",", ";") & ",subject=" & Uri.EscapeDataString(Message.Subject) & ",body=" & Uri.EscapeDataString(Message.Message)
         For Each attachment As String In Message.Attachments
             ' Commas in attachment paths are encoded as %2C so they are not read as field
-            ' separators.
-            sURL &= ",attachment='file:///" & attachment.Replace("\", "/").Replace(",", "%2C") & "'"
+            ' separators, and double quotes as %22 so they do not end the argument.
+            sURL &= ",attachment='file:///" & attachment.Replace("\", "/").Replace(",", "%2C").Replace("""", "%22") & "'"
         Next
         sURL &= """"
 

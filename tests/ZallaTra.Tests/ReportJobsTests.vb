@@ -422,6 +422,47 @@ Public Class ReportJobsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SendReportHandsThunderbirdTheWholeBodyWhenTheLodgeNameHasQuotesAndAComma()
+        Using folder As New ProgramFolder
+            Dim form As HomePageForm = StartByClient()
+            MailThroughOutlook(folder)
+            Assert.True(New LodgeBroker().UpdateRecord("Ann's ""Big Cove"", Quadra", "", "", "", "", "", "", "Lodge A"))
+            ' Thunderbird as its installer registers it, a stand-in that writes its arguments one a line.
+            File.WriteAllText(folder.Path & "thunderbird", $"#!/bin/sh{vbLf}printf '%s\n' ""$@"" > '{folder.Path}args.tmp' && mv '{folder.Path}args.tmp' '{folder.Path}args'{vbLf}")
+            Process.Start("chmod", $"+x ""{folder.Path}thunderbird""").WaitForExit()
+            Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Mozilla\Mozilla Thunderbird", "CurrentVersion", "1.0")
+            Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Mozilla\Mozilla Thunderbird\1.0\Main", "PathToExe", folder.Path & "thunderbird")
+            form.SportCatchToolStripButton.PerformClick()
+            Answering(Function(dialog)
+                          If TypeOf dialog Is EMailSetupForm Then
+                              DirectCast(dialog, EMailSetupForm).UseThunderbirdCheckBox.Checked = True
+                              DirectCast(dialog, EMailSetupForm).SaveToolStripButton.PerformClick()
+                          ElseIf TypeOf dialog Is ReportSendForm Then
+                              DirectCast(dialog, ReportSendForm).SendHOCheckBox.Checked = True
+                              DirectCast(dialog, ReportSendForm).SendToolStripButton.PerformClick()
+                              Return True
+                          End If
+                          dialog.DialogResult = If(dialog Is DecisionForm, DialogResult.Yes, DialogResult.Cancel)
+                          Return True
+                      End Function, Sub()
+                                        form.EmailSettingsToolStripMenuItem.PerformClick()
+                                        form.SendToolStripButton.PerformClick()
+                                    End Sub)
+            Dim waited As Integer = 0
+            Do Until File.Exists(folder.Path & "args") OrElse waited > 300
+                Threading.Thread.Sleep(100) : waited += 1
+            Loop
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Mozilla")
+            ' Thunderbird splits the compose argument at its commas and decodes each value given without quotes.
+            Dim args As String() = File.ReadAllLines(folder.Path & "args")
+            Assert.Equal(2, args.Length)
+            Assert.Equal("body=The attached document contains report information from Ann's ""Big Cove"", Quadra.", Uri.UnescapeDataString(args(1).Split(","c)(2)))
+            form.Close()
+            Assert.Equal("", ErrorsBesidesRelease(folder))
+        End Using
+    End Sub
+
     ''' <summary>A certificate for 127.0.0.1 with its key, made by BouncyCastle (Mono has no CertificateRequest).</summary>
     Private Shared Function SelfSignedCertificate() As X509Certificate2
         Dim keys As New BC.Crypto.Generators.RsaKeyPairGenerator
