@@ -52,20 +52,20 @@ Partial Public Class HalibutLogbookControl
 
                     Dim roundRow As DataGridViewRow = Me.BiologicalDataDataGridView.Rows(e.RowIndex)
 
-                    ' -9999.9999 is the marker for "not entered". Every branch below tests for
-                    ' this exact value, so it must not change in only one place.
+                    ' -9999.9999 is the marker for "not entered" or not a number. Every branch
+                    ' below tests for this exact value, so it must not change in only one place.
                     Dim decLen As Double = NullDbl
                     Dim unitLen As String = ""
                     Dim decWt As Double = NullDbl
                     Dim unitWt As String = ""
 
-                    If roundRow.Cells(3).Value IsNot Nothing AndAlso roundRow.Cells(3).Value.ToString <> "" Then
+                    If IsNumeric(roundRow.Cells(3).Value) Then
                         decLen = CDbl(roundRow.Cells(3).Value)
                     End If
                     If roundRow.Cells(4).Value IsNot Nothing AndAlso roundRow.Cells(4).Value.ToString <> "" Then
                         unitLen = roundRow.Cells(4).Value.ToString
                     End If
-                    If roundRow.Cells(5).Value IsNot Nothing AndAlso roundRow.Cells(5).Value.ToString <> "" Then
+                    If IsNumeric(roundRow.Cells(5).Value) Then
                         decWt = CDbl(roundRow.Cells(5).Value)
                     End If
                     If roundRow.Cells(6).Value IsNot Nothing AndAlso roundRow.Cells(6).Value.ToString <> "" Then

@@ -495,11 +495,11 @@ Partial Public Class HalibutLogbookControl
     ''' </summary>
     Private Sub BiologicalDataDataGridView_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles BiologicalDataDataGridView.CellBeginEdit
         If e.RowIndex >= 0 AndAlso Not Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value Is Nothing AndAlso (Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString = HALIBUT_QUOTA_STRING OrElse Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString = HALIBUT_REC_STRING) AndAlso e.ColumnIndex = 5 Then
-            If Not Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing AndAlso Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString <> "" Then
+            If IsNumeric(Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
                 m_RoundWtValue = CDec(Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             Else
-                ' This value stands for a blank cell before editing, so any weight typed into it
-                ' compares as different and is tagged as user-entered.
+                ' This value stands for a blank or non-numeric cell before editing, so any weight
+                ' typed into it compares as different and is tagged as user-entered.
                 m_RoundWtValue = NullDec
             End If
         End If
@@ -511,7 +511,7 @@ Partial Public Class HalibutLogbookControl
             OrElse Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString = HALIBUT_REC_STRING) _
             AndAlso e.ColumnIndex = 5 Then
 
-            If Not Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing AndAlso Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString <> "" Then
+            If IsNumeric(Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
                 ' Only a real change marks the weight as user-entered. Committing the same value
                 ' leaves whatever tag the cell already had, such as AutoPopulated.
                 If m_RoundWtValue <> CDec(Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
@@ -520,7 +520,8 @@ Partial Public Class HalibutLogbookControl
                     m_RoundWtValue = Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
                 End If
             Else
-                ' Clearing the weight marks it as not entered, whatever its previous tag was.
+                ' Clearing the weight, or leaving no number in it, marks it as not entered,
+                ' whatever its previous tag was.
                 Me.BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = RoundWtValueType.NotEntered
             End If
         End If

@@ -247,17 +247,15 @@ Partial Public Class LogbookControl
           If e.ColumnIndex = 3 OrElse e.ColumnIndex = 4 OrElse e.ColumnIndex = 6 Then
             With BiologicalDataDataGridView.Rows(e.RowIndex)
 
-              ' -9999.9999 marks a length or weight that was left blank.
+              ' -9999.9999 marks a length or weight that was left blank or is not a number.
               Dim size As Double = NullDbl
               Dim sizeUnit As String = ""
               Dim weight As Double = NullDbl
               Dim weightUnit As String = ""
 
-              ' A length or weight that is not a number throws here, because CType to Double does
-              ' not fall back to a default.
-              If Not .Cells(3).Value Is Nothing AndAlso .Cells(3).Value.ToString <> "" Then size = CType(.Cells(3).Value, Double)
+              If IsNumeric(.Cells(3).Value) Then size = CType(.Cells(3).Value, Double)
               If Not .Cells(4).Value Is Nothing AndAlso .Cells(4).Value.ToString <> "" Then sizeUnit = .Cells(4).Value.ToString
-              If Not .Cells(5).Value Is Nothing AndAlso .Cells(5).Value.ToString <> "" Then weight = CType(.Cells(5).Value, Double)
+              If IsNumeric(.Cells(5).Value) Then weight = CType(.Cells(5).Value, Double)
               If Not .Cells(6).Value Is Nothing AndAlso .Cells(6).Value.ToString <> "" Then weightUnit = .Cells(6).Value.ToString
 
               ' With no weight unit yet, the unit follows the length unit: inches give lbs and

@@ -277,13 +277,13 @@ Partial Public Class LogbookControl
         If e.RowIndex >= 0 AndAlso Not BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value Is Nothing Then
             If BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString() = HALIBUT_QUOTA_STRING OrElse BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString() = HALIBUT_REC_STRING Then
                 If e.ColumnIndex = 5 Then
-                    If Not BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing AndAlso BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString() <> "" Then
+                    If IsNumeric(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
                         ' This keeps the weight that was in the cell before editing, so
                         ' CellEndEdit can tell whether the user actually changed it.
                         m_RoundWtValue = CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, Decimal)
                     Else
-                        ' An empty cell uses a sentinel that no real weight will equal, so any
-                        ' value typed into it counts as user-entered.
+                        ' An empty or non-numeric cell uses a sentinel that no real weight will
+                        ' equal, so any value typed into it counts as user-entered.
                         m_RoundWtValue = NullDec
                     End If
                 End If
@@ -295,7 +295,7 @@ Partial Public Class LogbookControl
         If e.RowIndex >= 0 AndAlso Not BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value Is Nothing Then
             If BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString() = HALIBUT_QUOTA_STRING OrElse BiologicalDataDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString() = HALIBUT_REC_STRING Then
                 If e.ColumnIndex = 5 Then
-                    If Not BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing AndAlso BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString() <> "" Then
+                    If IsNumeric(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) Then
                         ' An edit that leaves the value the same does not change the Tag, so the
                         ' cell's existing origin is kept.
                         If m_RoundWtValue <> CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, Decimal) Then
@@ -303,8 +303,8 @@ Partial Public Class LogbookControl
                             m_RoundWtValue = CType(BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, Decimal)
                         End If
                     Else
-                        ' Clearing the cell marks the weight as not entered, whatever its earlier
-                        ' origin was.
+                        ' Clearing the cell, or leaving no number in it, marks the weight as not
+                        ' entered, whatever its earlier origin was.
                         BiologicalDataDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Tag = RoundWtValueType.NotEntered
                     End If
                 End If

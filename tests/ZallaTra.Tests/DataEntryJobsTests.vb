@@ -155,6 +155,32 @@ Public Class DataEntryJobsTests
                      End Function)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PaperLogbookHalibutSampleWeighsOnceItsPastedLengthIsANumber()
+        Using folder As New ProgramFolder
+            SeedLookups()
+            Dim host As New Form
+            Dim log As New LogbookControl(Nothing, Nothing)
+            host.Controls.Add(log)
+            host.Show()
+            Dim halibut As DataGridViewRow = log.OtherCatchDataGridView.Rows(log.OtherCatchDataGridView.RowCount - 1)
+            halibut.Cells(0).Value = CType(halibut.Cells(0), DataGridViewComboBoxCell).Items.Cast(Of Species).Single(Function(s) s.SpeciesName = "Halibut (Quota)")
+            halibut.Cells(1).Value = "1"
+            ' A length pasted into the sample row that is no number gives no weight; typed again as one, it does.
+            Dim bio As DataGridView = log.BiologicalDataDataGridView
+            bio.Select()
+            For Each length In {"1OO", "100"}
+                bio.CurrentCell = bio.Rows(0).Cells(3)
+                bio.BeginEdit(True)
+                bio.EditingControl.Text = length
+                bio.EndEdit()
+                bio.Rows(0).Cells(4).Value = "cm"
+            Next
+            Assert.Equal({"12.56", "kg"}, {CStr(bio.Rows(0).Cells(5).Value), CStr(bio.Rows(0).Cells(6).Value)})
+            host.Close()
+        End Using
+    End Sub
     Private Shared Function OpenHalibut() As HomePageForm
         Dim form As HomePageForm = StartMainWindow("Quota Halibut")
         Click(form.RecHalibutToolStripButton)
