@@ -991,7 +991,7 @@ Public Class TabletTripBroker
 	''' an empty string stays empty, while empty Area2 and Area3 become NULL. An SQLiteException is
 	''' logged and turns into False.
 	''' </summary>
-	Public Function UpdateRecord(ByVal DateEntered As Date, ByVal GuideName As String, ByVal Uploaded As Boolean, ByVal TripDate As Date, ByVal RecordedBy As String, _
+	Public Function UpdateRecord(ByVal DateEntered As Date, ByVal GuideName As String, ByVal Uploaded As Boolean, ByVal TripDate As Date, ByVal Period As String, ByVal RecordedBy As String, _
 		 ByVal Area1 As String, ByVal Area2 As String, ByVal Area3 As String, ByVal Comments As String, ByVal LodgeName As String, ByVal RecordBy As String, _
 		 ByVal TotalFishers As Integer, ByVal TotalGuides As Integer, ByVal TotalBoats As Integer, ByVal NoCatch As Boolean, ByVal TripIDOld As Integer) As Boolean
 
@@ -1001,6 +1001,7 @@ Public Class TabletTripBroker
 													& "guide_name = @GuideName, " _
 													& "uploaded = @Uploaded, " _
 													& "trip_date = @TripDate, " _
+													& "period = @Period, " _
 													& "recorded_by = @RecordedBy, " _
 													& "area1 = @Area1, " _
 													& "area2 = @Area2, " _
@@ -1023,6 +1024,7 @@ Public Class TabletTripBroker
 		End If
 		cmd.Parameters.AddWithValue("Uploaded", Uploaded)
 		cmd.Parameters.AddWithValue("TripDate", TripDate)
+		cmd.Parameters.AddWithValue("Period", Period)
 		cmd.Parameters.AddWithValue("RecordedBy", RecordedBy)
 		cmd.Parameters.AddWithValue("Area1", Area1)
 		If Area2 = "" Then

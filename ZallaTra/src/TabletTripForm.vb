@@ -238,7 +238,7 @@ Public Class TabletTripForm
             End If
             ' Lodge name, uploaded flag, RecordBy, NoCatch and TripID are passed back unchanged
             ' from the loaded trip. This form does not edit them.
-            bolReturn = TabletTripBroker.UpdateRecord(DateEnteredTimePicker.Value, GuideNameComboBox.Text.Trim(), Me.TabletTrip.Uploaded, TripDateDateTimePicker.Value, RecordedByTextBox.Text.Trim(), Location1ComboBox.Text, Location2ComboBox.Text, Location3ComboBox.Text, CommentsRichTextBox.Text.Trim(), Me.TabletTrip.LodgeName, Me.TabletTrip.RecordBy, intTotalNumFishers, intTotalNumGuides, intTotalNumBoats, Me.TabletTrip.NoCatch, Me.TabletTrip.TripID)
+            bolReturn = TabletTripBroker.UpdateRecord(DateEnteredTimePicker.Value, GuideNameComboBox.Text.Trim(), Me.TabletTrip.Uploaded, TripDateDateTimePicker.Value, PeriodComboBox.SelectedItem.ToString(), RecordedByTextBox.Text.Trim(), Location1ComboBox.Text, Location2ComboBox.Text, Location3ComboBox.Text, CommentsRichTextBox.Text.Trim(), Me.TabletTrip.LodgeName, Me.TabletTrip.RecordBy, intTotalNumFishers, intTotalNumGuides, intTotalNumBoats, Me.TabletTrip.NoCatch, Me.TabletTrip.TripID)
             If (bolReturn) Then
                 ' The home page is refreshed only after a successful update so that it shows the
                 ' saved values.

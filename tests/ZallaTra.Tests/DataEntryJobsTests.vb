@@ -593,6 +593,25 @@ Public Class DataEntryJobsTests
             Assert.Equal("", folder.LoggedErrors())
         End Using
     End Sub
+    <Fact>
+    Public Sub TabletTripPeriodPickedInTheTripFormIsSaved()
+        Using folder As New ProgramFolder
+            SeedTabletTrips()
+            Dim form As HomePageForm = StartMainWindow("Tablet", Global.ZallaTra.My.MyProject.Forms.HomePageForm)
+            Click(form.ByLodgeToolStripMenuItem)
+            Click(form.ModifyDataToolStripMenuItem)
+            Dim edit As EditDataControl = Find(Of EditDataControl)(form.TabletDataPanel)
+            edit.TabletListView.Items(0).Selected = True
+            Dim trip As TabletTrip = CType(edit.TabletListView.Items(0).Tag, TabletTrip)
+            WithDialog(Of TabletTripForm)(edit.UpdateTabletTripToolStripButton,
+                Sub(dialog)
+                    dialog.PeriodComboBox.SelectedItem = "PM"
+                    dialog.SaveToolStripButton.PerformClick()
+                End Sub)
+            form.Close()
+            Assert.Equal("PM", New TabletTripBroker().GetRecord(trip.TripID).Period)
+        End Using
+    End Sub
     ''' <summary>In client mode the catch and release forms save the client picked in them.</summary>
     <Fact>
     Public Sub TabletCatchAndReleaseFormsSaveTheClientPicked()
