@@ -237,6 +237,9 @@ Public Class MammalForm
             ' and compared as text elsewhere. Resetting it here keeps it in step with the 'Add'
             ' the label starts with.
             .AppendLine("   localStorage.MammalAdd = 'True';")
+            ' The IDs of an earlier screen's records are dropped, so that only records of this
+            ' time are updated or deleted on save.
+            .AppendLine("   Mammal_CleanUp();")
             .AppendLine("   var mammalBroker = new MammalBroker();")
             ' Mammal_Load2 is passed as the callback that receives the list of records for this
             ' trip and time.
@@ -462,7 +465,7 @@ Public Class MammalForm
             .AppendLine("}")
 
             ' Only the displayed counts are cleared. The SpeciesNMID keys stay in localStorage, so
-            ' a later save of a species still updates its existing record.
+            ' a later save deletes the existing record of a species left blank.
             .AppendLine("function Mammal_ClearButtonClick(){")
             .AppendLine("   SetButtonText(document.getElementById('Mammal_Species1Button'), '');")
             .AppendLine("   SetButtonText(document.getElementById('Mammal_Species2Button'), '');")
@@ -483,45 +486,45 @@ Public Class MammalForm
             ' One Time, read from the same TimeCaught key that Mammal_Load queries by, is shared
             ' by every record, so a later load of this screen finds these records again.
             .AppendLine("   var Time = new Date(localStorage.TimeCaught);")
-            ' Only species whose button shows a count are gathered. A blank button adds nothing to
-            ' MammalList, so a record that exists for that species is left as it is here.
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species1Button')) != '') {")
+            ' Species whose button shows a count are gathered, and so is a blank one whose record
+            ' Load2 found, so that the record is deleted below.
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species1Button')) != '' || localStorage.Species1MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species1Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species1MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species1Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species2Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species2Button')) != '' || localStorage.Species2MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species2Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species2MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species2Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species3Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species3Button')) != '' || localStorage.Species3MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species3Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species3MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species3Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("    }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species4Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species4Button')) != '' || localStorage.Species4MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species4Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species4MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species4Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species5Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species5Button')) != '' || localStorage.Species5MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species5Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species5MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species5Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species6Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species6Button')) != '' || localStorage.Species6MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species6Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species6MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species6Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
-            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species7Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('Mammal_Species7Button')) != '' || localStorage.Species7MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('Mammal_Species7Label').innerHTML;")
             .AppendLine("       Mammal = Mammal_GetMammal(localStorage.Species7MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('Mammal_Species7Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
@@ -534,8 +537,12 @@ Public Class MammalForm
             .AppendLine("       for( var i = 0; i <MammalList.length; i++){")
             ' A species' MammalID comes from localStorage.SpeciesNMID. When Load2 found no record
             ' for it, that key is undefined, and undefined != null is false, so the record is
-            ' inserted. A stored ID makes it an update.
-            .AppendLine("           if (MammalList[i].MammalID != null){")
+            ' inserted. A stored ID makes it an update, or a delete when the button is blank (its
+            ' NumSeen is NaN).
+            .AppendLine("           if (MammalList[i].MammalID != null && isNaN(MammalList[i].NumSeen)){")
+            .AppendLine("               mammalBroker.DeleteRecord(MammalList[i].MammalID, null, errorHandler);")
+            .AppendLine("           }")
+            .AppendLine("           else if (MammalList[i].MammalID != null){")
             .AppendLine("               mammalBroker.UpdateRecord(MammalList[i]);")
             .AppendLine("           }")
             .AppendLine("           else{")

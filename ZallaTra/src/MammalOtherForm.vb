@@ -163,7 +163,7 @@ Public Class MammalOtherForm
             ' Renaming GetName changes the file the page asks for.
             .AppendLine("       <DIV id=""content""><link rel=""stylesheet"" href=""" & Me.GetName & ".css"" type=""text/css"" media=""screen"" />")
             .AppendLine("           <div id=""MammalOtherForm"">")
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("MammalOther_ClearAllButton", "Clear All", "onClick=""Mammal_ClearButtonClick()""", True, False, False, ""))
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("MammalOther_ClearAllButton", "Clear All", "onClick=""MammalOther_ClearButtonClick()""", True, False, False, ""))
             .AppendLine("               <div id=""MammalOther_NumberSeenLabel"">Number Seen</div>")
             .AppendLine("               <div id=""MammalOther_Species1Label"">Orca Whale</div>")
             .AppendLine("               " & GUIBuilder.GetButtonHTML("MammalOther_Species1Button", "", "onClick=""MammalOther_SpeciesButtonClick('species1')""", True, False, False, ""))
@@ -207,9 +207,8 @@ Public Class MammalOtherForm
 
         With HTML
 
-            ' The handler name has no MammalOther_ prefix. It must stay the same as the function
-            ' defined in GetJS.
-            .AppendLine("               " & GUIBuilder.GetButtonHTML("MammalOther_ClearAllButton", "Clear All", "onClick=""Mammal_ClearButtonClick()""", True, False, False, ""))
+            ' The handler name must stay the same as the function defined in GetJS.
+            .AppendLine("               " & GUIBuilder.GetButtonHTML("MammalOther_ClearAllButton", "Clear All", "onClick=""MammalOther_ClearButtonClick()""", True, False, False, ""))
             .AppendLine("               <div id=""MammalOther_NumberSeenLabel"">Number Seen</div>")
             ' The label text is the species name saved and matched by the script. innerHTML
             ' returns &, < and > escaped, so those characters would be stored in escaped form.
@@ -260,6 +259,9 @@ Public Class MammalOtherForm
             ' Every load starts in Add mode. This matches the "Add" text the markup gives
             ' MammalOther_AddOrSubtractLabel.
             .AppendLine("   localStorage.MammalAdd = 'True';")
+            ' The IDs of an earlier screen's records are dropped, so that only records of this
+            ' time are updated or deleted on save.
+            .AppendLine("   MammalOther_CleanUp();")
             .AppendLine("   var mammalOtherBroker = new MammalBroker();")
             ' Records are looked up by trip and by the parsed TimeCaught. Save writes Time from
             ' the same localStorage value, so a saved row can be found again on the next load. The
@@ -274,8 +276,7 @@ Public Class MammalOtherForm
             .AppendLine("function MammalOther_Load2(MammalList) {")
             .AppendLine("   if (MammalList.length > 0){")
             .AppendLine("       for (var i = 0; i < MammalList.length; i++) {")
-            ' Rows with no matching record keep whatever OtherSpeciesNMID value localStorage
-            ' already holds.
+            ' Rows with no matching record keep no OtherSpeciesNMID value, as Load removed them.
             .AppendLine("           if(MammalList[i].SpeciesName == document.getElementById('MammalOther_Species1Label').innerHTML) {")
             .AppendLine("               SetButtonText(document.getElementById('MammalOther_Species1Button'), MammalList[i].NumSeen);")
             ' The stored ID makes Save update this record instead of inserting a second one for
@@ -504,9 +505,9 @@ Public Class MammalOtherForm
 
             .AppendLine("}")
 
-            ' Only the button texts are blanked. The OtherSpeciesNMID keys stay, and because Save
-            ' skips blank rows, stored records for the cleared species are left as they were.
-            .AppendLine("function Mammal_ClearButtonClick(){")
+            ' Only the button texts are blanked. The OtherSpeciesNMID keys stay, so Save deletes
+            ' the stored records of the cleared species.
+            .AppendLine("function MammalOther_ClearButtonClick(){")
             .AppendLine("   SetButtonText(document.getElementById('MammalOther_Species1Button'), '');")
             .AppendLine("   SetButtonText(document.getElementById('MammalOther_Species2Button'), '');")
             .AppendLine("   SetButtonText(document.getElementById('MammalOther_Species3Button'), '');")
@@ -526,9 +527,9 @@ Public Class MammalOtherForm
             .AppendLine("   MammalOther_Save('False');")
             .AppendLine("}")
 
-            ' Builds one record for each non-blank row. Every record gets the same Time, latitude
-            ' and longitude from localStorage. Blank rows are never written, so clearing a row
-            ' does not change or remove a record that already exists for it.
+            ' Builds one record for each non-blank row, and for each blank row whose record Load2
+            ' found, which is deleted. Every record gets the same Time, latitude and longitude
+            ' from localStorage.
             .AppendLine("function MammalOther_Save(MainSpecies){")
 
             .AppendLine("   var MammalList = new Array();")
@@ -540,7 +541,7 @@ Public Class MammalOtherForm
             ' shared by all rows.
             .AppendLine("   var Time = new Date(localStorage.TimeCaught);")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species1Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species1Button')) != '' || localStorage.OtherSpecies1MID != null) {")
             ' The label text is stored as the species name and is also the key Load2 matches on.
             ' Renaming a label means records saved under the old text are no longer matched.
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species1Label').innerHTML;")
@@ -549,42 +550,42 @@ Public Class MammalOtherForm
             .AppendLine("       Index++;")
             .AppendLine("   }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species2Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species2Button')) != '' || localStorage.OtherSpecies2MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species2Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies2MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species2Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species3Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species3Button')) != '' || localStorage.OtherSpecies3MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species3Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies3MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species3Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("    }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species4Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species4Button')) != '' || localStorage.OtherSpecies4MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species4Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies4MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species4Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species5Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species5Button')) != '' || localStorage.OtherSpecies5MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species5Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies5MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species5Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species6Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species6Button')) != '' || localStorage.OtherSpecies6MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species6Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies6MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species6Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
             .AppendLine("       Index++;")
             .AppendLine("   }")
 
-            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species7Button')) != '') {")
+            .AppendLine("   if (GetButtonText(document.getElementById('MammalOther_Species7Button')) != '' || localStorage.OtherSpecies7MID != null) {")
             .AppendLine("       SpeciesName = document.getElementById('MammalOther_Species7Label').innerHTML;")
             .AppendLine("       Mammal = MammalOther_GetMammal(localStorage.OtherSpecies7MID,localStorage.TripID, localStorage.LatitudeCaught, localStorage.LongitudeCaught, Time, SpeciesName,parseInt(GetButtonText(document.getElementById('MammalOther_Species7Button'))));")
             .AppendLine("       MammalList[Index] = Mammal;")
@@ -601,8 +602,11 @@ Public Class MammalOtherForm
 
             ' Loose != treats both null and undefined as absent. A row whose OtherSpeciesNMID key
             ' was never set reads as undefined, so it is inserted. A row whose key holds an ID
-            ' from Load2 is updated.
-            .AppendLine("           if (MammalList[i].MammalID != null){")
+            ' from Load2 is updated, or deleted when its button is blank (its NumSeen is NaN).
+            .AppendLine("           if (MammalList[i].MammalID != null && isNaN(MammalList[i].NumSeen)){")
+            .AppendLine("               mammalBroker.DeleteRecord(MammalList[i].MammalID, null, errorHandler);")
+            .AppendLine("           }")
+            .AppendLine("           else if (MammalList[i].MammalID != null){")
             .AppendLine("               mammalBroker.UpdateRecord(MammalList[i]);")
             .AppendLine("           }")
             .AppendLine("           else{")
