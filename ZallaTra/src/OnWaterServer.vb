@@ -122,10 +122,10 @@ Public Class OnWaterServer
             If Content.Length > 4 AndAlso Content.Substring(0, 3).ToUpper = "GET" Then
                 HandleConnection(Handler, Content)
 
-            ElseIf Content.Substring(0, 4).ToUpper = "POST" AndAlso Content.ToUpper.Contains("CONTENT-LENGTH:") = False Then
+            ElseIf Content.ToUpper.StartsWith("POST") AndAlso Content.ToUpper.Contains("CONTENT-LENGTH:") = False Then
                 Handler.BeginReceive(State.ByteArr, 0, StateObject.BUFFER_SIZE, 0, New AsyncCallback(AddressOf ReadCallback), State)
 
-            ElseIf Content.Substring(0, 4).ToUpper = "POST" AndAlso Content.ToUpper.Contains("CONTENT-LENGTH:") = True Then
+            ElseIf Content.ToUpper.StartsWith("POST") AndAlso Content.ToUpper.Contains("CONTENT-LENGTH:") = True Then
                 Dim I As Integer
                 Dim ContentLength As Integer = 0
                 For I = 0 To Lines.Length - 1
