@@ -193,6 +193,12 @@ Public Class OnWaterServer
 
         RequestText = Content
         I = RequestText.IndexOf("HTTP", 1)
+        If I < 0 OrElse I + 8 > RequestText.Length Then
+            Handler.Shutdown(SocketShutdown.Both)
+            Handler.Close()
+            AllDone.Set()
+            Return
+        End If
         HttpVersion = RequestText.Substring(I, 8)
 
         If Mid(LCase(RequestText), 1, 3) <> "get" And Mid(LCase(RequestText), 1, 4) <> "post" Then

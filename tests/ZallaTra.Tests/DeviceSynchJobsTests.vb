@@ -392,8 +392,9 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("", SendRaw(18082, "HEAD /index.html HTTP/1.1" & vbCrLf & vbCrLf))
                 ' A connection that sends nothing before it ends, as a browser's unused spare connection.
                 Assert.Equal("", SendRaw(18082, ""))
-                ' A connection that sends only an empty line.
+                ' A connection that sends only an empty line, and a post cut short before its protocol.
                 Assert.Equal("", SendRaw(18082, vbCrLf))
+                Assert.Equal("", SendRaw(18082, "POST /sync.php"))
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
             Finally
                 form.Timer1.Stop()
