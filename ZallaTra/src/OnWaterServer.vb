@@ -502,7 +502,8 @@ Public Class OnWaterServer
             ' Everything has been sent for the header, so send the actual web page:
             Handler.BeginSend(SendWebPage.Info, 0, SendWebPage.Info.Length, 0, AddressOf SendCallback, Handler)
         Catch ex As Exception
-
+            DirectCast(AR.AsyncState, SendWebPage).Handler.Close()
+            AllDone.Set()
         End Try
 
     End Sub

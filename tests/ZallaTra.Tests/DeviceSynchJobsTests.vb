@@ -371,6 +371,20 @@ Public Class DeviceSynchJobsTests
         Return reply.Result
     End Function
 
+    ''' <summary>Sends raw text to the OnWaterServer on the port and at once drops the connection with a reset, as a tablet that loses its link does.</summary>
+    Private Shared Sub Drop(ByVal port As Integer, ByVal request As String)
+        Dim dropped = Threading.Tasks.Task.Run(Sub()
+                                                   Using client As New Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Tcp)
+                                                       client.ReceiveTimeout = 20000
+                                                       client.Connect("127.0.0.1", port)
+                                                       client.Send(Text.Encoding.ASCII.GetBytes(request))
+                                                       client.LingerState = New Net.Sockets.LingerOption(True, 0)
+                                                   End Using
+                                               End Sub)
+        Assert.True(RunUntil(Function() dropped.IsCompleted, 30))
+        dropped.Wait()
+    End Sub
+
     ''' <summary>
     ''' What the tablet application server cannot serve still gets its answer and its connection
     ''' closed, and the server takes the next request.
@@ -395,6 +409,8 @@ Public Class DeviceSynchJobsTests
                 ' A connection that sends only an empty line, and a post cut short before its protocol.
                 Assert.Equal("", SendRaw(18082, vbCrLf))
                 Assert.Equal("", SendRaw(18082, "POST /sync.php"))
+                ' A tablet that drops its connection before the reply comes.
+                Drop(18082, "GET /notes.xml HTTP/1.1" & vbCrLf & vbCrLf)
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
             Finally
                 form.Timer1.Stop()
