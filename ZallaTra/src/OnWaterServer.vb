@@ -522,6 +522,8 @@ Public Class OnWaterServer
 
         Catch ex As Exception
             LogException(ex.Message)
+            CType(AR.AsyncState, Socket).Close()
+            AllDone.Set()
 
         End Try
 

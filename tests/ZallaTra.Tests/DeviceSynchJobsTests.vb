@@ -371,13 +371,16 @@ Public Class DeviceSynchJobsTests
         Return reply.Result
     End Function
 
-    ''' <summary>Sends raw text to the OnWaterServer on the port and at once drops the connection with a reset, as a tablet that loses its link does.</summary>
-    Private Shared Sub Drop(ByVal port As Integer, ByVal request As String)
+    ''' <summary>Sends raw text to the OnWaterServer on the port and drops the connection with a reset, as a tablet
+    ''' that loses its link does: at once, or once the reply has begun when waitForReply.</summary>
+    Private Shared Sub Drop(ByVal port As Integer, ByVal request As String, Optional ByVal waitForReply As Boolean = False)
         Dim dropped = Threading.Tasks.Task.Run(Sub()
                                                    Using client As New Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Tcp)
                                                        client.ReceiveTimeout = 20000
+                                                       client.ReceiveBufferSize = 2048 ' so a large reply cannot all be sent before the drop
                                                        client.Connect("127.0.0.1", port)
                                                        client.Send(Text.Encoding.ASCII.GetBytes(request))
+                                                       If waitForReply Then client.Receive(New Byte(0) {})
                                                        client.LingerState = New Net.Sockets.LingerOption(True, 0)
                                                    End Using
                                                End Sub)
@@ -411,6 +414,10 @@ Public Class DeviceSynchJobsTests
                 Assert.Equal("", SendRaw(18082, "POST /sync.php"))
                 ' A tablet that drops its connection before the reply comes.
                 Drop(18082, "GET /notes.xml HTTP/1.1" & vbCrLf & vbCrLf)
+                ' And one that drops it while a large picture is being sent.
+                Directory.CreateDirectory(folder.Path & "MobileHandheld/images")
+                File.WriteAllBytes(folder.Path & "MobileHandheld/images/photo.jpg", New Byte(16000000) {})
+                Drop(18082, "GET /photo.jpg HTTP/1.1" & vbCrLf & vbCrLf, waitForReply:=True)
                 Assert.Equal("HTTP/1.1 404 Not Found", SendRaw(18082, "GET /readme.md HTTP/1.1" & vbCrLf & vbCrLf))
             Finally
                 form.Timer1.Stop()
