@@ -110,7 +110,13 @@ Public Class OnWaterServer
         Dim State As StateObject = DirectCast(AR.AsyncState, StateObject)
         Dim Handler As Socket = State.WorkSocket
 
-        BytesRead = Handler.EndReceive(AR)
+        Try
+            BytesRead = Handler.EndReceive(AR)
+        Catch ex As SocketException
+            Handler.Close()
+            AllDone.Set()
+            Return
+        End Try
 
         If BytesRead > 0 Then
 

@@ -412,7 +412,8 @@ Public Class DeviceSynchJobsTests
                 ' A connection that sends only an empty line, and a post cut short before its protocol.
                 Assert.Equal("", SendRaw(18082, vbCrLf))
                 Assert.Equal("", SendRaw(18082, "POST /sync.php"))
-                ' A tablet that drops its connection before the reply comes.
+                ' A tablet that drops its connection while it posts, and one that drops it before the reply comes.
+                Drop(18082, "POST /sync.php HTTP/1.1" & vbCrLf & "Content-Length: 900" & vbCrLf & vbCrLf & "type=Trip")
                 Drop(18082, "GET /notes.xml HTTP/1.1" & vbCrLf & vbCrLf)
                 ' And one that drops it while a large picture is being sent.
                 Directory.CreateDirectory(folder.Path & "MobileHandheld/images")
