@@ -464,7 +464,7 @@ Public Class ReportBroker
         Dim DataReader As SQLite.SQLiteDataReader
 
         dataSelectCommand.Connection = Connection
-        dataSelectCommand.CommandText = "SELECT first_name + ' ' + last_name AS client_name, species_name, quantity, location_name FROM tablet_release AS tablet_release LEFT OUTER JOIN client AS client " & _
+        dataSelectCommand.CommandText = "SELECT first_name || ' ' || coalesce(last_name, '') AS client_name, species_name, quantity, location_name FROM tablet_release AS tablet_release LEFT OUTER JOIN client AS client " & _
             "ON tablet_release.client_id = client.client_id WHERE (tablet_release.trip_id = @TripID) " & Filter & " " & _
             "Order By first_name "
 

@@ -234,6 +234,9 @@ Public Class ReportJobsTests
             Assert.Contains($"Lodge A 03/08/{Y} AM Gus Client Name Species Name Size/Pieces Kept/Rel Marked Location Name Weigh Type Cid Caster Coho 3 pcs Released Pieces", report)
             Assert.Contains("Cid Caster Halibut 40.00 lbs Kept Pounds", report)
             Assert.DoesNotContain($"02/07/{Y}", report)
+            ' The released report names the client of each release.
+            Call New ReportManager(form).writeReport("Dock Side Released Report", "", "", Nothing)
+            Assert.Contains($"Lodge A 04/08/{Y} AM Gus Client Name Species Name Quantity Location Name Cid Caster Coho 4", Shown())
             form.Close()
             Assert.Equal("", folder.LoggedErrors())
         End Using
