@@ -381,7 +381,7 @@ Public Class ReportBroker
             Where = " AND " & Where
         End If
 
-        Where = Where & " AND trip_id = @TripID"
+        Where = Where & " AND trip_id = @TripID " & Filter
         LocalFilter = Where
 
         If LocalFilter.Contains("tablet_fish.marked") Or LocalFilter.Contains("tablet_fish.weight") Then
@@ -390,7 +390,7 @@ Public Class ReportBroker
 
         dataSelectCommand.CommandText = "SELECT species_name, CAST(SUM(COALESCE(total_kept, 0)) AS INTEGER) AS [Total Kept], " & _
            "SUM(COALESCE(total_released, 0)) + SUM(COALESCE(quantity_released, 0)) AS [Total Released] FROM (SELECT SUM(quantity) AS quantity_released, NULL AS total_released, NULL AS total_kept, species_name, date_entered " & _
-           "FROM tablet_release LEFT JOIN client on client.client_id = tablet_release.client_id WHERE " & Replace(LocalFilter.Replace("tablet_fish", "tablet_release"), "AND", "", 1, 1) & Where.Replace("tablet_fish", "tablet_release") & "" & _
+           "FROM tablet_release LEFT JOIN client on client.client_id = tablet_release.client_id WHERE " & Replace(LocalFilter.Replace("tablet_fish", "tablet_release"), "AND", "", 1, 1) & Where.Replace("tablet_fish", "tablet_release").Replace("tablet_release.weight", "tablet_release.quantity") & "" & _
            " GROUP BY trip_id, " & _
            "species_name UNION ALL SELECT NULL AS quantity_released, COUNT(species_name) AS total_released, NULL AS total_kept, species_name, date_entered FROM " & _
            "tablet_fish AS tablet_fish LEFT JOIN client ON client.client_id = tablet_fish.client_id WHERE (kept = @False) " & Where & _

@@ -243,6 +243,36 @@ Public Class ReportJobsTests
     End Sub
 
     <Fact>
+    Public Sub DockSideReportByGuideViewByPiecesTotalsOnlyTheFilteredCatch()
+        Using folder As New ProgramFolder
+            ' Gus's boat, whose catch is put in by guide, with no client.
+            AddTabletTrip(New Date(Y, 7, 2), "-9999|Chinook|12.5|True|Pounds", "-9999|Coho|6|True|Pounds", "-9999|Coho|5|True|Pounds")
+            Assert.True(New TabletReleaseBroker().InsertRecord(1, 2, 1, 1, False, New Date(Y, 7, 2), -9999, "Coho", 2, "", "Gus", "", -9999, -9999, ""))
+            Dim form As HomePageForm = StartMainWindow()
+            form.ByGuideToolStripMenuItem.PerformClick()
+            form.ReportsToolStripButton.PerformClick()
+            form.ViewStatusToolStripButton.PerformClick()
+            Assert.Contains("Species Name Total Kept Total Released Chinook 1 0 Coho 2 2", Shown())
+            ' Each row is added to the rows before it; a weight leaves out the released pieces, which have none.
+            For Each row In {New With {.Column = "Species Name", .Operator = "=", .Value = "Coho", .Totals = "Coho 2 2"}, New With {.Column = "Weight/Pieces", .Operator = ">", .Value = "5.5", .Totals = "Coho 1 0"}}
+                Answering(Function(dialog)
+                              Dim filter As RecFilterForm = DirectCast(dialog, RecFilterForm)
+                              filter.FilterComboBox.SelectedIndex = filter.FilterComboBox.FindStringExact(row.Column)
+                              filter.OperatorComboBox.SelectedItem = row.Operator
+                              filter.ValueTextBox.Text = row.Value
+                              filter.ConditionComboBox.SelectedItem = "AND"
+                              filter.AddToolStripButton.PerformClick()
+                              filter.RefreshAllToolStripButton.PerformClick()
+                              Return True
+                          End Function, AddressOf form.ReportFilterToolStripButton.PerformClick)
+                Assert.EndsWith("Species Name Total Kept Total Released " & row.Totals, Shown().TrimEnd())
+            Next
+            form.Close()
+            Assert.Equal("", folder.LoggedErrors())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GuestReportShowsEachGuestsDressedWeightsAndApplyFilterKeepsOneGuest()
         Using folder As New ProgramFolder
             Dim form As HomePageForm = StartByClient()
