@@ -844,6 +844,8 @@ Public Class ReportBroker
 
         If WhereFilter <> "" Then
             WhereFilter = " AND " & WhereFilter
+        Else
+            WhereAnglersStaff = WhereAnglersStaff.Replace("AND", "")
         End If
 
         For counter = 0 To DateDiff(DateInterval.Day, SeasonStart.Date, SeasonEnd.Date)
