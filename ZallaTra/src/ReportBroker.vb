@@ -1020,10 +1020,13 @@ Public Class ReportBroker
 
         connection = GetConnection()
         Where = TabletReportBroker.GetWhere()
+        If Where <> "" Then
+            Where = " AND " & Where
+        End If
         Where = Where & " " & Filter
         dataSelectCommand.Connection = connection
         dataSelectCommand.CommandText = "SELECT STRFTIME('%d/%m/%Y', trip_date) AS trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name) AS guide_name, tablet_fish.species_name, SUM(weight) AS [Total Weight (lbs)], ROUND(SUM(weight) * 0.6, 2) AS [Dressed Weight (lbs)] FROM tablet_fish LEFT JOIN tablet_trip " & _
-            "ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON tablet_fish.client_id = client.client_id WHERE weigh_type = 'Pounds' AND " & Where & "GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name), tablet_fish.species_name " & _
+            "ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON tablet_fish.client_id = client.client_id WHERE weigh_type = 'Pounds' " & Where & "GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name), tablet_fish.species_name " & _
             "UNION ALL SELECT STRFTIME('%d/%m/%Y', trip_date) AS trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), '') AS guide_name, tablet_bio_data.species_name, SUM(ConvertWeight(weight, weight_unit, 'lbs', 2)) AS [Total Weight (lbs)], ROUND(SUM(ConvertWeight(weight, weight_unit, 'lbs', 2)) * 0.6, 2) AS [Dressed Weight (lbs)] FROM tablet_bio_data " & _
             "LEFT JOIN tablet_trip ON tablet_bio_data.trip_id = tablet_trip.trip_id where weight IS NOT NULL GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), ''), tablet_bio_data.species_name"
 
@@ -1100,10 +1103,13 @@ Public Class ReportBroker
 
         connection = GetConnection()
         Where = TabletReportBroker.GetWhere()
+        If Where <> "" Then
+            Where = " AND " & Where
+        End If
         Where = Where & " " & Filter
         dataSelectCommand.Connection = connection
         dataSelectCommand.CommandText = "SELECT STRFTIME('%d/%m/%Y', trip_date) AS trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name) AS guide_name, SUM(weight) AS [Total Weight (lbs)], ROUND(SUM(weight) * 0.6, 2) AS [Dressed Weight (lbs)] FROM tablet_fish LEFT JOIN tablet_trip " & _
-           "ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON tablet_fish.client_id = client.client_id WHERE weigh_type = 'Pounds' AND " & Where & "GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name) " & _
+           "ON tablet_fish.trip_id = tablet_trip.trip_id LEFT JOIN client ON tablet_fish.client_id = client.client_id WHERE weigh_type = 'Pounds' " & Where & "GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), tablet_fish.guide_name) " & _
            "UNION ALL SELECT STRFTIME('%d/%m/%Y', trip_date) AS trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), '') AS guide_name, SUM(ConvertWeight(weight, weight_unit, 'lbs', 2)) AS [Total Weight (lbs)], ROUND(SUM(ConvertWeight(weight, weight_unit, 'lbs', 2)) * 0.6, 2) AS [Dressed Weight (lbs)] FROM tablet_bio_data " & _
            "LEFT JOIN tablet_trip ON tablet_bio_data.trip_id = tablet_trip.trip_id where weight IS NOT NULL GROUP BY trip_date, COALESCE(NULLIF(tablet_trip.guide_name, ''), '')"
         dataSelectCommand.CommandText = "SELECT COUNT(*) FROM (" & dataSelectCommand.CommandText & ")"
