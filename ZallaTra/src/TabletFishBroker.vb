@@ -890,20 +890,21 @@ Public Class TabletFishBroker
                         "kept_unmarked.weight AS kept_unmarked, " & _
                         "kept_unknown.weight AS kept_unknown " & _
                         "FROM tablet_fish " & _
-                        "LEFT JOIN (SELECT trip_id, species_name, client_id, room_number, weight " & _
-                            "FROM tablet_fish WHERE marked = 'Marked') AS kept_marked ON " & _
+                        "LEFT JOIN (SELECT trip_id, species_name, SUM(weight) AS weight " & _
+                            "FROM tablet_fish WHERE marked = 'Marked' AND kept = @True GROUP BY trip_id, species_name) AS kept_marked ON " & _
                                 "kept_marked.trip_id = tablet_fish.trip_id AND " & _
                                 "kept_marked.species_name = tablet_fish.species_name " & _
-                        "LEFT JOIN (SELECT trip_id, species_name, client_id, room_number, weight " & _
-                            "FROM tablet_fish WHERE marked = 'Unmarked') AS kept_unmarked ON " & _
+                        "LEFT JOIN (SELECT trip_id, species_name, SUM(weight) AS weight " & _
+                            "FROM tablet_fish WHERE marked = 'Unmarked' AND kept = @True GROUP BY trip_id, species_name) AS kept_unmarked ON " & _
                                 "kept_unmarked.trip_id = tablet_fish.trip_id AND " & _
                                 "kept_unmarked.species_name = tablet_fish.species_name " & _
-                        "LEFT JOIN (SELECT trip_id, species_name, client_id, room_number, weight " & _
-                            "FROM tablet_fish WHERE marked = 'Unknown' or marked = '' or marked IS NULL) AS kept_unknown ON " & _
+                        "LEFT JOIN (SELECT trip_id, species_name, SUM(weight) AS weight " & _
+                            "FROM tablet_fish WHERE (marked = 'Unknown' or marked = '' or marked IS NULL) AND kept = @True GROUP BY trip_id, species_name) AS kept_unknown ON " & _
                                 "kept_unknown.trip_id = tablet_fish.trip_id AND " & _
                                 "kept_unknown.species_name = tablet_fish.species_name " & _
                         "WHERE tablet_fish.trip_id = @TripID AND tablet_fish.species_name = @SpeciesName"
-        ' An aggregate with no GROUP BY always yields exactly one row, even when nothing matches.
+        ' Each joined part holds one total per trip and species, so DISTINCT leaves one row. An
+        ' aggregate with no GROUP BY always yields exactly one row, even when nothing matches.
         ' SUM then gives NULL, which GetTabletCatch reads as -9999.
         SelectCommand.CommandText = "SELECT tmp.trip_id AS trip_id, tmp.species_name AS species_name, SUM(tmp.kept_marked) AS kept_marked, " & _
                                                     "SUM(tmp.kept_unmarked) AS kept_unmarked, SUM(tmp.kept_unknown) AS kept_unknown " & _
@@ -911,6 +912,7 @@ Public Class TabletFishBroker
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
         SelectCommand.Parameters.AddWithValue("SpeciesName", SpeciesName)
+        SelectCommand.Parameters.AddWithValue("True", True)
         Try
             connection.Open()
             Dim reader As SQLiteDataReader = SelectCommand.ExecuteReader

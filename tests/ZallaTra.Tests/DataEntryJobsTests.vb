@@ -379,12 +379,30 @@ Public Class DataEntryJobsTests
             Tab(entry.OtherCatchDataGridView)
             entry.SaveButton.Select()
             Press(entry.SaveButton)
+            ' The trip also holds a second kept marked Chinook and a released one, as the tablet's catch form stores them.
+            For Each kept In {False, True}
+                Exec("INSERT INTO tablet_fish (trip_id, date_entered, client_id, species_name, weight, kept, marked, location_name, weigh_type, guide_name, room_number) SELECT trip_id, date_entered, client_id, species_name, weight, @p0, marked, location_name, weigh_type, guide_name, room_number FROM tablet_fish WHERE species_name = 'Chinook' AND kept = @p1", kept, True)
+            Next
             WithDialog(Of DockSideBioDataForm)(entry.BioDataButton,
                 Sub(bio)
                     ' The species is picked from the list that the first cell opens, as a user does.
                     bio.BiologicalDataDataGridView.BeginEdit(True)
                     CType(bio.BiologicalDataDataGridView.EditingControl, ComboBox).SelectedItem = "Chinook"
                     bio.BiologicalDataDataGridView.EndEdit()
+                    ' Chinook is offered for as many samples as Chinook were kept: two, the released one not counted.
+                    Dim offered = Function(row As Integer) CType(bio.BiologicalDataDataGridView.Rows(row).Cells(0), DataGridViewComboBoxCell).Items.Contains("Chinook")
+                    Assert.True(offered(1))
+                    bio.BiologicalDataDataGridView.CurrentCell = bio.BiologicalDataDataGridView.Rows(1).Cells(0)
+                    bio.BiologicalDataDataGridView.BeginEdit(True)
+                    CType(bio.BiologicalDataDataGridView.EditingControl, ComboBox).SelectedItem = "Chinook"
+                    bio.BiologicalDataDataGridView.EndEdit()
+                    Assert.False(offered(2))
+                    ' The second sample is taken back: blanking its species removes its row.
+                    bio.BiologicalDataDataGridView.CurrentCell = bio.BiologicalDataDataGridView.Rows(1).Cells(0)
+                    bio.BiologicalDataDataGridView.BeginEdit(True)
+                    CType(bio.BiologicalDataDataGridView.EditingControl, ComboBox).SelectedItem = ""
+                    bio.BiologicalDataDataGridView.EndEdit()
+                    Assert.Equal(2, bio.BiologicalDataDataGridView.Rows.Count)
                     With bio.BiologicalDataDataGridView.Rows(0)
                         .Cells(1).Value = "72"
                         .Cells(2).Value = "cm"
