@@ -1642,7 +1642,7 @@ Public Class TabletFishBroker
         SelectCommand.Connection = connection
         SelectCommand.CommandText = "SELECT tablet_fish.*,tablet_release.* FROM tablet_fish LEFT JOIN tablet_setup_species_weight ON" & _
                                     " tablet_setup_species_weight.species_name = tablet_fish.species_name LEFT JOIN tablet_release ON " & _
-                                    "tablet_fish.species_name = tablet_release.species_name WHERE " & _
+                                    "tablet_fish.species_name = tablet_release.species_name AND tablet_fish.trip_id = tablet_release.trip_id WHERE " & _
                                     "tablet_setup_species_weight.weigh_type <> 'POUNDS' AND tablet_fish.trip_id = @TripID"
         SelectCommand.Parameters.Clear()
         SelectCommand.Parameters.AddWithValue("TripID", TripID)
