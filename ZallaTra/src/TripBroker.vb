@@ -21,7 +21,11 @@ Public Class TripBroker
             .GuideName = reader("guide_name").ToString
             .TotalAnglers = reader("total_anglers")
             .Uploaded = reader("uploaded").ToString
-            .TripEndTime = reader("trip_end_time")
+            If reader("trip_end_time") Is DBNull.Value Then
+                .TripEndTime = Nothing
+            Else
+                .TripEndTime = reader("trip_end_time")
+            End If
             If reader.GetOrdinal("export_id") = -1 Then
                 .ExportID = NullInt
             Else

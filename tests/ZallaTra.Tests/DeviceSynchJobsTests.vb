@@ -301,9 +301,10 @@ Public Class DeviceSynchJobsTests
                 Dim trips As List(Of Trip) = New TripBroker().GetRecords()
                 Assert.Equal({"Guide A", "Guide B"}, trips.Select(Function(t) t.GuideName).OrderBy(Function(g) g))
                 Assert.Equal("Chinook 9.5", String.Join(",", trips.SelectMany(Function(t) New FishBroker().GetRecords(t.TripID)).Select(Function(f) f.SpeciesName & " " & f.Weight)))
-                ' Sent again with a new trip: the one already stored counts as done.
-                Assert.Contains("<result>true</result>", Browse("sync.php", String.Format(trip, 5, "B") & "&" & String.Format(trip, 6, "C")))
+                ' Sent again with a new trip not yet ended (jQuery sends its null end time empty): the one already stored counts as done.
+                Assert.Contains("<result>true</result>", Browse("sync.php", String.Format(trip, 5, "B") & "&" & String.Format(trip, 6, "C").Replace("trip_end_time=2024-06-06+12%3A00%3A00", "trip_end_time=")))
                 Assert.Equal(3, New TripBroker().GetRecords().Count)
+                Assert.Equal(Nothing, New TripBroker().GetRecords().Single(Function(t) t.GuideName = "Guide C").TripEndTime)
             Finally
                 ' Each page served arms a 10 s timer that hides the main window's progress bar; it
                 ' must fire while the window still exists, so the last request ends first.
