@@ -746,10 +746,10 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                 .AppendLine("       }")
 
                 ' The lodge table always ends with one row, with a new GUID on every update.
-                ' Only these five columns are written; the others take their defaults.
+                ' The party and program are written back from localStorage, as CreateDB writes them.
                 .AppendLine("       transaction.executeSql('DELETE FROM lodge', [], null, errorHandler);")
                 .AppendLine("         transaction.executeSql(")
-                .AppendLine("         'INSERT OR IGNORE INTO lodge (lodge_name, contact_name, contact_phone, comments, unique_key)VALUES(?, ?, ?, ?, ?);', [localStorage.LodgeName, '', '', '', CreateGUID()], ")
+                .AppendLine("         'INSERT OR IGNORE INTO lodge (lodge_name, contact_name, contact_phone, comments, unique_key, party_code, program_code)VALUES(?, ?, ?, ?, ?, ?, ?);', [localStorage.LodgeName, '', '', '', CreateGUID(), localStorage.PartyID, localStorage.ProgramCode], ")
                 .AppendLine("         function() {")
                 .AppendLine("         }, ")
                 .AppendLine("         errorHandler")
