@@ -253,8 +253,8 @@ Public Class MobileSyncManager : Inherits RelationalBroker
                     builder.AppendLine("         transaction.executeSql(")
                     ' Only the column names come from the query. The seven values are fixed by
                     ' position, so the lodge query must return exactly seven columns in this
-                    ' order: name, three blanks, the key, party and program.
-                    builder.AppendLine("         'INSERT OR IGNORE INTO lodge (" & Columns & ")VALUES(?, ?, ?, ?, ?, ?, ?);', [localStorage.LodgeName, '', '', '', CreateGUID(), localStorage.PartyID, localStorage.ProgramCode], ")
+                    ' order: name, two blanks, the key, a blank, party and program.
+                    builder.AppendLine("         'INSERT OR IGNORE INTO lodge (" & Columns & ")VALUES(?, ?, ?, ?, ?, ?, ?);', [localStorage.LodgeName, '', '', CreateGUID(), '', localStorage.PartyID, localStorage.ProgramCode], ")
                     builder.AppendLine("         function() {")
                     builder.AppendLine("         }, ")
                     builder.AppendLine("         errorHandler")
